@@ -1,0 +1,14 @@
+using Belmeren.dss.Forms2;
+namespace Belmeren.Mivetia.Business
+{
+    /// <summary>
+    ///     客先コントロールのインターフェースです。
+    /// </summary>
+    internal interface ICustomerControl
+    {
+        /// <summary>
+        /// Applies an edit state to a customer control.
+        /// </summary>
+        void SetEditState(EditState state);
+    }
+}

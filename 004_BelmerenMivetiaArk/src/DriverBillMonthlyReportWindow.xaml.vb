@@ -1,0 +1,6 @@
+''' <summary>
+''' The window has no code-behind logic; its content comes only from XAML.
+''' </summary>
+Public Class DriverBillMonthlyReportWindow
+
+End Class

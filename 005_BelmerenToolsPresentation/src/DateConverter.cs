@@ -1,0 +1,57 @@
+using System;
+using System.Globalization;
+using System.Windows;
+using System.Windows.Data;
+
+namespace Belmeren.Tools.Presentation
+{
+	/// <summary>
+	/// 日付を「yyyy年M月d日」で表示するコンバーターです。
+	/// </summary>
+	public sealed class DateConverter : IValueConverter
+	{
+		#region IValueConverter Members
+
+		/// <summary>
+		/// ソースとして使用される値をターゲットの値に変換します。
+		/// </summary>
+		/// <param name="value">バインディング ソースによって生成された値です。</param>
+		/// <param name="targetType">バインディング ターゲット プロパティの型です。</param>
+		/// <param name="parameter">使用するコンバーター パラメーター。</param>
+		/// <param name="culture">コンバーターで使用するカルチャ。</param>
+		/// <returns>
+		/// ターゲットに変換された値。値を渡すことができない場合は null。<see cref="T:System.Windows.Data.BindingExpression"/> の解析方法によっては、<see cref="F:System.Windows.DependencyProperty.UnsetValue"/> が返されることもあります。
+		/// </returns>
+		public object Convert (object value, Type targetType, object parameter, CultureInfo culture)
+		{
+			// The value must be a DateTime; null throws. Month and day are not zero-padded, so
+			// month 3 shows as "3月", not "03月".
+			return ((DateTime)value).ToString("yyyy年M月d日");
+		}
+
+		/// <summary>
+		/// ターゲットの値をバインディング ソースに変換します。
+		/// </summary>
+		/// <param name="value">ターゲットによって生成された値です。</param>
+		/// <param name="targetType">コンバーターが変換するクラスの型です。</param>
+		/// <param name="parameter">使用するコンバーター パラメーター。</param>
+		/// <param name="culture">コンバーターで使用するカルチャ。</param>
+		/// <returns>
+		/// ソースに変換された値。<see cref="M:System.Windows.Data.IValueConverter.ConvertBack(System.Object,System.Type,System.Object,System.Globalization.CultureInfo)"/> メソッドを実装する必要がない場合は <see cref="F:System.Windows.Data.Binding.DoNothing"/>。
+		/// </returns>
+		public object ConvertBack (object value, Type targetType, object parameter, CultureInfo culture) 
+		{
+			// Whatever value is passed in, this converts nothing back.
+			var text = "";
+
+			DateTime date;
+			if (DateTime.TryParse (text, out date)) {
+				return date;
+			} 
+			
+			return DependencyProperty.UnsetValue;
+		}
+
+		#endregion
+	}
+}

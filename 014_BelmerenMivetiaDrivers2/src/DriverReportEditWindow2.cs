@@ -1,0 +1,19 @@
+using Belmeren.Mivetia.Windows;
+using Infragistics.Windows.DataPresenter;
+using System.Windows;
+
+namespace Belmeren.Mivetia.Drivers2
+{
+    public partial class DriverReportEditWindow2 : BaseWindow
+    {
+        private readonly DriverReportEditViewModel _viewModel;
+
+        public DriverReportEditWindow2()
+        {
+            InitializeComponent();
+            // Holds the data context only if it is a DriverReportEditViewModel; otherwise the
+            // field is null.
+            _viewModel = this.DataContext as DriverReportEditViewModel;
+        }
+    }
+}

@@ -1,0 +1,47 @@
+Partial Public NotInheritable Class BillReport
+    Inherits Belmeren.dss.Business.BaseReport
+
+    Private WithEvents txtSumPrice As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents txtSumPriceType As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents SumFooter As GrapeCity.ActiveReports.SectionReportModel.GroupFooter
+    Private WithEvents riSubmitDate As GrapeCity.ActiveReports.SectionReportModel.ReportInfo
+    Private WithEvents ShapeTitle As GrapeCity.ActiveReports.SectionReportModel.Shape
+    Private WithEvents SumLineHeader As GrapeCity.ActiveReports.SectionReportModel.GroupHeader
+    Private WithEvents SumLineFooter As GrapeCity.ActiveReports.SectionReportModel.GroupFooter
+    Private WithEvents lblReSubmit As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents txtSubmitDate As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents reportInfo As GrapeCity.ActiveReports.SectionReportModel.ReportInfo
+    Private WithEvents DetailHeader As GrapeCity.ActiveReports.SectionReportModel.GroupHeader
+    Private WithEvents LineDetailHorizontal2 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents DetailFooter As GrapeCity.ActiveReports.SectionReportModel.GroupFooter
+    Private WithEvents Line2 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents Line3 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents LineSumHorizontal2 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents LineTitleFooter As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents txtDeliverAddress As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents lblDeliver As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents Line1 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents txtAccountTelephone As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents lineHeader01 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents lblPayPlanDate As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents txtPayPlanDate As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents Line4 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents Line5 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents Line6 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents Line7 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents txtPreviousAdjustment As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents txtInTax As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents shapeSeal As GrapeCity.ActiveReports.SectionReportModel.Shape
+    Private WithEvents lineSeal1 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents lineSeal2 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents lblBillPeriod As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents txtBillPeriod As GrapeCity.ActiveReports.SectionReportModel.TextBox
+    Private WithEvents lineSeal0 As GrapeCity.ActiveReports.SectionReportModel.Line
+    Private WithEvents lblSeal1 As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents lblSeal2 As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents lblSeal3 As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents lblPrintDate As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents pictureSeal As GrapeCity.ActiveReports.SectionReportModel.Picture
+    Private WithEvents lblInvoiceNumber As GrapeCity.ActiveReports.SectionReportModel.Label
+    Private WithEvents txtInvoiceNumber As GrapeCity.ActiveReports.SectionReportModel.TextBox
+End Class

@@ -1,0 +1,532 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class BillTemplate
+    Inherits GrapeCity.Win.MultiRow.Template
+
+    'テンプレートがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'コンポーネント デザイナで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    ' メモ: 以下のプロシージャはコンポーネント デザイナで必要です。
+    ' コンポーネント デザイナを使って変更できます。
+    ' コードエディタを使って変更しないでください。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Private Sub InitializeComponent()
+        Dim CellStyle1 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle2 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle3 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle4 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle5 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle6 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle7 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle8 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle9 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border1 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle10 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border2 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle11 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border3 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle12 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border4 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle13 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border5 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle14 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border6 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle15 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border7 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle16 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border8 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle17 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border9 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle18 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim Border10 As GrapeCity.Win.MultiRow.Border = New GrapeCity.Win.MultiRow.Border
+        Dim CellStyle19 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle20 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle21 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle22 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle23 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle24 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle25 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle26 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Dim CellStyle27 As GrapeCity.Win.MultiRow.CellStyle = New GrapeCity.Win.MultiRow.CellStyle
+        Me.columnFooterSection1 = New GrapeCity.Win.MultiRow.ColumnFooterSection
+        Me.txtInTax = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtFDenpyouCode = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtFAddress = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtFDistance = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtFPriceKbn = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtFPrice = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtFDate = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.textBoxCell1 = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.columnHeaderSection1 = New GrapeCity.Win.MultiRow.ColumnHeaderSection
+        Me.chcDate = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.chcDenpyouCode = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.chcReceiptAddress = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.chcDistance = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.chcPriceKbn = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.chcPrice = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.chcMemo = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.chcDeliverType = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.columnHeaderCell1 = New GrapeCity.Win.MultiRow.ColumnHeaderCell
+        Me.txtDate = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtDenpyouCode = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtReceipt = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtDistance = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtPriceKbn = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtPrice = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtMemo = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.ryoukin_count = New GrapeCity.Win.MultiRow.TextBoxCell
+        Me.txtDelivery = New GrapeCity.Win.MultiRow.TextBoxCell
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtDate)
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtDenpyouCode)
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtReceipt)
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtDistance)
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtPriceKbn)
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtPrice)
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtMemo)
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.ryoukin_count)
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtDelivery)
+        CellStyle1.Multiline = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        CellStyle1.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleLeft
+        CellStyle1.WordWrap = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).DefaultCellStyle = CellStyle1
+        Me.Row.Height = 15
+        CType(Me.Row, GrapeCity.Win.MultiRow.Section).Width = 820
+        '
+        'columnFooterSection1
+        '
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).BackColor = System.Drawing.SystemColors.Window
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtInTax)
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtFDenpyouCode)
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtFAddress)
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtFDistance)
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtFPriceKbn)
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtFPrice)
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.txtFDate)
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.textBoxCell1)
+        CellStyle2.BackColor = System.Drawing.Color.FloralWhite
+        CellStyle2.Multiline = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        CellStyle2.WordWrap = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).DefaultCellStyle = CellStyle2
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Height = 16
+        Me.columnFooterSection1.Name = "columnFooterSection1"
+        CType(Me.columnFooterSection1, GrapeCity.Win.MultiRow.Section).Width = 820
+        '
+        'txtInTax
+        '
+        Me.txtInTax.Location = New System.Drawing.Point(670, 1)
+        Me.txtInTax.Name = "txtInTax"
+        Me.txtInTax.Size = New System.Drawing.Size(150, 15)
+        CellStyle3.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopLeft
+        Me.txtInTax.Style = CellStyle3
+        Me.txtInTax.TabIndex = 7
+        Me.txtInTax.Value = "内消費税10％ (\200,000)"
+        '
+        'txtFDenpyouCode
+        '
+        Me.txtFDenpyouCode.Location = New System.Drawing.Point(40, 1)
+        Me.txtFDenpyouCode.Name = "txtFDenpyouCode"
+        Me.txtFDenpyouCode.Size = New System.Drawing.Size(108, 15)
+        CellStyle4.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        Me.txtFDenpyouCode.Style = CellStyle4
+        Me.txtFDenpyouCode.TabIndex = 1
+        '
+        'txtFAddress
+        '
+        Me.txtFAddress.Location = New System.Drawing.Point(148, 1)
+        Me.txtFAddress.Name = "txtFAddress"
+        Me.txtFAddress.Size = New System.Drawing.Size(155, 15)
+        Me.txtFAddress.TabIndex = 3
+        '
+        'txtFDistance
+        '
+        Me.txtFDistance.Location = New System.Drawing.Point(458, 1)
+        Me.txtFDistance.Name = "txtFDistance"
+        Me.txtFDistance.Size = New System.Drawing.Size(39, 15)
+        CellStyle5.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleRight
+        Me.txtFDistance.Style = CellStyle5
+        Me.txtFDistance.TabIndex = 4
+        '
+        'txtFPriceKbn
+        '
+        Me.txtFPriceKbn.Location = New System.Drawing.Point(497, 1)
+        Me.txtFPriceKbn.Name = "txtFPriceKbn"
+        Me.txtFPriceKbn.Size = New System.Drawing.Size(103, 15)
+        CellStyle6.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopRight
+        CellStyle6.WordWrap = GrapeCity.Win.MultiRow.MultiRowTriState.[False]
+        Me.txtFPriceKbn.Style = CellStyle6
+        Me.txtFPriceKbn.TabIndex = 5
+        '
+        'txtFPrice
+        '
+        Me.txtFPrice.Location = New System.Drawing.Point(600, 1)
+        Me.txtFPrice.Name = "txtFPrice"
+        Me.txtFPrice.Size = New System.Drawing.Size(70, 15)
+        CellStyle7.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopRight
+        Me.txtFPrice.Style = CellStyle7
+        Me.txtFPrice.TabIndex = 6
+        '
+        'txtFDate
+        '
+        Me.txtFDate.Location = New System.Drawing.Point(0, 1)
+        Me.txtFDate.Name = "txtFDate"
+        Me.txtFDate.Size = New System.Drawing.Size(40, 15)
+        CellStyle8.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        Me.txtFDate.Style = CellStyle8
+        Me.txtFDate.TabIndex = 0
+        '
+        'textBoxCell1
+        '
+        Me.textBoxCell1.Location = New System.Drawing.Point(303, 1)
+        Me.textBoxCell1.Name = "textBoxCell1"
+        Me.textBoxCell1.Size = New System.Drawing.Size(155, 15)
+        Me.textBoxCell1.TabIndex = 8
+        '
+        'columnHeaderSection1
+        '
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).BackColor = System.Drawing.Color.Gainsboro
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.chcDate)
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.chcDenpyouCode)
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.chcReceiptAddress)
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.chcDistance)
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.chcPriceKbn)
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.chcPrice)
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.chcMemo)
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.chcDeliverType)
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Cells.Add(Me.columnHeaderCell1)
+        CellStyle9.BackColor = System.Drawing.Color.Gainsboro
+        Border1.Outline = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle9.Border = Border1
+        CellStyle9.LineAdjustment = GrapeCity.Win.MultiRow.LineAdjustment.Single
+        CellStyle9.Multiline = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        CellStyle9.TextAdjustment = CType((GrapeCity.Win.MultiRow.TextAdjustment.Healthy Or GrapeCity.Win.MultiRow.TextAdjustment.Success), GrapeCity.Win.MultiRow.TextAdjustment)
+        CellStyle9.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        CellStyle9.WordWrap = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).DefaultCellStyle = CellStyle9
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Height = 30
+        Me.columnHeaderSection1.Name = "columnHeaderSection1"
+        CType(Me.columnHeaderSection1, GrapeCity.Win.MultiRow.Section).Width = 820
+        '
+        'chcDate
+        '
+        Me.chcDate.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.chcDate.Location = New System.Drawing.Point(0, 0)
+        Me.chcDate.Name = "chcDate"
+        Me.chcDate.Size = New System.Drawing.Size(40, 30)
+        CellStyle10.BackColor = System.Drawing.Color.Gainsboro
+        Border2.Outline = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle10.Border = Border2
+        CellStyle10.TextAdjustment = CType((GrapeCity.Win.MultiRow.TextAdjustment.Healthy Or GrapeCity.Win.MultiRow.TextAdjustment.Success), GrapeCity.Win.MultiRow.TextAdjustment)
+        CellStyle10.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle10.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.chcDate.Style = CellStyle10
+        Me.chcDate.TabIndex = 0
+        Me.chcDate.TabStop = False
+        Me.chcDate.Value = "日付"
+        '
+        'chcDenpyouCode
+        '
+        Me.chcDenpyouCode.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.chcDenpyouCode.Location = New System.Drawing.Point(40, 0)
+        Me.chcDenpyouCode.Name = "chcDenpyouCode"
+        Me.chcDenpyouCode.Size = New System.Drawing.Size(108, 15)
+        CellStyle11.BackColor = System.Drawing.Color.Gainsboro
+        Border3.Bottom = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thin, System.Drawing.Color.DimGray)
+        Border3.Left = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        Border3.Right = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        Border3.Top = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle11.Border = Border3
+        CellStyle11.TextAdjustment = CType((GrapeCity.Win.MultiRow.TextAdjustment.Healthy Or GrapeCity.Win.MultiRow.TextAdjustment.Success), GrapeCity.Win.MultiRow.TextAdjustment)
+        CellStyle11.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle11.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.chcDenpyouCode.Style = CellStyle11
+        Me.chcDenpyouCode.TabIndex = 1
+        Me.chcDenpyouCode.TabStop = False
+        Me.chcDenpyouCode.Value = "伝票番号"
+        '
+        'chcReceiptAddress
+        '
+        Me.chcReceiptAddress.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.chcReceiptAddress.Location = New System.Drawing.Point(148, 0)
+        Me.chcReceiptAddress.Name = "chcReceiptAddress"
+        Me.chcReceiptAddress.Size = New System.Drawing.Size(310, 30)
+        CellStyle12.BackColor = System.Drawing.Color.Gainsboro
+        Border4.Bottom = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thin, System.Drawing.Color.DimGray)
+        Border4.Left = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        Border4.Right = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        Border4.Top = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle12.Border = Border4
+        CellStyle12.TextAdjustment = GrapeCity.Win.MultiRow.TextAdjustment.Healthy
+        CellStyle12.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle12.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.chcReceiptAddress.Style = CellStyle12
+        Me.chcReceiptAddress.TabIndex = 3
+        Me.chcReceiptAddress.TabStop = False
+        Me.chcReceiptAddress.Value = "内　　訳"
+        '
+        'chcDistance
+        '
+        Me.chcDistance.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.chcDistance.Location = New System.Drawing.Point(458, 0)
+        Me.chcDistance.Name = "chcDistance"
+        Me.chcDistance.Size = New System.Drawing.Size(39, 30)
+        CellStyle13.BackColor = System.Drawing.Color.Gainsboro
+        Border5.Outline = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle13.Border = Border5
+        CellStyle13.TextAdjustment = CType((GrapeCity.Win.MultiRow.TextAdjustment.Healthy Or GrapeCity.Win.MultiRow.TextAdjustment.Success), GrapeCity.Win.MultiRow.TextAdjustment)
+        CellStyle13.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle13.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.chcDistance.Style = CellStyle13
+        Me.chcDistance.TabIndex = 5
+        Me.chcDistance.TabStop = False
+        Me.chcDistance.Value = "km/分/件"
+        '
+        'chcPriceKbn
+        '
+        Me.chcPriceKbn.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.chcPriceKbn.Location = New System.Drawing.Point(497, 0)
+        Me.chcPriceKbn.Name = "chcPriceKbn"
+        Me.chcPriceKbn.Size = New System.Drawing.Size(103, 30)
+        CellStyle14.BackColor = System.Drawing.Color.Gainsboro
+        Border6.Outline = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle14.Border = Border6
+        CellStyle14.TextAdjustment = CType((GrapeCity.Win.MultiRow.TextAdjustment.Healthy Or GrapeCity.Win.MultiRow.TextAdjustment.Success), GrapeCity.Win.MultiRow.TextAdjustment)
+        CellStyle14.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle14.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.chcPriceKbn.Style = CellStyle14
+        Me.chcPriceKbn.TabIndex = 6
+        Me.chcPriceKbn.TabStop = False
+        Me.chcPriceKbn.Value = "料金種別"
+        '
+        'chcPrice
+        '
+        Me.chcPrice.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.chcPrice.Location = New System.Drawing.Point(600, 0)
+        Me.chcPrice.Name = "chcPrice"
+        Me.chcPrice.Size = New System.Drawing.Size(70, 30)
+        CellStyle15.BackColor = System.Drawing.Color.Gainsboro
+        Border7.Outline = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle15.Border = Border7
+        CellStyle15.TextAdjustment = CType((GrapeCity.Win.MultiRow.TextAdjustment.Healthy Or GrapeCity.Win.MultiRow.TextAdjustment.Success), GrapeCity.Win.MultiRow.TextAdjustment)
+        CellStyle15.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle15.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.chcPrice.Style = CellStyle15
+        Me.chcPrice.TabIndex = 7
+        Me.chcPrice.TabStop = False
+        Me.chcPrice.Value = "料金"
+        '
+        'chcMemo
+        '
+        Me.chcMemo.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.chcMemo.Location = New System.Drawing.Point(670, 0)
+        Me.chcMemo.Name = "chcMemo"
+        Me.chcMemo.Size = New System.Drawing.Size(150, 30)
+        CellStyle16.BackColor = System.Drawing.Color.Gainsboro
+        Border8.Outline = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle16.Border = Border8
+        CellStyle16.TextAdjustment = CType((GrapeCity.Win.MultiRow.TextAdjustment.Healthy Or GrapeCity.Win.MultiRow.TextAdjustment.Success), GrapeCity.Win.MultiRow.TextAdjustment)
+        CellStyle16.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle16.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.chcMemo.Style = CellStyle16
+        Me.chcMemo.TabIndex = 8
+        Me.chcMemo.TabStop = False
+        Me.chcMemo.Value = "備考"
+        '
+        'chcDeliverType
+        '
+        Me.chcDeliverType.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.chcDeliverType.Location = New System.Drawing.Point(40, 15)
+        Me.chcDeliverType.Name = "chcDeliverType"
+        Me.chcDeliverType.Size = New System.Drawing.Size(108, 15)
+        CellStyle17.BackColor = System.Drawing.Color.Gainsboro
+        Border9.Bottom = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        Border9.Left = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        Border9.Right = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        Border9.Top = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thin, System.Drawing.Color.DimGray)
+        CellStyle17.Border = Border9
+        CellStyle17.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle17.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.chcDeliverType.Style = CellStyle17
+        Me.chcDeliverType.TabIndex = 2
+        Me.chcDeliverType.TabStop = False
+        Me.chcDeliverType.Value = "料金形態／便名"
+        '
+        'columnHeaderCell1
+        '
+        Me.columnHeaderCell1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.columnHeaderCell1.Location = New System.Drawing.Point(820, 0)
+        Me.columnHeaderCell1.Name = "columnHeaderCell1"
+        Me.columnHeaderCell1.Size = New System.Drawing.Size(20, 30)
+        CellStyle18.BackColor = System.Drawing.Color.Gainsboro
+        Border10.Outline = New GrapeCity.Win.MultiRow.Line(GrapeCity.Win.MultiRow.LineStyle.Thick, System.Drawing.Color.DimGray)
+        CellStyle18.Border = Border10
+        CellStyle18.TextAdjustment = CType((GrapeCity.Win.MultiRow.TextAdjustment.Healthy Or GrapeCity.Win.MultiRow.TextAdjustment.Success), GrapeCity.Win.MultiRow.TextAdjustment)
+        CellStyle18.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.MiddleCenter
+        CellStyle18.UseCompatibleTextRendering = GrapeCity.Win.MultiRow.MultiRowTriState.[True]
+        Me.columnHeaderCell1.Style = CellStyle18
+        Me.columnHeaderCell1.TabIndex = 10
+        Me.columnHeaderCell1.TabStop = False
+        Me.columnHeaderCell1.Value = "個数"
+        Me.columnHeaderCell1.Visible = False
+        '
+        'txtDate
+        '
+        Me.txtDate.DataField = "service_date"
+        Me.txtDate.Location = New System.Drawing.Point(0, 0)
+        Me.txtDate.Name = "txtDate"
+        Me.txtDate.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.txtDate.Size = New System.Drawing.Size(40, 15)
+        CellStyle19.Padding = New System.Windows.Forms.Padding(1)
+        CellStyle19.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopCenter
+        Me.txtDate.Style = CellStyle19
+        Me.txtDate.TabIndex = 0
+        '
+        'txtDenpyouCode
+        '
+        Me.txtDenpyouCode.DataField = "denpyou"
+        Me.txtDenpyouCode.Location = New System.Drawing.Point(40, 0)
+        Me.txtDenpyouCode.Name = "txtDenpyouCode"
+        Me.txtDenpyouCode.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.txtDenpyouCode.Size = New System.Drawing.Size(108, 15)
+        CellStyle20.Padding = New System.Windows.Forms.Padding(1)
+        CellStyle20.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopLeft
+        CellStyle20.WordWrap = GrapeCity.Win.MultiRow.MultiRowTriState.[False]
+        Me.txtDenpyouCode.Style = CellStyle20
+        Me.txtDenpyouCode.TabIndex = 1
+        '
+        'txtReceipt
+        '
+        Me.txtReceipt.DataField = "receipt"
+        Me.txtReceipt.Location = New System.Drawing.Point(148, 0)
+        Me.txtReceipt.Name = "txtReceipt"
+        Me.txtReceipt.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.txtReceipt.Size = New System.Drawing.Size(155, 15)
+        CellStyle21.LineAdjustment = GrapeCity.Win.MultiRow.LineAdjustment.Double
+        CellStyle21.Padding = New System.Windows.Forms.Padding(1, 2, 1, 1)
+        CellStyle21.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopLeft
+        CellStyle21.WordWrap = GrapeCity.Win.MultiRow.MultiRowTriState.[False]
+        Me.txtReceipt.Style = CellStyle21
+        Me.txtReceipt.TabIndex = 2
+        Me.txtReceipt.Value = "サンプル区見本町９－８－７"
+        '
+        'txtDistance
+        '
+        Me.txtDistance.DataField = "distance"
+        Me.txtDistance.Location = New System.Drawing.Point(458, 0)
+        Me.txtDistance.Name = "txtDistance"
+        Me.txtDistance.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.txtDistance.Size = New System.Drawing.Size(39, 15)
+        CellStyle22.Format = "#,###,##0"
+        CellStyle22.Padding = New System.Windows.Forms.Padding(1, 2, 1, 1)
+        CellStyle22.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopRight
+        Me.txtDistance.Style = CellStyle22
+        Me.txtDistance.TabIndex = 4
+        '
+        'txtPriceKbn
+        '
+        Me.txtPriceKbn.DataField = "ryoukin_kubun"
+        Me.txtPriceKbn.Location = New System.Drawing.Point(497, 0)
+        Me.txtPriceKbn.Name = "txtPriceKbn"
+        Me.txtPriceKbn.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.txtPriceKbn.Size = New System.Drawing.Size(103, 15)
+        CellStyle23.Padding = New System.Windows.Forms.Padding(1, 2, 1, 1)
+        CellStyle23.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopLeft
+        CellStyle23.WordWrap = GrapeCity.Win.MultiRow.MultiRowTriState.[False]
+        Me.txtPriceKbn.Style = CellStyle23
+        Me.txtPriceKbn.TabIndex = 5
+        '
+        'txtPrice
+        '
+        Me.txtPrice.DataField = "prices"
+        Me.txtPrice.Location = New System.Drawing.Point(600, 0)
+        Me.txtPrice.Name = "txtPrice"
+        Me.txtPrice.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.txtPrice.Size = New System.Drawing.Size(70, 15)
+        CellStyle24.Padding = New System.Windows.Forms.Padding(1, 2, 1, 1)
+        CellStyle24.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopRight
+        Me.txtPrice.Style = CellStyle24
+        Me.txtPrice.TabIndex = 6
+        '
+        'txtMemo
+        '
+        Me.txtMemo.DataField = "seikyuu_bikou"
+        Me.txtMemo.Location = New System.Drawing.Point(670, 0)
+        Me.txtMemo.Name = "txtMemo"
+        Me.txtMemo.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.txtMemo.Size = New System.Drawing.Size(150, 15)
+        CellStyle25.Padding = New System.Windows.Forms.Padding(1)
+        CellStyle25.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopLeft
+        Me.txtMemo.Style = CellStyle25
+        Me.txtMemo.TabIndex = 7
+        Me.txtMemo.Value = "あああああいいいいいうううううえええええ"
+        '
+        'ryoukin_count
+        '
+        Me.ryoukin_count.DataField = "ryoukin_count"
+        Me.ryoukin_count.Location = New System.Drawing.Point(820, 0)
+        Me.ryoukin_count.Name = "ryoukin_count"
+        Me.ryoukin_count.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.ryoukin_count.Size = New System.Drawing.Size(20, 15)
+        CellStyle26.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopLeft
+        Me.ryoukin_count.Style = CellStyle26
+        Me.ryoukin_count.TabIndex = 8
+        Me.ryoukin_count.Visible = False
+        '
+        'txtDelivery
+        '
+        Me.txtDelivery.DataField = "deliver"
+        Me.txtDelivery.Location = New System.Drawing.Point(303, 0)
+        Me.txtDelivery.Name = "txtDelivery"
+        Me.txtDelivery.ResizeMode = GrapeCity.Win.MultiRow.ResizeMode.Free
+        Me.txtDelivery.Size = New System.Drawing.Size(155, 15)
+        CellStyle27.Padding = New System.Windows.Forms.Padding(1, 2, 1, 1)
+        CellStyle27.TextAlign = GrapeCity.Win.MultiRow.MultiRowContentAlignment.TopLeft
+        CellStyle27.WordWrap = GrapeCity.Win.MultiRow.MultiRowTriState.[False]
+        Me.txtDelivery.Style = CellStyle27
+        Me.txtDelivery.TabIndex = 3
+        '
+        'BillTemplate
+        '
+        Me.ColumnFooters.AddRange(New GrapeCity.Win.MultiRow.ColumnFooterSection() {Me.columnFooterSection1})
+        Me.ColumnHeaders.AddRange(New GrapeCity.Win.MultiRow.ColumnHeaderSection() {Me.columnHeaderSection1})
+        Me.Height = 61
+        Me.Width = 820
+
+    End Sub
+
+    Friend WithEvents txtDate As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtDenpyouCode As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtReceipt As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtDistance As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtPriceKbn As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtPrice As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtMemo As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents ryoukin_count As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtDelivery As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents columnFooterSection1 As GrapeCity.Win.MultiRow.ColumnFooterSection
+    Friend WithEvents txtFDenpyouCode As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtFAddress As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtFDistance As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtFPriceKbn As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtFPrice As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents txtFDate As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents textBoxCell1 As GrapeCity.Win.MultiRow.TextBoxCell
+    Friend WithEvents columnHeaderSection1 As GrapeCity.Win.MultiRow.ColumnHeaderSection
+    Friend WithEvents chcDate As GrapeCity.Win.MultiRow.ColumnHeaderCell
+    Friend WithEvents chcDenpyouCode As GrapeCity.Win.MultiRow.ColumnHeaderCell
+    Friend WithEvents chcReceiptAddress As GrapeCity.Win.MultiRow.ColumnHeaderCell
+    Friend WithEvents chcDistance As GrapeCity.Win.MultiRow.ColumnHeaderCell
+    Friend WithEvents chcPriceKbn As GrapeCity.Win.MultiRow.ColumnHeaderCell
+    Friend WithEvents chcPrice As GrapeCity.Win.MultiRow.ColumnHeaderCell
+    Friend WithEvents chcMemo As GrapeCity.Win.MultiRow.ColumnHeaderCell
+    Friend WithEvents columnHeaderCell1 As GrapeCity.Win.MultiRow.ColumnHeaderCell
+    Private WithEvents txtInTax As GrapeCity.Win.MultiRow.TextBoxCell
+    Public WithEvents chcDeliverType As GrapeCity.Win.MultiRow.ColumnHeaderCell
+End Class
