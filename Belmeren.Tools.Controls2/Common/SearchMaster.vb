@@ -1,0 +1,12 @@
+Namespace Common
+
+    ''' <summary>
+    ''' 検索対象のマスターです。
+    ''' </summary>
+    Public Enum SearchMaster
+        None = 0
+        Company
+        CustomerGroup
+    End Enum
+
+End Namespace

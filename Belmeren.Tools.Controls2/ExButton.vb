@@ -1,0 +1,40 @@
+Imports System.ComponentModel
+
+''' <summary>
+''' 使用不可のときの背景色を持つボタンです。
+''' </summary>
+Public Class ExButton
+    Inherits Button
+
+    Private ReadOnly _backColors As DisabledBackColorKeeper
+
+    Public Sub New()
+        MyBase.New()
+        _backColors = New DisabledBackColorKeeper(Me)
+    End Sub
+
+    Public Sub New(ByVal container As IContainer)
+        Me.New()
+        If container IsNot Nothing Then
+            container.Add(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 使用不可のときの背景色を取得または設定します。Empty のときは変えません。
+    ''' </summary>
+    Public Property DisabledBackColor As Color
+        Get
+            Return _backColors.DisabledBackColor
+        End Get
+        Set(ByVal value As Color)
+            _backColors.DisabledBackColor = value
+        End Set
+    End Property
+
+    Protected Overrides Sub OnEnabledChanged(ByVal e As EventArgs)
+        _backColors.Apply()
+        MyBase.OnEnabledChanged(e)
+    End Sub
+
+End Class
