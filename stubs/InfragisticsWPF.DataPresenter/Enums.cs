@@ -1,0 +1,29 @@
+// Stand-in for Infragistics' data presenter enumerations: only the members this program uses.
+namespace Infragistics.Windows.DataPresenter
+{
+    /// <summary>
+    /// Whether the user may hide a field.
+    /// </summary>
+    public enum AllowFieldHiding
+    {
+        Always,
+        Never,
+    }
+
+    /// <summary>
+    /// Which user customizations ClearCustomizations removes.
+    /// </summary>
+    public enum CustomizationType
+    {
+        /// <summary>Field positions and visibility.</summary>
+        All,
+    }
+
+    /// <summary>
+    /// Order in which a field chooser lists the fields.
+    /// </summary>
+    public enum FieldChooserDisplayOrder
+    {
+        SameAsDataPresenter,
+    }
+}

@@ -1,0 +1,22 @@
+// Stand-in for Infragistics' FieldSettings: only the members this program calls.
+using System.Windows;
+
+namespace Infragistics.Windows.DataPresenter
+{
+    /// <summary>
+    /// Display settings of a field. Unset values are null, meaning the grid's default.
+    /// </summary>
+    public class FieldSettings
+    {
+        /// <summary>
+        /// セル編集エディタのスタイルを取得・設定します。
+        /// </summary>
+        public Style EditorStyle { get; set; }
+
+        public bool? AllowCellVirtualization { get; set; }
+
+        public bool? AllowLabelVirtualization { get; set; }
+
+        public bool? ForceCellVirtualization { get; set; }
+    }
+}
