@@ -117,35 +117,35 @@ namespace Infragistics.Documents.Excel
             {
                 w.WriteStartDocument();
                 w.WriteProcessingInstruction("mso-application", "progid=\"Excel.Sheet\"");
-                w.WriteStartElement("Workbook", SsNs);
+                w.WriteStartElement("", "Workbook", SsNs);
                 w.WriteAttributeString("xmlns", "ss", null, SsNs);
-                w.WriteStartElement("Styles", SsNs);
-                w.WriteStartElement("Style", SsNs);
-                w.WriteAttributeString("ID", SsNs, "Date");
-                w.WriteStartElement("NumberFormat", SsNs);
-                w.WriteAttributeString("Format", SsNs, "General Date");
+                w.WriteStartElement("", "Styles", SsNs);
+                w.WriteStartElement("", "Style", SsNs);
+                w.WriteAttributeString("ss", "ID", SsNs, "Date");
+                w.WriteStartElement("", "NumberFormat", SsNs);
+                w.WriteAttributeString("ss", "Format", SsNs, "General Date");
                 w.WriteEndElement();
                 w.WriteEndElement();
                 w.WriteEndElement();
 
                 foreach (var sheet in workbook.Worksheets)
                 {
-                    w.WriteStartElement("Worksheet", SsNs);
-                    w.WriteAttributeString("Name", SsNs, sheet.Name);
-                    w.WriteStartElement("Table", SsNs);
+                    w.WriteStartElement("", "Worksheet", SsNs);
+                    w.WriteAttributeString("ss", "Name", SsNs, sheet.Name);
+                    w.WriteStartElement("", "Table", SsNs);
                     foreach (var row in sheet.Rows)
                     {
-                        w.WriteStartElement("Row", SsNs);
-                        w.WriteAttributeString("Index", SsNs, (row.Index + 1).ToString(CultureInfo.InvariantCulture));
+                        w.WriteStartElement("", "Row", SsNs);
+                        w.WriteAttributeString("ss", "Index", SsNs, (row.Index + 1).ToString(CultureInfo.InvariantCulture));
                         foreach (var cell in row.Cells)
                         {
                             if (cell.Value == null || cell.Value is DBNull) continue;
-                            w.WriteStartElement("Cell", SsNs);
-                            w.WriteAttributeString("Index", SsNs, (cell.ColumnIndex + 1).ToString(CultureInfo.InvariantCulture));
-                            if (cell.Value is DateTime) w.WriteAttributeString("StyleID", SsNs, "Date");
-                            w.WriteStartElement("Data", SsNs);
+                            w.WriteStartElement("", "Cell", SsNs);
+                            w.WriteAttributeString("ss", "Index", SsNs, (cell.ColumnIndex + 1).ToString(CultureInfo.InvariantCulture));
+                            if (cell.Value is DateTime) w.WriteAttributeString("ss", "StyleID", SsNs, "Date");
+                            w.WriteStartElement("", "Data", SsNs);
                             string text;
-                            w.WriteAttributeString("Type", SsNs, SpreadsheetMLType(cell.Value, out text));
+                            w.WriteAttributeString("ss", "Type", SsNs, SpreadsheetMLType(cell.Value, out text));
                             w.WriteString(text);
                             w.WriteEndElement();
                             w.WriteEndElement();

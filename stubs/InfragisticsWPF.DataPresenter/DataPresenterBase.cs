@@ -34,6 +34,7 @@ namespace Infragistics.Windows.DataPresenter
         private readonly ObservableCollection<object> _dataItems = new ObservableCollection<object>();
         private readonly SelectedItemHolder _selectedItems = new SelectedItemHolder();
         private readonly Dictionary<SummaryDefinition, SummaryResult> _summaryResults = new Dictionary<SummaryDefinition, SummaryResult>();
+        private bool _initializing;
 
         protected DataPresenterBase()
         {
@@ -221,6 +222,23 @@ namespace Infragistics.Windows.DataPresenter
 
         #region Records and summaries
 
+        /// <summary>
+        /// While XAML sets the grid up, records wait, so that field layouts declared in XAML are
+        /// in place before the first data item meets them.
+        /// </summary>
+        public override void BeginInit()
+        {
+            base.BeginInit();
+            _initializing = true;
+        }
+
+        public override void EndInit()
+        {
+            _initializing = false;
+            RefreshRecords();
+            base.EndInit();
+        }
+
         private void OnDataSourceChanged(IEnumerable oldValue, IEnumerable newValue)
         {
             var oldNotify = oldValue as INotifyCollectionChanged;
@@ -246,6 +264,7 @@ namespace Infragistics.Windows.DataPresenter
         /// </summary>
         private void RefreshRecords()
         {
+            if (_initializing) return;
             IEnumerable source = DataSource ?? _dataItems;
             var items = source.Cast<object>().ToList();
             var previous = _records.OfType<DataRecord>().ToList();

@@ -21,6 +21,10 @@ namespace Infragistics.Windows.DataPresenter
         public FieldLayout()
         {
             _fields = new FieldCollection(this);
+            _summaryDefinitions.CollectionChanged += (s, e) =>
+            {
+                if (Presenter != null) Presenter.CalculateSummaries();
+            };
         }
 
         /// <summary>
