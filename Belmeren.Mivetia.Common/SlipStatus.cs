@@ -1,0 +1,44 @@
+namespace Belmeren.Mivetia.Common
+{
+    /// <summary>
+    /// 伝票の状態 (d_denpyou.denpyou_status) です。値は SQL の直書きと同じ番号です
+    /// (10 未手配、30 配送中、50 完了、60 確定)。別名は同じ状態を指します。
+    /// </summary>
+    public enum SlipStatus
+    {
+        /// <summary>未設定</summary>
+        NULL = 0,
+
+        /// <summary>受付 (未手配)</summary>
+        Accepted = 10,
+        /// <summary>受付 (未手配) の別名: 見積金額を入力できる状態</summary>
+        Waiting = Accepted,
+        /// <summary>受付 (未手配) の別名: ドライバー未割当の予約</summary>
+        Reserved = Accepted,
+
+        /// <summary>配送中</summary>
+        InLoad = 30,
+
+        /// <summary>完了</summary>
+        Finished = 50,
+        /// <summary>完了の別名</summary>
+        Finish = Finished,
+        /// <summary>完了の別名</summary>
+        Resulted = Finished,
+        /// <summary>完了</summary>
+        完了 = Finished,
+
+        /// <summary>確定 (締め完了)</summary>
+        Fixed = 60,
+        /// <summary>確定の別名</summary>
+        Result = Fixed,
+        /// <summary>確定の別名</summary>
+        DefinitionComplete = Fixed,
+        /// <summary>確定の別名</summary>
+        ApprovedGroup = Fixed,
+        /// <summary>確定の別名: 締め伝票 (出精値引など) の最終状態</summary>
+        Last = Fixed,
+        /// <summary>確定</summary>
+        確定 = Fixed,
+    }
+}
