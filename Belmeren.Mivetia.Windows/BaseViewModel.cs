@@ -1,0 +1,147 @@
+using Infragistics.Windows.DataPresenter;
+using Livet;
+using Livet.Commands;
+using Livet.Messaging.Windows;
+using Belmeren.dss.Forms2;
+
+namespace Belmeren.Mivetia.Windows
+{
+    /// <summary>
+    /// 業務画面のビューモデルの基本クラスです。オペレータ情報、画面タイトル、処理中フラグ、
+    /// Esc で閉じるコマンドと、一覧の DataPresenter を持ちます。
+    /// </summary>
+    /// <remarks>
+    /// Mono (WPF なし) でも動くよう、WPF の型はフィールドに持たず、DataPresenter プロパティを
+    /// 呼んだときにだけ読み込まれます。
+    /// </remarks>
+    public class BaseViewModel : ViewModel
+    {
+        /// <summary>
+        /// オペレータ情報
+        /// </summary>
+        protected OperatorInfo _OperatorInfo;
+
+        private string _Title = "";
+        private bool _IsWorking;
+        private object _DataPresenter;
+        private ViewModelCommand _EscCommand;
+
+        /// <summary>
+        /// オペレータ情報を取得または設定します。設定すると画面タイトルを作り直します (SetTitle)。
+        /// </summary>
+        public virtual OperatorInfo OperatorInfo
+        {
+            get { return _OperatorInfo; }
+            set
+            {
+                if (Equals(_OperatorInfo, value))
+                {
+                    return;
+                }
+                _OperatorInfo = value;
+                RaisePropertyChanged();
+                SetTitle();
+            }
+        }
+
+        /// <summary>
+        /// 画面タイトルを取得または設定します。
+        /// </summary>
+        public string Title
+        {
+            get { return _Title; }
+            set
+            {
+                if (_Title == value)
+                {
+                    return;
+                }
+                _Title = value;
+                RaisePropertyChanged();
+            }
+        }
+
+        /// <summary>
+        /// 処理中かを取得または設定します。変わるとコマンドの実行可否を更新します。
+        /// </summary>
+        public bool IsWorking
+        {
+            get { return _IsWorking; }
+            set
+            {
+                if (_IsWorking == value)
+                {
+                    return;
+                }
+                _IsWorking = value;
+                RaisePropertyChanged();
+                RaiseCanExecuteChanged();
+            }
+        }
+
+        /// <summary>
+        /// 一覧を表示している DataPresenter (XamDataGrid など) を取得または設定します。
+        /// </summary>
+        public DataPresenterBase DataPresenter
+        {
+            get { return (DataPresenterBase)_DataPresenter; }
+            set
+            {
+                if (ReferenceEquals(_DataPresenter, value))
+                {
+                    return;
+                }
+                _DataPresenter = value;
+                RaisePropertyChanged();
+                RaiseCanExecuteChanged();
+            }
+        }
+
+        /// <summary>
+        /// Esc キーで画面を閉じるコマンドです (Close を呼びます)。
+        /// </summary>
+        public ViewModelCommand EscCommand
+        {
+            get
+            {
+                if (_EscCommand == null)
+                {
+                    _EscCommand = new ViewModelCommand(Close);
+                }
+                return _EscCommand;
+            }
+        }
+
+        /// <summary>
+        /// このビューモデルのコマンドの実行可否を更新します。派生クラスは自分のコマンドを加えます。
+        /// </summary>
+        public virtual void RaiseCanExecuteChanged()
+        {
+            _EscCommand?.RaiseCanExecuteChanged();
+        }
+
+        /// <summary>
+        /// 画面タイトルを作ります。派生クラスがオペレータ情報から Title を設定します。
+        /// </summary>
+        protected virtual void SetTitle()
+        {
+        }
+
+        /// <summary>
+        /// 画面を閉じます。メッセージキー "Close" の WindowActionMessage を送ります
+        /// (BaseWindow はこのメッセージで自分を閉じます)。
+        /// </summary>
+        protected virtual void Close()
+        {
+            Messenger.Raise(new WindowActionMessage(WindowAction.Close, "Close"));
+        }
+
+        /// <summary>
+        /// Excel 出力できるかを返します。処理中でなく DataPresenter があるときに出力できます。
+        /// </summary>
+        protected virtual bool CanExportExcel()
+        {
+            return !IsWorking && _DataPresenter != null;
+        }
+    }
+}
