@@ -17,7 +17,8 @@ namespace Livet.Commands
 			}
 			Dispatcher dispatcher = DispatcherHelper.UIDispatcher;
 			if (dispatcher != null && !dispatcher.CheckAccess()) {
-				dispatcher.Invoke(new Action(() => handler(sender, EventArgs.Empty)));
+				// Invoke(Delegate, object[]) is the overload Mono's WindowsBase also has.
+				dispatcher.Invoke(handler, sender, EventArgs.Empty);
 				return;
 			}
 			handler(sender, EventArgs.Empty);
