@@ -1,0 +1,36 @@
+' Helpers the program's data access calls: query tagging, null checks and parameters.
+Imports System.Reflection
+Imports System.Text
+
+''' <summary>
+''' データベース処理の共通関数。
+''' </summary>
+Public Module DbModule
+
+    ''' <summary>
+    ''' SQL の先頭に、呼出し元メソッドと接続先データベース名を示すコメント行を書き込む。
+    ''' </summary>
+    ''' <param name="sql">SQL を組み立てるビルダー。</param>
+    ''' <param name="method">呼出し元メソッド (MethodBase.GetCurrentMethod)。</param>
+    ''' <remarks>書込み例: <c>-- Belmeren.dss.Business.BillSelector.GetBill [belmeren]</c></remarks>
+    <Extension>
+    Public Sub SetMethodAndDatabaseName(sql As StringBuilder, method As MethodBase)
+        If sql Is Nothing Then Throw New ArgumentNullException(NameOf(sql))
+
+        Dim methodName As String = ""
+        If method IsNot Nothing Then
+            Dim type = If(method.ReflectedType, method.DeclaringType)
+            methodName = If(type Is Nothing, method.Name, type.FullName & "." & method.Name)
+        End If
+        ' 行コメントなので改行で閉じる。"*/" などが名前に含まれても SQL を壊さない。
+        sql.AppendLine(String.Format("-- {0} [{1}]", methodName, ConnectionInfo.DatabaseName).Replace(vbCr, " ").Replace(vbLf, " "))
+    End Sub
+
+    ''' <summary>
+    ''' 値が Nothing でも DBNull でもないとき True を返す。
+    ''' </summary>
+    Public Function IsNotNull(value As Object) As Boolean
+        Return value IsNot Nothing AndAlso Not Convert.IsDBNull(value)
+    End Function
+
+End Module
