@@ -1,0 +1,24 @@
+' Day boundaries of a date, used for date ranges in queries.
+
+''' <summary>
+''' 日付の範囲指定に使う拡張メソッド。
+''' </summary>
+Public Module DateTimeExtension
+
+    ''' <summary>
+    ''' その日の始まり (00:00:00) を返す。
+    ''' </summary>
+    <Extension>
+    Public Function [Date](value As DateTime) As DateTime
+        Return value.Date
+    End Function
+
+    ''' <summary>
+    ''' その日の終わり (23:59:59) を返す。データベースの日時は秒までなので、秒の端数は付けない。
+    ''' </summary>
+    <Extension>
+    Public Function DateEnd(value As DateTime) As DateTime
+        Return value.Date.AddDays(1).AddSeconds(-1)
+    End Function
+
+End Module
