@@ -8,10 +8,13 @@ Public Module DataRowExtension
     ''' <summary>列値を Integer で返す。DBNull は 0。</summary>
     <Extension>
     Public Function ToInt32(row As DataRow, columnName As String) As Integer
-        Dim value = row(columnName)
-        If Convert.IsDBNull(value) Then Return 0
-        If TypeOf value Is Boolean Then Return If(CBool(value), 1, 0)
-        Return Convert.ToInt32(value)
+        Return ToInt32(row(columnName))
+    End Function
+
+    ''' <summary>列番号で列値を Integer で返す。DBNull は 0。</summary>
+    <Extension>
+    Public Function ToInt32(row As DataRow, columnIndex As Integer) As Integer
+        Return ToInt32(row(columnIndex))
     End Function
 
     ''' <summary>列値を Decimal で返す。DBNull は 0。</summary>
@@ -56,6 +59,12 @@ Public Module DataRowExtension
         Dim value = row(columnName)
         If Convert.IsDBNull(value) Then Return Nothing
         Return Convert.ToDateTime(value)
+    End Function
+
+    Private Function ToInt32(value As Object) As Integer
+        If Convert.IsDBNull(value) Then Return 0
+        If TypeOf value Is Boolean Then Return If(CBool(value), 1, 0)
+        Return Convert.ToInt32(value)
     End Function
 
     ''' <summary>列値を文字列で返す。DBNull は空文字列。</summary>

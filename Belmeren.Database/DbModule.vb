@@ -29,8 +29,30 @@ Public Module DbModule
     ''' <summary>
     ''' 値が Nothing でも DBNull でもないとき True を返す。
     ''' </summary>
+    <Extension>
     Public Function IsNotNull(value As Object) As Boolean
         Return value IsNot Nothing AndAlso Not Convert.IsDBNull(value)
+    End Function
+
+    ''' <summary>
+    ''' <paramref name="value"/> が Nothing でも DBNull でもないとき True を返す。<paramref name="receiver"/> は使わない。
+    ''' </summary>
+    ''' <remarks>
+    ''' Visual Basic の型の中で修飾なしに <c>IsNotNull(value)</c> と書くと、Object の拡張メソッドは
+    ''' Me を受け手として解決される。この形があるので、その書き方でも <paramref name="value"/> が調べられる。
+    ''' </remarks>
+    <Extension>
+    Public Function IsNotNull(receiver As Object, value As Object) As Boolean
+        Return IsNotNull(value)
+    End Function
+
+    ''' <summary>
+    ''' 型を指定してパラメーターを追加する。Nothing (値のない Nullable を含む) は DBNull として渡す。
+    ''' </summary>
+    <Extension>
+    Public Function AddParams(parameters As MySqlParameterCollection, parameterName As String, value As Object, dbType As DbType) As MySqlParameter
+        Dim parameter As New MySqlParameter(parameterName, If(value, DBNull.Value)) With {.DbType = dbType}
+        Return parameters.Add(parameter)
     End Function
 
 End Module
