@@ -15,6 +15,20 @@ Public Module DbModule
     ''' <remarks>書込み例: <c>-- Belmeren.dss.Business.BillSelector.GetBill [belmeren]</c></remarks>
     <Extension>
     Public Sub SetMethodAndDatabaseName(sql As StringBuilder, method As MethodBase)
+        SetMethodAndDatabaseName(sql, method, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' SQL の先頭に、呼出し元メソッドとデータベース名を示すコメント行を書き込む。
+    ''' </summary>
+    ''' <param name="sql">SQL を組み立てるビルダー。</param>
+    ''' <param name="method">呼出し元メソッド (MethodBase.GetCurrentMethod)。</param>
+    ''' <param name="databaseName">書き込むデータベース名。省略時は接続先のデータベース名。</param>
+    ''' <remarks>
+    ''' 拡張メソッドでない形。C# の <c>using static Belmeren.Database.DbModule</c> から
+    ''' <c>SetMethodAndDatabaseName(sql, method)</c> と呼ぶとこちらになる。
+    ''' </remarks>
+    Public Sub SetMethodAndDatabaseName(sql As StringBuilder, method As MethodBase, Optional databaseName As String = Nothing)
         If sql Is Nothing Then Throw New ArgumentNullException(NameOf(sql))
 
         Dim methodName As String = ""
@@ -22,8 +36,9 @@ Public Module DbModule
             Dim type = If(method.ReflectedType, method.DeclaringType)
             methodName = If(type Is Nothing, method.Name, type.FullName & "." & method.Name)
         End If
-        ' 行コメントなので改行で閉じる。"*/" などが名前に含まれても SQL を壊さない。
-        sql.AppendLine(String.Format("-- {0} [{1}]", methodName, ConnectionInfo.DatabaseName).Replace(vbCr, " ").Replace(vbLf, " "))
+        If databaseName Is Nothing Then databaseName = ConnectionInfo.DatabaseName
+        ' 行コメントなので改行で閉じる。名前に改行があっても SQL を壊さないよう空白にする。
+        sql.AppendLine(String.Format("-- {0} [{1}]", methodName, databaseName).Replace(vbCr, " ").Replace(vbLf, " "))
     End Sub
 
     ''' <summary>

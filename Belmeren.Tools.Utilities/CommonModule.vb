@@ -114,8 +114,21 @@ Public Module CommonModule
     ''' <summary>
     ''' オブジェクトを丸ごと複製する。参照先のオブジェクト・コレクションも複製し、イベントの購読 (デリゲート) は引き継がない。
     ''' </summary>
+    <Extension>
     Public Function DeepCopy(Of T)(source As T) As T
         Return DirectCast(DeepCopier.Copy(source, New Dictionary(Of Object, Object)(ReferenceComparer.Instance)), T)
+    End Function
+
+    ''' <summary>
+    ''' <paramref name="source"/> を丸ごと複製する。<paramref name="receiver"/> は使わない。
+    ''' </summary>
+    ''' <remarks>
+    ''' Visual Basic の型の中で修飾なしに <c>DeepCopy(value)</c> と書くと、拡張メソッドは Me を受け手として
+    ''' 解決される。この形があるので、その書き方でも <paramref name="source"/> が複製される。
+    ''' </remarks>
+    <Extension>
+    Public Function DeepCopy(Of T)(receiver As Object, source As T) As T
+        Return DeepCopy(source)
     End Function
 
 End Module
