@@ -6,27 +6,33 @@ Imports Belmeren.Database
 ''' </summary>
 ''' <remarks>
 ''' 最初の呼出しでサーバーとの時刻の差を求め、以後はその差を端末の時刻に足して返す。
-''' サーバーに接続できないときは端末の時刻を返し、次の呼出しで再び問い合わせる。
+''' サーバーに接続できないときは端末の時刻を返し、1 分たってから再び問い合わせる。
 ''' </remarks>
 Public NotInheritable Class ServerDate
 
     Private Shared ReadOnly _lock As New Object()
     Private Shared _offset As TimeSpan?
+    Private Shared _lastFailure As DateTime?
+
+    ''' <summary>接続に失敗してから再び問い合わせるまでの時間。</summary>
+    Private Shared ReadOnly RetryInterval As TimeSpan = TimeSpan.FromMinutes(1)
 
     Private Sub New()
     End Sub
 
     ''' <summary>
-    ''' サーバーの現在日時を返す。
+    ''' サーバーの現在日時を返す。サーバーの NOW() と同じく秒単位 (1 秒未満は切り捨て)。
     ''' </summary>
     Public Shared Function Now() As DateTime
         Dim offset = GetOffset()
-        Return DateTime.Now + offset.GetValueOrDefault()
+        Dim value = DateTime.Now + offset.GetValueOrDefault()
+        Return New DateTime(value.Ticks - value.Ticks Mod TimeSpan.TicksPerSecond, value.Kind)
     End Function
 
     Private Shared Function GetOffset() As TimeSpan?
         SyncLock _lock
             If _offset.HasValue OrElse Not ConnectionInfo.HasConnectionString Then Return _offset
+            If _lastFailure.HasValue AndAlso DateTime.Now - _lastFailure.Value < RetryInterval Then Return _offset
             Try
                 Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
                     Dim before = DateTime.Now
@@ -40,6 +46,7 @@ Public NotInheritable Class ServerDate
                     End If
                 End Using
             Catch ex As Exception When TypeOf ex Is MySql.Data.MySqlClient.MySqlException OrElse TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is TimeoutException
+                _lastFailure = DateTime.Now
                 Trace.TraceWarning("ServerDate: {0}", ex.Message)
             End Try
             Return _offset
