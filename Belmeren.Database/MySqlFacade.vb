@@ -4,7 +4,7 @@
 ''' データベース接続を一つ保持し、クエリの実行・データの取得・更新・トランザクションを受け持つ。
 ''' </summary>
 ''' <remarks>
-''' <see cref="Create"/> で接続を開き、<see cref="Dispose"/> (または <see cref="Close"/>) で閉じる。
+''' <see cref="Create"/> で接続を開き、<see cref="Dispose"/> で閉じる。
 ''' 実行するコマンドには、この接続と実行中のトランザクションが設定される。
 ''' </remarks>
 Public NotInheritable Class MySqlFacade
@@ -104,15 +104,6 @@ Public NotInheritable Class MySqlFacade
     End Function
 
     ''' <summary>
-    ''' SQL文を実行し、影響を受けた行数を返す。
-    ''' </summary>
-    Public Function ExecuteNonQuery(commandText As String) As Integer
-        Using command As New MySqlCommand(commandText)
-            Return ExecuteNonQuery(command)
-        End Using
-    End Function
-
-    ''' <summary>
     ''' コマンドを実行し、影響を受けた行数を返す。
     ''' </summary>
     Public Function ExecuteNonQuery(command As MySqlCommand) As Integer
@@ -200,19 +191,11 @@ Public NotInheritable Class MySqlFacade
 #End Region
 
     ''' <summary>
-    ''' 接続を閉じる。確定していないトランザクションは取り消される。
-    ''' </summary>
-    Public Sub Close()
-        Rollback()
-        _connection.Close()
-    End Sub
-
-    ''' <summary>
-    ''' 接続を閉じて破棄する。
+    ''' 接続を閉じて破棄する。確定していないトランザクションは取り消される。
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
-            Close()
+            Rollback()
         Finally
             _connection.Dispose()
         End Try
