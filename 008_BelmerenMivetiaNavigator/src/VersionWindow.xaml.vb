@@ -1,5 +1,5 @@
 ''' <summary>
-''' Code-behind for the version window. Its layout is a single empty grid.
+''' Code-behind for the version window. Its view model comes with the navigator's transition message.
 ''' </summary>
 Public NotInheritable Class VersionWindow
 End Class
