@@ -36,4 +36,16 @@ Public Class ExGcNumber
     <DefaultValue(GetType(Common.GroupTypes), "None")>
     Public Property FieldGroupType As Common.GroupTypes = Common.GroupTypes.None
 
+    ''' <summary>
+    ''' 入力エラーのときに表示する文字列を取得または設定します。
+    ''' </summary>
+    <DefaultValue(CType(Nothing, String))>
+    Public Property ErrorString As String
+
+    ''' <summary>
+    ''' 描画設定の記録を取得します。
+    ''' </summary>
+    <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>
+    Public ReadOnly Property AbsolutePaint As New AbsolutePaintSettings()
+
 End Class
