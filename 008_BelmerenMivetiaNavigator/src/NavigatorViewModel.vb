@@ -413,7 +413,7 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                     Dim xmlS As New XmlSerializer(GetType(MivetiaOption))
                     ' FileMode.Truncate opens an existing option.xml and empties it before
                     ' writing; it does not create the file.
-                    Using stFile As New FileStream(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\option.xml", IO.FileMode.Truncate, IO.FileAccess.Write)
+                    Using stFile As New FileStream(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\option.xml", FileMode.Truncate, FileAccess.Write)
                         xmlS.Serialize(stFile, cd)
                     End Using
                 Else
@@ -454,7 +454,7 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                 DbModule.SetMethodAndDatabaseName(sqlstring, MethodBase.GetCurrentMethod())
                 sqlstring.AppendLine("-- 請求日時カラムの設定漏れを防ぐ ")
                 ' 前項を取得するか
-                If (SystemInfo.DefaultAccountDateType = DefaultAccountDateType.[Not]) Then
+                If (SystemInfo.DefaultAccountDateType = DefaultAccountDateType.RegistDate) Then
                     sqlstring.AppendLine("-- 請求日 = 登録日なら以下のクエリを流す")
                     sqlstring.AppendLine("update  ")
                     sqlstring.AppendLine("	d_denpyou dd ")
@@ -464,7 +464,7 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                     sqlstring.AppendLine("	and dd.account_date  is null ")
                     sqlstring.AppendLine("	and dd.sakujo_flg = 0; ")
                 End If
-                If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.Allocation Then
+                If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.DeliverDate Then
                     sqlstring.AppendLine("-- 請求日 = 配車日なら以下のクエリを流す")
                     sqlstring.AppendLine("update  ")
                     sqlstring.AppendLine("	d_denpyou dd,  ")
@@ -482,8 +482,8 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                 ' only rows whose account_date is still null, so the first date set wins.
                 ' Example: a slip whose rider 1 has a delivery date keeps that date, and only
                 ' slips without one get the order_no 0 completion date.
-                If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.Allocation OrElse _
-                   SystemInfo.DefaultAccountDateType = DefaultAccountDateType.Pick Then
+                If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.DeliverDate OrElse _
+                   SystemInfo.DefaultAccountDateType = DefaultAccountDateType.ReceiptDate Then
                     sqlstring.AppendLine("-- 請求日 = 引取完了日もしくは配車日なら以下のクエリを流す")
                     sqlstring.AppendLine("-- 注：上記クエリとの実行順序に注意すること ")
                     sqlstring.AppendLine("update  ")
@@ -498,7 +498,7 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                     sqlstring.AppendLine("	and ddk.kanryou_date is not null ")
                     sqlstring.AppendLine("	and dd.sakujo_flg = 0; ")
                 End If
-                If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.Deliver Then
+                If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.FinishDate Then
                     sqlstring.AppendLine("-- 請求日 = 配送完了日なら以下のクエリを流す")
                     sqlstring.AppendLine("update  ")
                     sqlstring.AppendLine("	d_denpyou dd,  ")
@@ -512,7 +512,7 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                     sqlstring.AppendLine("	and ddk.kanryou_date is not null ")
                     sqlstring.AppendLine("	and dd.sakujo_flg = 0; ")
                 End If
-                If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.PickPlan Then
+                If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.ScheduleReceipt Then
                     sqlstring.AppendLine("-- 請求日 = 引取予定日なら以下のクエリを流す")
                     sqlstring.AppendLine("update  ")
                     sqlstring.AppendLine("	d_denpyou dd,  ")
@@ -572,7 +572,7 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                     Dim xmlS As New XmlSerializer(GetType(MivetiaOption))
                     Dim cd As MivetiaOption
 
-                    Using stFile As New FileStream(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\option.xml", IO.FileMode.Open, IO.FileAccess.Read)
+                    Using stFile As New FileStream(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\option.xml", FileMode.Open, FileAccess.Read)
                         Try
                             ' XmlSerializer reports malformed XML as an
                             ' InvalidOperationException wrapping an XmlException. Only that

@@ -32,4 +32,13 @@ Partial Public NotInheritable Class LoginWindow
         End If
     End Sub
 
+    Private Sub PasswordBox1_PasswordChanged(sender As Object, e As RoutedEventArgs) Handles PasswordBox1.PasswordChanged
+        ' A PasswordBox cannot be bound, so its text is handed to the view model here.
+        _viewModel.Password = PasswordBox1.Password
+    End Sub
+
+    Private Sub ButtonClose_Click(sender As Object, e As RoutedEventArgs) Handles ButtonClose.Click
+        Close()
+    End Sub
+
 End Class
