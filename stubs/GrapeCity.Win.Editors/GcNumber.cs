@@ -36,6 +36,7 @@ namespace GrapeCity.Win.Editors
 		private readonly NumberDisplayFieldCollection _displayFields = new NumberDisplayFieldCollection ();
 		private readonly NumberAlternateText _alternateText = new NumberAlternateText ();
 		private readonly PopUpCalculatorSettings _popUpCalculator = new PopUpCalculatorSettings ();
+		private readonly SpinSettings _spin = new SpinSettings ();
 
 		public GcNumber ()
 		{
@@ -88,6 +89,12 @@ namespace GrapeCity.Win.Editors
 			get { return _popUpCalculator; }
 		}
 
+		/// <summary>Spin settings: when spinning is allowed, Up and Down add or take one.</summary>
+		[DesignerSerializationVisibility (DesignerSerializationVisibility.Content)]
+		public SpinSettings Spin {
+			get { return _spin; }
+		}
+
 		protected override bool SelectsAllOnEnter {
 			get { return HighlightText; }
 		}
@@ -95,6 +102,17 @@ namespace GrapeCity.Win.Editors
 		protected internal override void ClearValue ()
 		{
 			Value = null;
+		}
+
+		protected override void OnKeyDown (KeyEventArgs e)
+		{
+			base.OnKeyDown (e);
+			if (e.Handled || !Spin.AllowSpin || ReadOnly || e.Modifiers != Keys.None) return;
+			if (e.KeyCode == Keys.Up || e.KeyCode == Keys.Down) {
+				Value = (_value ?? 0m) + (e.KeyCode == Keys.Up ? 1m : -1m);
+				SelectAll ();
+				e.Handled = true;
+			}
 		}
 
 		protected virtual void OnValueChanged (EventArgs e)
@@ -229,6 +247,13 @@ namespace GrapeCity.Win.Editors
 
 		[DesignerSerializationVisibility (DesignerSerializationVisibility.Content)]
 		public AlternateTextInfo DisplayZero { get; } = new AlternateTextInfo ();
+	}
+
+	/// <summary>Spin settings of a number editor.</summary>
+	[TypeConverter (typeof (ExpandableObjectConverter))]
+	public sealed class SpinSettings
+	{
+		public bool AllowSpin { get; set; } = true;
 	}
 
 	/// <summary>Pop-up calculator settings.</summary>

@@ -59,11 +59,21 @@ namespace GrapeCity.Win.MultiRow
 		[Browsable (false)]
 		public Section Section { get; internal set; }
 
-		/// <summary>Index of the cell in its section.</summary>
+		/// <summary>Index of the cell in its section. Setting it moves the cell to that place.</summary>
 		[Browsable (false)]
 		public int CellIndex {
 			get { return Section == null ? -1 : Section.Cells.IndexOf (this); }
+			set {
+				var section = Section;
+				var index = CellIndex;
+				if (section == null || index == value) return;
+				section.Cells.RemoveAt (index);
+				section.Cells.Insert (Math.Max (0, Math.Min (value, section.Cells.Count)), this);
+			}
 		}
+
+		/// <summary>Tip shown when the mouse rests on the cell.</summary>
+		public string ToolTipText { get; set; } = "";
 
 		/// <summary>Index of the row that holds the cell; -1 outside the grid's rows.</summary>
 		[Browsable (false)]
@@ -308,8 +318,6 @@ namespace GrapeCity.Win.MultiRow
 		public string SortCellName { get; set; }
 
 		public int SortCellIndex { get; set; } = -1;
-
-		public string ToolTipText { get; set; } = "";
 	}
 
 	/// <summary>The cells of a section; a cell can be found by name.</summary>

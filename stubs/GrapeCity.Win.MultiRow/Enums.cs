@@ -26,7 +26,9 @@ namespace GrapeCity.Win.MultiRow
 		None,
 		Thin,
 		Thick,
-		Double
+		Double,
+		/// <summary>Drawn once where two cells meet.</summary>
+		Shared
 	}
 
 	public enum LineAdjustment

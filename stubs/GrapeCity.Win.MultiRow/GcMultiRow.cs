@@ -406,7 +406,7 @@ namespace GrapeCity.Win.MultiRow
 		{
 			for (var c = 0; c < _headerCells.Length && c < _view.Columns.Count; c++) {
 				_view.Columns[c].HeaderText = _headerCells[c]?.Value?.ToString () ?? "";
-				if (_headerCells[c] is ColumnHeaderCell header) _view.Columns[c].ToolTipText = header.ToolTipText;
+				_view.Columns[c].ToolTipText = _headerCells[c]?.ToolTipText ?? "";
 			}
 		}
 
@@ -646,7 +646,7 @@ namespace GrapeCity.Win.MultiRow
 			var style = UseAlternatingRowsCellStyle && e.RowIndex % 2 == 1
 				? (cell.Style ?? new CellStyle ()).Over (AlternatingRowsDefaultCellStyle).Over (cell.Section.DefaultCellStyle)
 				: cell.Section.EffectiveStyle (cell);
-			var back = cell.Enabled ? style.BackColor : (style.DisabledBackColor.IsEmpty ? SystemColors.Control : style.DisabledBackColor);
+			var back = cell.Enabled ? (style.BackColor.IsEmpty ? cell.Section.BackColor : style.BackColor) : (style.DisabledBackColor.IsEmpty ? SystemColors.Control : style.DisabledBackColor);
 			var fore = cell.Enabled ? style.ForeColor : (style.DisabledForeColor.IsEmpty ? SystemColors.GrayText : style.DisabledForeColor);
 			if (!back.IsEmpty && back != Color.Transparent) e.CellStyle.BackColor = back;
 			if (!fore.IsEmpty) e.CellStyle.ForeColor = fore;

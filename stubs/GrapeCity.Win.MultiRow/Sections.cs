@@ -21,6 +21,12 @@ namespace GrapeCity.Win.MultiRow
 
 		public int Width { get; set; }
 
+		/// <summary>Colour behind the section's cells.</summary>
+		public System.Drawing.Color BackColor { get; set; } = System.Drawing.Color.Empty;
+
+		/// <summary>Lines around the section.</summary>
+		public Border Border { get; set; }
+
 		/// <summary>Style the section's cells take their unset values from.</summary>
 		public CellStyle DefaultCellStyle { get; set; }
 
