@@ -1,0 +1,110 @@
+// Stand-in for the page report and its document: the document asks its LocateDataSource handlers for the data and lists the records on pages.
+using System;
+using System.Collections;
+using System.ComponentModel;
+using System.Globalization;
+using System.Linq;
+using GrapeCity.ActiveReports.Document;
+
+namespace GrapeCity.ActiveReports
+{
+	/// <summary>A page report. Its layout is not read here; its document lists the data it is given.</summary>
+	public class PageReport : IDisposable
+	{
+		private PageDocument _document;
+
+		/// <summary>The document of the report, made when first asked for.</summary>
+		public PageDocument Document {
+			get { return _document ?? (_document = new PageDocument (this)); }
+		}
+
+		public void Dispose ()
+		{
+			_document?.Dispose ();
+			_document = null;
+		}
+	}
+
+	/// <summary>Asks for the data of the report; the handler sets Data.</summary>
+	public class LocateDataSourceEventArgs : EventArgs
+	{
+		/// <summary>The data: a list or any enumerable of records.</summary>
+		public object Data { get; set; }
+	}
+}
+
+namespace GrapeCity.ActiveReports.Document
+{
+	using GrapeCity.ActiveReports.Document.Section;
+
+	/// <summary>
+	/// The document of a page report. <see cref="Run" /> raises LocateDataSource and puts one line per
+	/// record (its properties as "name: value") on A4 pages.
+	/// </summary>
+	public class PageDocument : IDisposable
+	{
+		private const int LinesPerPage = 60;
+
+		/// <summary>A document for the report; the report's data comes through LocateDataSource.</summary>
+		public PageDocument (PageReport report)
+		{
+		}
+
+		public PagesCollection Pages { get; } = new PagesCollection ();
+
+		public event EventHandler<LocateDataSourceEventArgs> LocateDataSource;
+
+		/// <summary>Raised once for each page printed.</summary>
+		public event EventHandler PrintProgress;
+
+		/// <summary>Fetches the data through LocateDataSource and lays the records out on pages.</summary>
+		public void Run ()
+		{
+			Pages.Clear ();
+			var args = new LocateDataSourceEventArgs ();
+			LocateDataSource?.Invoke (this, args);
+			var records = args.Data is IEnumerable enumerable && !(args.Data is string)
+				? enumerable.Cast<object> ().ToList ()
+				: new System.Collections.Generic.List<object> ();
+			Page page = null;
+			for (var i = 0; i < records.Count || page == null; i++) {
+				if (i % LinesPerPage == 0) {
+					page = new Page (Pages.Count + 1, 8.267716f, 11.69291f);
+					Pages.Add (page);
+				}
+				if (i >= records.Count) break;
+				page.Items.Add (new PageItem (Describe (records[i]), 0.5f, 0.5f + (i % LinesPerPage) * 0.17f, 7.2f, 0.17f, 8f));
+			}
+		}
+
+		/// <summary>Prints the pages, running the document first if it has none.</summary>
+		public bool Print (bool showPrintDialog, bool showPrintProgressDialog, bool usePrintingThread)
+		{
+			if (Pages.Count == 0) Run ();
+			return PagePrinter.Print (Pages, showPrintDialog, e => PrintProgress?.Invoke (this, e));
+		}
+
+		/// <summary>Writes the pages (running the document first if it has none) as a PDF file.</summary>
+		public void Render (Export.Pdf.Page.PdfRenderingExtension extension, Rendering.IO.FileStreamProvider provider, Export.Pdf.Page.Settings settings)
+		{
+			if (Pages.Count == 0) Run ();
+			using (var stream = provider.CreatePrimaryStream ()) {
+				PdfWriter.Write (Pages, stream);
+			}
+		}
+
+		public void Dispose ()
+		{
+			Pages.Clear ();
+		}
+
+		private static string Describe (object record)
+		{
+			if (record == null) return "";
+			var properties = TypeDescriptor.GetProperties (record);
+			if (properties.Count == 0) return record.ToString ();
+			return string.Join ("  ", properties.Cast<PropertyDescriptor> ()
+				.Select (p => p.Name + ": " + Convert.ToString (p.GetValue (record), CultureInfo.CurrentCulture)));
+		}
+	}
+}
