@@ -16,6 +16,7 @@ namespace GrapeCity.Win.Editors
 	{
 		private DateTime? _value;
 		private bool _writing;
+		private bool _editing;
 		private readonly DateFieldCollection _fields = new DateFieldCollection ();
 		private readonly DateDisplayFieldCollection _displayFields = new DateDisplayFieldCollection ();
 		private readonly DateAlternateText _alternateText = new DateAlternateText ();
@@ -87,12 +88,14 @@ namespace GrapeCity.Win.Editors
 
 		protected override void OnEnter (EventArgs e)
 		{
+			_editing = true;
 			WriteText ();
 			base.OnEnter (e);
 		}
 
 		protected override void OnLeave (EventArgs e)
 		{
+			_editing = false;
 			base.OnLeave (e);
 			var text = Text.Trim ();
 			if (text.Length == 0) {
@@ -105,7 +108,7 @@ namespace GrapeCity.Win.Editors
 
 		protected override void OnTextChanged (EventArgs e)
 		{
-			if (!_writing && Focused) {
+			if (!_writing && _editing) {
 				var text = Text.Trim ();
 				if (text.Length == 0) {
 					SetValue (null, false);
@@ -148,7 +151,7 @@ namespace GrapeCity.Win.Editors
 			string text;
 			if (!_value.HasValue) {
 				text = "";
-			} else if (!Focused && _displayFields.Count > 0) {
+			} else if (!_editing && _displayFields.Count > 0) {
 				text = _displayFields.Write (_value.Value);
 			} else {
 				text = _value.Value.ToString (EditPattern, DatePatterns.Japanese);

@@ -32,6 +32,7 @@ namespace GrapeCity.Win.Editors
 	{
 		private decimal? _value;
 		private bool _writing;
+		private bool _editing;
 		private readonly NumberFieldCollection _fields = new NumberFieldCollection ();
 		private readonly NumberDisplayFieldCollection _displayFields = new NumberDisplayFieldCollection ();
 		private readonly NumberAlternateText _alternateText = new NumberAlternateText ();
@@ -122,12 +123,14 @@ namespace GrapeCity.Win.Editors
 
 		protected override void OnEnter (EventArgs e)
 		{
+			_editing = true;
 			WriteText ();
 			base.OnEnter (e);
 		}
 
 		protected override void OnLeave (EventArgs e)
 		{
+			_editing = false;
 			base.OnLeave (e);
 			if (_value.HasValue) SetValue (Limit (_value.Value), false);
 			WriteText ();
@@ -161,7 +164,7 @@ namespace GrapeCity.Win.Editors
 
 		protected override void OnTextChanged (EventArgs e)
 		{
-			if (!_writing && Focused) {
+			if (!_writing && _editing) {
 				var text = Text.Trim ();
 				if (text.Length == 0) {
 					SetValue (null, false);
@@ -217,7 +220,7 @@ namespace GrapeCity.Win.Editors
 			string text;
 			if (!_value.HasValue) {
 				text = "";
-			} else if (!Focused && _displayFields.Count > 0) {
+			} else if (!_editing && _displayFields.Count > 0) {
 				var decimalField = _displayFields.OfType<NumberDecimalPartDisplayField> ().FirstOrDefault ();
 				var parts = NumberParts.Of (_value.Value, decimalField == null ? 0 : decimalField.MaxDigits);
 				text = string.Concat (_displayFields.Select (f => f.Write (parts)));
