@@ -54,9 +54,6 @@ namespace GrapeCity.ActiveReports
 		/// <summary>The records: a list, a DataTable or DataView, a list source or any enumerable.</summary>
 		public object DataSource { get; set; }
 
-		/// <summary>The list of the data source to use, such as a table of a DataSet.</summary>
-		public string DataMember { get; set; } = "";
-
 		#endregion
 
 		#region Run
@@ -102,7 +99,7 @@ namespace GrapeCity.ActiveReports
 		internal IEnumerable<object> Records ()
 		{
 			if (DataSource == null) return new object[] { null };
-			var list = ListBindingHelper.GetList (DataSource, DataMember ?? "");
+			var list = ListBindingHelper.GetList (DataSource);
 			if (list is IEnumerable enumerable && !(list is string)) return enumerable.Cast<object> ().ToList ();
 			return new[] { list };
 		}

@@ -25,7 +25,6 @@ namespace GrapeCity.Win.MultiRow
 		private readonly ColumnFooterSectionCollection _columnFooters = new ColumnFooterSectionCollection ();
 		private Template _template;
 		private object _dataSource;
-		private string _dataMember = "";
 		private IList _list;
 		private IBindingList _bindingList;
 		private int[] _columnCells = new int[0];
@@ -116,16 +115,6 @@ namespace GrapeCity.Win.MultiRow
 			get { return _dataSource; }
 			set {
 				_dataSource = value;
-				Bind ();
-			}
-		}
-
-		/// <summary>The list of the data source to show, such as a table of a DataSet.</summary>
-		[DefaultValue ("")]
-		public string DataMember {
-			get { return _dataMember; }
-			set {
-				_dataMember = value ?? "";
 				Bind ();
 			}
 		}
@@ -475,7 +464,7 @@ namespace GrapeCity.Win.MultiRow
 		{
 			if (_bindingList != null) _bindingList.ListChanged -= OnListChanged;
 			_bindingList = null;
-			_list = _dataSource == null ? null : ListBindingHelper.GetList (_dataSource, _dataMember) as IList;
+			_list = _dataSource == null ? null : ListBindingHelper.GetList (_dataSource) as IList;
 			_bindingList = _list as IBindingList;
 			if (_bindingList != null) _bindingList.ListChanged += OnListChanged;
 			RebuildRows ();
