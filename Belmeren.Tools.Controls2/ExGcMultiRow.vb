@@ -55,11 +55,7 @@ Public Class ExGcMultiRow
         End If
         Dim dataSet = TryCast(source, DataSet)
         If dataSet IsNot Nothing Then
-            If String.IsNullOrEmpty(DataMember) OrElse Not dataSet.Tables.Contains(DataMember) Then
-                dataSet.Clear()
-            Else
-                dataSet.Tables(DataMember).Clear()
-            End If
+            dataSet.Clear()
             Return True
         End If
         Dim list = TryCast(source, IList)
