@@ -157,14 +157,14 @@ Public Class BaseMasterForm
 	''' <returns>Boolean</returns>
 	Protected Function ExecInsert() As Boolean
 		Dim retIcInserted As Boolean = False
-		Dim ManualAccessMode As Belmeren.dss.Forms2.DataAccessType = Belmeren.dss.Forms2.DataAccessType.NewEntry
+		Dim ManualAccessMode As Belmeren.dss.Forms2.DataAccessType = Belmeren.dss.Forms2.DataAccessType.Insert
 
 		' Only a count of exactly 1 means update. A count of 0 or 2 or more takes the insert path.
 		If m_count = 1 Then
-			ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.Edit
+			ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.InsertToUpdate
 		End If
 
-		If ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.Edit Then
+		If ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.InsertToUpdate Then
 			'更新を登録して宜しいですか？
 			If MessageBox.Show(Me, String.Format(Message.MessageText.ConfirmRegistToUpdate, m_dataName), Message.Caption.ConfirmUpdate, MessageBoxButtons.YesNo, MessageBoxIcon.None, MessageBoxDefaultButton.Button2) = DialogResult.No Then
 				'更新を行わない場合
@@ -182,12 +182,12 @@ Public Class BaseMasterForm
 			Using con As New MySqlConnection(Database.ConnectionInfo.ConnectionString)
 				con.Open()
 				Select Case ManualAccessMode
-					Case Belmeren.dss.Forms2.DataAccessType.NewEntry
+					Case Belmeren.dss.Forms2.DataAccessType.Insert
 						' 新規登録
-						ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.NewEntry
+						ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.Insert
 						ExecuteInsert(con)
 						retIcInserted = True
-					Case Belmeren.dss.Forms2.DataAccessType.Edit
+					Case Belmeren.dss.Forms2.DataAccessType.InsertToUpdate
 						ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.Update
 						retIcInserted = ExecuteUpdate(con)
 				End Select
@@ -196,16 +196,16 @@ Public Class BaseMasterForm
 			MessageBox.Show(Me, Message.MessageText.ErrorDatabaseRegist & ControlChars.CrLf & ex.Message, "データベースエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			' On the update branch the mode is already Update before ExecuteUpdate runs. So only a
 			' failed insert keeps the keys.
-			If ManualAccessMode <> Belmeren.dss.Forms2.DataAccessType.NewEntry Then TargetKeyValues.Clear()
+			If ManualAccessMode <> Belmeren.dss.Forms2.DataAccessType.Insert Then TargetKeyValues.Clear()
 			Return retIcInserted
 		End Try
 
 		' The form closes only on success. A False from ExecuteUpdate leaves it open without a
 		' message.
 		If retIcInserted = True Then
-			If ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.NewEntry Then
+			If ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.Insert Then
 				MessageBox.Show(Me, String.Format("{0}情報を登録しました。", m_dataName), Message.Caption.InfoRegister)
-			ElseIf ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.Edit Then
+			ElseIf ManualAccessMode = Belmeren.dss.Forms2.DataAccessType.InsertToUpdate Then
 				MessageBox.Show(Me, String.Format(Message.MessageText.Updated, String.Format("{0}情報", m_dataName)), Message.Caption.InfoUpdate)
 			End If
 			'閉じる

@@ -80,9 +80,9 @@ Public Class BaseMasterSearchEditForm
 	Protected Overrides Sub KeyF05()
 
 		' CheckRecord sets m_count, which decides whether ExecInsert inserts or updates.
-		If CheckInput(Belmeren.dss.Forms2.DataAccessType.NewEntry) Then
+		If CheckInput(Belmeren.dss.Forms2.DataAccessType.Insert) Then
 			'データの件数チェック
-			m_count = CheckRecord(Belmeren.dss.Forms2.DataAccessType.NewEntry)
+			m_count = CheckRecord(Belmeren.dss.Forms2.DataAccessType.Insert)
 			'登録処理
 			ExecInsert()
 		End If

@@ -73,7 +73,7 @@ Public NotInheritable Class RiderStandByEditForm
     Protected Overrides Function CheckInput(ByVal accessMode As DataAccessType) As Boolean
 
         Select Case accessMode
-            Case DataAccessType.Append
+            Case DataAccessType.Insert
                 ' Only Append checks for an empty or duplicate name. Other modes pass with no
                 ' input check.
                 If ctxtStandbyLocate.TextLength = 0 Then

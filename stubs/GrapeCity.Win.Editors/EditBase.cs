@@ -10,7 +10,7 @@ namespace GrapeCity.Win.Editors
 	/// Base of the text, number and date editors. The back colour follows the state: DisabledBackColor
 	/// while disabled, ReadOnlyBackColor while read-only, else the colour last set to BackColor.
 	/// </summary>
-	public class EditBase : TextBox
+	public class EditBase : TextBox, ISupportInitialize
 	{
 		private ContentAlignment _contentAlignment = ContentAlignment.MiddleLeft;
 		private Color _backColor = Color.Empty;
@@ -96,6 +96,15 @@ namespace GrapeCity.Win.Editors
 		[DesignerSerializationVisibility (DesignerSerializationVisibility.Content)]
 		public DropDownSettings DropDown {
 			get { return _dropDown; }
+		}
+
+		// The designer brackets its property settings with BeginInit and EndInit; every setting applies at once.
+		void ISupportInitialize.BeginInit ()
+		{
+		}
+
+		void ISupportInitialize.EndInit ()
+		{
 		}
 
 		/// <summary>Whether all text is selected when the editor gets the focus.</summary>

@@ -16,7 +16,7 @@ namespace GrapeCity.Win.MultiRow
 	/// one column per cell of the template row (captions from the header cell above it), and the
 	/// footer cells' values in a line below.
 	/// </summary>
-	public class GcMultiRow : UserControl
+	public class GcMultiRow : UserControl, ISupportInitialize
 	{
 		private readonly DataGridView _view;
 		private readonly Label _footer;
@@ -68,6 +68,15 @@ namespace GrapeCity.Win.MultiRow
 			_view.ColumnHeaderMouseClick += OnViewColumnHeaderMouseClick;
 			_view.KeyDown += (sender, e) => OnKeyDown (e);
 			_view.DataError += (sender, e) => e.ThrowException = false;
+		}
+
+		// The designer brackets its property settings with BeginInit and EndInit; every setting applies at once.
+		void ISupportInitialize.BeginInit ()
+		{
+		}
+
+		void ISupportInitialize.EndInit ()
+		{
 		}
 
 		#region Events
