@@ -7,8 +7,11 @@ Imports GrapeCity.Win.Editors
 Public Class ExGcDate
     Inherits GcDateTime
 
+    Private ReadOnly _focusBackColor As FocusBackColorKeeper
+
     Public Sub New()
         MyBase.New()
+        _focusBackColor = New FocusBackColorKeeper(Me)
     End Sub
 
     Public Sub New(ByVal container As IContainer)
@@ -35,6 +38,38 @@ Public Class ExGcDate
     ''' </summary>
     <DefaultValue(GetType(Common.GroupTypes), "None")>
     Public Property FieldGroupType As Common.GroupTypes = Common.GroupTypes.None
+
+    ''' <summary>
+    ''' フォーカスがある間の背景色を取得または設定します。Empty のときは変えません。
+    ''' </summary>
+    Public Property FocusBackColor As Color
+        Get
+            Return _focusBackColor.FocusBackColor
+        End Get
+        Set(ByVal value As Color)
+            _focusBackColor.FocusBackColor = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' 期間の開始日と終了日を検証します。どちらかが空か、開始日が終了日より後なら、
+    ''' メッセージを出してその入力欄にフォーカスを移し、False を返します。
+    ''' </summary>
+    Public Shared Function CheckInputPariodDate(ByVal beginDate As ExGcDate, ByVal endDate As ExGcDate) As Boolean
+        For Each box In {beginDate, endDate}
+            If Not box.Value.HasValue Then
+                MessageBox.Show(box.FindForm(), String.Format("{0}が入力されていません。", If(box.FieldName.Length = 0, "日付", box.FieldName)), "入力エラー")
+                box.Focus()
+                Return False
+            End If
+        Next
+        If beginDate.Value.Value.Date > endDate.Value.Value.Date Then
+            MessageBox.Show(beginDate.FindForm(), "期間の開始日が終了日より後になっています。", "期間設定エラー")
+            beginDate.Focus()
+            Return False
+        End If
+        Return True
+    End Function
 
     Private _displayFormat As String = ""
 

@@ -43,6 +43,12 @@ Public Class ExGcNumber
     Public Property ErrorString As String
 
     ''' <summary>
+    ''' 入力値を検証部品 (GcNumberValidator) の検証の対象にするかどうかを取得または設定します。
+    ''' </summary>
+    <DefaultValue(True)>
+    Public Property UseValidator As Boolean = True
+
+    ''' <summary>
     ''' 描画設定の記録を取得します。
     ''' </summary>
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)>

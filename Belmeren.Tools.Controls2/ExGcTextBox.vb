@@ -7,8 +7,11 @@ Imports GrapeCity.Win.Editors
 Public Class ExGcTextBox
     Inherits GcTextBox
 
+    Private ReadOnly _focusBackColor As FocusBackColorKeeper
+
     Public Sub New()
         MyBase.New()
+        _focusBackColor = New FocusBackColorKeeper(Me)
     End Sub
 
     Public Sub New(ByVal container As IContainer)
@@ -35,5 +38,17 @@ Public Class ExGcTextBox
     ''' </summary>
     <DefaultValue(GetType(Common.GroupTypes), "None")>
     Public Property FieldGroupType As Common.GroupTypes = Common.GroupTypes.None
+
+    ''' <summary>
+    ''' フォーカスがある間の背景色を取得または設定します。Empty のときは変えません。
+    ''' </summary>
+    Public Property FocusBackColor As Color
+        Get
+            Return _focusBackColor.FocusBackColor
+        End Get
+        Set(ByVal value As Color)
+            _focusBackColor.FocusBackColor = value
+        End Set
+    End Property
 
 End Class
