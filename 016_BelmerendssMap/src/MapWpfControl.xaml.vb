@@ -728,7 +728,10 @@ Public NotInheritable Class MapWpfControl
 		' The goal is disabled both in the route and in the view-model list. This assumes the
 		' goal's entry is the last one in RoutePoints.
 		_MapRoute.RoutePoint(11).Enabled = False
-		_viewModel.RoutePoints(_viewModel.RoutePoints.Count - 1).Enabled = False
+		' A RoutePoint keeps the Enabled it was made with, so the entry is replaced by a disabled copy.
+		Dim goalIndex = _viewModel.RoutePoints.Count - 1
+		Dim goal = _viewModel.RoutePoints(goalIndex)
+		_viewModel.RoutePoints(goalIndex) = New RoutePoint(goal.X, goal.Y, False, goal.Comment, goal.CommentVisible) With {.Address = goal.Address}
 		Call _MapRoute.ShowRoutePoint(11, 1)
 	End Sub
 
