@@ -37,6 +37,12 @@ Partial Public NotInheritable Class LoginWindow
         _viewModel.Password = PasswordBox1.Password
     End Sub
 
+    Protected Overrides Sub OnClosed(e As EventArgs)
+        MyBase.OnClosed(e)
+        ' The view model ends the program when it is disposed.
+        _viewModel.Dispose()
+    End Sub
+
     Private Sub ButtonClose_Click(sender As Object, e As RoutedEventArgs) Handles ButtonClose.Click
         Close()
     End Sub
