@@ -1,0 +1,73 @@
+using System;
+using System.Data;
+using System.Reflection;
+using Belmeren.dss.Forms2;
+using Belmeren.Mivetia.Reports;
+using Belmeren.Mivetia.Windows;
+using GrapeCity.ActiveReports;
+using Livet.Messaging;
+using Xunit;
+
+namespace Belmeren.Tests.Reports
+{
+    public class ReportManagerTests
+    {
+        /// <summary>
+        /// Listens on a messenger the way the window's message trigger does (the trigger itself is
+        /// WPF, which Mono lacks). The receiver must be kept alive by the caller.
+        /// </summary>
+        private static void Listen(InteractionMessenger messenger, Action<InteractionMessage> receiver)
+        {
+            typeof(InteractionMessenger)
+                .GetMethod("Subscribe", BindingFlags.Instance | BindingFlags.NonPublic)
+                .Invoke(messenger, new object[] { receiver });
+        }
+
+        /// <summary>
+        /// A screen's view model asks its window, by the "PrintPreview" message, to open the
+        /// report preview holding the report and a title naming the operator. The preview's view
+        /// model is disposed once the window is done, and the report with it.
+        /// </summary>
+        [Fact]
+        public void PreviewMessageCarriesTheReport()
+        {
+            var table = new DataTable();
+            table.Columns.Add("name", typeof(string));
+            table.Rows.Add("東京都千代田区丸の内");
+            var report = new SectionReport { DataSource = table };
+            var disposed = false;
+            report.Disposed += (sender, e) => disposed = true;
+            var operatorInfo = new OperatorInfo();
+            var viewModel = new BaseViewModel { OperatorInfo = operatorInfo };
+            TransitionMessage received = null;
+            string title = null;
+            Action<InteractionMessage> receiver = message =>
+            {
+                received = message as TransitionMessage;
+                title = ((ReportViewModel)received.TransitionViewModel).Title;
+            };
+            Listen(viewModel.Messenger, receiver);
+
+            viewModel.PrintPreviewMessage(report, "請求書印刷");
+
+            GC.KeepAlive(receiver);
+            Assert.Equal("PrintPreview", received.MessageKey);
+            var preview = Assert.IsType<ReportViewModel>(received.TransitionViewModel);
+            Assert.Same(report, preview.Report);
+            Assert.Same(operatorInfo, preview.OperatorInfo);
+            Assert.Equal("請求書印刷 - [ - ]", title);
+            Assert.True(disposed);
+        }
+
+        /// <summary>
+        /// The title heads the window title, so an empty one is refused before anything opens.
+        /// </summary>
+        [Fact]
+        public void EmptyTitleIsRefused()
+        {
+            var viewModel = new BaseViewModel { OperatorInfo = new OperatorInfo() };
+
+            Assert.Throws<ArgumentException>(() => viewModel.PrintPreviewMessage(new SectionReport(), ""));
+        }
+    }
+}
