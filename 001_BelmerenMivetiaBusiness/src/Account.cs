@@ -10,7 +10,7 @@ using MySql.Data.MySqlClient;
 using System.Data;
 using System.Linq;
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
     /// <summary>
     /// 請負先データを保有します。請負先情報を取得します。
     /// </summary>

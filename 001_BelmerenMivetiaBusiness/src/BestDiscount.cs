@@ -3,7 +3,7 @@ using System;
 using System.Text;
 using Belmeren.Database;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
 	public sealed class BestDiscount
 	{

@@ -5,7 +5,7 @@ using System.Text;
 using System.Data;
 using Belmeren.Database;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
 	public sealed class BillBalancer
 	{

@@ -11,7 +11,7 @@ using Belmeren.Mivetia.Common;
 using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Utilities;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// 請求伝票データを生成する

@@ -9,7 +9,7 @@ using Belmeren.dss.Forms2;
 using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Utilities;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
 	/// <summary>
 	/// 請求書情報です。

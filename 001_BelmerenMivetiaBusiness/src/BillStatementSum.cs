@@ -7,7 +7,7 @@ using Belmeren.Database;
 using Belmeren.dss.Forms2;
 using Belmeren.Tools.Utilities;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// 請求集計クラス

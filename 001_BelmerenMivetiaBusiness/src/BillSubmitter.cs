@@ -3,7 +3,7 @@ using System.Linq;
 using System.Text;
 using Belmeren.Database;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// 請求情報クラス

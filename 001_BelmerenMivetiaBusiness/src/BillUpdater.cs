@@ -4,7 +4,7 @@ using System;
 using System.Text;
 
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
 	#region 請求書作成処理に必要なクエリ
 

@@ -14,7 +14,7 @@ using Belmeren.Tools.Utilities;
 
 #endregion
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
     #region BillWasher
 
     /// <summary>

@@ -14,7 +14,7 @@ using Belmeren.Database;
 using Belmeren.Tools.Utilities;
 using Belmeren.Tools.Controls2;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// クラス名称  : 顧客

@@ -3,7 +3,7 @@ using System;
 using Belmeren.Database;
 using Belmeren.dss.Forms2;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// 顧客コード生成クラス

@@ -2,7 +2,7 @@ using System;
 
 using Belmeren.dss.Forms2;
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
     /// <summary>
     /// CustomerChangedイベントのイベントデータを格納します。
     /// </summary>

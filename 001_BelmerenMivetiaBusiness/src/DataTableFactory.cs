@@ -12,7 +12,7 @@ using MySql.Data.MySqlClient;
 using Belmeren.Database;
 using Belmeren.Mivetia.Common;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// データテーブル作成クラス

@@ -1,4 +1,4 @@
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
 	using System;
 	using System.Collections.Generic;

@@ -4,7 +4,7 @@ using System.Diagnostics.CodeAnalysis;
 
 using Livet;
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
   /// <summary>
   /// 運転者の手当設定クラスを表します。
   /// </summary>

@@ -3,7 +3,7 @@ using System.Diagnostics;
 using System.Diagnostics.CodeAnalysis;
 using Livet;
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
   /// <summary>
   /// 運転者グループを表します。
   /// </summary>

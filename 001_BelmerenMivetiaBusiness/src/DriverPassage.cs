@@ -1,6 +1,6 @@
 using System;
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
   /// <summary>
   /// 運転者の通行設定クラスを表します。
   /// </summary>

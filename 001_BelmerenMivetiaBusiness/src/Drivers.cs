@@ -10,7 +10,7 @@ using Belmeren.Mivetia.Windows;
 using static Belmeren.Database.DbModule;
 using static Belmeren.Database.DataRowExtension;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     public static class Drivers
     {

@@ -1,6 +1,6 @@
 using System;
 using System.ComponentModel;
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// Value 5 is not defined here, while CustomerType uses 5 for Account and 6 for Other.

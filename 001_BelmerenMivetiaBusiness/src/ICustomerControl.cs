@@ -1,5 +1,5 @@
 using Belmeren.dss.Forms2;
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     ///     客先コントロールのインターフェースです。

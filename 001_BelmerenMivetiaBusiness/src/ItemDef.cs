@@ -1,4 +1,4 @@
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
 	/// <summary>
 	/// 品目テーブル/アイテムデータの定義を定義します。
 	/// </summary>

@@ -15,7 +15,7 @@ using Belmeren.Tools.Utilities;
 using Belmeren.Tools.Utilities.Message;
 using Belmeren.Database;
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
 	/// <summary>
 	/// 自動送信メール管理クラス。
 	/// </summary>

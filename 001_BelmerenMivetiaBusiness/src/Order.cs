@@ -13,7 +13,7 @@ using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Utilities;
 using Belmeren.Database;
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
 
 	/// <summary>
 	/// 伝票を表すオブジェクト。

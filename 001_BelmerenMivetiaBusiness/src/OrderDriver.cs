@@ -3,7 +3,7 @@ using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Common;
 using Belmeren.Tools.Utilities;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// 集配参加者の情報

@@ -11,7 +11,7 @@ using MySql.Data.MySqlClient;
 
 using Belmeren.Database;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// Holds the d_denpyou_rider rows of one order as a DataTable for lookup by order number and

@@ -15,7 +15,7 @@ using SlipTypes = Belmeren.Mivetia.Common.SlipTypes;
 using SystemInfo = Belmeren.dss.Forms2.SystemInfo;
 
 
-namespace Belmeren.Mivetia.Business {
+namespace Belmeren.dss.Business {
 
     /// <summary>
     /// 指示伝票登録クラス

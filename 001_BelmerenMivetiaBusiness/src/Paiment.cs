@@ -2,7 +2,7 @@ using Livet;
 using System;
 using System.Diagnostics;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// 集配員給与計算用エンティティ

@@ -1,6 +1,6 @@
 using Livet;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// 集配員への支払い口座情報

@@ -1,7 +1,7 @@
 using Livet;
 using System.Diagnostics;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     ///オプション料金 エンティティ

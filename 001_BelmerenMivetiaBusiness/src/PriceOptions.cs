@@ -7,7 +7,7 @@ using MySql.Data.MySqlClient;
 using System.Reflection;
 using System.Text;
 using System.Data;
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     ///     料金付加コレクションを取得するクラスです。

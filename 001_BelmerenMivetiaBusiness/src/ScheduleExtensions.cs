@@ -1,4 +1,4 @@
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     /// 客先御予定クラスを拡張したメソッドを定義します。

@@ -5,7 +5,7 @@ using System.Reflection;
 using System.Text;
 using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Utilities.Message;
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     ///     予定クラスです。

@@ -1,4 +1,4 @@
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     /// <summary>
     ///     待機場所クラスです。
