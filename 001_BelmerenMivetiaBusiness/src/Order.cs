@@ -45,7 +45,7 @@ namespace Belmeren.dss.Business {
 		private bool _Tag4; // タグ
 
 		// カスタムオプション
-		private Common.CustomOption _CustomOption = new CustomOption();
+		private Mivetia.Common.CustomOption _CustomOption = new CustomOption();
 		#endregion
 
 
@@ -481,7 +481,7 @@ namespace Belmeren.dss.Business {
 		}
 
 		/// <summary>カスタムオプション</summary>
-		public Common.CustomOption CustomOption {
+		public Mivetia.Common.CustomOption CustomOption {
 			get { return _CustomOption; }
 			set { _CustomOption = value; }
 		}
