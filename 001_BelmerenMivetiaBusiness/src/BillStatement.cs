@@ -416,7 +416,7 @@ namespace Belmeren.dss.Business
 				// Tax is reset first so that, when tax is not worked out per order, no tax from an
 				// earlier period stays in the sum.
 				this.Tax = decimal.Zero;
-				if (SystemInfo.TaxType == TaxType.Order)
+				if (SystemInfo.TaxType == TaxType.Outside)
 				{
 					Tax = dss.Forms2.Tax.Calculate(sales, rate);
 				}

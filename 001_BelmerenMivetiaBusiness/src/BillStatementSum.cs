@@ -359,13 +359,13 @@ namespace Belmeren.dss.Business
 
             MySql.Data.MySqlClient.MySqlCommand cmd = new MySql.Data.MySqlClient.MySqlCommand(sql.ToString());
 
-            cmd.Parameters.AddWithValue("@fixed", (int)Enum.DenpyoStatus.Fixed);
-            cmd.Parameters.AddWithValue("@sales_total", ((int)Enum.RyoukinKubun.SalesTotal));
-            cmd.Parameters.AddWithValue("@extra_time", ((int)Enum.RyoukinKubun.BabridgeTimeOver));
-            cmd.Parameters.AddWithValue("@extra_distance", (int)Enum.RyoukinKubun.BabridgeDistanceOver);
-            cmd.Parameters.AddWithValue("@advance_subtotal", ((int)Enum.RyoukinKubun.TatekaeSubTotal));
-            cmd.Parameters.AddWithValue("@sales_tax", (int)Enum.RyoukinKubun.Tax);
-            cmd.Parameters.AddWithValue("@discount", ((int)Enum.RyoukinKubun.Discount));
+            cmd.Parameters.AddWithValue("@fixed", (int)Mivetia.Common.SlipStatus.Fixed);
+            cmd.Parameters.AddWithValue("@sales_total", ((int)PriceTypes.SalesSubtotalTF));
+            cmd.Parameters.AddWithValue("@extra_time", ((int)PriceTypes.CharterExtraTime));
+            cmd.Parameters.AddWithValue("@extra_distance", (int)PriceTypes.CharterExtraDistance);
+            cmd.Parameters.AddWithValue("@advance_subtotal", ((int)PriceTypes.AdvanceSubtotalTF));
+            cmd.Parameters.AddWithValue("@sales_tax", (int)PriceTypes.SalesTax);
+            cmd.Parameters.AddWithValue("@discount", ((int)PriceTypes.Discount));
             cmd.Parameters.AddWithValue("@begin_date", beginDate);
             // DateEnd is applied here as well as in GetTotalTable. The caller's endDate may also
             // have a time part.
@@ -444,12 +444,12 @@ namespace Belmeren.dss.Business
 
             MySql.Data.MySqlClient.MySqlCommand cmd = new MySql.Data.MySqlClient.MySqlCommand(sql.ToString());
 
-            cmd.Parameters.AddWithValue("@sales_total", ((int)Enum.RyoukinKubun.SalesTotal));
-            cmd.Parameters.AddWithValue("@extra_time", ((int)Enum.RyoukinKubun.BabridgeTimeOver));
-            cmd.Parameters.AddWithValue("@extra_distance", (int)Enum.RyoukinKubun.BabridgeDistanceOver);
-            cmd.Parameters.AddWithValue("@advance_subtotal", ((int)Enum.RyoukinKubun.TatekaeSubTotal));
-            cmd.Parameters.AddWithValue("@sales_tax", (int)Enum.RyoukinKubun.Tax);
-            cmd.Parameters.AddWithValue("@discount", ((int)Enum.RyoukinKubun.Discount));
+            cmd.Parameters.AddWithValue("@sales_total", ((int)PriceTypes.SalesSubtotalTF));
+            cmd.Parameters.AddWithValue("@extra_time", ((int)PriceTypes.CharterExtraTime));
+            cmd.Parameters.AddWithValue("@extra_distance", (int)PriceTypes.CharterExtraDistance);
+            cmd.Parameters.AddWithValue("@advance_subtotal", ((int)PriceTypes.AdvanceSubtotalTF));
+            cmd.Parameters.AddWithValue("@sales_tax", (int)PriceTypes.SalesTax);
+            cmd.Parameters.AddWithValue("@discount", ((int)PriceTypes.Discount));
             cmd.Parameters.AddWithValue("@seikyuu_id", billId);
 
             return cmd;
@@ -525,7 +525,7 @@ namespace Belmeren.dss.Business
                     _PriceAdvance = dr.ToDecimal("advance_total");
 
                     // 消費税(消費税計算)
-                    if (SystemInfo.TaxType == TaxType.Addition)
+                    if (SystemInfo.TaxType == TaxType.Outside)
                     {
                         _TaxTotal = Tax.Calculate(_SalesTotal, _taxRate);
                     }

@@ -259,10 +259,10 @@ namespace Belmeren.dss.Business {
                                     // 消費税取得
                                     var tax = 0M;
 
-                                    // Tax is added here only under the EligibleAmount tax type. It
+                                    // Tax is added here only under the Outside tax type. It
                                     // uses the rate in force on the period end date. Under other
                                     // tax types tax stays 0.
-                                    if (SystemInfo.TaxType == TaxType.EligibleAmount) {
+                                    if (SystemInfo.TaxType == TaxType.Outside) {
                                         tax = Tax.Calculate(sales, Tax.Create(bill.End).Rate);
                                     }
 
@@ -288,10 +288,10 @@ namespace Belmeren.dss.Business {
 
                                     } else {
                                         switch (SystemInfo.TaxRoundType) {
-                                            case RoundType.Down:
+                                            case RoundType.Floor:
                                                 best.Price = CommonModule.GetNumericFloor(salesTotal, best.Rate);
                                                 break;
-                                            case RoundType.Up:
+                                            case RoundType.Ceil:
                                                 best.Price = CommonModule.GetNumericCeiling(salesTotal, best.Rate);
                                                 break;
                                             case RoundType.Round:

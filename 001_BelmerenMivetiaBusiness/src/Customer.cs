@@ -430,7 +430,7 @@ namespace Belmeren.dss.Business
                 // This raises CustomerChanged instead of PropertyChanged. Bindings are not told
                 // about Id changes, while CustomerChanged subscribers fire on every distinct id,
                 // including the return to 0.
-                CustomerChanged?.Invoke(this, new CustomerEventArgs(_Id, EditState.Update));
+                CustomerChanged?.Invoke(this, new CustomerEventArgs(_Id, EditState.Edit));
             }
         }
 
@@ -1674,9 +1674,9 @@ namespace Belmeren.dss.Business
                 return;
             }
 
-            // The event carries id 0 with EditState.Update whatever the previous id was. Listeners
+            // The event carries id 0 with EditState.Edit whatever the previous id was. Listeners
             // take id 0 to mean no customer is selected.
-            CustomerChanged?.Invoke(this, new CustomerEventArgs(0, EditState.Update));
+            CustomerChanged?.Invoke(this, new CustomerEventArgs(0, EditState.Edit));
         }
 
         /// <summary>
@@ -2320,16 +2320,16 @@ namespace Belmeren.dss.Business
                     switch (customer.OrderNo)
                     {
                         case DeliveryOrderNo.Client:
-                        case DeliveryOrderNo.SendingAddress01:
-                        case DeliveryOrderNo.SendingAddress02:
-                        case DeliveryOrderNo.SendingAddress03:
-                        case DeliveryOrderNo.SendingAddress04:
-                        case DeliveryOrderNo.SendingAddress05:
-                        case DeliveryOrderNo.SendingAddress06:
-                        case DeliveryOrderNo.SendingAddress07:
-                        case DeliveryOrderNo.SendingAddress08:
-                        case DeliveryOrderNo.SendingAddress09:
-                        case DeliveryOrderNo.SendingAddress10:
+                        case DeliveryOrderNo.StopAt01:
+                        case DeliveryOrderNo.StopAt02:
+                        case DeliveryOrderNo.StopAt03:
+                        case DeliveryOrderNo.StopAt04:
+                        case DeliveryOrderNo.StopAt05:
+                        case DeliveryOrderNo.StopAt06:
+                        case DeliveryOrderNo.StopAt07:
+                        case DeliveryOrderNo.StopAt08:
+                        case DeliveryOrderNo.StopAt09:
+                        case DeliveryOrderNo.StopAt10:
                         case DeliveryOrderNo.Deliver:
                             // customer is passed by ref, but SetPacking only writes its
                             // properties, so the same instance comes back.

@@ -152,7 +152,7 @@ namespace Belmeren.dss.Business
 
             switch (SystemInfo.DriverComboBoxSortType)
             {
-                case DriverComboBoxSortType.Code:
+                case DriverComboBoxSortType.DriverCode:
                     sql.AppendLine("order by code ");
                     break;
                 case DriverComboBoxSortType.Kana:

@@ -847,7 +847,7 @@ namespace Belmeren.dss.Business {
 		/// </summary>
 		/// <param name="orderId">設定対象の伝票ID</param>
 		public static void SetAccountDateFromDelivered(MySqlFacade db, int orderId) {
-			if(SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.Deliver) return;
+			if(SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.DeliverDate) return;
 
 			// 配車日時がないときは受付日時
 			var query = new StringBuilder();
@@ -913,7 +913,7 @@ namespace Belmeren.dss.Business {
 		/// </summary>
 		/// <param name="orderId">設定対象の伝票ID</param>
 		public static void SetAccountDateFromFinished(MySqlFacade db, int orderId) {
-			if(SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.Finish) return;
+			if(SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.FinishDate) return;
 
 			var query = new StringBuilder();
 			Belmeren.Database.DbModule.SetMethodAndDatabaseName(query, System.Reflection.MethodInfo.GetCurrentMethod());
@@ -947,7 +947,7 @@ namespace Belmeren.dss.Business {
 		/// <param name="orderId">設定対象の伝票ID</param>
 		public static void SetAccountDateFromReceipted(MySqlFacade db, int orderId, bool isDelivered = false) {
 			// 配車日時がないときに配車日時から呼ばれたかどうかで条件を制御する
-			if(!isDelivered && SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.Receive) return;
+			if(!isDelivered && SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.ReceiptDate) return;
 
 			var query = new StringBuilder();
 			Belmeren.Database.DbModule.SetMethodAndDatabaseName(query, System.Reflection.MethodInfo.GetCurrentMethod());
@@ -981,7 +981,7 @@ namespace Belmeren.dss.Business {
 		/// </summary>
 		/// <param name="orderId">設定対象の伝票ID</param>
 		public static void SetAccountDateFromRegisted(MySqlFacade db, int orderId) {
-			if(SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.Regist) return;
+			if(SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.RegistDate) return;
 
 			var query = new StringBuilder();
 			Belmeren.Database.DbModule.SetMethodAndDatabaseName(query, System.Reflection.MethodInfo.GetCurrentMethod());
@@ -1012,7 +1012,7 @@ namespace Belmeren.dss.Business {
 		/// </summary>
 		/// <param name="orderId">設定対象の伝票ID</param>
 		public static void SetAccountDateFromScheduleReceipt(MySqlFacade db, int orderId) {
-			if(SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.ScheduleReceive) return;
+			if(SystemInfo.DefaultAccountDateType != Belmeren.dss.Forms2.DefaultAccountDateType.ScheduleReceipt) return;
 
 			var query = new StringBuilder();
 			Belmeren.Database.DbModule.SetMethodAndDatabaseName(query, System.Reflection.MethodInfo.GetCurrentMethod());

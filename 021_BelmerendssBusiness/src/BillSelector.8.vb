@@ -531,8 +531,8 @@ Partial Public NotInheritable Class BillSelector
 		Dim cmd As MySqlCommand = New MySqlCommand(sql.ToString)
 		cmd.Parameters.AddWithValue("ryoukin_kubun", PriceTypes.Total)
 		cmd.Parameters.AddWithValue("denpyou_status", SlipStatus.Result)
-		cmd.Parameters.AddWithValue("monthly_charge", ItemDef.PaymentWay.MonthlyCharge)
-		cmd.Parameters.AddWithValue("monthly_collect", ItemDef.PaymentWay.MonthlyCollect)
+		cmd.Parameters.AddWithValue("monthly_charge", PaymentWay.MonthlyCharge)
+		cmd.Parameters.AddWithValue("monthly_collect", PaymentWay.MonthlyCollect)
 		cmd.Parameters.AddWithValue("account_code", accountCode)
 
 		Return cmd

@@ -5,6 +5,7 @@ Imports MySql.Data.MySqlClient
 Imports Belmeren.Database
 Imports Belmeren.dss.Forms2
 Imports Belmeren.dss.Map
+Imports Belmeren.Mivetia.Common
 Imports Belmeren.Tools.Utilities
 
 ''' <summary>

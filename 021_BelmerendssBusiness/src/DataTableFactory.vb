@@ -74,14 +74,14 @@ Public NotInheritable Class DataTableFactory
             AddDataRow(table.Rows, slipType, price)
 
             '小計=合計とする
-            AddDataRow(table.Rows, PriceTypes.TotalTax, price)
+            AddDataRow(table.Rows, PriceTypes.SalesSubtotalTF, price)
 
             '消費税項目を追加する
-            AddDataRow(table.Rows, PriceTypes.Tax, taxAmount)
+            AddDataRow(table.Rows, PriceTypes.SalesTax, taxAmount)
 
             '請求料金を設定する
 
-            AddDataRow(table.Rows, PriceTypes.TotalPrice, total)
+            AddDataRow(table.Rows, PriceTypes.Total, total)
 
         Catch ex As Exception
             ' A new topmost form is the owner, so the error dialog opens in front of other
@@ -125,23 +125,23 @@ Public NotInheritable Class DataTableFactory
                 Exit Select
         End Select
 
-        AddDataRow(table.Rows, PriceTypes.PackCharge, Decimal.Zero)
+        AddDataRow(table.Rows, PriceTypes.Basic, Decimal.Zero)
         AddDataRow(table.Rows, regularSlipType, price)
-        AddDataRow(table.Rows, PriceTypes.PackDiscount, discount)
+        AddDataRow(table.Rows, PriceTypes.Discount, discount)
 
         '割引があった場合の単価を計算する
         Dim suryou = price - discount
 
         ' The subtotal is the price minus the discount, so 5000 with a discount of 500 gives
         ' 4500. Tax and total are both worked from this figure.
-        AddDataRow(table.Rows, PriceTypes.TotalTax, suryou)
+        AddDataRow(table.Rows, PriceTypes.SalesSubtotalTF, suryou)
         ' The rate is the one in force on the given date, so a back-dated charge uses that
         ' date's rate.
         Dim currentTax = Tax.Create([date])
         Dim taxAmount = Tax.Calculate(suryou, currentTax.Rate)
-        AddDataRow(table.Rows, PriceTypes.Tax, taxAmount)
+        AddDataRow(table.Rows, PriceTypes.SalesTax, taxAmount)
         Dim total = suryou + taxAmount
-        AddDataRow(table.Rows, PriceTypes.TotalPrice, total)
+        AddDataRow(table.Rows, PriceTypes.Total, total)
 
         Return table
     End Function

@@ -91,9 +91,9 @@ Public Class [Operator]
 				' are. For example, UseOrder becomes UseOrder Or UseBill. The nested
 				' Authorities setter raises its own notification after "UseBill".
 				If Value = True Then
-					Me.Authorities = Me.Authorities Or AuthorityType.UseBill
+					Me.Authorities = Me.Authorities Or AuthorityType.Bill
 				Else
-					Me.Authorities = Me.Authorities And (Not AuthorityType.UseBill)
+					Me.Authorities = Me.Authorities And (Not AuthorityType.Bill)
 				End If
 			End If
 		End Set
@@ -108,9 +108,9 @@ Public Class [Operator]
 				m_UseDelivery = Value
 				RaisePropertyChanged( "UseDelivery" )
 				If Value = True Then
-					Me.Authorities = Me.Authorities Or AuthorityType.UseDelivery
+					Me.Authorities = Me.Authorities Or AuthorityType.Delivery
 				Else
-					Me.Authorities = Me.Authorities And (Not AuthorityType.UseDelivery)
+					Me.Authorities = Me.Authorities And (Not AuthorityType.Delivery)
 				End If
 			End If
 		End Set
@@ -125,9 +125,9 @@ Public Class [Operator]
 				m_UseDriverBill = Value
 				RaisePropertyChanged( "UseDriverBill" )
 				If Value = True Then
-					Me.Authorities = Me.Authorities Or AuthorityType.UseDriverBill
+					Me.Authorities = Me.Authorities Or AuthorityType.DriverBill
 				Else
-					Me.Authorities = Me.Authorities And (Not AuthorityType.UseDriverBill)
+					Me.Authorities = Me.Authorities And (Not AuthorityType.DriverBill)
 				End If
 			End If
 		End Set
@@ -142,9 +142,9 @@ Public Class [Operator]
 				m_UseMaintain = Value
 				RaisePropertyChanged( "UseMaintain" )
 				If Value = True Then
-					Me.Authorities = Me.Authorities Or AuthorityType.UseMaintain
+					Me.Authorities = Me.Authorities Or AuthorityType.Maintain
 				Else
-					Me.Authorities = Me.Authorities And (Not AuthorityType.UseMaintain)
+					Me.Authorities = Me.Authorities And (Not AuthorityType.Maintain)
 				End If
 			End If
 		End Set
@@ -159,9 +159,9 @@ Public Class [Operator]
 				m_UseMaster = Value
 				RaisePropertyChanged( "UseMaster" )
 				If Value = True Then
-					Me.Authorities = Me.Authorities Or AuthorityType.UseMaster
+					Me.Authorities = Me.Authorities Or AuthorityType.Master
 				Else
-					Me.Authorities = Me.Authorities And (Not AuthorityType.UseMaster)
+					Me.Authorities = Me.Authorities And (Not AuthorityType.Master)
 				End If
 			End If
 		End Set
@@ -176,9 +176,9 @@ Public Class [Operator]
 				m_UseOrder = Value
 				RaisePropertyChanged( "UseOrder" )
 				If Value = True Then
-					Me.Authorities = Me.Authorities Or AuthorityType.UseOrder
+					Me.Authorities = Me.Authorities Or AuthorityType.Order
 				Else
-					Me.Authorities = Me.Authorities And (Not AuthorityType.UseOrder)
+					Me.Authorities = Me.Authorities And (Not AuthorityType.Order)
 				End If
 			End If
 		End Set
@@ -193,9 +193,9 @@ Public Class [Operator]
 				m_UseSales = Value
 				RaisePropertyChanged( "UseSales" )
 				If Value = True Then
-					Me.Authorities = Me.Authorities Or AuthorityType.UseSales
+					Me.Authorities = Me.Authorities Or AuthorityType.Sales
 				Else
-					Me.Authorities = Me.Authorities And (Not AuthorityType.UseSales)
+					Me.Authorities = Me.Authorities And (Not AuthorityType.Sales)
 				End If
 			End If
 		End Set

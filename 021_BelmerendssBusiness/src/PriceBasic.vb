@@ -7,7 +7,7 @@ Imports Livet
 Public NotInheritable Class PriceBasic
 	Inherits NotificationObject
 	Private m_PatternName As String = ""
-	Private m_CalcType As Belmeren.dss.Map.CalculateType = Map.CalculateType.Distance
+	Private m_CalcType As Belmeren.dss.Map.CalculateType = Map.CalculateType.StraightDistance
 	Private m_HighwayTollType As Belmeren.dss.Business.HighwayTollTypes = HighwayTollTypes.None
 	''' <summary>
 	''' Seven distance tiers, each an independent unit and price pair. A tier that is never set
@@ -475,7 +475,7 @@ Public NotInheritable Class PriceBasic
 	''' </summary>
 	Public Sub Clear()
 		Me.m_PatternName = String.Empty
-		Me.m_CalcType = Map.CalculateType.Distance
+		Me.m_CalcType = Map.CalculateType.StraightDistance
 		' A cleared object gets Normal here, while a new instance starts with None, so Clear does
 		' not reproduce the initial state.
 		Me.m_HighwayTollType = HighwayTollTypes.Normal
