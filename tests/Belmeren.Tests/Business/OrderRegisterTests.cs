@@ -1,0 +1,75 @@
+using System;
+using Belmeren.Database;
+using Belmeren.dss.Business;
+using Belmeren.dss.Forms2;
+using Xunit;
+
+namespace Belmeren.Tests.Business
+{
+    [Collection("Database")]
+    public class OrderRegisterTests
+    {
+        private static Customer NewCustomer(CustomerType type, string name)
+        {
+            return new Customer
+            {
+                CustomerType = type,
+                Name = name,
+                Kana = "テスト",
+                PrefectureId = 13,
+                Address = "千代田区丸の内1-1",
+                Telephone = "03-1111-2222",
+                PaymentWay = PaymentWay.Cash,
+            };
+        }
+
+        [Fact]
+        public void RegistersAnOrderForANewCustomerAndReadsItBack()
+        {
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString)) SystemInfo.Reset(db);
+            var name = "依頼主" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            var client = NewCustomer(CustomerType.Client, name);
+            var order = new Order { SlipType = SlipTypes.Spot, Status = Belmeren.Mivetia.Common.SlipStatus.Accepted, PaymentWay = PaymentWay.Cash, PatternId = 1, OrderNote = "テスト伝票" };
+            var register = new OrderRegister(order);
+            register.SetClient(client);
+            // Receipt, deliver and account are the same business as the client, so they take its new id.
+            register.SetReceipt(NewCustomer(CustomerType.Receipt, name));
+            register.SetDeliver(NewCustomer(CustomerType.Deliver, name));
+            register.SetAccount(NewCustomer(CustomerType.Account, name));
+
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                db.BeginTransaction();
+                // The new customer gets its id and code the way OrderRegister.RegistCustomer gives them.
+                var generator = CustomerCodeGenerator.Create(db);
+                client.Id = client.AccountId = generator.NewId;
+                client.Code = generator.NewCustomerCode;
+                Assert.Equal(1, db.ExecuteNonQuery(OrderUpdater.GetInsertCustomer(client, 1)));
+                Assert.True(register.Regist(db, 1));
+                db.Commit();
+            }
+
+            Assert.NotEqual(0, order.OrderId);
+            Assert.StartsWith("SP" + DateTime.Now.ToString("yyMMdd"), order.Code);
+            var stored = Customer.Create(client.Id);
+            Assert.Equal(name, stored.Name);
+            Assert.Equal(8, stored.Code.Length);
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                var onOrder = Customer.Create(client.Id, order.OrderId, DeliveryOrderNo.Deliver, db);
+                Assert.Equal(name, onOrder.Name);
+                Assert.Equal(client.Code, onOrder.Code);
+            }
+        }
+
+        [Fact]
+        public void AMissingCustomerIsNotFound()
+        {
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                Assert.False(Customer.Exists(db, int.MaxValue));
+                Assert.Equal(0, Customer.Create(db, int.MaxValue).Id);
+            }
+        }
+    }
+}
