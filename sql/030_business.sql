@@ -409,7 +409,7 @@ create table b_teikibin (
 	distance decimal(15,3) null,
 	price decimal(15,2) null,
 	discount decimal(15,2) null,
-	youbi varchar(20) null,
+	youbi int null,
 	rider_id int null,
 	rider_type int null,
 	rider_price decimal(15,2) null,

@@ -1,0 +1,89 @@
+Imports System.Reflection
+Imports Belmeren.Database
+Imports Belmeren.dss.Business
+Imports Belmeren.dss.Forms2
+Imports MySql.Data.MySqlClient
+Imports Xunit
+
+<Collection("Database")>
+Public Class RegularTests
+
+    ''' <summary>A customer already in the master, as the regular screens pick it.</summary>
+    Private Shared Function StoredCustomer(db As MySqlFacade, type As CustomerType, name As String) As Customer
+        Dim customer As New Customer With {.CustomerType = type, .Name = name, .Kana = "テスト", .PrefectureId = 13, .Address = "新宿区西新宿2-8-1"}
+        Dim generator = CustomerCodeGenerator.Create(db)
+        customer.Id = generator.NewId
+        customer.AccountId = generator.NewId
+        customer.Code = generator.NewCustomerCode
+        db.ExecuteNonQuery(OrderUpdater.GetInsertCustomer(customer, 1))
+        Return customer
+    End Function
+
+    Private Shared Function RegisterRegular(beginDate As Date, endDate As Date) As Regular
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            SystemInfo.Reset(db)
+        End Using
+        Dim regular As New Regular With {
+            .SlipType = SlipTypes.Regular, .Title = "定期" & Guid.NewGuid().ToString("N").Substring(0, 6), .PatternId = 1,
+            .BeginDate = beginDate, .EndDate = endDate, .Week = &B101010, .Price = 5000D, .Discount = 500D,
+            .BeginTime = "09:00", .EndTime = "17:00"}
+        Dim register As New RegularRegister(regular) With {.StartTime = "09:00", .EndTime = "17:00"}
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            Dim client = StoredCustomer(db, CustomerType.Client, "定期依頼主")
+            regular.ClientId = client.Id
+            regular.AccountId = client.Id
+            register.SetClient(client)
+            register.SetReceipt(StoredCustomer(db, CustomerType.Receipt, "定期荷受"))
+            register.SetDeliver(StoredCustomer(db, CustomerType.Deliver, "定期荷届"))
+            register.SetAccount(Customer.Create(db, client.Id))
+        End Using
+        Assert.True(register.Regist(1))
+        Return regular
+    End Function
+
+    <Fact>
+    Public Sub RegistersARegularWithItsWeekdaysAndPeriod()
+        Dim regular = RegisterRegular(Date.Today.AddDays(-10), Date.Today.AddDays(10))
+
+        Assert.NotEqual(0, regular.RegularId)
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            Dim row = db.GetDataTable(RegularSelector.GetRegular(regular.RegularId)).Rows(0)
+            Assert.Equal(regular.Title, row("title").ToString())
+            Assert.Equal(42, row.ToInt32("youbi"))
+            Assert.Equal(Date.Today.AddDays(-10), row.ToDateTime("begin_date"))
+            Assert.Equal(5000D, row.ToDecimal("price"))
+            Assert.NotEqual(0, row.ToInt32("receipt_id"))
+            Assert.Equal(1, db.GetDataTable(RegularSelector.GetRegularPeriod(regular.RegularId)).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ARegularWhoseContractEndedIsNotInItsPeriod()
+        Dim regular = RegisterRegular(Date.Today.AddDays(-40), Date.Today.AddDays(-10))
+
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            Assert.Equal(0, db.GetDataTable(RegularSelector.GetRegularPeriod(regular.RegularId)).Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ADayOfARegularIsChargedItsPriceLessDiscountWithThatDaysTax()
+        Dim day As New Date(2023, 6, 5)
+        ' Tax asks a web service for the rate of a day; the test gives the answer in its place (10%).
+        Dim rates = DirectCast(GetType(Tax).GetField("_dictionary", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Dictionary(Of Date, Decimal))
+        rates(day) = 10D
+
+        Dim charge = DataTableFactory.CreateRegularCharge(SlipTypes.Regular, 5001D, 500D, day)
+        Dim price = Function(type As PriceTypes) charge.Select("ryoukin_kubun_id = " & CInt(type)).Single().ToDecimal("price")
+
+        Assert.Equal(5001D, price(PriceTypes.RegularOnce))
+        Assert.Equal(4501D, price(PriceTypes.SalesSubtotalTF))
+        Assert.Equal(450D, price(PriceTypes.SalesTax))
+        Assert.Equal(4951D, price(PriceTypes.Total))
+
+        ' A monthly regular is billed once a month, so a day of it is charged nothing.
+        Dim monthly = DataTableFactory.CreateRegularCharge(SlipTypes.RegularMonthly, 5001D, 500D, day)
+        Assert.Equal(0D, monthly.Select("ryoukin_kubun_id = " & CInt(PriceTypes.Total)).Single().ToDecimal("price"))
+    End Sub
+
+End Class
