@@ -1,4 +1,5 @@
 using System;
+using System.Linq;
 using Belmeren.Database;
 using Belmeren.dss.Business;
 using Belmeren.dss.Forms2;
@@ -59,6 +60,17 @@ namespace Belmeren.Tests.Business
                 var onOrder = Customer.Create(client.Id, order.OrderId, DeliveryOrderNo.Deliver, db);
                 Assert.Equal(name, onOrder.Name);
                 Assert.Equal(client.Code, onOrder.Code);
+
+                // The order search finds it by the client's code, but not among fixed orders.
+                var searcher = new OrderSearcher { CustomerCode = client.Code, SelectionCustomerType = (int)CustomerType.Client, IsSpot = true, IsNotYet = true };
+                searcher.CreateOrders(db);
+                var found = searcher.GetOrders(db);
+                Assert.Equal(order.OrderId, Assert.Single(found.Rows.Cast<System.Data.DataRow>()).ToInt32("denpyou_id"));
+                Assert.Equal(4, searcher.GetCustomers(db).Rows.Count);
+
+                searcher = new OrderSearcher { CustomerCode = client.Code, SelectionCustomerType = (int)CustomerType.Client, IsFixed = true };
+                searcher.CreateOrders(db);
+                Assert.Empty(searcher.GetOrders(db).Rows);
             }
         }
 
