@@ -873,7 +873,7 @@ namespace Belmeren.dss.Business {
                     }
                     else {
                         if (customer.Parent != null) {
-                            ((ICustomerControl)customer.Parent).SetEditState(Belmeren.dss.Forms2.EditState.None);
+                            ((ICustomerControl)customer.Parent).SetEditState(Belmeren.dss.Forms2.EditState.Error);
                         }
                         result = false;
                     }

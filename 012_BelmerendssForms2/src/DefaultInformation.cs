@@ -18,6 +18,8 @@ namespace Belmeren.dss.Forms2
         Selected = 3,
         Fixed = 4,
         Reference = 5,
+        /// <summary>登録に失敗した状態</summary>
+        Error = 6,
     }
 
     /// <summary>
