@@ -11,6 +11,7 @@ Public Module CommonModule
     ''' <summary>
     ''' メソッドの名前を「型の完全名.メソッド名」で返す (メッセージの標題用)。
     ''' </summary>
+    <Extension>
     Public Function GetCurrentMethodName(method As MethodBase) As String
         If method Is Nothing Then Return ""
         Dim type = If(method.ReflectedType, method.DeclaringType)
@@ -30,6 +31,7 @@ Public Module CommonModule
     ''' <summary>
     ''' 半角・全角の空白をすべて取り除く。Nothing は空文字列。
     ''' </summary>
+    <Extension>
     Public Function TrimAllSpace(value As String) As String
         If String.IsNullOrEmpty(value) Then Return ""
         Return value.Replace(" ", "").Replace("　", "")

@@ -21,4 +21,20 @@ Public Module DateTimeExtension
         Return value.Date.AddDays(1).AddSeconds(-1)
     End Function
 
+    ''' <summary>
+    ''' その日の始まり (00:00:00) を返す。値がなければ例外。
+    ''' </summary>
+    <Extension>
+    Public Function [Date](value As DateTime?) As DateTime
+        Return value.Value.Date
+    End Function
+
+    ''' <summary>
+    ''' その日の終わり (23:59:59) を返す。値がなければ例外。
+    ''' </summary>
+    <Extension>
+    Public Function DateEnd(value As DateTime?) As DateTime
+        Return value.Value.DateEnd()
+    End Function
+
 End Module

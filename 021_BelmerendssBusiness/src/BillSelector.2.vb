@@ -532,7 +532,7 @@ Partial Public NotInheritable Class BillSelector
             result.Parameters.AddWithValue("begin_date", beginDate)
         End If
         If endDate.HasValue = True Then
-            result.Parameters.AddWithValue("end_date", endDate.Value.DateEnd)
+            result.Parameters.AddWithValue("end_date", endDate.DateEnd)
         End If
 
         Return result

@@ -222,11 +222,11 @@ Partial Public NotInheritable Class BillSelector
         ' The bill-date parameters are added only when their value exists, matching the SQL above,
         ' which refers to each one only in that case.
         If billBeginDate.HasValue Then
-            sqlc.Parameters.AddWithValue("@seikyuu_begin_date", DateTimeExtension.Date(billBeginDate.Value))
+            sqlc.Parameters.AddWithValue("@seikyuu_begin_date", DateTimeExtension.Date(billBeginDate))
         End If
 
         If billEndDate.HasValue Then
-            sqlc.Parameters.AddWithValue("@seikyuu_end_date", DateTimeExtension.DateEnd(billEndDate.Value))
+            sqlc.Parameters.AddWithValue("@seikyuu_end_date", DateTimeExtension.DateEnd(billEndDate))
         End If
 
         sqlc.Parameters.AddWithValue("@account_code", accountCode)
@@ -371,11 +371,11 @@ Partial Public NotInheritable Class BillSelector
         sqlc.Parameters.AddWithValue("submit_end_date", submitEndDate)
         ' These parameters are added only when set, matching the conditional SQL above.
         If billBeginDate.HasValue Then
-            sqlc.Parameters.AddWithValue("@seikyuu_begin_date", DateTimeExtension.Date(billBeginDate.Value))
+            sqlc.Parameters.AddWithValue("@seikyuu_begin_date", DateTimeExtension.Date(billBeginDate))
         End If
 
         If billEndDate.HasValue Then
-            sqlc.Parameters.AddWithValue("@seikyuu_end_date", DateTimeExtension.DateEnd(billEndDate.Value))
+            sqlc.Parameters.AddWithValue("@seikyuu_end_date", DateTimeExtension.DateEnd(billEndDate))
         End If
 
         sqlc.Parameters.AddWithValue("@account_code", accountCode)

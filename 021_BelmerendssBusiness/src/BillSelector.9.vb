@@ -298,7 +298,7 @@ Partial Public NotInheritable Class BillSelector
         Dim cm As New MySql.Data.MySqlClient.MySqlCommand(sql.ToString)
 
         If [date].HasValue Then
-            cm.Parameters.AddWithValue("@target_date", DateTimeExtension.Date([date].Value))
+            cm.Parameters.AddWithValue("@target_date", DateTimeExtension.Date([date]))
 
         End If
 
