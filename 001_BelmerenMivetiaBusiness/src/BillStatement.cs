@@ -9,7 +9,7 @@ using Belmeren.dss.Forms2;
 using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Utilities;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
 	/// <summary>
 	/// 請求書情報です。
@@ -416,7 +416,7 @@ namespace Belmeren.Mivetia.Business
 				// Tax is reset first so that, when tax is not worked out per order, no tax from an
 				// earlier period stays in the sum.
 				this.Tax = decimal.Zero;
-				if (SystemInfo.TaxType == TaxType.Order)
+				if (SystemInfo.TaxType == TaxType.Outside)
 				{
 					Tax = dss.Forms2.Tax.Calculate(sales, rate);
 				}
