@@ -176,7 +176,7 @@ Partial Public NotInheritable Class BillAllDeliverWpfReport
         '------------------------------------------------------------------------------------
         ' 税込額の設定
         '-----------------------------------------------------------------------------------
-        If SystemInfo.TaxType <> TaxType.Tax_Include Then    'フッターは 外税および非課税の場合の処理
+        If SystemInfo.TaxType <> TaxType.Inside Then    'フッターは 外税および非課税の場合の処理
             ' Bills with tax added outside the price and non-taxed bills print no tax note.
             txtInTax.Visible = False                    '税込み額を非表示
         Else                                                '内税の場合の処理

@@ -189,7 +189,7 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
 
         ' The included-tax line appears only for this tax type and only when sales are nonzero.
         ' Zero sales, or any other tax type, hides txtInTax.
-        If SystemInfo.TaxType = TaxType.内税External AndAlso _statement.Sales <> 0 Then
+        If SystemInfo.TaxType = TaxType.Inside AndAlso _statement.Sales <> 0 Then
             ' When the tax-inclusive total setting is on, the tax is worked from the statement
             ' total rather than from sales.
             Dim price As Decimal = If(SystemInfo.IsTaxInclusiveTotal, _statement.StatementSum.PriceTotal, _statement.Sales)

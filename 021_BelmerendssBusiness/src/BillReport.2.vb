@@ -312,7 +312,7 @@ Partial Public NotInheritable Class BillReport
 
             ' The included-tax line appears only for consumption tax and nonzero sales. In every
             ' other case within this block it is hidden.
-            If SystemInfo.TaxType = TaxType.ConsumptionTax AndAlso _statement.Sales <> 0 Then
+            If SystemInfo.TaxType = TaxType.Inside AndAlso _statement.Sales <> 0 Then
                 Dim sales As Decimal
                 ' With a tax-inclusive total, the tax is worked out from the statement's price
                 ' total instead of the sales amount.

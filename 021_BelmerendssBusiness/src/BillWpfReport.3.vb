@@ -15,102 +15,6 @@ Partial Public NotInheritable Class BillWpfReport
     '='-------------------------------------------------------------------------
     '= コントロール定義
     '='-------------------------------------------------------------------------
-    Private Property txtAccountAddress As TextBox
-    Private Property txtAccountCode As TextBox
-    Private Property customerBarcode As Barcode
-    Private Property lblComment As Label
-    Private Property lblSeikyuuNo As Label
-    Private Property lblSubmitDate As Label
-    Private Property txtSeikyuuNo As TextBox
-    Private Property lblTitle As Label
-    Private Property txtInformation As TextBox
-    Private Property txtBankAccount As TextBox
-    Private Property lblPresentCharge As Label
-    Private Property lblPreviousCharge As Label
-    Private Property lblPreviousReceipt As Label
-    Private Property lblPreviousAdjustment As Label
-    Private Property lblCarryOver As Label
-    Private Property lblPresentBalance As Label
-    Private Property txtPresentCharge As TextBox
-    Private Property txtPreviousCharge As TextBox
-    Private Property txtPreviousReceipt As TextBox
-    Private Property txtCarryOver As TextBox
-    Private Property txtPresentBalance As TextBox
-    Private Property txtBillerAddress As TextBox
-    Private Property txtPrice As TextBox
-    Private Property txtReceiptAddress As TextBox
-    Private Property txtDistance As TextBox
-    Private Property txtDate As TextBox
-    Private Property txtHaiku As TextBox
-    Private Property txtPriceType As TextBox
-    Private Property txtMemo As TextBox
-    Private Property LineDetailVertical1 As Line
-    Private Property LineDetailVertical2 As Line
-    Private Property LineDetailVertical3 As Line
-    Private Property LineDetailVertical4 As Line
-    Private Property LineDetailVertical5 As Line
-    Private Property LineDetailVertical6 As Line
-    Private Property LineDetailVertical7 As Line
-    Private Property LineDetailVertical9 As Line
-    Private Property ShapeHeader As Shape
-    Private Property LineHeaderVertical1 As Line
-    Private Property LineHeaderVertical2 As Line
-    Private Property LineHeaderVertical3 As Line
-    Private Property LineHeaderVertical4 As Line
-    Private Property LineHeaderVertical5 As Line
-    Private Property LineHeaderHorizontal1 As Line
-    Private Property ShapeInformation As Shape
-    Private Property lblDate As Label
-    Private Property lblDenpyouCode As Label
-    Private Property lblReceipt As Label
-    Private Property lblDistance As Label
-    Private Property lblPriceType As Label
-    Private Property lblPrice As Label
-    Private Property lblMemo As Label
-    Private Property LineDetailHorizontal1 As Line
-    Private Property LineSumVertical1 As Line
-    Private Property LineSumVertical6 As Line
-    Private Property LineSumVertical7 As Line
-    Private Property LineSumVertical9 As Line
-    Private Property LineSumVertical2 As Line
-    Private Property LineSumVertical3 As Line
-    Private Property LineSumVertical4 As Line
-    Private Property LineSumVertical5 As Line
-    Private Property LineSumHorizontal1 As Line
-    Private Property txtSumPrice As TextBox
-    Private Property txtSumPriceType As TextBox
-    Private Property riSubmitDate As ReportInfo
-    Private Property ShapeTitle As Shape
-    Private Property lblReSubmit As Label
-    Private Property txtSubmitDate As TextBox
-    Private Property reportInfo As ReportInfo
-    Private Property LineDetailHorizontal2 As Line
-    Private Property Line2 As Line
-    Private Property Line3 As Line
-    Private Property LineSumHorizontal2 As Line
-    Private Property LineTitleFooter As Line
-    Private Property txtDeliverAddress As TextBox
-    Private Property lblDeliver As Label
-    Private Property Line1 As Line
-    Private Property txtAccountTelephone As TextBox
-    Private Property lineHeader01 As Line
-    Private Property lblPayPlanDate As Label
-    Private Property txtPayPlanDate As TextBox
-    Private Property Line4 As Line
-    Private Property Line5 As Line
-    Private Property Line6 As Line
-    Private Property Line7 As Line
-    Private Property txtPreviousAdjustment As TextBox
-    Private Property txtInTax As TextBox
-    Private Property shapeSeal As Shape
-    Private Property lineSeal1 As Line
-    Private Property lineSeal2 As Line
-    Private Property lblBillPeriod As Label
-    Private Property txtBillPeriod As TextBox
-    Private Property lineSeal0 As Line
-    Private Property lblSeal1 As Label
-    Private Property lblSeal2 As Label
-    Private Property lblSeal3 As Label
 
     '='<Method>='----------------------------------------------------------------
     '= Name    : SetColor()
@@ -324,7 +228,7 @@ Partial Public NotInheritable Class BillWpfReport
         Me.txtPresentBalance.Visible = SystemInfo.IsVisiblePresentBalance
 
         ' 消費税の場合の処理
-        If SystemInfo.TaxType = TaxType.ItemDiscriminate AndAlso
+        If SystemInfo.TaxType = TaxType.Inside AndAlso
            (_supporter.Sales <> 0 OrElse Not String.IsNullOrEmpty(_supporter.FooterNotes?.ToString())) Then
             ' This holds the amount the included tax is worked out from. Which amount it holds
             ' depends on the tax-inclusive setting.

@@ -167,7 +167,7 @@ Partial Public NotInheritable Class QuadetoBillAllDeliverReport
 
             ' The included-tax note appears only for tax-exclusive billing with nonzero sales.
             ' Negative sales still show it. Zero sales, or any other tax type, hide the note.
-            If (Forms2.SystemInfo.TaxType = Forms2.TaxType.外税) AndAlso (_statement.Sales <> 0) Then
+            If (Forms2.SystemInfo.TaxType = Forms2.TaxType.Outside) AndAlso (_statement.Sales <> 0) Then
                 ' The rate comes from the tax object built for the statement end date and the
                 ' sales amount.
                 Dim salesTax = Forms2.Tax.Create(_statement.EndDate, _statement.Sales)

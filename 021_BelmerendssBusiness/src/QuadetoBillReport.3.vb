@@ -174,10 +174,10 @@ Partial Public NotInheritable Class QuadetoBillReport
         Me.lblPresentBalance.Text = If(Belmeren.dss.Forms2.SystemInfo.IsVisiblePresentBalance, Belmeren.dss.Forms2.SystemInfo.PresentBalanceName, "") '今回残高
         Me.txtPresentBalance.Visible = Belmeren.dss.Forms2.SystemInfo.IsVisiblePresentBalance
 
-        ' The tax line prints only for TaxType.Normal with non-zero sales. Zero sales or any other
+        ' The tax line prints only for TaxType.Outside with non-zero sales. Zero sales or any other
         ' tax type hides it. Rate 10 and Inclusive 1000 give "内消費税10％ (¥1,000)" under a Japanese
         ' culture, because {1:C} follows the current culture's currency format.
-        If Belmeren.dss.Forms2.SystemInfo.TaxType = Belmeren.dss.Forms2.TaxType.Normal AndAlso Me._statement.Sales <> 0 Then
+        If Belmeren.dss.Forms2.SystemInfo.TaxType = Belmeren.dss.Forms2.TaxType.Outside AndAlso Me._statement.Sales <> 0 Then
             Dim tax = Belmeren.dss.Forms2.Tax.Create(Me._statement.EndDate, Me._statement.Sales)
             Dim text = String.Format("内消費税{0:0}％ ({1:C})", tax.Rate, tax.Inclusive)
             Me.txtInTax.Value = text

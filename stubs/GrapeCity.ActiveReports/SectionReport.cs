@@ -22,7 +22,7 @@ namespace GrapeCity.ActiveReports
 	/// above the page footer starts a new page (page footer, page header, repeated group headers).
 	/// The pages and the texts on them make <see cref="Document" />.
 	/// </summary>
-	public class SectionReport : Component
+	public class SectionReport : Component, ISupportInitialize
 	{
 		private int _pageNumber;
 		private SectionDocument _document;
@@ -53,6 +53,14 @@ namespace GrapeCity.ActiveReports
 
 		/// <summary>The records: a list, a DataTable or DataView, a list source or any enumerable.</summary>
 		public object DataSource { get; set; }
+
+		void ISupportInitialize.BeginInit ()
+		{
+		}
+
+		void ISupportInitialize.EndInit ()
+		{
+		}
 
 		#endregion
 
