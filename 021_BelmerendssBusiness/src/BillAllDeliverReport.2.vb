@@ -73,16 +73,24 @@ Partial Public NotInheritable Class BillAllDeliverReport
     ' converted through PNG bytes in memory. A CorporateSeal that is not a BitmapSource makes
     ' the cast throw.
     If SystemInfo.ShowCorporateSeal Then
-      _biller.SetSeal()
-      ' SetSeal may leave no seal, and then no picture is set.
-      If _biller.CorporateSeal IsNot Nothing Then
-        Using ms = New System.IO.MemoryStream()
-          Dim encoder = New System.Windows.Media.Imaging.PngBitmapEncoder()
-          encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(CType(_biller.CorporateSeal, System.Windows.Media.Imaging.BitmapSource)))
-          encoder.Save(ms)
-          Me.pictureSeal.Image = System.Drawing.Image.FromStream(ms)
-        End Using
-      End If
+      SetCorporateSeal()
+    End If
+  End Sub
+
+  ''' <summary>
+  ''' Puts the biller's seal, a WPF bitmap, into the picture. Apart from the constructor, so
+  ''' that the WPF imaging types load only when a seal is printed.
+  ''' </summary>
+  Private Sub SetCorporateSeal()
+    _biller.SetSeal()
+    ' SetSeal may leave no seal, and then no picture is set.
+    If _biller.CorporateSeal IsNot Nothing Then
+      Using ms = New System.IO.MemoryStream()
+        Dim encoder = New System.Windows.Media.Imaging.PngBitmapEncoder()
+        encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(CType(_biller.CorporateSeal, System.Windows.Media.Imaging.BitmapSource)))
+        encoder.Save(ms)
+        Me.pictureSeal.Image = System.Drawing.Image.FromStream(ms)
+      End Using
     End If
   End Sub
 

@@ -96,25 +96,33 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
         '法人角印をセットする
         '印鑑設定の場合は個別評価
         If SystemInfo.ShowCorporateSeal Then
-            ' CorporateSeal is read only after SetSeal, and a Nothing seal leaves the picture as
-            ' designed.
-            _biller.SetSeal()
-            If Not _biller.CorporateSeal Is Nothing Then
-                Dim encoder As PngBitmapEncoder
-                encoder = New PngBitmapEncoder()
-                'データソース
-                encoder.Frames.Add(BitmapFrame.Create(DirectCast(_biller.CorporateSeal, BitmapSource)))
-
-                'ストリーム変換
-                Using stream As New System.IO.MemoryStream()
-                    ' Re-encoding as PNG turns the WPF bitmap into bytes that System.Drawing can
-                    ' load into the report picture.
-                    encoder.Save(stream)
-                    pictureSeal.Image = System.Drawing.Image.FromStream(stream)
-                End Using
-            End If
+            SetCorporateSeal()
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Puts the biller's seal, a WPF bitmap, into the picture. Apart from the constructor, so
+    ''' that the WPF imaging types load only when a seal is printed.
+    ''' </summary>
+    Private Sub SetCorporateSeal()
+        ' CorporateSeal is read only after SetSeal, and a Nothing seal leaves the picture as
+        ' designed.
+        _biller.SetSeal()
+        If Not _biller.CorporateSeal Is Nothing Then
+            Dim encoder As PngBitmapEncoder
+            encoder = New PngBitmapEncoder()
+            'データソース
+            encoder.Frames.Add(BitmapFrame.Create(DirectCast(_biller.CorporateSeal, BitmapSource)))
+
+            'ストリーム変換
+            Using stream As New System.IO.MemoryStream()
+                ' Re-encoding as PNG turns the WPF bitmap into bytes that System.Drawing can
+                ' load into the report picture.
+                encoder.Save(stream)
+                pictureSeal.Image = System.Drawing.Image.FromStream(stream)
+            End Using
+        End If
     End Sub
 
 

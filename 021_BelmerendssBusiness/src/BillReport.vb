@@ -26,19 +26,7 @@ Partial Public NotInheritable Class BillReport
 
         '請求元カスタマイズ画像（社印など）の読み込み部分
         If SystemInfo.ShowCorporateSeal Then
-            _biller.SetSeal()
-            If _biller.CorporateSeal IsNot Nothing Then
-                ' The seal is re-encoded as PNG to turn the WPF bitmap into a System.Drawing image
-                ' for the picture control.
-                Using msPicture As New IO.MemoryStream
-                    Dim pngEncoder = New System.Windows.Media.Imaging.PngBitmapEncoder()
-                    pngEncoder.Frames.Add(
-                        System.Windows.Media.Imaging.BitmapFrame.Create(
-                            _biller.CorporateSeal))
-                    pngEncoder.Save(msPicture)
-                    pictureSeal.Image = Drawing.Image.FromStream(msPicture)
-                End Using
-            End If
+            SetCorporateSeal()
         End If
         ' The seal is already loaded by this point, so a statement without detail rows still
         ' prints it.
@@ -56,6 +44,26 @@ Partial Public NotInheritable Class BillReport
             lblDeliver.Text = "荷届先／単 価"
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Puts the biller's seal, a WPF bitmap, into the picture. Apart from the constructor, so
+    ''' that the WPF imaging types load only when a seal is printed.
+    ''' </summary>
+    Private Sub SetCorporateSeal()
+        _biller.SetSeal()
+        If _biller.CorporateSeal IsNot Nothing Then
+            ' The seal is re-encoded as PNG to turn the WPF bitmap into a System.Drawing image
+            ' for the picture control.
+            Using msPicture As New IO.MemoryStream
+                Dim pngEncoder = New System.Windows.Media.Imaging.PngBitmapEncoder()
+                pngEncoder.Frames.Add(
+                    System.Windows.Media.Imaging.BitmapFrame.Create(
+                        _biller.CorporateSeal))
+                pngEncoder.Save(msPicture)
+                pictureSeal.Image = Drawing.Image.FromStream(msPicture)
+            End Using
+        End If
     End Sub
 
     Private Sub BillReport_DataInitialize(sender As Object, e As EventArgs) Handles MyBase.DataInitialize

@@ -26,19 +26,26 @@ Partial Public NotInheritable Class BillTotalReport
         lblPeriodValue.Text = period
         ' 会社印設定
         If Forms2.SystemInfo.ShowCorporateSeal Then
-            _biller.SetSeal()
-            If _biller.CorporateSeal IsNot Nothing Then
-                ' BitmapImage => Imageへの変換処理
-                Using memoryStream = New IO.MemoryStream
-                    ' The seal arrives as a WPF bitmap. Encoding it to PNG lets GDI+ read it as
-                    ' the Image the Picture control takes.
-                    Dim encoder = New System.Windows.Media.Imaging.PngBitmapEncoder
-                    encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(_biller.CorporateSeal))
-                    encoder.Save(memoryStream)
-                    pictureSeal.Image = System.Drawing.Image.FromStream(memoryStream)
-                End Using
-            End If
+            SetCorporateSeal()
+        End If
+    End Sub
 
+    ''' <summary>
+    ''' Puts the biller's seal, a WPF bitmap, into the picture. Apart from the constructor, so
+    ''' that the WPF imaging types load only when a seal is printed.
+    ''' </summary>
+    Private Sub SetCorporateSeal()
+        _biller.SetSeal()
+        If _biller.CorporateSeal IsNot Nothing Then
+            ' BitmapImage => Imageへの変換処理
+            Using memoryStream = New IO.MemoryStream
+                ' The seal arrives as a WPF bitmap. Encoding it to PNG lets GDI+ read it as
+                ' the Image the Picture control takes.
+                Dim encoder = New System.Windows.Media.Imaging.PngBitmapEncoder
+                encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(_biller.CorporateSeal))
+                encoder.Save(memoryStream)
+                pictureSeal.Image = System.Drawing.Image.FromStream(memoryStream)
+            End Using
         End If
     End Sub
 
