@@ -10,7 +10,7 @@ using Belmeren.Mivetia.Windows;
 using static Belmeren.Database.DbModule;
 using static Belmeren.Database.DataRowExtension;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
     public static class Drivers
     {
@@ -152,7 +152,7 @@ namespace Belmeren.Mivetia.Business
 
             switch (SystemInfo.DriverComboBoxSortType)
             {
-                case DriverComboBoxSortType.Code:
+                case DriverComboBoxSortType.DriverCode:
                     sql.AppendLine("order by code ");
                     break;
                 case DriverComboBoxSortType.Kana:

@@ -165,9 +165,9 @@ Partial Public NotInheritable Class QuadetoBillAllDeliverReport
             Me.lblPresentBalance.Text = If(Forms2.SystemInfo.IsVisiblePresentBalance, Forms2.SystemInfo.PresentBalanceName, "")
             Me.txtPresentBalance.Visible = Forms2.SystemInfo.IsVisiblePresentBalance
 
-            ' The included-tax note appears only for tax-exclusive billing with nonzero sales.
+            ' The included-tax note appears only for prices that hold their tax, with nonzero sales.
             ' Negative sales still show it. Zero sales, or any other tax type, hide the note.
-            If (Forms2.SystemInfo.TaxType = Forms2.TaxType.Outside) AndAlso (_statement.Sales <> 0) Then
+            If (Forms2.SystemInfo.TaxType = Forms2.TaxType.Inside) AndAlso (_statement.Sales <> 0) Then
                 ' The rate comes from the tax object built for the statement end date and the
                 ' sales amount.
                 Dim salesTax = Forms2.Tax.Create(_statement.EndDate, _statement.Sales)
