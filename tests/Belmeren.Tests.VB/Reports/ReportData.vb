@@ -107,7 +107,7 @@ Friend Module ReportData
     End Sub
 
     ''' <summary>A finished spot slip billed monthly: base charge = sales, with its subtotal and total rows.</summary>
-    Public Sub AddSlip(code As String, account As String, day As Date, sales As Decimal, Optional advance As Decimal = 0D)
+    Public Function AddSlip(code As String, account As String, day As Date, sales As Decimal, Optional advance As Decimal = 0D) As Integer
         Execute("insert into d_denpyou (denpyou_code, denpyou_status, denpyou_shubetsu_id, shiharai_houhou_id, account_date, seikyuu_bikou) " &
                 "values (@p0, 60, 100, 2, @p1, '')", code, day)
         Dim id = LastId()
@@ -116,7 +116,8 @@ Friend Module ReportData
         AddCharge(id, 19, sales)
         If advance <> 0D Then AddCharge(id, 29, advance)
         AddCharge(id, 49, sales + advance)
-    End Sub
+        Return id
+    End Function
 
     ''' <summary>A payment slip (type 210): the amounts are stored negative, their total as kind 78.</summary>
     Public Sub AddReceipt(code As String, account As String, day As Date, amount As Decimal)
@@ -145,8 +146,7 @@ Friend Module ReportData
                 "values ('RPT-BILL', @p0, @p1, @p2, @p2, @p2)", account, beginDate, endDate)
         Dim billId = LastId("d_seikyuu")
         Execute("insert into d_seikyuu_detail (id, present_charge, present_balance, balance) values (@p0, @p1, @p1, @p1)", billId, charge)
-        AddSlip(String.Format("RPT-S{0}", billId), account, beginDate, sales)
-        Dim slipId = LastId()
+        Dim slipId = AddSlip(String.Format("RPT-S{0}", billId), account, beginDate, sales)
         Execute("insert into d_seikyuu_to_denpyou (seikyuu_id, denpyou_id) values (@p0, @p1)", billId, slipId)
         Execute("insert into d_denpyou_ryoukin (denpyou_id, ryoukin_kubun_id, price) values (@p0, 29, @p1), (@p0, 81, @p2)", slipId, advance, discount)
     End Sub
