@@ -25,14 +25,37 @@ Friend Module ReportData
 
     ''' <summary>
     ''' Removes earlier test rows, sets the bill settings and the given ones (key, value, key,
-    ''' value...), loads them, and answers tax requests locally. <see cref="Restore"/> puts the
-    ''' settings back.
+    ''' value...), loads them, and answers tax requests locally. <see cref="Restore"/> removes the
+    ''' rows and puts the settings back.
     ''' </summary>
     Public Sub Prepare(ParamArray settings As String())
         FakeTaxService.Register()
         ' Reports format in the application's culture, which Mono takes from the UI culture.
         Thread.CurrentThread.CurrentCulture = Japanese
         Thread.CurrentThread.CurrentUICulture = Japanese
+        ClearRows()
+        Dim pairs = BillSettings.Concat(settings).ToArray()
+        For index = 0 To pairs.Length - 1 Step 2
+            SetSetting(pairs(index), pairs(index + 1))
+        Next
+        ResetSettings()
+    End Sub
+
+    ''' <summary>Removes the test rows and puts back the settings <see cref="Prepare"/> changed.</summary>
+    Public Sub Restore()
+        ClearRows()
+        For Each saved In _savedSettings
+            If saved.Value Is Nothing Then
+                Execute("delete from m_system where search_key = @p0", saved.Key)
+            Else
+                Execute("update m_system set value = @p1 where search_key = @p0", saved.Key, saved.Value)
+            End If
+        Next
+        _savedSettings.Clear()
+        ResetSettings()
+    End Sub
+
+    Private Sub ClearRows()
         Execute("delete from d_denpyou_kokyaku where denpyou_id in (select id from d_denpyou where denpyou_code like 'RPT%')")
         Execute("delete from d_denpyou_ryoukin where denpyou_id in (select id from d_denpyou where denpyou_code like 'RPT%')")
         Execute("delete from d_denpyou_takuhaibin where denpyou_id in (select id from d_denpyou where denpyou_code like 'RPT%')")
@@ -44,24 +67,6 @@ Friend Module ReportData
         Execute("delete from m_kokyaku_tel where kokyaku_code like 'RPT%'")
         Execute("delete from m_kokyaku where kokyaku_code like 'RPT%'")
         Execute("delete from m_seikyuu_info where name like 'RPT%'")
-        Dim pairs = BillSettings.Concat(settings).ToArray()
-        For index = 0 To pairs.Length - 1 Step 2
-            SetSetting(pairs(index), pairs(index + 1))
-        Next
-        ResetSettings()
-    End Sub
-
-    ''' <summary>Puts back the settings <see cref="Prepare"/> changed.</summary>
-    Public Sub Restore()
-        For Each saved In _savedSettings
-            If saved.Value Is Nothing Then
-                Execute("delete from m_system where search_key = @p0", saved.Key)
-            Else
-                Execute("update m_system set value = @p1 where search_key = @p0", saved.Key, saved.Value)
-            End If
-        Next
-        _savedSettings.Clear()
-        ResetSettings()
     End Sub
 
     Private Sub SetSetting(key As String, value As String)
