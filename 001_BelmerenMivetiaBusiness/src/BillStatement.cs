@@ -753,7 +753,7 @@ namespace Belmeren.dss.Business
 			}
 			catch (Exception e)
 			{
-				TopMostMessageBox.ShowError(
+				ShowError(
 					"前回請求金額・入金額の読み込みに失敗しました。\r\n" + e.Message, "データベースエラー");
 			}
 
@@ -800,9 +800,17 @@ namespace Belmeren.dss.Business
 			}
 			catch (Exception e)
 			{
-				TopMostMessageBox.ShowError(
+				ShowError(
 					"請求明細データの読み込みに失敗しました。\r\n" + e.Message, "データベースエラー");
 			}
+		}
+
+		/// <summary>
+		/// エラーを最前面のメッセージボックスで表示します。別メソッドにして、呼び出す側がWPFなしでも動くようにします。
+		/// </summary>
+		private static void ShowError(string message, string caption)
+		{
+			TopMostMessageBox.ShowError(message, caption);
 		}
 
 		/// <summary>

@@ -48,7 +48,8 @@ Public NotInheritable Class Biller
 			End If
 		End Set
 	End Property
-	Private _CorporateSeal As BitmapImage
+	' Object, not BitmapImage, so that a Biller loads where WPF is missing (the data layer runs under Mono).
+	Private _CorporateSeal As Object
 	Public Property Fax() As String
 		Get
 			Return _Fax
