@@ -1,6 +1,7 @@
 using System;
 using System.Data;
 using System.Reflection;
+using Belmeren.dss.Business;
 using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Reports;
 using Belmeren.Mivetia.Windows;
@@ -25,16 +26,18 @@ namespace Belmeren.Tests.Reports
 
         /// <summary>
         /// A screen's view model asks its window, by the "PrintPreview" message, to open the
-        /// report preview holding the report and a title naming the operator. The preview's view
+        /// report preview holding the report (here the driver's instruction sheet) and a title
+        /// naming the operator. The preview's view
         /// model is disposed once the window is done, and the report with it.
         /// </summary>
         [Fact]
         public void PreviewMessageCarriesTheReport()
         {
-            var table = new DataTable();
-            table.Columns.Add("name", typeof(string));
-            table.Rows.Add("東京都千代田区丸の内");
-            var report = new SectionReport { DataSource = table };
+            var stops = new DataTable();
+            stops.Columns.Add("customer_name", typeof(string));
+            stops.Columns.Add("customer_address", typeof(string));
+            stops.Rows.Add("荷受商店", "東京都千代田区丸の内1-9-1");
+            var report = new DelivererReport { DriverName = "佐藤 一郎", OrderCode = "SP-0001", DataSource = stops };
             var disposed = false;
             report.Disposed += (sender, e) => disposed = true;
             var operatorInfo = new OperatorInfo();
