@@ -71,7 +71,10 @@ insert into m_system (search_key, value, system_comment) values
 	('ZeiType', 'outside', '消費税の区分（inside: 内税）'),
 	('TaxRoundType', 'floor', '消費税の端数処理（floor/ceil/round）'),
 	('IsValidateAccountDate', '0', '請求日の補完を行わない'),
-	('DefaultAccountDateType', '0', '既定の請求日');
+	('DefaultAccountDateType', '0', '既定の請求日'),
+	('TaxRateUrl', 'http://127.0.0.1:18089/sys/getTax.php?search=', '消費税率サービス（stubs/MapServer）'),
+	('TaxInclusiveUrl', 'http://127.0.0.1:18089/sys/getInclusive.php?search={0}&price={1}', '内税額サービス（stubs/MapServer）'),
+	('NavigatorInfoUrl', 'http://127.0.0.1:18089/info', 'ナビゲータのお知らせ（stubs/MapServer）');
 
 insert into item (id, sub_id, value, order_no) values
 	(24, 1, '北海道', 1),

@@ -17,12 +17,13 @@ namespace Belmeren.dss.Forms2
         /// <summary>
         /// 消費税取得用URL
         /// </summary>
-        private const string TaxRateUrl = @"http://tax-service.example/sys/getTax.php?search=";        
+        // The tax service's addresses are settings (m_system): the date, and the date and price, follow them.
+        private static string TaxRateUrl => SystemInfo.Value("TaxRateUrl");
 
         /// <summary>
         /// 内税取得用URL
         /// </summary>
-        private const string InclusiveUrl = @"http://tax-service.example/sys/getInclusive.php?search={0}&price={1}";
+        private static string InclusiveUrl => SystemInfo.Value("TaxInclusiveUrl");
         
         /// <summary>参照構築防止</summary>
         private Tax() { }

@@ -694,17 +694,17 @@ Public NotInheritable Class MapControl
 
         ' A new order starts empty, and its operation controls, tab stops and zooming are turned
         ' off.
-        If state = EditState.Insert Then
+        If state = EditState.Started Then
             Me.Clear()
             Me.numDistance.Value = 0D
             Me.txtMinutes.Text = Nothing
         End If
 
-        Me.TabStop = (state <> EditState.Insert)
-        Me.AMVMap.TabStop = (state <> EditState.Insert)
-        Me.IsOperation = (state <> EditState.Insert)
+        Me.TabStop = (state <> EditState.Started)
+        Me.AMVMap.TabStop = (state <> EditState.Started)
+        Me.IsOperation = (state <> EditState.Started)
 
-        If state = EditState.Insert Then
+        If state = EditState.Started Then
             Me.AMVMap.MapScroll = AMV20Lib.MAPAC.MAPAC_NONE
             Me.MapBar.Visible = False
         End If

@@ -57,7 +57,7 @@ Public NotInheritable Class MapWpfControl
 		_viewModel.OperatorInfo = operatorInfo
 		Initialize()
 
-		Call SetEditState(EditState.View)
+		Call SetEditState(EditState.Reference)
 	End Sub
 
 	Public ReadOnly Property AreaPrice As Decimal
@@ -675,15 +675,15 @@ Public NotInheritable Class MapWpfControl
 	End Function
 
 	Public Sub SetEditState(state As EditState)
-		' Leaving Create does not restore scrolling or the bar. Only ButtonZoom turns them
+		' Leaving Started does not restore scrolling or the bar. Only ButtonZoom turns them
 		' back on.
-		If state = EditState.Create Then
+		If state = EditState.Started Then
 			Clear()
 			_Map.MapScroll = CType(0, AMV20Lib.MAPAC)
 			MapBar.Visible = False
 		End If
-		_viewModel.IsEnabled = state <> EditState.Create
-		_Map.TabStop = state <> EditState.Create
+		_viewModel.IsEnabled = state <> EditState.Started
+		_Map.TabStop = state <> EditState.Started
 	End Sub
 
 	Public Function SetGoalPoint(address As String) As Boolean

@@ -1,4 +1,4 @@
-// Part of the map server stand-in: the HTTP listener and the mapping of paths to services.
+// Part of the server stand-in: the HTTP listener and the mapping of paths to services.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -11,7 +11,8 @@ namespace Belmeren.MapServer
 {
     /// <summary>
     /// Listens on 127.0.0.1. Map requests go to /map/ (the MapServerURL setting), area price
-    /// requests to /area/ (the AreaPriceURL setting). Requests are form posts; answers are XML.
+    /// requests to /area/ (the AreaPriceURL setting): form posts answered with XML. Tax requests go to
+    /// /sys/ and the news page to /info, asked with a query string.
     /// </summary>
     public sealed class Server : IDisposable
     {
@@ -19,6 +20,8 @@ namespace Belmeren.MapServer
         private readonly SearchService _search;
         private readonly RouteService _route;
         private readonly AreaService _area;
+        private readonly TaxService _tax = new TaxService();
+        private readonly NewsService _news = new NewsService();
         private readonly Thread _thread;
 
         /// <param name="port">Port on 127.0.0.1.</param>
@@ -76,6 +79,10 @@ namespace Belmeren.MapServer
                     body = reader.ReadToEnd();
                 }
                 var fields = ParseForm(body);
+                foreach (var field in ParseForm(context.Request.Url.Query.TrimStart('?')))
+                {
+                    fields[field.Key] = field.Value;
+                }
                 var answer = Dispatch(context.Request.Url.AbsolutePath.TrimEnd('/'), fields);
                 if (answer == null)
                 {
@@ -84,7 +91,7 @@ namespace Belmeren.MapServer
                     return;
                 }
                 var bytes = Encoding.UTF8.GetBytes(answer);
-                response.ContentType = "text/xml; charset=utf-8";
+                response.ContentType = answer.StartsWith("<html", StringComparison.Ordinal) ? "text/html; charset=utf-8" : "text/xml; charset=utf-8";
                 response.ContentLength64 = bytes.Length;
                 response.OutputStream.Write(bytes, 0, bytes.Length);
                 response.Close();
@@ -117,7 +124,19 @@ namespace Belmeren.MapServer
                 var document = fields.TryGetValue("Param", out param) ? _area.Price(param) : null;
                 return document == null ? null : document.Declaration + Environment.NewLine + document.ToString();
             }
-            if (path.EndsWith("/version", StringComparison.Ordinal))
+            if (path == "/info")
+            {
+                return _news.Page(fields);
+            }
+            if (path == "/sys/getTax.php")
+            {
+                answer = _tax.Rate(fields);
+            }
+            else if (path == "/sys/getInclusive.php")
+            {
+                answer = _tax.Inclusive(fields);
+            }
+            else if (path.EndsWith("/version", StringComparison.Ordinal))
             {
                 answer = _search.Version();
             }

@@ -1,3 +1,4 @@
+Imports AxAMRTV20Lib
 Imports Belmeren.Database
 Imports Belmeren.dss.Forms2
 Imports Belmeren.dss.Map
@@ -6,7 +7,8 @@ Imports MySql.Data.MySqlClient
 Namespace Map
 
     ''' <summary>
-    ''' What the map tests share: an operator and database statements.
+    ''' What the map tests share: an operator, database statements, and a route computed by the
+    ''' route control through the map server.
     ''' </summary>
     Friend Module MapTestData
 
@@ -26,6 +28,26 @@ Namespace Map
                     Return command.LastInsertedId
                 End Using
             End Using
+        End Function
+
+        ''' <summary>
+        ''' A route control with the start and goal looked up by RoutePointFactory and a route
+        ''' computed from one to the other.
+        ''' </summary>
+        Public Function ComputeRoute(start As String, goal As String, useTollway As Boolean) As AxAMRTV20
+            Dim route As New AxAMRTV20 With {
+                .RouteServerURL = SystemInfo.MapServerURL,
+                .RouteServerUsed = True,
+                .UseTallWay = useTollway
+            }
+            RoutePoint.Copy(RoutePointFactory.Create(CreateOperator(), start), route.RoutePoint(0))
+            RoutePoint.Copy(RoutePointFactory.Create(CreateOperator(), goal), route.RoutePoint(11))
+            Dim minutes = 0
+            Dim distance = 0
+            If route.CalcRoute(minutes, distance, 0) <> 0 Then
+                Throw New InvalidOperationException("The route was not computed.")
+            End If
+            Return route
         End Function
 
     End Module

@@ -25,11 +25,9 @@ Friend Module ReportData
 
     ''' <summary>
     ''' Removes earlier test rows, sets the bill settings and the given ones (key, value, key,
-    ''' value...), loads them, and answers tax requests locally. <see cref="Restore"/> removes the
-    ''' rows and puts the settings back.
+    ''' value...) and loads them. <see cref="Restore"/> removes the rows and puts the settings back.
     ''' </summary>
     Public Sub Prepare(ParamArray settings As String())
-        FakeTaxService.Register()
         ' Reports format in the application's culture, which Mono takes from the UI culture.
         Thread.CurrentThread.CurrentCulture = Japanese
         Thread.CurrentThread.CurrentUICulture = Japanese

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Reflection;
 using Belmeren.Database;
 using Belmeren.dss.Business;
 using Belmeren.dss.Forms2;
@@ -14,13 +13,6 @@ namespace Belmeren.Tests.Business
     {
         private static readonly DateTime Begin = new DateTime(2023, 4, 1);
         private static readonly DateTime End = new DateTime(2023, 4, 30);
-
-        /// <summary>Tax asks a web service for the rate of a day; the test gives the answer in its place (10%).</summary>
-        private static void KnowTaxRate(DateTime date)
-        {
-            var rates = (Dictionary<DateTime, decimal>)typeof(Tax).GetField("_dictionary", BindingFlags.NonPublic | BindingFlags.Static).GetValue(null);
-            rates[date.Date] = 10m;
-        }
 
         private static void WithRoundType(string roundType, Action action)
         {
@@ -96,7 +88,6 @@ namespace Belmeren.Tests.Business
             var accountCode = NewAccountWithOrders();
             WithRoundType(roundType, () =>
             {
-                KnowTaxRate(End);
                 var sum = new BillStatementSum(End);
                 sum.SetData(accountCode, Begin, End, false);
 
@@ -120,7 +111,6 @@ namespace Belmeren.Tests.Business
                 db.ExecuteNonQuery(new MySqlCommand(
                     "insert into d_seikyuu_to_denpyou (seikyuu_id, denpyou_id) select last_insert_id(), denpyou_id from d_denpyou_kokyaku where kokyaku_code = '" + accountCode + "'"));
             }
-            KnowTaxRate(End);
             var sum = new BillStatementSum(End);
 
             sum.SetData(accountCode, Begin, End, false);
