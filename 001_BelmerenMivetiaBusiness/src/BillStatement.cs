@@ -9,7 +9,7 @@ using Belmeren.dss.Forms2;
 using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Utilities;
 
-namespace Belmeren.Mivetia.Business
+namespace Belmeren.dss.Business
 {
 	/// <summary>
 	/// 請求書情報です。
@@ -416,7 +416,7 @@ namespace Belmeren.Mivetia.Business
 				// Tax is reset first so that, when tax is not worked out per order, no tax from an
 				// earlier period stays in the sum.
 				this.Tax = decimal.Zero;
-				if (SystemInfo.TaxType == TaxType.Order)
+				if (SystemInfo.TaxType == TaxType.Outside)
 				{
 					Tax = dss.Forms2.Tax.Calculate(sales, rate);
 				}
@@ -753,7 +753,7 @@ namespace Belmeren.Mivetia.Business
 			}
 			catch (Exception e)
 			{
-				TopMostMessageBox.ShowError(
+				ShowError(
 					"前回請求金額・入金額の読み込みに失敗しました。\r\n" + e.Message, "データベースエラー");
 			}
 
@@ -800,9 +800,17 @@ namespace Belmeren.Mivetia.Business
 			}
 			catch (Exception e)
 			{
-				TopMostMessageBox.ShowError(
+				ShowError(
 					"請求明細データの読み込みに失敗しました。\r\n" + e.Message, "データベースエラー");
 			}
+		}
+
+		/// <summary>
+		/// エラーを最前面のメッセージボックスで表示します。別メソッドにして、呼び出す側がWPFなしでも動くようにします。
+		/// </summary>
+		private static void ShowError(string message, string caption)
+		{
+			TopMostMessageBox.ShowError(message, caption);
 		}
 
 		/// <summary>
