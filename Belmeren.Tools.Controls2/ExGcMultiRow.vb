@@ -19,6 +19,40 @@ Public Class ExGcMultiRow
         End If
     End Sub
 
+    ''' <summary>行が選ばれている (現在のセルがある) かどうか</summary>
+    Public Function IsRowSelected() As Boolean
+        Return CurrentRow IsNot Nothing
+    End Function
+
+    ''' <summary>選ばれている行が先頭の行かどうか</summary>
+    Public Function IsFirstRowSelected() As Boolean
+        Return IsRowSelected() AndAlso CurrentCellPosition.RowIndex = 0
+    End Function
+
+    ''' <summary>選ばれている行が最後の行かどうか</summary>
+    Public Function IsLastRowSelected() As Boolean
+        Return IsRowSelected() AndAlso CurrentCellPosition.RowIndex = RowCount - 1
+    End Function
+
+    ''' <summary>次の行を選びます。最後の行ではそのままです。</summary>
+    Public Sub NextRowSelected()
+        MoveRow(1)
+    End Sub
+
+    ''' <summary>前の行を選びます。先頭の行ではそのままです。</summary>
+    Public Sub PreviousRowSelected()
+        MoveRow(-1)
+    End Sub
+
+    Private Sub MoveRow(ByVal offset As Integer)
+        Dim position = CurrentCellPosition
+        Dim row = position.RowIndex + offset
+        If position.RowIndex < 0 OrElse row < 0 OrElse row >= RowCount Then
+            Return
+        End If
+        CurrentCellPosition = New CellPosition(row, position.CellIndex)
+    End Sub
+
     ''' <summary>
     ''' データソースはそのままで、その中身 (表の行、リストの要素) を消去します。
     ''' 中身を消せないデータソースは外します。

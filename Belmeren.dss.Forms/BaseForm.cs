@@ -90,6 +90,14 @@ namespace Belmeren.dss.Forms2
             KeyF04();
         }
 
+        /// <summary>画面の複数行グリッドを _multiRow に取ってから読み込み時の処理をします。</summary>
+        protected override void OnLoad(EventArgs e)
+        {
+            if (_multiRow == null)
+                _multiRow = MultiRow;
+            base.OnLoad(e);
+        }
+
         protected override void OnKeyDown(KeyEventArgs e)
         {
             base.OnKeyDown(e);

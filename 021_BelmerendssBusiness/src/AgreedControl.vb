@@ -125,7 +125,7 @@ Public NotInheritable Class AgreedControl
     Private Sub SetReadOnlyControls()
         ' Only the EDITING state makes the box read-only on AliceBlue; any other state leaves it
         ' editable on white.
-        Dim mode As Boolean = (_editStatus = Forms2.EditState.EDITING)
+        Dim mode As Boolean = (_editStatus = Forms2.EditState.Edit)
         numAgreed.ReadOnly = mode
         numAgreed.BackColor = If(mode, Color.AliceBlue, Color.White)
     End Sub

@@ -13,7 +13,6 @@ Public Class BaseBillingForm
         If DesignMode OrElse Not SystemInfo.HasInstance Then
             Return
         End If
-        _multiRow = MultiRow
         SetHandler()
         ClearFields()
     End Sub

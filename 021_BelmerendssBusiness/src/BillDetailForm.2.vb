@@ -232,9 +232,9 @@ Partial Public NotInheritable Class BillDetailForm
         ' unknown round type falls back to floor in both places.
         Dim rate As Decimal
         Select Case SystemInfo.TaxRoundType
-            Case RoundType.CUT
+            Case RoundType.Floor
                 rate = CommonModule.GetNumericFloor(_statement.StatementSum.PresentChargeOriginal, numBestDiscountRate.Value)
-            Case RoundType.UP
+            Case RoundType.Ceil
                 rate = CommonModule.GetNumericCeiling(_statement.StatementSum.PresentChargeOriginal, numBestDiscountRate.Value)
             Case RoundType.ROUND
                 rate = CommonModule.GetNumericRound(_statement.StatementSum.PresentChargeOriginal, numBestDiscountRate.Value)
@@ -309,9 +309,9 @@ Partial Public NotInheritable Class BillDetailForm
         ' The amount is derived from the original present charge, so it does not compound with
         ' a discount already applied.
         Select Case SystemInfo.TaxRoundType
-            Case RoundType.CUT
+            Case RoundType.Floor
                 Me.numBestDiscountPrice.Value = CommonModule.GetNumericFloor(_statement.StatementSum.PresentChargeOriginal, Me.numBestDiscountRate.Value)
-            Case RoundType.UP
+            Case RoundType.Ceil
                 Me.numBestDiscountPrice.Value = CommonModule.GetNumericCeiling(_statement.StatementSum.PresentChargeOriginal, Me.numBestDiscountRate.Value)
             Case RoundType.ROUND
                 Me.numBestDiscountPrice.Value = CommonModule.GetNumericRound(_statement.StatementSum.PresentChargeOriginal, Me.numBestDiscountRate.Value)

@@ -113,7 +113,7 @@ Partial Public NotInheritable Class BillDetailForm : Inherits BaseBillingForm : 
 
 
         '  新消費税対応
-        If SystemInfo.TaxType = TaxType.Current AndAlso _statement.Sales <> 0D Then
+        If SystemInfo.TaxType = TaxType.Inside AndAlso _statement.Sales <> 0D Then
             '外税合計を表示する場合は合計額に対し、そうでない場合は便数制請求を含めない売上額に対し消費税を売上
             Dim Total As Decimal
             If SystemInfo.IsTaxInclusiveTotal Then

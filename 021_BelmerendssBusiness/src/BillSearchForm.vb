@@ -478,7 +478,7 @@ Public NotInheritable Class BillSearchForm
         ' the control.
         Dim selectedBiller As Biller = Me.Invoke(Function() Me.cboBiller.SelectedItem)
         Select Case SystemInfo.DefaultBillReportType
-            Case DefaultBillReportType.Combined
+            Case DefaultBillReportType.AllDeliver
                 Using report As New BillAllDeliverReport(False, selectedBiller, customer, Me._statement)
                     report.OperatorInfo = Me.OperatorInfo
                     ReportWindow.Print(report)
@@ -583,7 +583,7 @@ Public NotInheritable Class BillSearchForm
         ' _successCount nor _unRegistCount.
         If billregist.Regist(Me.OperatorInfo.OperatorId) Then
             Select Case SystemInfo.DefaultBillReportType
-                Case DefaultBillReportType.Combined
+                Case DefaultBillReportType.AllDeliver
                     Using report As New BillAllDeliverReport(False, selectedBiller, customer, Me._statement)
                         report.OperatorInfo = Me.OperatorInfo
                         ReportWindow.Print(report)

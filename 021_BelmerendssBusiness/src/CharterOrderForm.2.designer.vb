@@ -1283,7 +1283,7 @@ Partial Class CharterOrderForm
         Me.cstClient.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Info
         Me.cstClient.CustomerType = Belmeren.dss.Business.CustomerType.None
         Me.cstClient.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.cstClient.EditType = Belmeren.dss.Forms2.EditType.Readonly
+        Me.cstClient.EditType = Belmeren.dss.Forms2.EditType.Modify
         Me.cstClient.FixButtonCaption = Nothing
         Me.cstClient.IsButtonAddressEnabled = False
         Me.cstClient.IsEditable = False
@@ -1304,7 +1304,7 @@ Partial Class CharterOrderForm
         Me.cstAccount.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Info
         Me.cstAccount.CustomerType = Belmeren.dss.Business.CustomerType.Account
         Me.cstAccount.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.cstAccount.EditType = Belmeren.dss.Forms2.EditType.Readonly
+        Me.cstAccount.EditType = Belmeren.dss.Forms2.EditType.Modify
         Me.cstAccount.FixButtonCaption = Nothing
         Me.cstAccount.IsButtonAddressEnabled = False
         Me.cstAccount.IsCustomerSearchMonthly = True

@@ -41,7 +41,7 @@ Partial Public NotInheritable Class CustomerEditForm
         Me.CloseCancel = False
 
         ' The account panel starts in Query state rather than in an editing state.
-        Me.customerAccount.SetEditState(Belmeren.dss.Forms2.EditState.Query)
+        Me.customerAccount.SetEditState(Belmeren.dss.Forms2.EditState.Started)
     End Sub
 #End Region
 

@@ -118,7 +118,7 @@ Partial Public NotInheritable Class CustomerEditForm
 
         cboPrefecture.Text = SystemInfo.DefaultPrefecture
         grpPayWay.CheckedValue = PaymentWay.Cash
-        grpFinishInform.CheckedValue = FinishInform.Till
+        grpFinishInform.CheckedValue = FinishInform.Has
         ' The validity period defaults to 2000/01/01 through 9999/12/31 00:00, the date part of
         ' Date.MaxValue.
         cdtBeginDate.Value = Convert.ToDateTime("2000/01/01 00:00")
@@ -330,7 +330,7 @@ Partial Public NotInheritable Class CustomerEditForm
         cboKaishaCD.SelectedIndex = cboKaishaCD.StartIndex
         cboPrefecture.Text = SystemInfo.DefaultPrefecture
         grpPayWay.CheckedValue = PaymentWay.Cash
-        grpFinishInform.CheckedValue = FinishInform.Till
+        grpFinishInform.CheckedValue = FinishInform.Has
 
         customerAccount.Clear()
         Me.SetAccountLavel()

@@ -499,7 +499,7 @@ Public NotInheritable Class DriverControl
     Private Sub SetReadOnlyControls()
         ' The combo locks only in Display mode. The amount fields also lock whenever no driver is
         ' selected.
-        Dim isReadOnly As Boolean = (Me._editStatus = EditState.Display)
+        Dim isReadOnly As Boolean = (Me._editStatus = EditState.Reference)
 
 
         Me.cboDriver.ReadOnly = isReadOnly
@@ -558,7 +558,7 @@ Public NotInheritable Class DriverControl
     Private Sub ShowSelectWindow()
         ' Any key pressed in the combo opens the search window instead of typing, except in
         ' Display mode.
-        If Me._editStatus <> EditState.Display Then
+        If Me._editStatus <> EditState.Reference Then
             Dim dialog As New DriverSelectWindow
             dialog.Left = Me.PointToScreen(Me.Location).X + 100
             dialog.Top = Me.PointToScreen(Me.Location).Y - 100

@@ -208,13 +208,13 @@ Public NotInheritable Class HistoryControl
 
     Private Sub btnClient_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles btnClient.CheckedChanged
         If Me._isLocked AndAlso Me.btnClient.Checked Then
-            Me.SetGridData(Me._customerId, Common.CustomerType.Client)
+            Me.SetGridData(Me._customerId, CustomerType.Client)
         End If
     End Sub
 
     Private Sub btnDeliver_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles btnDeliver.CheckedChanged
         If Me._isLocked AndAlso Me.btnDeliver.Checked Then
-            Me.SetGridData(Me._customerId, Common.CustomerType.Deliver)
+            Me.SetGridData(Me._customerId, CustomerType.Deliver)
         End If
     End Sub
 
@@ -236,7 +236,7 @@ Public NotInheritable Class HistoryControl
 
     Private Sub btnReceipt_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles btnReceipt.CheckedChanged
         If Me._isLocked AndAlso Me.btnReceipt.Checked Then
-            Me.SetGridData(Me._customerId, Common.CustomerType.Receipt)
+            Me.SetGridData(Me._customerId, CustomerType.Receipt)
         End If
     End Sub
 
@@ -246,20 +246,20 @@ Public NotInheritable Class HistoryControl
     Private Sub btnReserch_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnReserch.Click
         If Me._isLocked Then
             If Me.btnClient.Checked Then
-                Me.SetGridData(Me._customerId, Common.CustomerType.Client)
+                Me.SetGridData(Me._customerId, CustomerType.Client)
             ElseIf Me.btnReceipt.Checked Then
-                Me.SetGridData(Me._customerId, Common.CustomerType.Receipt)
+                Me.SetGridData(Me._customerId, CustomerType.Receipt)
             ElseIf Me.btnDeliver.Checked Then
-                Me.SetGridData(Me._customerId, Common.CustomerType.Deliver)
+                Me.SetGridData(Me._customerId, CustomerType.Deliver)
             ElseIf Me.btnStopAt.Checked Then
-                Me.SetGridData(Me._customerId, Common.CustomerType.StopAt)
+                Me.SetGridData(Me._customerId, CustomerType.StopAt)
             End If
         End If
     End Sub
 
     Private Sub btnStopAt_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles btnStopAt.CheckedChanged
         If Me._isLocked AndAlso Me.btnStopAt.Checked Then
-            Me.SetGridData(Me._customerId, Common.CustomerType.StopAt)
+            Me.SetGridData(Me._customerId, CustomerType.StopAt)
         End If
     End Sub
 

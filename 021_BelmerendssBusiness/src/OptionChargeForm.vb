@@ -10,7 +10,7 @@ Public NotInheritable Class OptionChargeForm
 #Region "Property"
     Private WithEvents _charge As Charge = Nothing
 
-    Private _editState As EditState = EditState.View
+    Private _editState As EditState = EditState.Reference
 
     Private _bindingSource As BindingSource
 #End Region
@@ -183,7 +183,7 @@ Public NotInheritable Class OptionChargeForm
 
     Private Sub SetButtonEnabled()
         ' In View mode the delete button keeps the state SetEditState gave it.
-        If Not _editState = EditState.View Then
+        If Not _editState = EditState.Reference Then
             btnDelete.Enabled = grdOption.RowCount > 0
         End If
     End Sub
@@ -216,18 +216,18 @@ Public NotInheritable Class OptionChargeForm
         _editState = state
 
         '料金種別と数量はコンボボックスによるため、ビューモードの場合のみ読み取り専用
-        cboChargeType.ReadOnly = (_editState = EditState.View)
-        numCount.ReadOnly = (_editState = EditState.View)
-        numPrice.ReadOnly = (_editState = EditState.View)
+        cboChargeType.ReadOnly = (_editState = EditState.Reference)
+        numCount.ReadOnly = (_editState = EditState.Reference)
+        numPrice.ReadOnly = (_editState = EditState.Reference)
 
         '追加ボタンとクリアボタンは、ビューモード以外で有効
-        btnAdd.Enabled = Not (_editState = EditState.View)
-        btnClear.Enabled = Not (_editState = EditState.View)
+        btnAdd.Enabled = Not (_editState = EditState.Reference)
+        btnClear.Enabled = Not (_editState = EditState.Reference)
 
         '削除ボタンは、ビューモード以外の場合、一覧の行数によって制御
-        btnDelete.Enabled = Not (_editState = EditState.View)
+        btnDelete.Enabled = Not (_editState = EditState.Reference)
 
-        If Not _editState = EditState.View Then
+        If Not _editState = EditState.Reference Then
 
             SetButtonEnabled()
         End If

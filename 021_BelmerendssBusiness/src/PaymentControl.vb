@@ -256,7 +256,7 @@ Public NotInheritable Class PaymentControl
     ''' <remarks></remarks>
     '''----------------------------------------------------------------------------
     Public Sub SetEditState(ByVal state As EditState)
-        If state = EditState.Display Then
+        If state = EditState.Reference Then
             ' 表示モードのの場合
 
             ' 支払い名称

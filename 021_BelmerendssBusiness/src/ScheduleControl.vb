@@ -204,7 +204,7 @@ Public NotInheritable Class ScheduleControl
         SetRegularMode(_isRegular)
         SetReviseMode(_reviseMode)
         If Not Belmeren.Tools.Controls2.DesignerInfo.IsDesignMode Then
-            SetEditState(Forms2.EditState.Insert)
+            SetEditState(Forms2.EditState.Started)
         End If
         dateSchedule.Fields.Clear()
         dateSchedule.Fields.AddRange("yyyy/MM/dd HH:mm")
@@ -338,7 +338,7 @@ Public NotInheritable Class ScheduleControl
         If IsRegular Then
             cboReserve.ReadOnly = False
         End If
-        If state = Forms2.EditState.Reference OrElse state = Forms2.EditState.CopyInsert Then
+        If state = Forms2.EditState.Reference OrElse state = Forms2.EditState.Started Then
             _scheduleFlag = False
             _finishFlag = False
         End If

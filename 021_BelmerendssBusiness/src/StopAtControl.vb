@@ -182,7 +182,7 @@ Partial Public NotInheritable Class StopAtControl
             .Cursor = Cursors.Default
             .IsVisible = True
             .Clear()
-            .SetEditState(EditState.Add)
+            .SetEditState(EditState.Started)
             .CustomerSearchStyle = m_customerSearchStyle
         End With
     End Sub
@@ -507,7 +507,7 @@ Partial Public NotInheritable Class StopAtControl
         '入力項目をクリアして追加状態にする
         cstStopAt.Clear()
         ' Leaves the entry area empty and in add state, ready for the next stop.
-        cstStopAt.SetEditState(EditState.Add)
+        cstStopAt.SetEditState(EditState.Started)
     End Sub
 
     ''' <summary>探索処理で使用する予定情報を行にセット</summary>

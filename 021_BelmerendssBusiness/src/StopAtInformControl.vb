@@ -179,20 +179,20 @@ Public NotInheritable Class StopAtInformControl
     Public Sub SetEditState(ByVal state As EditState)
         Try
             Me.SuspendLayout()
-            Me.btnShow.Enabled = state <> EditState.Delete
+            Me.btnShow.Enabled = state <> EditState.None
 
             Dim source As DataTable = Nothing
             If Me.grdStopAt.DataSource IsNot Nothing Then
                 source = CType(Me.grdStopAt.DataSource, DataTable)
             End If
-            If state = EditState.Delete Then
+            If state = EditState.None Then
                 Me.txtCount.Text = ""
                 If source IsNot Nothing Then
                     source.Rows.Clear()
                     ' Leaves the emptied table with no pending changes.
                     source.AcceptChanges()
                 End If
-            ElseIf state = EditState.Disp Then
+            ElseIf state = EditState.Reference Then
                 ' In display mode the button stays enabled only when there are stops.
                 If source Is Nothing OrElse source.Rows.Count = 0 Then
                     Me.btnShow.Enabled = False

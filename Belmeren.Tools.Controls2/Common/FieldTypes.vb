@@ -17,6 +17,7 @@ Namespace Common
         Number
         Numeric
         Money
+        [Decimal]
         [Date]
         Others
     End Enum

@@ -14,7 +14,8 @@ namespace GrapeCity.Win.Editors
 	public enum EllipsisMode
 	{
 		None,
-		EllipsisEnd
+		EllipsisEnd,
+		Auto
 	}
 
 	/// <summary>What is selected when the editor gets the focus.</summary>
@@ -29,7 +30,8 @@ namespace GrapeCity.Win.Editors
 	{
 		Always,
 		PostDisplay,
-		FocusedAndReadOnlyWithoutLiterals
+		FocusedAndReadOnlyWithoutLiterals,
+		All
 	}
 
 	/// <summary>Kana kind that an IME reading is written in.</summary>

@@ -613,9 +613,12 @@ namespace GrapeCity.Win.MultiRow
 			if (cell == null) return;
 			var value = cell.FormattedValue;
 			if (CellFormatting != null) {
-				var args = new CellFormattingEventArgs (e.RowIndex, cell.CellIndex, cell.Name, value);
+				// The handler gets the cell's value (DBNull for a null field) and may replace it; a
+				// replaced value is formatted like a cell value.
+				var raw = cell.Value;
+				var args = new CellFormattingEventArgs (e.RowIndex, cell.CellIndex, cell.Name, raw);
 				CellFormatting (this, args);
-				value = args.Value;
+				if (!ReferenceEquals (args.Value, raw)) value = Cell.Format (args.Value, cell.Section?.EffectiveStyle (cell) ?? cell.Style);
 			}
 			if (cell is RadioGroupCell radio) {
 				var i = value is int n ? n : -1;

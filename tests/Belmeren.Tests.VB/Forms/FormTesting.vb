@@ -1,0 +1,137 @@
+Imports System.Reflection
+Imports System.Reflection.Emit
+Imports System.Windows.Forms
+Imports Belmeren.Database
+Imports Belmeren.dss.Forms2
+Imports LoginManager = Belmeren.Mivetia.LoginManager
+Namespace Forms
+
+    ''' <summary>
+    ''' Runs the Windows Forms screens under Mono: WPF's Window (named by IOperatable.ShowWindow) resolves
+    ''' to an empty type, the settings are read, an operator signs in, and modal message boxes are answered.
+    ''' </summary>
+    Friend Module FormTesting
+
+        Private _presentationFramework As Assembly
+        Private _operator As OperatorInfo
+        Private ReadOnly _errors As New List(Of Exception)
+
+        ''' <summary>Call from a test class's constructor, before any screen type is touched.</summary>
+        Public Sub Prepare()
+            If _operator IsNot Nothing Then
+                Return
+            End If
+            AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf ResolveWpf
+        AddHandler Application.ThreadException, Sub(sender, e) _errors.Add(e.Exception)
+            Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+                SystemInfo.Reset(db)
+            End Using
+            Dim manager As New LoginManager With {.Division = "0001", .UserId = "admin", .Password = "admin"}
+            If Not manager.Authenticate() Then
+                Throw New InvalidOperationException(manager.ErrorMessage)
+            End If
+            _operator = manager.OperatorInfo
+        End Sub
+
+        ''' <summary>The signed-in operator.</summary>
+        Public ReadOnly Property SignedIn As OperatorInfo
+            Get
+                Return _operator
+            End Get
+        End Property
+
+        ''' <summary>Opens a screen the way the navigator does.</summary>
+        Public Function Open(Of T As {Form, IOperatable})(ByVal screen As T) As T
+            screen.OperatorInfo = _operator
+            screen.ShowWindow(Nothing)
+            Application.DoEvents()
+            ThrowErrors()
+            Return screen
+        End Function
+
+        ''' <summary>A control of the form by name.</summary>
+        Public Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
+            Dim found = form.Controls.Find(name, True)
+            If found.Length = 0 Then
+                Throw New ArgumentException("no control " & name)
+            End If
+            Return DirectCast(found(0), T)
+        End Function
+
+        ''' <summary>
+        ''' Runs an action while every modal dialog it opens is answered with the next of the answers
+        ''' (the last one repeats). Returns the captions of the dialogs in the order they opened.
+        ''' </summary>
+        Public Function Answering(ByVal action As Action, ByVal ParamArray answers() As DialogResult) As List(Of String)
+            Dim captions As New List(Of String)
+            Dim before = Application.OpenForms.Cast(Of Form)().ToList()
+            Using timer As New Timer With {.Interval = 50}
+                AddHandler timer.Tick,
+                    Sub()
+                        Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso Not before.Contains(f))
+                        If dialog Is Nothing OrElse Not dialog.Visible Then
+                            Return
+                        End If
+                        captions.Add(dialog.Text)
+                        dialog.DialogResult = If(answers.Length = 0, DialogResult.OK, answers(Math.Min(captions.Count, answers.Length) - 1))
+                    End Sub
+                timer.Start()
+                action()
+                Application.DoEvents()
+            End Using
+            ThrowErrors()
+            Return captions
+        End Function
+
+            ''' <summary>Rethrows an exception that an event handler of a screen raised.</summary>
+        Public Sub ThrowErrors()
+            If _errors.Count = 0 Then
+                Return
+            End If
+            Dim first = _errors(0)
+            _errors.Clear()
+            Throw New InvalidOperationException("A screen's event handler failed: " & first.ToString(), first)
+        End Sub
+
+        ''' <summary>Runs a query and returns its first value.</summary>
+        Public Function Scalar(ByVal sql As String, ByVal ParamArray values() As Object) As Object
+            Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+                Return db.ExecuteScalar(Command(sql, values))
+            End Using
+        End Function
+
+        ''' <summary>Runs a statement with @p0, @p1 ... as the values.</summary>
+        Public Function Execute(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+            Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+                Return db.ExecuteNonQuery(Command(sql, values))
+            End Using
+        End Function
+
+        ''' <summary>A name no earlier run used.</summary>
+        Public Function Unique(ByVal prefix As String) As String
+            Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
+        End Function
+
+        Private Function Command(ByVal sql As String, ByVal values() As Object) As MySql.Data.MySqlClient.MySqlCommand
+            Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sql)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, values(i))
+            Next
+            Return cmd
+        End Function
+
+        Private Function ResolveWpf(ByVal sender As Object, ByVal e As ResolveEventArgs) As Assembly
+            If New AssemblyName(e.Name).Name <> "PresentationFramework" Then
+                Return Nothing
+            End If
+            If _presentationFramework Is Nothing Then
+                Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
+                builder.DefineDynamicModule("PresentationFramework").DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
+                _presentationFramework = builder
+            End If
+            Return _presentationFramework
+        End Function
+
+    End Module
+
+End Namespace
