@@ -15,9 +15,10 @@ Public Class ExRadioButton
     End Sub
 
     ''' <summary>
-    ''' このボタンが選択されているときのグループの値を取得または設定します。
+    ''' 選ばれたときにグループ (ExPanel・ExGroupBox) の CheckedValue になる値。設計時に書かない既定値は 1 です。
     ''' </summary>
-    Public Property CheckedValue As Object
+    <DefaultValue(1)>
+    Public Property CheckedValue As Object = 1
 
     ''' <summary>
     ''' 使用不可のときの背景色を取得または設定します。Empty のときは変えません。
