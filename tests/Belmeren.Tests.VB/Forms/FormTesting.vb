@@ -4,6 +4,9 @@ Imports System.Windows.Forms
 Imports Belmeren.Database
 Imports Belmeren.dss.Forms2
 Imports LoginManager = Belmeren.Mivetia.LoginManager
+
+' Screens of different test classes share the application's open forms and answer their dialogs, so test classes must not run at the same time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 Namespace Forms
 
     ''' <summary>
@@ -13,6 +16,7 @@ Namespace Forms
     Friend Module FormTesting
 
         Private _presentationFramework As Assembly
+        Private _presentationCore As Assembly
         Private _operator As OperatorInfo
         Private ReadOnly _errors As New List(Of Exception)
 
@@ -68,7 +72,7 @@ Namespace Forms
             Using timer As New Timer With {.Interval = 50}
                 AddHandler timer.Tick,
                     Sub()
-                        Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso Not before.Contains(f))
+                        Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso Not before.Contains(f) AndAlso Not f.InvokeRequired)
                         If dialog Is Nothing OrElse Not dialog.Visible Then
                             Return
                         End If
@@ -120,16 +124,39 @@ Namespace Forms
             Return cmd
         End Function
 
+        ''' <summary>
+        ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names), the message box
+        ''' enums (in signatures of error helpers), Color (of PatternInfo) and Visibility (a field of OrderRow), so the classes
+        ''' and methods that name them load.
+        ''' </summary>
         Private Function ResolveWpf(ByVal sender As Object, ByVal e As ResolveEventArgs) As Assembly
-            If New AssemblyName(e.Name).Name <> "PresentationFramework" Then
-                Return Nothing
-            End If
-            If _presentationFramework Is Nothing Then
-                Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
-                builder.DefineDynamicModule("PresentationFramework").DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
-                _presentationFramework = builder
-            End If
-            Return _presentationFramework
+            Select Case New AssemblyName(e.Name).Name
+                Case "PresentationFramework"
+                    If _presentationFramework Is Nothing Then
+                        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
+                        Dim moduleBuilder = builder.DefineDynamicModule("PresentationFramework")
+                        moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
+                        For Each name In {"MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions"}
+                            moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
+                        Next
+                        _presentationFramework = builder
+                    End If
+                    Return _presentationFramework
+                Case "PresentationCore"
+                    If _presentationCore Is Nothing Then
+                        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run)
+                        Dim moduleBuilder = builder.DefineDynamicModule("PresentationCore")
+                        moduleBuilder.DefineType("System.Windows.Media.Color", TypeAttributes.Public Or TypeAttributes.Sealed Or TypeAttributes.SequentialLayout, GetType(ValueType)).CreateType()
+                        Dim visibility = moduleBuilder.DefineEnum("System.Windows.Visibility", TypeAttributes.Public, GetType(Integer))
+                        visibility.DefineLiteral("Visible", 0)
+                        visibility.DefineLiteral("Hidden", 1)
+                        visibility.DefineLiteral("Collapsed", 2)
+                        visibility.CreateType()
+                        _presentationCore = builder
+                    End If
+                    Return _presentationCore
+            End Select
+            Return Nothing
         End Function
 
     End Module
