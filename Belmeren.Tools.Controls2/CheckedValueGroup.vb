@@ -107,8 +107,9 @@ Friend NotInheritable Class CheckedValueGroup
     End Sub
 
     Private Sub OnButtonCheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
-        ' Only the button that becomes checked reports, so one change raises one event.
-        If DirectCast(sender, ExRadioButton).Checked Then
+        ' Only the button that becomes checked reports, so one change raises one event. Settings made
+        ' while the designer builds the form (before the group has a window) raise nothing.
+        If DirectCast(sender, ExRadioButton).Checked AndAlso _owner.IsHandleCreated Then
             _changed?.Invoke()
         End If
     End Sub

@@ -151,6 +151,11 @@ Public Class BizComboBox
             blank("item_name") = ""
             table.Rows.InsertAt(blank, 0)
         End If
+        ' The designer sets the list before the box is placed on the form; a binding context of its
+        ' own lets the items appear at once, so an index can be chosen straight away.
+        If BindingContext Is Nothing Then
+            BindingContext = New BindingContext()
+        End If
         DataSource = Nothing
         DisplayMember = "item_name"
         ValueMember = "item_value"

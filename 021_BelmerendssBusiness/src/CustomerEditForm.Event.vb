@@ -443,7 +443,7 @@ Partial Public NotInheritable Class CustomerEditForm
 
                 Dim q As IEnumerable(Of Object) =
                     From item In cboPattern.Items.Cast(Of Object)()
-                    Where CType(item, PatternInfo).Id = CType(.Item("pattern_id"), Integer)
+                    Where CType(item, PatternInfo).Id = CType(.Item("default_pattern_id"), Integer)
                     Select item
                 ' If no pattern has the stored Id, the selection is cleared.
                 cboPattern.SelectedItem = q.FirstOrDefault

@@ -47,9 +47,10 @@ Namespace Forms
         ''' <summary>Opens a screen the way the navigator does.</summary>
         Public Function Open(Of T As {Form, IOperatable})(ByVal screen As T) As T
             screen.OperatorInfo = _operator
-            screen.ShowWindow(Nothing)
-            Application.DoEvents()
-            ThrowErrors()
+            Dim captions = Answering(Sub() screen.ShowWindow(Nothing), DialogResult.OK)
+            If captions.Count > 0 Then
+                Throw New InvalidOperationException("The screen showed messages while it opened: " & String.Join(" / ", LastMessages.Skip(LastMessages.Count - captions.Count)))
+            End If
             Return screen
         End Function
 
@@ -77,6 +78,7 @@ Namespace Forms
                             Return
                         End If
                         captions.Add(dialog.Text)
+                        LastMessages.Add(dialog.Text & ": " & MessageText(dialog))
                         dialog.DialogResult = If(answers.Length = 0, DialogResult.OK, answers(Math.Min(captions.Count, answers.Length) - 1))
                     End Sub
                 timer.Start()
@@ -87,7 +89,17 @@ Namespace Forms
             Return captions
         End Function
 
-            ''' <summary>Rethrows an exception that an event handler of a screen raised.</summary>
+            ''' <summary>The captions and texts of the dialogs answered so far (for a failing test's message).</summary>
+        Public ReadOnly Property LastMessages As New List(Of String)
+
+        ''' <summary>The text a message box shows (the longest text field of the dialog).</summary>
+        Private Function MessageText(ByVal dialog As Form) As String
+            Dim texts = dialog.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).
+                Where(Function(f) f.FieldType Is GetType(String)).Select(Function(f) TryCast(f.GetValue(dialog), String)).Where(Function(t) t IsNot Nothing)
+            Return texts.OrderByDescending(Function(t) t.Length).FirstOrDefault()
+        End Function
+
+        ''' <summary>Rethrows an exception that an event handler of a screen raised.</summary>
         Public Sub ThrowErrors()
             If _errors.Count = 0 Then
                 Return
