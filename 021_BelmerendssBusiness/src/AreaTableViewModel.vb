@@ -137,7 +137,7 @@ Public NotInheritable Class AreaTableViewModel
 
 	Private Sub Delete()
 		' A topmost owner keeps the confirmation above other windows.
-		Dim win As New Windows.Window With {.Topmost = True}
+		Dim win As New System.Windows.Window With {.Topmost = True}
 		Dim result As MessageBoxResult = MessageBox.Show(win, "区間料金を削除します。" & ControlChars.NewLine & "よろしいですか?", "区間料金", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No)
 		If result = MessageBoxResult.Yes Then
 			AreaPrices.Delete()

@@ -34,7 +34,7 @@ Public NotInheritable Class DriverGroupWindow
         Me.disposedValue = True
     End Sub
 
-    Public Sub Dispose()
+    Public Sub Dispose() Implements IDisposable.Dispose
         ' このコードは変更しないでください。クリーンアップ コードを上の Dispose(ByVal disposing As Boolean) に記述します。 
         Dispose(True)
         GC.SuppressFinalize(Me)

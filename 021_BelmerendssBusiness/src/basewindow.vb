@@ -40,7 +40,7 @@ Partial Public NotInheritable Class BasePriceWindow
 
     End Sub
 
-    Public Overloads Sub Dispose()
+    Public Overloads Sub Dispose() Implements IDisposable.Dispose
         Dispose(True)
         GC.SuppressFinalize(Me)
     End Sub
@@ -66,7 +66,7 @@ Partial Public NotInheritable Class BasePriceWindow
         _viewModel = DirectCast(Me.DataContext, BasePriceViewModel)
     End Sub
 
-    Public Sub ShowWindow(parent As Window)
+    Public Sub ShowWindow(parent As Window) Implements Forms2.IOperatable.ShowWindow
         Me.ShowDialog()
     End Sub
 
@@ -91,7 +91,7 @@ Partial Public NotInheritable Class DeliverPatternWindow
 
     End Sub
 
-    Public Overloads Sub Dispose()
+    Public Overloads Sub Dispose() Implements IDisposable.Dispose
         Dispose(True)
         GC.SuppressFinalize(Me)
     End Sub
@@ -130,7 +130,7 @@ Partial Public NotInheritable Class DeliverPatternWindow
         End Set
     End Property
 
-    Public Sub ShowWindow(parent As Window)
+    Public Sub ShowWindow(parent As Window) Implements Forms2.IOperatable.ShowWindow
         Me.ShowDialog()
     End Sub
 End Class
