@@ -48,7 +48,7 @@ Public NotInheritable Class DriverGroupViewModel
                                       _errors("ActiveGroup") = "グループ名は空にできません。"
                                       ' The new Topmost window is used as owner so the warning is
                                       ' not hidden behind the editor.
-                                      MessageBox.Show(New Windows.Window() With {.Topmost = True}, _errors.Item("ActiveGroup"), "ドライバーグループ管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                      MessageBox.Show(New System.Windows.Window() With {.Topmost = True}, _errors.Item("ActiveGroup"), "ドライバーグループ管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
                                   End If
                               Else
                                   _errors("ActiveGroup") = Nothing
@@ -241,7 +241,7 @@ Public NotInheritable Class DriverGroupViewModel
         End If
 
         DriverGroups.Update(Groups, OriginGroups, OperatorInfo)
-        OriginGroups = Groups
+        OriginGroups = DeepCopy(Groups)
 
         NativeMethods.SHMessageBoxCheck(WindowHelper.GetCurrentWindowHandle, "データは正常に更新されました。", "ドライバーグループ管理", 0, 0, "Belmeren.Mivetia.Order.DriverGroupViewModel.Update02")
     End Sub
