@@ -614,7 +614,7 @@ Partial Public Class BillDetailViewModel
             If total.Sales <> 0 Then
                 stringBuilderTypes.AppendLine("【売上合計】")
                 stringBuilderPrices.AppendLine(total.Sales.ToString("c"))
-                If SystemInfo.TaxType = TaxType.Inclusive Then
+                If SystemInfo.TaxType = TaxType.Inside Then
                     If SystemInfo.IsTaxInclusiveTotal Then
                         stringBuilderNotes.AppendLine()
                     Else
@@ -624,7 +624,7 @@ Partial Public Class BillDetailViewModel
                     End If
                 End If
             End If
-            If SystemInfo.TaxType = TaxType.Exclusive Then
+            If SystemInfo.TaxType = TaxType.Outside Then
                 ' Exclusive tax: the summed line tax is replaced by tax calculated once on summed
                 ' sales, and that tax is added to Total.
                 total.Tax = Tax.Calculate(total.Sales, taxInfo.Rate)
@@ -637,7 +637,7 @@ Partial Public Class BillDetailViewModel
             If total.Advance <> 0 Then
                 stringBuilderTypes.AppendLine("【立替合計】")
                 stringBuilderPrices.AppendLine(total.Advance.ToString("c"))
-                If (SystemInfo.TaxType = TaxType.Inclusive) AndAlso
+                If (SystemInfo.TaxType = TaxType.Inside) AndAlso
                         SystemInfo.IsTaxInclusiveTotal Then
                     stringBuilderNotes.AppendLine()
                 End If
@@ -645,7 +645,7 @@ Partial Public Class BillDetailViewModel
             If total.Discount <> 0 Then
                 stringBuilderTypes.AppendLine("【値　引】")
                 stringBuilderPrices.AppendLine(total.Discount.ToString("c"))
-                If (SystemInfo.TaxType = TaxType.Inclusive) AndAlso
+                If (SystemInfo.TaxType = TaxType.Inside) AndAlso
                         SystemInfo.IsTaxInclusiveTotal Then
                     stringBuilderNotes.AppendLine()
                 End If
@@ -653,7 +653,7 @@ Partial Public Class BillDetailViewModel
             If total.Total <> 0 Then
                 stringBuilderTypes.AppendLine("【合　計】")
                 stringBuilderPrices.AppendLine(total.Total.ToString("c"))
-                If (SystemInfo.TaxType = TaxType.Inclusive) AndAlso
+                If (SystemInfo.TaxType = TaxType.Inside) AndAlso
                         SystemInfo.IsTaxInclusiveTotal Then
                     ' Tax-inclusive on total: the rate is taken at the order's account date, or
                     ' now if it has none, and the note goes beside the total row.
