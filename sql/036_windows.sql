@@ -27,3 +27,7 @@ create table d_post (
 alter table d_rider
 	add column place varchar(255) null,
 	add column memo text null;
+
+-- A driver's LINE id is text (Driver.LineId; the driver edit window registers '' when it has none).
+alter table m_rider
+	modify line_id varchar(255) null;

@@ -174,12 +174,14 @@ Public NotInheritable Class AreaCopyViewModel
             AreaPrices.Clear()
             AreaPrices = Nothing
         End If
+        ' OriginInfo is cleared before Infos is set to Nothing. The OriginInfo setter empties
+        ' Infos, so the other order would throw.
+        If OriginInfo IsNot Nothing Then
+            OriginInfo = Nothing
+        End If
         If Infos IsNot Nothing Then
             Infos.Clear()
             Infos = Nothing
-        End If
-        If OriginInfo IsNot Nothing Then
-            OriginInfo = Nothing
         End If
     End Sub
 

@@ -18,6 +18,11 @@ Public NotInheritable Class DriverAttendViewModel
     ''' </summary>
     Private _isBulkUpdating As Boolean
 
+    ''' <summary>
+    ''' 画面が一覧 (DataPresenter) を渡したか。
+    ''' </summary>
+    Private _hasPresenter As Boolean
+
 #Region "プロパティ"
 
     Private _Drivers As ObservableCollection(Of Driver)
@@ -187,10 +192,30 @@ Public NotInheritable Class DriverAttendViewModel
         If Drivers Is Nothing Then
             Return Enumerable.Empty(Of Driver)()
         End If
-        If DataPresenter Is Nothing Then
+        If Not _hasPresenter Then
             Return Drivers
         End If
+        Return GetFilteredDrivers()
+    End Function
+
+    ''' <summary>
+    ''' 一覧のフィルタを通ったドライバー。一覧 (WPF) に触れるのはここだけです。
+    ''' </summary>
+    Private Function GetFilteredDrivers() As IEnumerable(Of Driver)
         Return DataPresenterHelper.GetFilteredInItems(Of Driver)(DataPresenter)
+    End Function
+
+    ''' <summary>
+    ''' 画面が一覧 (DataPresenter) を渡したかを覚えます。一覧のないところ (WPF のないところ) では一覧に触れません。
+    ''' </summary>
+    Private Sub OnPropertyChanged(sender As Object, e As PropertyChangedEventArgs) Handles Me.PropertyChanged
+        If e.PropertyName = "DataPresenter" Then
+            _hasPresenter = HasPresenter()
+        End If
+    End Sub
+
+    Private Function HasPresenter() As Boolean
+        Return DataPresenter IsNot Nothing
     End Function
 
     Private Sub RunBulk(update As Func(Of IEnumerable(Of Driver), Integer))

@@ -229,12 +229,12 @@ Public NotInheritable Class MaterialViewModel
         sql.AppendLine("where sakujo_flg = 0 ")
         sql.AppendLine("order by material_type, priority, material_id; ")
 
-        Dim materials As New ObservableCollection(Of Material)
+        Dim loaded As New ObservableCollection(Of Material)
         Using cmd As New MySqlCommand(sql.ToString)
             Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
                 Using table = db.GetDataTable(cmd)
                     For Each row As DataRow In table.Rows
-                        materials.Add(New Material With {
+                        loaded.Add(New Material With {
                             .Id = row.ToInt32("material_id"),
                             .MaterialType = CType(row.ToInt32("material_type"), MaterialType),
                             .Name = row("material_name").ToString(),
@@ -244,11 +244,11 @@ Public NotInheritable Class MaterialViewModel
                 End Using
             End Using
         End Using
-        _originMaterials = DeepCopy(materials.ToList())
-        For Each material In materials
+        _originMaterials = DeepCopy(loaded.ToList())
+        For Each material In loaded
             AddHandler material.PropertyChanged, AddressOf OnMaterialPropertyChanged
         Next
-        Materials = materials
+        Materials = loaded
     End Sub
 
     ''' <summary>
