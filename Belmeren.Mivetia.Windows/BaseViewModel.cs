@@ -1,3 +1,6 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
 using Infragistics.Windows.DataPresenter;
 using Livet;
 using Livet.Commands;
@@ -25,6 +28,19 @@ namespace Belmeren.Mivetia.Windows
         private bool _IsWorking;
         private object _DataPresenter;
         private ViewModelCommand _EscCommand;
+
+        /// <summary>
+        /// 入力エラー: プロパティ名ごとのメッセージ (空ならエラーなし)。
+        /// </summary>
+        protected readonly Dictionary<string, string> _errors = new Dictionary<string, string>();
+
+        /// <summary>
+        /// 空でない入力エラーのメッセージを改行でつないだもの。エラーがなければ空文字列。
+        /// </summary>
+        public string Error
+        {
+            get { return string.Join(Environment.NewLine, _errors.Values.Where(message => !string.IsNullOrEmpty(message))); }
+        }
 
         /// <summary>
         /// オペレータ情報を取得または設定します。設定すると画面タイトルを作り直します (SetTitle)。

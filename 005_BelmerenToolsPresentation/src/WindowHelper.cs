@@ -32,20 +32,21 @@ namespace Belmeren.Tools.Presentation
         }
 
         /// <summary>
-        /// Runs on the UI dispatcher and waits, so ret is set before returning. Returns null when
+        /// Runs on the UI dispatcher and waits, so ret is set before returning (through the Delegate
+        /// overload of Invoke, which Mono's dispatcher also has). Returns null when
         /// there is no dispatcher or no active window. SingleOrDefault throws if more than one
         /// window reports IsActive.
         /// </summary>
         public static Window? GetCurrentWindow()
         {
             Window? ret = null;
-            DispatcherHelper.UIDispatcher?.Invoke(() =>
+            DispatcherHelper.UIDispatcher?.Invoke((Delegate)new Action(() =>
             {
                 if (Application.Current != null)
                 {
                     ret = (from Window? w in Application.Current.Windows where w != null && w.IsActive select w).SingleOrDefault();
                 }
-            });
+            }));
 
             return ret;
         }
@@ -53,7 +54,7 @@ namespace Belmeren.Tools.Presentation
         public static IntPtr GetCurrentWindowHandle()
         {
             IntPtr ret = IntPtr.Zero;
-            DispatcherHelper.UIDispatcher?.Invoke(() =>
+            DispatcherHelper.UIDispatcher?.Invoke((Delegate)new Action(() =>
             {
                 // Same search as GetCurrentWindow. Returns zero when nothing is active.
                 var window = (from Window?w in Application.Current.Windows where w != null && w.IsActive select w).SingleOrDefault();
@@ -62,7 +63,7 @@ namespace Belmeren.Tools.Presentation
                     var helper = new WindowInteropHelper(window);
                     ret = helper.Handle;
                 }
-            });
+            }));
 
             return ret;
         }

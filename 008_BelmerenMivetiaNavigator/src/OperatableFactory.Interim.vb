@@ -12,10 +12,24 @@ Public NotInheritable Class OperatableFactory
     ''' Returns a new screen for the menu code, or Nothing when that screen is not built yet.
     ''' </summary>
     Public Shared Function Create(ByVal info As OperatorInfo, ByVal elementNo As String) As IOperatable
+        Dim operatable As IOperatable = Nothing
         Select Case elementNo
-            Case Else
-                Return Nothing
+            Case "5050", "19040"
+                operatable = New Belmeren.dss.Business.DriverListWindow()
+            Case "5061", "19060"
+                operatable = New Belmeren.dss.Business.DeliverPatternWindow()
+            Case "19075"
+                operatable = New Belmeren.dss.Business.MaterialWindow()
+            Case "2012", "12012"
+                operatable = New Belmeren.dss.Business.DriverAttendWindow()
+            Case "2014", "12014"
+                operatable = New Belmeren.dss.Business.WithBillSettingWindow()
+            Case "2015", "12015"
+                operatable = New Belmeren.dss.Business.DriverGroupWindow()
+            Case "2016", "12016"
+                operatable = New Belmeren.dss.Business.TrafficInfoWindow()
         End Select
+        Return operatable
     End Function
 
 End Class
