@@ -13,8 +13,13 @@ Public Class ExPanel
     Public Sub New()
         MyBase.New()
         SetStyle(ControlStyles.ResizeRedraw, True)
-        _group = New CheckedValueGroup(Me, Nothing)
+        _group = New CheckedValueGroup(Me, Sub() RaiseEvent CheckedValueChanged(Me, EventArgs.Empty))
     End Sub
+
+    ''' <summary>
+    ''' 中のラジオボタンの選択が変わって CheckedValue が変わったときに発生します。
+    ''' </summary>
+    Public Event CheckedValueChanged As EventHandler
 
     ''' <summary>
     ''' 枠線の描き方を取得または設定します。

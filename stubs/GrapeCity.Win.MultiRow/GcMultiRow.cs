@@ -377,6 +377,8 @@ namespace GrapeCity.Win.MultiRow
 					if (cell is TextBoxCell text) ((DataGridViewTextBoxColumn)column).MaxInputLength = text.MaxLength;
 				}
 				column.Name = cell.Name;
+				// DataGridView refuses a width under MinimumWidth (5); a template cell may be narrower.
+				column.MinimumWidth = 2;
 				column.Width = Math.Max (2, cell.Width);
 				column.Visible = cell.Visible && cell.Width > 0;
 				column.SortMode = DataGridViewColumnSortMode.Programmatic;
@@ -568,22 +570,43 @@ namespace GrapeCity.Win.MultiRow
 			_view.Invalidate ();
 		}
 
-		private void SortBy (string cellName)
+		/// <summary>The cell the rows were last sorted by, or null.</summary>
+		[Browsable (false)]
+		public string SortedCellName {
+			get { return _sortedCellName; }
+		}
+
+		/// <summary>The order of the last sort, or None.</summary>
+		[Browsable (false)]
+		public SortOrder SortOrder {
+			get { return _sortedCellName == null ? SortOrder.None : _sortedDescending ? SortOrder.Descending : SortOrder.Ascending; }
+		}
+
+		/// <summary>Raised after the rows are sorted (a header click or <see cref="Sort" />).</summary>
+		public event EventHandler Sorted;
+
+		/// <summary>Sorts the rows by a cell of the template row.</summary>
+		public void Sort (string cellName, SortOrder order)
+		{
+			SortBy (cellName, order == SortOrder.Descending);
+		}
+
+		private void SortBy (string cellName, bool descending)
 		{
 			var index = _template.Row.Cells.IndexOf (_template.Row.Cells.FirstOrDefault (c => c.Name == cellName));
 			if (index < 0) return;
-			_sortedDescending = _sortedCellName == cellName && !_sortedDescending;
+			_sortedDescending = descending;
 			_sortedCellName = cellName;
 			var field = _template.Row.Cells[index].DataField;
-			if (_bindingList != null && _bindingList.SupportsSorting && !string.IsNullOrEmpty (field)) {
-				var property = ListBindingHelper.GetListItemProperties (_list).Find (field, true);
-				if (property != null) {
-					_bindingList.ApplySort (property, _sortedDescending ? ListSortDirection.Descending : ListSortDirection.Ascending);
-					return;
-				}
+			var property = _bindingList != null && _bindingList.SupportsSorting && !string.IsNullOrEmpty (field)
+				? ListBindingHelper.GetListItemProperties (_list).Find (field, true) : null;
+			if (property != null) {
+				_bindingList.ApplySort (property, _sortedDescending ? ListSortDirection.Descending : ListSortDirection.Ascending);
+			} else {
+				_rows.Sort (index, _sortedDescending);
+				_view.Invalidate ();
 			}
-			_rows.Sort (index, _sortedDescending);
-			_view.Invalidate ();
+			Sorted?.Invoke (this, EventArgs.Empty);
 		}
 
 		#endregion
@@ -706,7 +729,7 @@ namespace GrapeCity.Win.MultiRow
 				name = _template.Row.Cells[header.SortCellIndex].Name;
 			}
 			if (string.IsNullOrEmpty (name)) name = CellNameAt (e.ColumnIndex);
-			SortBy (name);
+			SortBy (name, _sortedCellName == name && !_sortedDescending);
 		}
 
 		#endregion

@@ -1,16 +1,82 @@
 // Stand-in for Infragistics' UltraComboEditor: only the members this program calls; a WinForms ComboBox.
+using System;
+using System.Collections.ObjectModel;
 using System.ComponentModel;
+using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinEditors
 {
     /// <summary>
-    /// Combo box editor. It is a WinForms ComboBox; the look settings are kept as set.
+    /// Combo box editor. It is a WinForms ComboBox; the look settings are kept as set. With check
+    /// boxes (CheckedListSettings.CheckBoxStyle), picking an item checks or unchecks it, the checked
+    /// items are in CheckedItems and the box shows their names.
     /// </summary>
     public class UltraComboEditor : ComboBox, ISupportInitialize
     {
         private readonly CheckedListSettings _checkedListSettings = new CheckedListSettings();
+        private readonly ObservableCollection<object> _checkedItems = new ObservableCollection<object>();
         private DropDownStyle _dropDownStyle = DropDownStyle.DropDown;
+
+        public UltraComboEditor()
+        {
+            _checkedItems.CollectionChanged += (sender, e) => Invalidate();
+        }
+
+        /// <summary>
+        /// The checked items (list items, e.g. the data source's objects); adding or removing one
+        /// checks or unchecks it.
+        /// </summary>
+        [Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+        public ObservableCollection<object> CheckedItems
+        {
+            get { return _checkedItems; }
+        }
+
+        private bool HasCheckBoxes
+        {
+            get { return _checkedListSettings.CheckBoxStyle == CheckStyle.CheckBox; }
+        }
+
+        protected override void OnCreateControl()
+        {
+            base.OnCreateControl();
+            if (HasCheckBoxes)
+                DrawMode = DrawMode.OwnerDrawFixed;
+        }
+
+        protected override void OnSelectionChangeCommitted(EventArgs e)
+        {
+            if (HasCheckBoxes && SelectedItem != null)
+            {
+                if (!_checkedItems.Remove(SelectedItem))
+                    _checkedItems.Add(SelectedItem);
+            }
+            base.OnSelectionChangeCommitted(e);
+        }
+
+        protected override void OnDrawItem(DrawItemEventArgs e)
+        {
+            e.DrawBackground();
+            var bounds = e.Bounds;
+            string text;
+            if (e.Index < 0 || (e.State & DrawItemState.ComboBoxEdit) != 0)
+            {
+                // The box itself shows the names of the checked items.
+                text = string.Join(", ", _checkedItems.Select(GetItemText));
+            }
+            else
+            {
+                var item = Items[e.Index];
+                var box = new Rectangle(bounds.Left + 2, bounds.Top + (bounds.Height - 12) / 2, 12, 12);
+                ControlPaint.DrawCheckBox(e.Graphics, box, _checkedItems.Contains(item) ? ButtonState.Checked : ButtonState.Normal);
+                bounds = new Rectangle(box.Right + 4, bounds.Top, bounds.Width - box.Width - 6, bounds.Height);
+                text = GetItemText(item);
+            }
+            TextRenderer.DrawText(e.Graphics, text, e.Font, bounds, e.ForeColor, TextFormatFlags.VerticalCenter | TextFormatFlags.EndEllipsis);
+            e.DrawFocusRectangle();
+        }
 
         /// <summary>
         /// 枠線の種類を取得・設定します。
