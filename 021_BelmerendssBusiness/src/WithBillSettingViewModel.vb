@@ -127,7 +127,7 @@ Public NotInheritable Class WithBillSettingViewModel
         Get
             Return _Account
         End Get
-        Private Set(value As Customer)
+        Set(value As Customer)
             _Account = value
             RaisePropertyChanged("Account")
         End Set

@@ -138,7 +138,7 @@ Namespace Forms
 
         ''' <summary>
         ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names), the message box
-        ''' enums (in signatures of error helpers), Color (of PatternInfo) and Visibility (a field of OrderRow), so the classes
+        ''' enums (in signatures of error helpers), Color (of PatternInfo), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
         ''' and methods that name them load.
         ''' </summary>
         Private Function ResolveWpf(ByVal sender As Object, ByVal e As ResolveEventArgs) As Assembly
@@ -159,6 +159,7 @@ Namespace Forms
                         Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run)
                         Dim moduleBuilder = builder.DefineDynamicModule("PresentationCore")
                         moduleBuilder.DefineType("System.Windows.Media.Color", TypeAttributes.Public Or TypeAttributes.Sealed Or TypeAttributes.SequentialLayout, GetType(ValueType)).CreateType()
+                        moduleBuilder.DefineType("System.Windows.Media.Imaging.BitmapImage", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
                         Dim visibility = moduleBuilder.DefineEnum("System.Windows.Visibility", TypeAttributes.Public, GetType(Integer))
                         visibility.DefineLiteral("Visible", 0)
                         visibility.DefineLiteral("Hidden", 1)

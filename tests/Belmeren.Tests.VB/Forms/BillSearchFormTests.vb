@@ -1,0 +1,98 @@
+Imports System.Windows.Forms
+Imports Belmeren.dss.Business
+Imports Belmeren.Tools.Controls2
+Imports Xunit
+Namespace Forms
+
+    <Collection("Database")>
+    Public Class BillSearchFormTests
+
+        Private ReadOnly _code As String = Unique("B")
+
+        ''' <summary>A customer closing on the 20th with a fixed order of 10,000 yen sales in the period 2024-04-21 to 2024-05-20.</summary>
+        Public Sub New()
+            Prepare()
+            Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, juusho1_id, juusho2, shiharai_houhou_id, shime_bi, shiharai_bi, shiharai_site, furikomi_id, shuuryou_houkoku_umu_flg, sakujo_flg) values (@p0, '請求発行テスト', 13, '千代田区1-1', 2, 20, 30, 1, 0, 0, 0)", _code)
+            Dim customerId = CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", _code))
+            Execute("insert into d_denpyou (denpyou_code, client_id, account_id, denpyou_status, denpyou_shubetsu_id, pattern_id, seikyuu_kokyaku_kubun_id, shiharai_houhou_id, sakujo_flg, touroku_date, account_date) values (@p0, @p1, @p1, 60, 100, 1, 1, 2, 0, '2024-05-01', '2024-05-01')", "O" & _code, customerId)
+            Dim orderId = CInt(Scalar("select id from d_denpyou where denpyou_code = @p0", "O" & _code))
+            Execute("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_code, kokyaku_mei, reserve_flg) values (@p0, @p1, -9999, @p2, '請求発行テスト', 0), (@p0, @p1, -1, @p2, '請求発行テスト', 0), (@p0, @p1, 0, @p2, '請求発行テスト', 0), (@p0, @p1, 19, @p2, '請求発行テスト', 0)", orderId, customerId, _code)
+            Execute("insert into d_denpyou_ryoukin (denpyou_id, ryoukin_kubun_id, unit_size, price) values (@p0, 1, 1, 10000), (@p0, 19, 1, 10000), (@p0, 41, 1, 1000), (@p0, 49, 1, 11000)", orderId)
+        End Sub
+
+        Private Sub SetConditions(ByVal form As BillSearchForm, ByVal code As String)
+            Find(Of ExGcDate)(form, "cdtBeginDate").Value = New Date(2024, 4, 21)
+            Find(Of ExGcDate)(form, "cdtEndDate").Value = New Date(2024, 5, 20)
+            Find(Of ComboBox)(form, "cboCutoffDate").SelectedIndex = 0
+            Find(Of ExGcTextBox)(form, "ctxtCustomerCodeFrom").Text = code
+            Find(Of ExCheckBox)(form, "chkHasSales").Checked = True
+        End Sub
+
+        <Fact>
+        Public Sub SearchListsTheCustomersToBillWithTheirSalesAndTotal()
+            Using form = Open(New BillSearchForm())
+                SetConditions(form, _code)
+                Assert.Equal(_code, Find(Of ExGcTextBox)(form, "ctxtCustomerCodeTo").Text)
+
+                Dim captions = Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+
+                Assert.Empty(captions)
+                Dim grid = Find(Of ExGcMultiRow)(form, "cMultiRow")
+                Assert.Equal(1, grid.RowCount)
+                Assert.Equal(_code, grid.Rows(0).Cells("kokyaku_code").Value)
+                Assert.Equal(10000D, CDec(DirectCast(grid.DataSource, DataTable).Rows(0)("sum_sales")))
+                Dim rate = Belmeren.dss.Forms2.Tax.Create(New Date(2024, 5, 20, 23, 59, 59)).Rate
+                Assert.Equal(10000D + Belmeren.dss.Forms2.Tax.Calculate(10000D, rate), CDec(grid.Rows(0).Cells("sum_total").Value))
+                Assert.Equal("ヒット件数 = 1件", grid.ColumnFooters(0).Cells("f_count").Value)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub ASearchWithoutABillTypeOrWithNothingToBillIsRefused()
+            Using form = Open(New BillSearchForm())
+                SetConditions(form, _code)
+                Find(Of ExCheckBox)(form, "chkHasSales").Checked = False
+                Find(Of ExCheckBox)(form, "chkHasBalance").Checked = False
+                Find(Of ExCheckBox)(form, "chkHasReceipt").Checked = False
+                Dim captions = Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+                Assert.Equal({"検索条件エラー"}, captions)
+
+                SetConditions(form, "Z" & _code)
+                captions = Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+                Assert.Equal({Belmeren.Tools.Utilities.Message.Caption.WarnNomal}, captions)
+                Assert.Equal(0, Find(Of ExGcMultiRow)(form, "cMultiRow").RowCount)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub TheDetailShowsTheBillOfTheSelectedCustomer()
+            Using form = Open(New BillSearchForm())
+                SetConditions(form, _code)
+                Find(Of ExGcDate)(form, "dtSubmitDate").Value = New Date(2024, 5, 25)
+                Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+
+                Dim captions = Answering(Sub() Find(Of ExButton)(form, "cbtnDetail").PerformClick(), DialogResult.Cancel)
+
+                Assert.Equal({"請求明細書"}, captions)
+            End Using
+        End Sub
+
+        ''' <summary>What the corporation mode's detail (the with-bill window) reads for the selected row, without a search of its own.</summary>
+        <Fact>
+        Public Sub TheWithBillStatementOfTheSelectedCustomerIsReadFromTheSubmitter()
+            Dim submitter As New BillSubmitter With {.SubmitDate = New Date(2024, 5, 25)}
+            Dim model As New WithBillSettingViewModel With {
+                .IsHistory = False, .Account = Customer.Create(CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", _code))), .Submitter = submitter,
+                .BeginDate = New Date(2024, 4, 21), .EndDate = New Date(2024, 5, 20)}
+
+            model.SetData()
+
+            Assert.Equal(_code, model.AccountCode)
+            Assert.Equal(New Date(2024, 5, 25), model.IssueDate)
+            Assert.Equal(1, model.Details.Rows.Count)
+            Assert.Equal(10000D, model.PriceSales)
+        End Sub
+
+    End Class
+
+End Namespace
