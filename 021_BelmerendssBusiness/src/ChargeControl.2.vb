@@ -53,10 +53,10 @@ Partial Public NotInheritable Class ChargeControl
     Private WithEvents _charge As Charge
 
     ''' <summary>料金計算タイプ</summary>
-    Private m_calcType As CalculateType = CalculateType.NormalQuery
+    Private m_calcType As CalculateType = CalculateType.None
 
     ''' <summary>入力モード</summary>
-    Private m_editState As EditState = EditState.Entry
+    Private m_editState As EditState = EditState.Started
 
     ''' <summary>入力されている中断からの距離</summary>
     Private m_stopAtCount As Decimal = 0D

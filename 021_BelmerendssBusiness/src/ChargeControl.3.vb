@@ -218,10 +218,24 @@ Partial Public NotInheritable Class ChargeControl
         RaiseEvent ChargeChanged(Me, ev)
     End Sub
 
+    ''' <summary>
+    ''' 料金パターンを選び直したとき: 選んだパターンの計算タイプと単位を取り、料金の単価表をそのパターンにして、SelectedChanged で知らせます。
+    ''' 画面が値を入れている間 (_IsLockEvent) は何もしません。
+    ''' </summary>
+    Private Sub OnSelecting(sender As Object, e As EventArgs) _
+        Handles cboPattern.SelectedIndexChanged
+        If _IsLockEvent OrElse cboPattern.SelectedItem Is Nothing Then
+            Return
+        End If
+        Me.SetPatternInfo()
+        Me._charge?.SetRateManager(Me.m_patternId)
+        RaiseEvent SelectedChanged(Me, EventArgs.Empty)
+    End Sub
+
     Private Sub OnTaxClick(sender As Object, e As EventArgs) _
         Handles btnTax.Click
         ' The tax window opens only while adding or modifying.
-        If Me.m_editState = Forms2.EditState.Add OrElse Me.m_editState = Forms2.EditState.Modify Then
+        If Me.m_editState = Forms2.EditState.Started OrElse Me.m_editState = Forms2.EditState.Edit Then
             Me.ShowTaxWindow()
         End If
     End Sub
@@ -443,7 +457,7 @@ Partial Public NotInheritable Class ChargeControl
     Private Sub priceTollway_ValueChanged(sender As Object, e As EventArgs) _
         Handles numPriceTollway.ValueChanged
         ' With no edit state, the round-trip button stays off.
-        If Me.m_editState = Forms2.EditState.Undefined OrElse Me.m_editState = Forms2.EditState.Undefined Then
+        If Me.m_editState = Forms2.EditState.None OrElse Me.m_editState = Forms2.EditState.None Then
             Me.buttonTollway.Enabled = False
         Else
             ' The button is enabled only once a charge exists and the toll is non-zero; doubling 0

@@ -493,8 +493,8 @@ Partial Public NotInheritable Class ChargeControl
             Me.SuspendLayout()
             m_editState = state
             ' Add counts as read-only, the same as Reference.
-            IsReadOnly = (m_editState = EditState.Add OrElse m_editState = EditState.Reference)
-            If m_editState = EditState.Add Then
+            IsReadOnly = (m_editState = EditState.Started OrElse m_editState = EditState.Reference)
+            If m_editState = EditState.Started Then
                 ' The caller's lock state is saved and restored, so resetting the pattern to the
                 ' first item does not trigger selection handling.
                 Dim lockEvent As Boolean = _IsLockEvent
@@ -523,7 +523,7 @@ Partial Public NotInheritable Class ChargeControl
             Else
                 ' Outside revise mode the buttons depend only on the edit state. They are disabled
                 ' in Add and hidden in Reference.
-                btnOption.Enabled = (m_editState <> EditState.Add)
+                btnOption.Enabled = (m_editState <> EditState.Started)
                 btnOption.Visible = (m_editState <> EditState.Reference)
             End If
 
@@ -531,7 +531,7 @@ Partial Public NotInheritable Class ChargeControl
                 btnTax.Enabled = (IsCancelMode = False AndAlso IsReadOnly = False)
                 btnTax.BackColor = Color.WhiteSmoke
             Else
-                btnTax.Enabled = (m_editState <> EditState.Add)
+                btnTax.Enabled = (m_editState <> EditState.Started)
                 btnTax.Visible = (m_editState <> EditState.Reference)
             End If
 
@@ -545,7 +545,7 @@ Partial Public NotInheritable Class ChargeControl
             End If
 
             ' Clearing comes last, after all the read-only states are set.
-            If m_editState = EditState.Add Then
+            If m_editState = EditState.Started Then
                 Clear()
             End If
 

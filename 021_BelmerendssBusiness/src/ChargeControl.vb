@@ -52,11 +52,6 @@ Partial Public NotInheritable Class ChargeControl
     ''' </summary>
     Public Event SelectedChanged As SelectedChangedEventHandler
 
-    ''' <summary>
-    ''' Implements the interface event so that data binding can subscribe to it. Listeners learn
-    ''' only of the property names passed when this event is raised.
-    ''' </summary>
-    Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
 
 #End Region
 
