@@ -77,6 +77,74 @@ Namespace Forms
             End Using
         End Sub
 
+        ''' <summary>Runs an action on the modal form of type T once it shows, then closes it with Cancel.</summary>
+        Private Shared Sub WithModal(Of T As Form)(ByVal open As Action, ByVal onShown As Action(Of T))
+            Dim done = False
+            Using timer As New Timer With {.Interval = 50}
+                AddHandler timer.Tick,
+                    Sub()
+                        Dim shown = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal)
+                        If shown Is Nothing OrElse done Then
+                            Return
+                        End If
+                        done = True
+                        Try
+                            onShown(shown)
+                        Finally
+                            shown.DialogResult = DialogResult.Cancel
+                        End Try
+                    End Sub
+                timer.Start()
+                open()
+            End Using
+            ThrowErrors()
+            Assert.True(done, "the form did not show")
+        End Sub
+
+        <Fact>
+        Public Sub TheDetailShowsTheOrdersAndChargeAndTakesADiscountRate()
+            Using form = Open(New BillSearchForm())
+                SetConditions(form, _code)
+                Find(Of ExGcDate)(form, "dtSubmitDate").Value = New Date(2024, 5, 25)
+                Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+                Dim total = CDec(Find(Of ExGcMultiRow)(form, "cMultiRow").Rows(0).Cells("sum_total").Value)
+                Dim rows = 0
+                Dim charge As Decimal? = Nothing
+                Dim discount As Decimal? = Nothing
+
+                WithModal(Of BillDetailForm)(
+                    Sub() Find(Of ExButton)(form, "cbtnDetail").PerformClick(),
+                    Sub(detail)
+                        rows = Find(Of ExGcMultiRow)(detail, "multiRowDefault").RowCount
+                        charge = Find(Of ExGcNumber)(detail, "numPresentCharge").Value
+                        Find(Of ExGcNumber)(detail, "numBestDiscountRate").Value = 10D
+                        discount = Find(Of ExGcNumber)(detail, "numBestDiscountPrice").Value
+                    End Sub)
+
+                Assert.Equal(1, rows)
+                Assert.Equal(total, charge.Value)
+                Assert.Equal(Math.Floor(total * 0.1D), discount.Value)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub IssuingFromTheDetailRegistersTheBillAndDropsItFromTheList()
+            Using form = Open(New BillSearchForm())
+                SetConditions(form, _code)
+                Find(Of ExGcDate)(form, "dtSubmitDate").Value = New Date(2024, 5, 25)
+                Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+                Dim captions As List(Of String) = Nothing
+
+                WithModal(Of BillDetailForm)(
+                    Sub() Find(Of ExButton)(form, "cbtnDetail").PerformClick(),
+                    Sub(detail) captions = Answering(Sub() Find(Of ExButton)(detail, "btnRegist").PerformClick(), DialogResult.Yes))
+
+                Assert.Equal(Belmeren.Tools.Utilities.Message.Caption.ConfirmSubmit, captions.First())
+                Assert.Equal(1, CInt(Scalar("select count(*) from d_seikyuu where account_code = @p0 and sakujo_flg = 0", _code)))
+                Assert.Equal(0, Find(Of ExGcMultiRow)(form, "cMultiRow").RowCount)
+            End Using
+        End Sub
+
         ''' <summary>What the corporation mode's detail (the with-bill window) reads for the selected row, without a search of its own.</summary>
         <Fact>
         Public Sub TheWithBillStatementOfTheSelectedCustomerIsReadFromTheSubmitter()
