@@ -129,6 +129,110 @@ Public Class CustomerControl
         End Get
     End Property
 
+    ''' <summary>表示している顧客の請求先の ID</summary>
+    <Browsable(False)>
+    Public ReadOnly Property AccountId As Integer
+        Get
+            Return _customer.AccountId
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の顧客グループ (会社) コード</summary>
+    <Browsable(False)>
+    Public ReadOnly Property CompanyCode As String
+        Get
+            Return _customer.CompanyCode
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の顧客名</summary>
+    <Browsable(False)>
+    Public ReadOnly Property CustomerName As String
+        Get
+            Return _customer.Name
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の顧客名のカナ</summary>
+    <Browsable(False)>
+    Public ReadOnly Property CustomerKana As String
+        Get
+            Return _customer.Kana
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の都道府県の ID</summary>
+    <Browsable(False)>
+    Public ReadOnly Property PrefectureId As Integer
+        Get
+            Return _customer.PrefectureId
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の都道府県名</summary>
+    <Browsable(False)>
+    Public ReadOnly Property PrefectureName As String
+        Get
+            Return _customer.PrefectureName
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の住所 (市区町村・番地)</summary>
+    <Browsable(False)>
+    Public ReadOnly Property Address As String
+        Get
+            Return _customer.Address
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の住所 (建物など)</summary>
+    <Browsable(False)>
+    Public ReadOnly Property SubAddress As String
+        Get
+            Return _customer.SubAddress
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の支店名</summary>
+    <Browsable(False)>
+    Public ReadOnly Property Branch As String
+        Get
+            Return _customer.Branch
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の部署名</summary>
+    <Browsable(False)>
+    Public ReadOnly Property Post As String
+        Get
+            Return _customer.Post
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の担当者名</summary>
+    <Browsable(False)>
+    Public ReadOnly Property Person As String
+        Get
+            Return _customer.Person
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の備考</summary>
+    <Browsable(False)>
+    Public ReadOnly Property Note As String
+        Get
+            Return _customer.Note
+        End Get
+    End Property
+
+    ''' <summary>表示している顧客の電話番号</summary>
+    <Browsable(False)>
+    Public ReadOnly Property Telephone As String
+        Get
+            Return _customer.Telephone
+        End Get
+    End Property
+
     ''' <summary>顧客を表示します。</summary>
     Public Sub SetCustomerInfo(ByVal customer As Customer)
         _customer = If(customer, New Customer())
@@ -164,15 +268,21 @@ Public Class CustomerControl
         Next
     End Sub
 
-    ''' <summary>顧客が選ばれているか検証し、選ばれていなければ知らせて False を返します。</summary>
+    ''' <summary>顧客が選ばれているか (名前だけの入力も可)。選ばれていなければコードの欄に移って False を返します (知らせるのは呼び出し側です)。</summary>
     Public Function ValidateInput() As Boolean
         If _customer.Id <> 0 OrElse Not String.IsNullOrEmpty(_customer.Name) Then
             Return True
         End If
-        MessageBox.Show(FindForm(), String.Format("{0}が選択されていません。", CustomerTypeName()), "入力エラー")
         _txtCode.Focus()
         Return False
     End Function
+
+    ''' <summary>顧客が選ばれていないときの知らせの文 (例: 立寄先が選択されていません。)</summary>
+    Public ReadOnly Property NotSelectedMessage As String
+        Get
+            Return String.Format("{0}が選択されていません。", CustomerTypeName())
+        End Get
+    End Property
 
     Private Sub TxtCode_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         If e.KeyCode <> Keys.Enter OrElse _txtCode.ReadOnly Then
