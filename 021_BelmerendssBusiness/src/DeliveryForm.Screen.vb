@@ -7,7 +7,7 @@ Imports MySql.Data.MySqlClient
 
 ''' <summary>
 ''' 配車画面 (配送情報): スポットか常駐便の伝票と配送者の一覧を、表示する日・伝票状態・配送種別・配送者の種別とグループで絞って表示し、
-''' 一定時間ごとに最新にします。伝票詳細 (F3) で伝票の画面を開き、配車 (F4) で選んだ配送者を選んだ伝票に割り当てます。
+''' 一定時間ごとに最新にします。伝票詳細 (F3) で伝票の画面を開き、配車 (F4) で選んだ配送者を選んだ伝票に割り当てます。求貨求車 (F1) と勤怠情報 (F8) の画面も開きます。
 ''' 表示の設定 (フォント、位置と大きさ、列幅) は利用者ごとに保存します。
 ''' </summary>
 Partial Public NotInheritable Class DeliveryForm
@@ -51,7 +51,7 @@ Partial Public NotInheritable Class DeliveryForm
         _IsInit = True
         Try
             CloseCancel = False
-            For Each unused In {cbtn01, cbtn02, cbtn08, cbtn09, cbtn10, cbtn11}
+            For Each unused In {cbtn02, cbtn09, cbtn10, cbtn11}
                 unused.Enabled = False
             Next
             itemReqTransport.Enabled = False
@@ -75,6 +75,9 @@ Partial Public NotInheritable Class DeliveryForm
 
     Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
         tmrLatest.Stop()
+        If _TrafficInfoWindow IsNot Nothing Then
+            _TrafficInfoWindow.Close()
+        End If
         SaveSetting()
         MyBase.OnFormClosed(e)
     End Sub
@@ -338,6 +341,14 @@ Partial Public NotInheritable Class DeliveryForm
         End If
     End Sub
 
+    Private Sub cbtn01_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cbtn01.Click
+        KeyF01()
+    End Sub
+
+    Private Sub cbtn08_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cbtn08.Click
+        KeyF08()
+    End Sub
+
     Private Sub cbtn03_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cbtn03.Click
         KeyF03()
     End Sub
@@ -365,6 +376,23 @@ Partial Public NotInheritable Class DeliveryForm
 #End Region
 
 #Region " ファンクションキー "
+
+    ''' <summary>F1: 求貨求車情報の画面を開きます。開いていれば前に出します。配車画面を閉じると一緒に閉じます。</summary>
+    Protected Overrides Sub KeyF01()
+        If _TrafficInfoWindow IsNot Nothing Then
+            _TrafficInfoWindow.Activate()
+            Return
+        End If
+        _TrafficInfoWindow = New TrafficInfoWindow With {.OperatorInfo = OperatorInfo}
+        AddHandler _TrafficInfoWindow.Closed, Sub() _TrafficInfoWindow = Nothing
+        _TrafficInfoWindow.ShowWindow(Nothing)
+    End Sub
+
+    ''' <summary>F8: 配送者の勤怠情報の画面を開きます (メニューの勤怠情報と同じ画面)。</summary>
+    Protected Overrides Sub KeyF08()
+        Dim window As New DriverAttendWindow With {.OperatorInfo = OperatorInfo}
+        window.ShowWindow(Nothing)
+    End Sub
 
     ''' <summary>F3: 選んだ伝票を開きます (常駐便は常駐便修正、スポットは伝票修正)。閉じたら一覧を読み直します。</summary>
     Protected Overrides Sub KeyF03()
