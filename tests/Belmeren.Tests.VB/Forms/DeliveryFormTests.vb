@@ -40,7 +40,7 @@ Namespace Forms
             Execute("insert into d_denpyou (denpyou_code, client_id, account_id, denpyou_status, denpyou_shubetsu_id, pattern_id, seikyuu_kokyaku_kubun_id, shiharai_houhou_id, sakujo_flg, touroku_date, account_date) values (@p0, @p1, @p1, @p2, @p3, @p4, 1, 2, 0, now(), now())", code, customerId, status, type, _patternId)
             Dim id = CInt(Scalar("select id from d_denpyou where denpyou_code = @p0", code))
             Dim pickup = Date.Today.AddHours(Math.Min(Date.Now.Hour + 1, 23))
-            Execute("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_code, kokyaku_mei, yotei_date, reserve_flg) values (@p0, @p1, 0, @p2, '荷受テスト', @p3, 0), (@p0, @p1, 19, @p2, '荷届テスト', @p3, 0)", id, customerId, _code, pickup)
+            Execute("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_code, kokyaku_mei, juusho1_id, yotei_date, reserve_flg) values (@p0, @p1, -1, @p2, '配車テスト商事', 13, null, 0), (@p0, @p1, 0, @p2, '荷受テスト', 13, @p3, 0), (@p0, @p1, 19, @p2, '荷届テスト', 13, @p3, 0), (@p0, @p1, -9999, @p2, '配車テスト商事', 13, null, 0)", id, customerId, _code, pickup)
             Return id
         End Function
 
@@ -141,6 +141,37 @@ Namespace Forms
                 SelectRow(Find(Of ExGcMultiRow)(form, "multiRowCharter"), "denpyou_id", _charterId)
                 captions = Answering(Sub() Find(Of Button)(form, "cbtn03").PerformClick(), DialogResult.Cancel)
                 Assert.Equal({"常駐便修正/確定"}, captions)
+            End Using
+        End Sub
+
+        ''' <summary>The spot order's edit form (what F3 opens): swapping pickup and delivery and the notes are saved on F11.</summary>
+        <Fact>
+        Public Sub TheSpotOrderFormSavesSwappedPlacesAndNotes()
+            Using form = Open(New OrderEditForm(_spotId, SignedIn))
+                Assert.Equal("S" & _code, Find(Of TextBox)(form, "txtOrderCode").Text)
+                Assert.Equal("荷受テスト", Find(Of CustomerControl)(form, "cstReceipt").Customer.Name)
+                Find(Of FunctionButton)(form, "btn06").PerformClick()
+                Find(Of TextBox)(form, "txtNoteOrder").Text = "午前中"
+
+                Dim captions = Answering(Sub() Find(Of FunctionButton)(form, "btn11").PerformClick(), DialogResult.Yes)
+
+                Assert.Equal({Belmeren.Tools.Utilities.Message.Caption.ConfirmUpdate, Belmeren.Tools.Utilities.Message.Caption.InfoUpdate}, captions)
+                Assert.Equal("午前中", Scalar("select denpyou_bikou from d_denpyou where id = @p0", _spotId))
+                Assert.Equal("荷届テスト", Scalar("select kokyaku_mei from d_denpyou_kokyaku where denpyou_id = @p0 and order_no = 0", _spotId))
+                Assert.Equal("荷受テスト", Scalar("select kokyaku_mei from d_denpyou_kokyaku where denpyou_id = @p0 and order_no = 19", _spotId))
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub AFixedSpotOrderIsNotChanged()
+            Execute("update d_denpyou set denpyou_status = 60 where id = @p0", _spotId)
+            Using form = Open(New OrderEditForm(_spotId, SignedIn))
+                Find(Of TextBox)(form, "txtNoteOrder").Text = "午前中"
+
+                Dim captions = Answering(Sub() Find(Of FunctionButton)(form, "btn11").PerformClick(), DialogResult.Yes)
+
+                Assert.Equal({Belmeren.Tools.Utilities.Message.Caption.WarnNomal}, captions)
+                Assert.True(IsDBNull(Scalar("select denpyou_bikou from d_denpyou where id = @p0", _spotId)))
             End Using
         End Sub
 
