@@ -18,8 +18,12 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.DriverListWindow()
             Case "5061", "19060"
                 operatable = New Belmeren.dss.Business.DeliverPatternWindow()
+            Case "5062", "19070"
+                operatable = New Belmeren.dss.Business.OptionPriceSearchForm()
             Case "19075"
                 operatable = New Belmeren.dss.Business.MaterialWindow()
+            Case "2010", "12010"
+                operatable = New Belmeren.dss.Business.DeliveryForm()
             Case "2012", "12012"
                 operatable = New Belmeren.dss.Business.DriverAttendWindow()
             Case "2014", "12014"
@@ -28,6 +32,12 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.DriverGroupWindow()
             Case "2016", "12016"
                 operatable = New Belmeren.dss.Business.TrafficInfoWindow()
+            Case "3010", "13010"
+                operatable = New Belmeren.dss.Business.BillSearchForm()
+            Case "3020", "13020"
+                operatable = New Belmeren.dss.Business.BillHistorySearchForm()
+            Case "3030", "13030"
+                operatable = New Belmeren.dss.Business.BillTotalSearchForm()
         End Select
         Return operatable
     End Function
