@@ -5,6 +5,7 @@ using Belmeren.Database;
 using Belmeren.Mivetia.Windows;
 using System.Windows.Controls;
 using Belmeren.Mivetia.Business;
+using Belmeren.dss.Business;
 namespace Belmeren.Mivetia.Business
 {
     /// <summary>
@@ -78,9 +79,9 @@ namespace Belmeren.Mivetia.Business
         {
             // Both collections are replaced rather than filled, so bindings follow through the
             // property change.
-            Drivers = Belmeren.Mivetia.Business.Drivers.Create(OperatorInfo, DriverAciveType.All, false, false);
+            Drivers = Belmeren.dss.Business.Drivers.Create(OperatorInfo, DriverAciveType.All, false, false);
             // Loads the assignments for a fixed order number, not for OrderId.
-            OrderDrivers = Belmeren.Mivetia.Business.OrderDrivers.GetCollection(29121);
+            OrderDrivers = Belmeren.dss.Business.OrderDrivers.GetCollection(29121);
         }
 
         /// <summary>
@@ -94,7 +95,7 @@ namespace Belmeren.Mivetia.Business
                 return;
             }
 
-            OrderDrivers = Belmeren.Mivetia.Business.OrderDrivers.GetCollection(OrderId);
+            OrderDrivers = Belmeren.dss.Business.OrderDrivers.GetCollection(OrderId);
         }
 
         protected override void SetTitle()

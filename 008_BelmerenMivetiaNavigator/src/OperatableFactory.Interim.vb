@@ -22,6 +22,8 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.OptionPriceSearchForm()
             Case "19075"
                 operatable = New Belmeren.dss.Business.MaterialWindow()
+            Case "11070"
+                operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"
                 operatable = New Belmeren.dss.Business.DeliveryForm()
             Case "2012", "12012"
