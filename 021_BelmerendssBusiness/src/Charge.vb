@@ -20,7 +20,7 @@ Public NotInheritable Class Charge
     ''' <summary>料金パターンの単価 (料金区分ごと)。</summary>
     Private ReadOnly _rates As New Dictionary(Of PriceTypes, Rate)
 
-    Private _baseCount As Decimal
+    Private _baseCount As Decimal?
     Private _stopAtCount As Decimal
     Private _outsidePercent As Decimal
     Private _extraPercent As Decimal
@@ -58,13 +58,15 @@ Public NotInheritable Class Charge
     ''' <summary>付帯料金の一覧を取得、設定します。</summary>
     Public Property PriceOptions As ObservableCollection(Of PriceOption)
 
-    ''' <summary>基本 (距離・時間・個数など) の数量。</summary>
-    Public Property BaseCount As Decimal
+    ''' <summary>基本 (距離・時間・個数など) の数量。読み込む前と消した後は Nothing です。</summary>
+    Public Property BaseCount As Decimal?
         Get
             Return _baseCount
         End Get
-        Set(value As Decimal)
-            SetCount(_baseCount, value)
+        Set(value As Decimal?)
+            If Nullable.Equals(_baseCount, value) Then Return
+            _baseCount = value
+            Recalculate()
         End Set
     End Property
 
@@ -440,10 +442,18 @@ Public NotInheritable Class Charge
     End Sub
 
     ''' <summary>
-    ''' 数量と料金をすべて 0 にします。単価と税率はそのままです。
+    ''' 数量と料金をすべて 0 (基本の数量は Nothing) にします。単価と税率はそのままです。
     ''' </summary>
     Public Sub ClearPrice()
-        _baseCount = 0D
+        ClearCounts()
+        _prices.Clear()
+        _customerDiscount = Nothing
+        PriceOptions = Nothing
+        Calculate()
+    End Sub
+
+    Private Sub ClearCounts()
+        _baseCount = Nothing
         _stopAtCount = 0D
         _outsidePercent = 0D
         _extraPercent = 0D
@@ -452,10 +462,6 @@ Public NotInheritable Class Charge
         _handCount = 0D
         _storageCount = 0D
         _assistCount = 0D
-        _prices.Clear()
-        _customerDiscount = Nothing
-        PriceOptions = Nothing
-        Calculate()
     End Sub
 
     ''' <summary>
@@ -466,9 +472,15 @@ Public NotInheritable Class Charge
     End Function
 
     ''' <summary>
-    ''' 料金パターンの単価 (料金基本マスタ) を読み込みます。
+    ''' 料金パターンの単価 (料金基本マスタ) を読み込みます。接続を渡さなければ設定の接続を開きます。
     ''' </summary>
-    Public Sub SetRateManager(patternId As Integer, db As MySqlFacade)
+    Public Sub SetRateManager(patternId As Integer, Optional db As MySqlFacade = Nothing)
+        If db Is Nothing Then
+            Using connection = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+                SetRateManager(patternId, connection)
+            End Using
+            Return
+        End If
         _rates.Clear()
         Dim sql As New StringBuilder()
         SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
@@ -494,9 +506,40 @@ Public NotInheritable Class Charge
     End Sub
 
     ''' <summary>
-    ''' 伝票料金 (d_denpyou_ryoukin) から数量と料金を読み込みます。
+    ''' 伝票 (<see cref="OrderId"/>) の請求基準日・登録日時から消費税率を設定します。
     ''' </summary>
-    Public Sub SetData(db As MySqlFacade)
+    Public Sub SetTaxRate()
+        Dim accountDate As Date? = Nothing
+        Dim registDate As Date? = Nothing
+        Dim sql As New StringBuilder()
+        SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
+        sql.AppendLine("select account_date, touroku_date ")
+        sql.AppendLine("from d_denpyou ")
+        sql.AppendLine("where id = @id; ")
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString),
+              command As New MySqlCommand(sql.ToString())
+            command.Parameters.AddWithValue("@id", OrderId)
+            Using table = db.GetDataTable(command)
+                If table.Rows.Count > 0 Then
+                    accountDate = table.Rows(0).ToNullableDateTime("account_date")
+                    registDate = table.Rows(0).ToNullableDateTime("touroku_date")
+                End If
+            End Using
+        End Using
+        SetTaxRate(accountDate, registDate)
+    End Sub
+
+    ''' <summary>
+    ''' 伝票料金 (d_denpyou_ryoukin) から数量と料金を読み込みます。接続を渡さなければ設定の接続を開きます。
+    ''' </summary>
+    Public Sub SetData(Optional db As MySqlFacade = Nothing)
+        If db Is Nothing Then
+            Using connection = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+                SetData(connection)
+            End Using
+            Return
+        End If
+        ClearCounts()
         _prices.Clear()
         _customerDiscount = Nothing
         Using command = OrderSelector.GetOrderCharge(OrderId)
@@ -533,9 +576,9 @@ Public NotInheritable Class Charge
     ''' <summary>
     ''' 現在の料金を伝票料金 (d_denpyou_ryoukin) の形の表で返します。値のない料金区分は行を作りません。
     ''' </summary>
-    Public Function GetTable(db As MySqlFacade) As DataTable
-        Dim table = DataUtilities.GetOrderChargeStructure(db)
-        AddRow(table, PriceTypes.Basic, _baseCount)
+    Public Function GetTable(Optional db As MySqlFacade = Nothing) As DataTable
+        Dim table = If(db Is Nothing, DataUtilities.GetOrderChargeStructure(), DataUtilities.GetOrderChargeStructure(db))
+        AddRow(table, PriceTypes.Basic, _baseCount.GetValueOrDefault())
         AddRow(table, PriceTypes.Extra, _extraPercent)
         AddRow(table, PriceTypes.WaitLoad, _waitMinutes)
         AddRow(table, PriceTypes.AgencyFee, _agentCount)
@@ -608,7 +651,11 @@ Public NotInheritable Class Charge
     Private Sub SetCount(ByRef field As Decimal, value As Decimal)
         If field = value Then Return
         field = value
-        PriceFromRate(PriceTypes.Basic, _baseCount)
+        Recalculate()
+    End Sub
+
+    Private Sub Recalculate()
+        PriceFromRate(PriceTypes.Basic, _baseCount.GetValueOrDefault())
         PriceFromRate(PriceTypes.StopAt, _stopAtCount)
         PriceFromRate(PriceTypes.WaitLoad, _waitMinutes)
         PriceFromRate(PriceTypes.AgencyFee, _agentCount)
