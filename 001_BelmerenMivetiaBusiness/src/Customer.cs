@@ -1969,10 +1969,9 @@ namespace Belmeren.dss.Business
                         customer.Note = dr["bikou"].ToString();
                         customer.Memo = dr["memo"].ToString();
                         customer.DefaultPatternId = ConverterModule.ToInt32(dr["default_pattern_id"]);
-                        // pay_way is unboxed straight into PaymentWay. This only works when the
-                        // column's boxed CLR type matches the enum's underlying type, which is why
-                        // the id-based overload goes through an int and byte conversion instead.
-                        customer.PaymentWay = (PaymentWay)dr["pay_way"];
+                        // pay_way is read as an int and narrowed to byte, as in the id-based overload:
+                        // coalesce() widens the column (MariaDB gives a decimal), so it can't be unboxed.
+                        customer.PaymentWay = (PaymentWay)(byte)dr.ToInt32("pay_way");
                         customer.PaymentWayName = dr["pay_type"].ToString();
                         customer.Fixed = dr.ToBool("kakutei_flg");
                         customer.Deleted = dr.ToBool("sakujo_flg");

@@ -55,6 +55,19 @@ Namespace Forms
         End Sub
 
         <Fact>
+        Public Sub AStopOverCustomerIsFoundByTheCodeTyped()
+            Using form = Host()
+                Dim box = Find(Of ExGcTextBox)(Find(Of CustomerControl)(form, "cstStopAt"), "txtCustomerCode")
+                box.Text = CStr(Scalar("select kokyaku_code from m_kokyaku where id = @p0", _customerId))
+                GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+
+                Dim found = Find(Of CustomerControl)(form, "cstStopAt").Customer
+                Assert.Equal(_customerId, found.Id)
+                Assert.Equal(PaymentWay.Cash, found.PaymentWay)
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AnEmptyStopOverIsNotAdded()
             Using form = Host()
                 Dim captions = Answering(Sub() Find(Of Button)(form, "btnAdd").PerformClick())
