@@ -15,7 +15,6 @@ namespace GrapeCity.Win.Editors
 	public class GcDateTime : FieldsEditorControl
 	{
 		private DateTime? _value;
-		private bool _writing;
 		private bool _editing;
 		private readonly DateFieldCollection _fields = new DateFieldCollection ();
 		private readonly DateDisplayFieldCollection _displayFields = new DateDisplayFieldCollection ();
@@ -108,7 +107,7 @@ namespace GrapeCity.Win.Editors
 
 		protected override void OnTextChanged (EventArgs e)
 		{
-			if (!_writing && _editing) {
+			if (!Writing && _editing) {
 				var text = Text.Trim ();
 				if (text.Length == 0) {
 					SetValue (null, false);
@@ -156,13 +155,7 @@ namespace GrapeCity.Win.Editors
 			} else {
 				text = _value.Value.ToString (EditPattern, DatePatterns.Japanese);
 			}
-			if (text == Text) return;
-			_writing = true;
-			try {
-				Text = text;
-			} finally {
-				_writing = false;
-			}
+			ShowText (text);
 		}
 	}
 

@@ -21,6 +21,21 @@ namespace GrapeCity.Win.Editors
 		}
 
 		private FlatStyleEx _flatStyle;
+
+		/// <summary>True while the editor itself writes its text, so that OnTextChanged does not read it back.</summary>
+		protected bool Writing { get; private set; }
+
+		/// <summary>Writes the text the editor made from its value, unless it is already shown.</summary>
+		protected void ShowText (string text)
+		{
+			if (text == Text) return;
+			Writing = true;
+			try {
+				Text = text;
+			} finally {
+				Writing = false;
+			}
+		}
 	}
 
 	/// <summary>
@@ -31,7 +46,6 @@ namespace GrapeCity.Win.Editors
 	public class GcNumber : FieldsEditorControl
 	{
 		private decimal? _value;
-		private bool _writing;
 		private bool _editing;
 		private readonly NumberFieldCollection _fields = new NumberFieldCollection ();
 		private readonly NumberDisplayFieldCollection _displayFields = new NumberDisplayFieldCollection ();
@@ -164,7 +178,7 @@ namespace GrapeCity.Win.Editors
 
 		protected override void OnTextChanged (EventArgs e)
 		{
-			if (!_writing && _editing) {
+			if (!Writing && _editing) {
 				var text = Text.Trim ();
 				if (text.Length == 0) {
 					SetValue (null, false);
@@ -231,13 +245,7 @@ namespace GrapeCity.Win.Editors
 					+ NumberParts.Group (NumberParts.PadInteger (parts.Integer, Math.Max (1, Fields.IntegerPart.MinDigits)), Fields.IntegerPart.GroupSizes)
 					+ (decimals.Length > 0 ? "." + decimals : "");
 			}
-			if (text == Text) return;
-			_writing = true;
-			try {
-				Text = text;
-			} finally {
-				_writing = false;
-			}
+			ShowText (text);
 		}
 	}
 
