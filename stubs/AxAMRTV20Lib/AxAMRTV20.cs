@@ -89,10 +89,11 @@ namespace AxAMRTV20Lib
 
         /// <summary>
         /// Has the route server compute the route through the points from leg <paramref name="section"/>
-        /// on. Returns 0 and sets the minutes and metres on success; otherwise returns the server's
-        /// code (-82: the goal cannot be reached without a ferry) and leaves both as they were.
+        /// on. Returns 0 and sets the travel time in seconds and the distance in metres on success;
+        /// otherwise returns the server's code (-82: the goal cannot be reached without a ferry) and
+        /// leaves both as they were.
         /// </summary>
-        public int CalcRoute(ref int minutes, ref int distance, int section)
+        public int CalcRoute(ref int seconds, ref int distance, int section)
         {
             ClearAnswer();
             if (!RouteServerUsed)
@@ -134,7 +135,7 @@ namespace AxAMRTV20Lib
             }
 
             _answer = answer;
-            minutes = (int)answer.Attribute("minutes");
+            seconds = (int)answer.Attribute("seconds");
             distance = (int)answer.Attribute("distance");
             foreach (var charge in answer.Elements("Toll"))
             {

@@ -8,8 +8,9 @@ using System.Xml.Linq;
 namespace Belmeren.MapServer
 {
     /// <summary>
-    /// Route search. Each leg's road length is its straight distance times a detour factor, its
-    /// time the length at the speed of the road used:
+    /// Route search: answers the route's length in metres and its travel time in seconds. Each
+    /// leg's road length is its straight distance times a detour factor, its time the length at
+    /// the speed of the road used:
     /// <list type="bullet">
     /// <item>ordinary roads, time priority: 1.25 times the straight distance at 30 km/h;</item>
     /// <item>ordinary roads, distance priority: 1.15 times at 24 km/h;</item>
@@ -119,7 +120,7 @@ namespace Belmeren.MapServer
 
             var route = new XElement("Route",
                 new XAttribute("code", 0),
-                new XAttribute("minutes", Math.Max(1, (int)Math.Round(minutes))),
+                new XAttribute("seconds", Math.Max(1, (int)Math.Round(minutes * 60))),
                 new XAttribute("distance", (int)Math.Round(metres)),
                 line,
                 crosses);

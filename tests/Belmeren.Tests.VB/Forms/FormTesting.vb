@@ -138,7 +138,7 @@ Namespace Forms
 
         ''' <summary>
         ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names), the message box
-        ''' enums (in signatures of error helpers), Color (of PatternInfo), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
+        ''' enums (in signatures of error helpers) and MessageBox (see DefineMessageBox), Color (of PatternInfo), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
         ''' and methods that name them load.
         ''' </summary>
         Private Function ResolveWpf(ByVal sender As Object, ByVal e As ResolveEventArgs) As Assembly
@@ -148,9 +148,11 @@ Namespace Forms
                         Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
                         Dim moduleBuilder = builder.DefineDynamicModule("PresentationFramework")
                         moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
+                        Dim enums As New Dictionary(Of String, Type)
                         For Each name In {"MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions"}
-                            moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
+                            enums(name) = moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
                         Next
+                        DefineMessageBox(moduleBuilder, enums)
                         _presentationFramework = builder
                     End If
                     Return _presentationFramework
@@ -171,6 +173,25 @@ Namespace Forms
             End Select
             Return Nothing
         End Function
+
+        ''' <summary>
+        ''' WPF's MessageBox.Show (caption, text, buttons, image[, default]) as the map's route search calls it: it
+        ''' throws with the caption and text, so a message the code shows fails the test that reaches it.
+        ''' </summary>
+        Private Sub DefineMessageBox(ByVal moduleBuilder As ModuleBuilder, ByVal enums As Dictionary(Of String, Type))
+            Dim box = moduleBuilder.DefineType("System.Windows.MessageBox", TypeAttributes.Public Or TypeAttributes.Class Or TypeAttributes.Sealed)
+            Dim shortForm = {GetType(String), GetType(String), enums("MessageBoxButton"), enums("MessageBoxImage")}
+            For Each parameters In {shortForm, shortForm.Concat({enums("MessageBoxResult")}).ToArray()}
+                Dim il = box.DefineMethod("Show", MethodAttributes.Public Or MethodAttributes.Static, enums("MessageBoxResult"), parameters).GetILGenerator()
+                il.Emit(OpCodes.Ldarg_1)
+                il.Emit(OpCodes.Ldstr, ": ")
+                il.Emit(OpCodes.Ldarg_0)
+                il.Emit(OpCodes.Call, GetType(String).GetMethod("Concat", {GetType(String), GetType(String), GetType(String)}))
+                il.Emit(OpCodes.Newobj, GetType(InvalidOperationException).GetConstructor({GetType(String)}))
+                il.Emit(OpCodes.Throw)
+            Next
+            box.CreateType()
+        End Sub
 
     End Module
 
