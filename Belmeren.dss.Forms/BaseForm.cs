@@ -45,10 +45,10 @@ namespace Belmeren.dss.Forms2
             get { return FindMultiRow(Controls); }
         }
 
-        /// <summary>メニューから開かれたときに画面を表示します。</summary>
+        /// <summary>メニューから開かれたときに画面をモーダルで表示し、閉じられるまで戻りません (ナビゲータはその後で画面を破棄します)。</summary>
         public void ShowWindow(System.Windows.Window parent)
         {
-            Show();
+            ShowDialog();
         }
 
         /// <summary>CloseCancel を設定して画面を閉じます。</summary>

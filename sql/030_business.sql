@@ -746,7 +746,8 @@ insert ignore into m_system (search_key, value, system_comment) values
 	('RouteConfigCalcMethod', '1', 'ルート計算の優先（1: 時間、2: 距離）'),
 	('RouteConfigFerry', '0', 'フェリーを使う'),
 	('RouteConfigStartingPoint', '1', '出発地点（1: 一般道、2: 高速道）'),
-	('RouteConfigUseTollway', '0', '有料道路を使う');
+	('RouteConfigUseTollway', '0', '有料道路を使う'),
+	('DefaultBiller', '1', '請求書発行者の既定（m_seikyuu_info の id）');
 
 -- Lists the business queries join (item.id): 3 slip status, 4 slip type, 14 charge kind, 15 sex, 17 payment way,
 -- 19 sign, 20 surcharge tax kind, 21 surcharge amount kind, 29 stop-at kind, 30 transfer, 40 appointed time.
@@ -776,3 +777,6 @@ insert ignore into item (id, sub_id, value, order_no) values
 
 -- Digits the driver code generator combines (0000 to 9999).
 insert into m_digit (value) values ('0'), ('1'), ('2'), ('3'), ('4'), ('5'), ('6'), ('7'), ('8'), ('9');
+
+-- The biller the DefaultBiller setting names (the bill screens select it when they open).
+insert ignore into m_seikyuu_info (id, name, prefecture_id) values (1, '本社', 13);

@@ -30,7 +30,7 @@ Namespace Forms
 
         <Fact>
         Public Sub SearchListsTheCustomersToBillWithTheirSalesAndTotal()
-            Using form = Open(New BillSearchForm())
+            Open(New BillSearchForm(), Sub(form)
                 SetConditions(form, _code)
                 Assert.Equal(_code, Find(Of ExGcTextBox)(form, "ctxtCustomerCodeTo").Text)
 
@@ -44,12 +44,12 @@ Namespace Forms
                 Dim rate = Belmeren.dss.Forms2.Tax.Create(New Date(2024, 5, 20, 23, 59, 59)).Rate
                 Assert.Equal(10000D + Belmeren.dss.Forms2.Tax.Calculate(10000D, rate), CDec(grid.Rows(0).Cells("sum_total").Value))
                 Assert.Equal("ヒット件数 = 1件", grid.ColumnFooters(0).Cells("f_count").Value)
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub ASearchWithoutABillTypeOrWithNothingToBillIsRefused()
-            Using form = Open(New BillSearchForm())
+            Open(New BillSearchForm(), Sub(form)
                 SetConditions(form, _code)
                 Find(Of ExCheckBox)(form, "chkHasSales").Checked = False
                 Find(Of ExCheckBox)(form, "chkHasBalance").Checked = False
@@ -61,12 +61,12 @@ Namespace Forms
                 captions = Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
                 Assert.Equal({Belmeren.Tools.Utilities.Message.Caption.WarnNomal}, captions)
                 Assert.Equal(0, Find(Of ExGcMultiRow)(form, "cMultiRow").RowCount)
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub TheDetailShowsTheBillOfTheSelectedCustomer()
-            Using form = Open(New BillSearchForm())
+            Open(New BillSearchForm(), Sub(form)
                 SetConditions(form, _code)
                 Find(Of ExGcDate)(form, "dtSubmitDate").Value = New Date(2024, 5, 25)
                 Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
@@ -74,7 +74,7 @@ Namespace Forms
                 Dim captions = Answering(Sub() Find(Of ExButton)(form, "cbtnDetail").PerformClick(), DialogResult.Cancel)
 
                 Assert.Equal({"請求明細書"}, captions)
-            End Using
+            End Sub)
         End Sub
 
         ''' <summary>Runs an action on the modal form of type T once it shows, then closes it with Cancel.</summary>
@@ -103,7 +103,7 @@ Namespace Forms
 
         <Fact>
         Public Sub TheDetailShowsTheOrdersAndChargeAndTakesADiscountRate()
-            Using form = Open(New BillSearchForm())
+            Open(New BillSearchForm(), Sub(form)
                 SetConditions(form, _code)
                 Find(Of ExGcDate)(form, "dtSubmitDate").Value = New Date(2024, 5, 25)
                 Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
@@ -124,12 +124,30 @@ Namespace Forms
                 Assert.Equal(1, rows)
                 Assert.Equal(total, charge.Value)
                 Assert.Equal(Math.Floor(total * 0.1D), discount.Value)
-            End Using
+            End Sub)
+        End Sub
+
+        ''' <summary>The detail opens with the biller the DefaultBiller setting names selected and its address shown.</summary>
+        <Fact>
+        Public Sub TheDetailOpensWithTheDefaultBiller()
+            Dim biller = Billers.Create().Single(Function(b) b.Id = Belmeren.dss.Forms2.SystemInfo.DefaultBiller)
+            Open(New BillSearchForm(), Sub(form)
+                SetConditions(form, _code)
+                Find(Of ExGcDate)(form, "dtSubmitDate").Value = New Date(2024, 5, 25)
+                Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+
+                WithModal(Of BillDetailForm)(
+                    Sub() Find(Of ExButton)(form, "cbtnDetail").PerformClick(),
+                    Sub(detail)
+                        Assert.Equal(biller.Id, DirectCast(Find(Of ComboBox)(detail, "cboBiller").SelectedItem, Biller).Id)
+                        Assert.Contains(biller.Name, Find(Of ExGcTextBox)(detail, "ctxtMyAddr").Text)
+                    End Sub)
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub IssuingFromTheDetailRegistersTheBillAndDropsItFromTheList()
-            Using form = Open(New BillSearchForm())
+            Open(New BillSearchForm(), Sub(form)
                 SetConditions(form, _code)
                 Find(Of ExGcDate)(form, "dtSubmitDate").Value = New Date(2024, 5, 25)
                 Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
@@ -142,7 +160,7 @@ Namespace Forms
                 Assert.Equal(Belmeren.Tools.Utilities.Message.Caption.ConfirmSubmit, captions.First())
                 Assert.Equal(1, CInt(Scalar("select count(*) from d_seikyuu where account_code = @p0 and sakujo_flg = 0", _code)))
                 Assert.Equal(0, Find(Of ExGcMultiRow)(form, "cMultiRow").RowCount)
-            End Using
+            End Sub)
         End Sub
 
         ''' <summary>What the corporation mode's detail (the with-bill window) reads for the selected row, without a search of its own.</summary>

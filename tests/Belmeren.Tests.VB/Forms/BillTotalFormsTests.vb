@@ -32,7 +32,7 @@ Namespace Forms
 
         <Fact>
         Public Sub SearchSumsTheBillsOfEachCustomerOfTheGroupInThePeriod()
-            Using form = Open(New BillTotalSearchForm())
+            Open(New BillTotalSearchForm(), Sub(form)
                 Search(form)
 
                 Dim grid = Find(Of ExGcMultiRow)(form, "cMultiRow")
@@ -40,12 +40,12 @@ Namespace Forms
                 Assert.Equal("A" & _group, grid.Rows(0).Cells("txtCustomerCode").Value)
                 Assert.Equal(5500D, CDec(grid.Rows(0).Cells("txtPresentCharge").Value))
                 Assert.Equal(3300D, CDec(grid.Rows(1).Cells("txtPresentCharge").Value))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub TheDetailOpensForTheTickedCustomersOnly()
-            Using form = Open(New BillTotalSearchForm())
+            Open(New BillTotalSearchForm(), Sub(form)
                 Search(form)
                 Dim grid = Find(Of ExGcMultiRow)(form, "cMultiRow")
                 grid.Rows(0).Cells("chkVisible").Value = False
@@ -56,7 +56,7 @@ Namespace Forms
                 Dim captions = Answering(Sub() Find(Of ExButton)(form, "btnDetail").PerformClick(), DialogResult.Cancel)
 
                 Assert.Equal({"合算請求書詳細"}, captions)
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
@@ -68,18 +68,18 @@ Namespace Forms
             table.Rows.Add("A" & _group, "合算先A", 5500D)
             table.Rows.Add("B" & _group, "合算先B", 3300D)
 
-            Using form = Open(New BillTotalDetailForm(_group, "合算テスト商事", New Date(2024, 5, 1), New Date(2024, 5, 31), table))
+            Open(New BillTotalDetailForm(_group, "合算テスト商事", New Date(2024, 5, 1), New Date(2024, 5, 31), table), Sub(form)
                 Assert.Equal(_group, Find(Of Label)(form, "lblCompanyCode").Text)
                 Assert.Equal("合算テスト商事", Find(Of Label)(form, "lblCompanyName").Text)
                 Assert.Equal("2024/05/01 ～ 2024/05/31", Find(Of Label)(form, "lblPeriod").Text)
                 Assert.Equal(8800D.ToString("C"), Find(Of Label)(form, "lblBalance").Text)
                 Assert.Equal(2, Find(Of DataGridView)(form, "grdDetail").Rows.Count)
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub NothingFoundIsTold()
-            Using form = Open(New BillTotalSearchForm())
+            Open(New BillTotalSearchForm(), Sub(form)
                 Find(Of ExGcDate)(form, "cdtSubmitBeginDate").Value = New Date(2022, 5, 1)
                 Find(Of ExGcDate)(form, "cdtSubmitEndDate").Value = New Date(2022, 5, 31)
                 Find(Of ComboBox)(form, "cboGroupCode").Text = _group
@@ -87,7 +87,7 @@ Namespace Forms
 
                 Assert.Equal({Belmeren.Tools.Utilities.Message.Caption.WarnNomal}, captions)
                 Assert.Equal(0, Find(Of ExGcMultiRow)(form, "cMultiRow").RowCount)
-            End Using
+            End Sub)
         End Sub
 
     End Class

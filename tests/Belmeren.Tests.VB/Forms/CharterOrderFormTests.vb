@@ -26,7 +26,7 @@ Namespace Forms
 
         <Fact>
         Public Sub OvertimeAndExtraDistanceArePricedByThePatternAndSavedWithTheTotals()
-            Using form = Open(New CharterOrderForm With {.Current = New OrderRow With {.伝票ID = _orderId}})
+            Open(New CharterOrderForm With {.Current = New OrderRow With {.伝票ID = _orderId}}, Sub(form)
                 Assert.Equal(20000D, Find(Of ExGcNumber)(form, "numSingly").Value.Value)
 
                 Find(Of ExGcNumber)(form, "numOvertime").Value = 45D
@@ -45,12 +45,12 @@ Namespace Forms
                 Dim total = CDec(Scalar("select price from d_denpyou_ryoukin where denpyou_id = @p0 and ryoukin_kubun_id = 49", _orderId))
                 Assert.Equal(23200D + CDec(Scalar("select price from d_denpyou_ryoukin where denpyou_id = @p0 and ryoukin_kubun_id = 41", _orderId)), total)
                 Assert.Equal(10, CInt(Scalar("select denpyou_status from d_denpyou where id = @p0", _orderId)))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub ConfirmingFixesTheOrderAndAFixedOrderIsNotChangedAgain()
-            Using form = Open(New CharterOrderForm With {.Current = New OrderRow With {.伝票ID = _orderId}})
+            Open(New CharterOrderForm With {.Current = New OrderRow With {.伝票ID = _orderId}}, Sub(form)
                 Answering(Sub() Find(Of FunctionButton)(form, "btn10").PerformClick(), DialogResult.Yes)
                 Assert.Equal(60, CInt(Scalar("select denpyou_status from d_denpyou where id = @p0", _orderId)))
 
@@ -59,7 +59,7 @@ Namespace Forms
 
                 Assert.Equal({Belmeren.Tools.Utilities.Message.Caption.WarnNomal}, captions)
                 Assert.Equal(20000D, CDec(Scalar("select price from d_denpyou_ryoukin where denpyou_id = @p0 and ryoukin_kubun_id = 17", _orderId)))
-            End Using
+            End Sub)
         End Sub
 
     End Class

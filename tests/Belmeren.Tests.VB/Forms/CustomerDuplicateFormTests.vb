@@ -26,7 +26,7 @@ Namespace Forms
 
         <Fact>
         Public Sub ChoosingARegisteredCustomerGivesItsId()
-            Using form = Open(New CustomerDuplicateForm(Duplicates()))
+            Open(New CustomerDuplicateForm(Duplicates()), Sub(form)
                 Dim grid = Find(Of DataGridView)(form, "gridCustomer")
                 Assert.Equal(2, grid.Rows.Count)
                 Dim row = grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CInt(r.Cells("customer_id").Value) = _ids(1))
@@ -37,12 +37,12 @@ Namespace Forms
 
                 Assert.Equal(_ids(1), form.CustomerId)
                 Assert.Equal(DialogResult.OK, form.DialogResult)
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub ChoosingWithoutARowIsRefusedAndANewCustomerGivesNoId()
-            Using form = Open(New CustomerDuplicateForm(Duplicates()))
+            Open(New CustomerDuplicateForm(Duplicates()), Sub(form)
                 Find(Of DataGridView)(form, "gridCustomer").CurrentCell = Nothing
 
                 Dim captions = Answering(Sub() Find(Of Button)(form, "btnFixed").PerformClick())
@@ -53,7 +53,7 @@ Namespace Forms
                 Find(Of Button)(form, "btnNew").PerformClick()
                 Assert.Equal(DialogResult.OK, form.DialogResult)
                 Assert.Equal(0, form.CustomerId)
-            End Using
+            End Sub)
         End Sub
 
     End Class

@@ -57,7 +57,7 @@ Namespace Forms
 
         <Fact>
         Public Sub AssigningARiderArrangesTheSpotOrder()
-            Using form = Open(New DeliveryForm())
+            Open(New DeliveryForm(), Sub(form)
                 Dim spot = Find(Of ExGcMultiRow)(form, "multiRowSpot")
                 Dim riders = Find(Of ExGcMultiRow)(form, "multiRowDriver")
                 Assert.True(spot.Visible)
@@ -72,12 +72,12 @@ Namespace Forms
                 Assert.Equal(20, CInt(Scalar("select denpyou_status from d_denpyou where id = @p0", _spotId)))
                 Assert.Equal("配車 太郎", CStr(spot.Rows.Cast(Of Row)().Single(Function(r) CInt(r.Cells("denpyou_id").Value) = _spotId).Cells("rider_name").Value))
                 Assert.Equal(1, CInt(riders.Rows.Cast(Of Row)().First(Function(r) CInt(r.Cells("rider_id").Value) = _riderId).Cells("lblCount").Value))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub NoRiderIsAssignedWithoutASelectionOrToAFinishedOrder()
-            Using form = Open(New DeliveryForm())
+            Open(New DeliveryForm(), Sub(form)
                 Dim spot = Find(Of ExGcMultiRow)(form, "multiRowSpot")
                 Dim riders = Find(Of ExGcMultiRow)(form, "multiRowDriver")
                 riders.CurrentCellPosition = New CellPosition(-1, -1)
@@ -93,12 +93,12 @@ Namespace Forms
                 Assert.Equal(1, captions.Count)
                 Assert.Contains("完了・確定", LastMessages.Last())
                 Assert.Null(Scalar("select rider_id from d_denpyou_rider where denpyou_id = @p0", _spotId))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub TheOrderTypeDaysStatusesAndPatternsChooseTheOrders()
-            Using form = Open(New DeliveryForm())
+            Open(New DeliveryForm(), Sub(form)
                 Dim spot = Find(Of ExGcMultiRow)(form, "multiRowSpot")
                 Dim charter = Find(Of ExGcMultiRow)(form, "multiRowCharter")
 
@@ -122,12 +122,12 @@ Namespace Forms
                 menu = DirectCast(form.GetType().GetProperty("menuItemCheckAll", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(form), ToolStripMenuItem)
                 menu.PerformClick()
                 Assert.Equal({"S" & _code}, Codes(spot))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub TheDetailOpensTheOrderOnTheScreenOfItsType()
-            Using form = Open(New DeliveryForm())
+            Open(New DeliveryForm(), Sub(form)
                 Find(Of ExGcMultiRow)(form, "multiRowSpot").CurrentCellPosition = New CellPosition(-1, -1)
                 Dim captions = Answering(Sub() Find(Of Button)(form, "cbtn03").PerformClick())
                 Assert.Equal(1, captions.Count)
@@ -141,13 +141,13 @@ Namespace Forms
                 SelectRow(Find(Of ExGcMultiRow)(form, "multiRowCharter"), "denpyou_id", _charterId)
                 captions = Answering(Sub() Find(Of Button)(form, "cbtn03").PerformClick(), DialogResult.Cancel)
                 Assert.Equal({"常駐便修正/確定"}, captions)
-            End Using
+            End Sub)
         End Sub
 
         ''' <summary>The spot order's edit form (what F3 opens): swapping pickup and delivery and the notes are saved on F11.</summary>
         <Fact>
         Public Sub TheSpotOrderFormSavesSwappedPlacesAndNotes()
-            Using form = Open(New OrderEditForm(_spotId, SignedIn))
+            Open(New OrderEditForm(_spotId, SignedIn), Sub(form)
                 Assert.Equal("S" & _code, Find(Of TextBox)(form, "txtOrderCode").Text)
                 Assert.Equal("荷受テスト", Find(Of CustomerControl)(form, "cstReceipt").Customer.Name)
                 Find(Of FunctionButton)(form, "btn06").PerformClick()
@@ -159,25 +159,25 @@ Namespace Forms
                 Assert.Equal("午前中", Scalar("select denpyou_bikou from d_denpyou where id = @p0", _spotId))
                 Assert.Equal("荷届テスト", Scalar("select kokyaku_mei from d_denpyou_kokyaku where denpyou_id = @p0 and order_no = 0", _spotId))
                 Assert.Equal("荷受テスト", Scalar("select kokyaku_mei from d_denpyou_kokyaku where denpyou_id = @p0 and order_no = 19", _spotId))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub AFixedSpotOrderIsNotChanged()
             Execute("update d_denpyou set denpyou_status = 60 where id = @p0", _spotId)
-            Using form = Open(New OrderEditForm(_spotId, SignedIn))
+            Open(New OrderEditForm(_spotId, SignedIn), Sub(form)
                 Find(Of TextBox)(form, "txtNoteOrder").Text = "午前中"
 
                 Dim captions = Answering(Sub() Find(Of FunctionButton)(form, "btn11").PerformClick(), DialogResult.Yes)
 
                 Assert.Equal({Belmeren.Tools.Utilities.Message.Caption.WarnNomal}, captions)
                 Assert.True(IsDBNull(Scalar("select denpyou_bikou from d_denpyou where id = @p0", _spotId)))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub TheRiderGroupChoosesTheRiders()
-            Using form = Open(New DeliveryForm())
+            Open(New DeliveryForm(), Sub(form)
                 Dim riders = Find(Of ExGcMultiRow)(form, "multiRowDriver")
                 Assert.Contains(riders.Rows.Cast(Of Row)(), Function(r) CInt(r.Cells("rider_id").Value) = _riderId)
 
@@ -186,12 +186,12 @@ Namespace Forms
 
                 Find(Of CheckBox)(form, "chkRiderSpot").Checked = False
                 Assert.Empty(riders.Rows.Cast(Of Row)())
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub TheTimerShowsNewOrdersAndTheSortIsKept()
-            Using form = Open(New DeliveryForm())
+            Open(New DeliveryForm(), Sub(form)
                 Dim spot = Find(Of ExGcMultiRow)(form, "multiRowSpot")
                 spot.Sort("denpyou_code", SortOrder.Descending)
                 Threading.Thread.Sleep(1100)
@@ -202,7 +202,7 @@ Namespace Forms
                 tick.Invoke(form, {Nothing, EventArgs.Empty})
 
                 Assert.Equal({"T" & _code, "S" & _code}, Codes(spot))
-            End Using
+            End Sub)
         End Sub
 
     End Class

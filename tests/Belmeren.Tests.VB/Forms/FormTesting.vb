@@ -44,15 +44,102 @@ Namespace Forms
             End Get
         End Property
 
-        ''' <summary>Opens a screen the way the navigator does.</summary>
-        Public Function Open(Of T As {Form, IOperatable})(ByVal screen As T) As T
+        ''' <summary>
+        ''' Opens a screen the way the navigator does: ShowWindow, which returns when the screen is closed, then
+        ''' Dispose. Once the screen shows, the test's steps run on it while its modal loop runs; a screen the steps
+        ''' leave open is then closed. A message the screen shows while it opens, or a failed step, fails the test.
+        ''' Returns the closed screen, for what it leaves behind (DialogResult, chosen values).
+        ''' </summary>
+        Public Function Open(Of T As {Form, IOperatable})(ByVal screen As T, ByVal steps As Action(Of T)) As T
             screen.OperatorInfo = _operator
-            Dim captions = Answering(Sub() screen.ShowWindow(Nothing), DialogResult.OK)
-            If captions.Count > 0 Then
-                Throw New InvalidOperationException("The screen showed messages while it opened: " & String.Join(" / ", LastMessages.Skip(LastMessages.Count - captions.Count)))
+            Dim opening As New List(Of String)
+            Dim returned = False
+            Dim ran = False
+            Dim failure As Exception = Nothing
+            Using timer As New Timer With {.Interval = 50}, quitWindow As New Control()
+                quitWindow.CreateControl()
+                ' Answers the messages the screen shows while it opens, until it shows.
+                AddHandler timer.Tick,
+                    Sub()
+                        Dim dialog = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f IsNot screen AndAlso f.Visible AndAlso Not f.InvokeRequired)
+                        If dialog Is Nothing Then
+                            Return
+                        End If
+                        opening.Add(dialog.Text)
+                        LastMessages.Add(dialog.Text & ": " & MessageText(dialog))
+                        dialog.DialogResult = DialogResult.OK
+                    End Sub
+                ' The steps run from the screen's message loop, once it has shown.
+                Dim run As Action =
+                    Sub()
+                        ran = True
+                        Try
+                            If returned Then
+                                Throw New InvalidOperationException("ShowWindow returned while the screen was open.")
+                            End If
+                            If opening.Count > 0 Then
+                                Throw New InvalidOperationException("The screen showed messages while it opened: " & String.Join(" / ", LastMessages.Skip(LastMessages.Count - opening.Count)))
+                            End If
+                            steps(screen)
+                        Catch ex As Exception
+                            failure = ex
+                        End Try
+                        Try
+                            If Not screen.IsDisposed AndAlso screen.Visible Then
+                                ' Closed as the user closes it; a question before closing is answered Yes.
+                                Answering(Sub() screen.Close(), DialogResult.Yes)
+                            End If
+                        Catch ex As Exception
+                            ' An error of the screen's handlers, which Answering rethrows once the screen is closed.
+                            failure = If(failure, ex)
+                        End Try
+                        If screen.IsDisposed Then
+                            EndLoopOfDisposed(quitWindow)
+                        ElseIf screen.Visible Then
+                            ' It did not close: hidden, which ends its modal loop, so the test fails instead of waiting.
+                            failure = If(failure, New InvalidOperationException("The screen did not close."))
+                            screen.Hide()
+                        End If
+                    End Sub
+                Dim onShown As EventHandler = Nothing
+                onShown =
+                    Sub()
+                        RemoveHandler screen.Shown, onShown
+                        timer.Stop()
+                        screen.BeginInvoke(run)
+                    End Sub
+                AddHandler screen.Shown, onShown
+                timer.Start()
+                Using screen
+                    screen.ShowWindow(Nothing)
+                    returned = True
+                    If Not ran Then
+                        ' Steps of a screen that ShowWindow left open run now, and fail with the message above.
+                        Application.DoEvents()
+                    End If
+                End Using
+            End Using
+            If failure Is Nothing AndAlso Not ran Then
+                failure = New InvalidOperationException("ShowWindow returned before the screen showed.")
             End If
+            If failure IsNot Nothing Then
+                Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+            End If
+            ThrowErrors()
             Return screen
         End Function
+
+        ''' <summary>
+        ''' Ends Mono's modal loop of a screen that disposed itself while it closed (.NET's loop ends by itself): that
+        ''' loop waits for WM_QUIT, which Application.ExitThread would post to the disposed screen's window, so it is
+        ''' posted here to a window of this thread instead.
+        ''' </summary>
+        Private Sub EndLoopOfDisposed(ByVal window As Control)
+            Dim winForms = GetType(Form).Assembly
+            Dim msg = winForms.GetType("System.Windows.Forms.Msg")
+            winForms.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", BindingFlags.Static Or BindingFlags.NonPublic, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing).
+                Invoke(Nothing, {window.Handle, [Enum].ToObject(msg, &H12), IntPtr.Zero, IntPtr.Zero})
+        End Sub
 
         ''' <summary>A control of the form by name.</summary>
         Public Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
@@ -137,7 +224,7 @@ Namespace Forms
         End Function
 
         ''' <summary>
-        ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names), the message box
+        ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names; see DefineWindow), the message box
         ''' enums (in signatures of error helpers) and MessageBox (see DefineMessageBox), Color (of PatternInfo), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
         ''' and methods that name them load.
         ''' </summary>
@@ -147,7 +234,7 @@ Namespace Forms
                     If _presentationFramework Is Nothing Then
                         Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
                         Dim moduleBuilder = builder.DefineDynamicModule("PresentationFramework")
-                        moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
+                        DefineWindow(moduleBuilder)
                         Dim enums As New Dictionary(Of String, Type)
                         For Each name In {"MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions"}
                             enums(name) = moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
@@ -173,6 +260,20 @@ Namespace Forms
             End Select
             Return Nothing
         End Function
+
+        ''' <summary>
+        ''' WPF's Window with the Close that a screen's closing calls on the WPF windows it opened (DeliveryForm): no WPF
+        ''' window opens under Mono, so it throws.
+        ''' </summary>
+        Private Sub DefineWindow(ByVal moduleBuilder As ModuleBuilder)
+            Dim window = moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class)
+            window.DefineDefaultConstructor(MethodAttributes.Public)
+            Dim il = window.DefineMethod("Close", MethodAttributes.Public, GetType(Void), Type.EmptyTypes).GetILGenerator()
+            il.Emit(OpCodes.Ldstr, "WPF windows do not open under Mono.")
+            il.Emit(OpCodes.Newobj, GetType(InvalidOperationException).GetConstructor({GetType(String)}))
+            il.Emit(OpCodes.Throw)
+            window.CreateType()
+        End Sub
 
         ''' <summary>
         ''' WPF's MessageBox.Show (caption, text, buttons, image[, default]) as the map's route search calls it: it

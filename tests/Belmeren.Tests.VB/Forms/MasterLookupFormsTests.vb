@@ -15,8 +15,7 @@ Namespace Forms
         Public Sub TheCustomerGroupLookupReturnsTheChosenGroupsCode()
             Dim code = Unique("G")
             Execute("insert into m_kaisha_code (kaisha_code, kaisha_mei, juusho1_id, juusho2, tel, current_flg, sakujo_flg) values (@p0, '検索テスト商事', 13, '千代田区1-1', '03-0000-0000', 1, 0)", code)
-            Using form As New KaishaSearchForm With {.EditModeType = BaseMasterForm.eEditModeType.Refer}
-                Open(form)
+            Dim closed = Open(New KaishaSearchForm With {.EditModeType = BaseMasterForm.eEditModeType.Refer}, Sub(form)
                 Find(Of ExGcTextBox)(form, "ctxtCompanyCD").Text = code
                 Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
                 Dim grid = Find(Of ExGcMultiRow)(form, "cMultiRow")
@@ -24,17 +23,17 @@ Namespace Forms
                 grid.CurrentCellPosition = New GrapeCity.Win.MultiRow.CellPosition(0, grid.CurrentCellPosition.CellIndex)
 
                 Answering(Sub() Find(Of ExButton)(form, "cbtnDetail").PerformClick())
+            End Sub)
 
-                Assert.Equal(DialogResult.OK, form.DialogResult)
-                Assert.Equal(code, form.KaishaCode)
-            End Using
+            Assert.Equal(DialogResult.OK, closed.DialogResult)
+            Assert.Equal(code, closed.KaishaCode)
         End Sub
 
         <Fact>
         Public Sub TheCancelFeeDialogKeepsThePatternsFeeAndItsTax()
             Execute("delete from m_ryoukin_kihon where pattern_id = 0 and ryoukin_kbn_id = @p0", CInt(PriceTypes.Cancel))
             Execute("insert into m_ryoukin_kihon (pattern_id, ryoukin_kbn_id, unit_size, price) values (0, @p0, 0, 3000)", CInt(PriceTypes.Cancel))
-            Using form = Open(New CancelForm())
+            Open(New CancelForm(), Sub(form)
                 Assert.Equal(3000D, Find(Of ExGcNumber)(form, "cnumCancelPrice").Value.Value)
                 Find(Of ExGcNumber)(form, "cnumCancelPrice").Value = 2000D
 
@@ -45,7 +44,7 @@ Namespace Forms
                 Dim rate = Belmeren.dss.Forms2.Tax.Create(Belmeren.Tools.Utilities.ServerDate.Now()).Rate
                 Assert.Equal(Belmeren.dss.Forms2.Tax.Calculate(2000D, rate), form.SalesTax)
                 Assert.Equal(2000D + form.SalesTax, form.TotalPrice)
-            End Using
+            End Sub)
         End Sub
 
     End Class

@@ -26,7 +26,7 @@ Namespace Forms
         <Fact>
         Public Sub AddedOptionsArePricedAndGivenToTheChargeAsSalesAndAdvance()
             Dim charge As New Charge With {.TaxRate = 10D}
-            Dim form = Open(New OptionChargeForm(charge))
+            Open(New OptionChargeForm(charge), Sub(form)
             form.SetEditState(EditState.Edit)
 
             Choose(form, _taxed, 3D)
@@ -38,9 +38,7 @@ Namespace Forms
             Assert.True(Find(Of RadioButton)(form, "rdoTatekae").Checked)
             Find(Of Button)(form, "btnAdd").PerformClick()
             Assert.Equal(2, Find(Of DataGridView)(form, "grdOption").RowCount)
-
-            form.Close()
-            form.Dispose()
+            End Sub)
 
             Assert.Equal(4500D, CDec(charge.PriceSalesOption))
             Assert.Equal(1600D, CDec(charge.PriceAdvanceOption))
@@ -50,13 +48,13 @@ Namespace Forms
         <Fact>
         Public Sub OptionsAreOnlyShownWhenTheOrderIsNotEdited()
             Dim charge As New Charge With {.TaxRate = 10D}
-            Using form = Open(New OptionChargeForm(charge))
+            Open(New OptionChargeForm(charge), Sub(form)
                 form.SetEditState(EditState.Reference)
 
                 Assert.False(Find(Of Button)(form, "btnAdd").Enabled)
                 Assert.False(Find(Of Button)(form, "btnDelete").Enabled)
                 Assert.True(Find(Of ComboBox)(form, "cboChargeType").Enabled AndAlso DirectCast(Find(Of Control)(form, "cboChargeType"), BizComboBox).ReadOnly)
-            End Using
+            End Sub)
         End Sub
 
     End Class

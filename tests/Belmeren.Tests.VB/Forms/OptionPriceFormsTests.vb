@@ -16,7 +16,7 @@ Namespace Forms
             Dim name = Unique("付加")
             Execute("insert into m_ryoukin_fuka (ryoukin_shubetsu_mei, fuka_ryoukin_kubun_id, fuka_suuryou_kubun_id, unit_name, price, sakujo_flg) values (@p0, 1, 2, 'km', 1500, 0)", name)
 
-            Using form = Open(New OptionPriceSearchForm())
+            Open(New OptionPriceSearchForm(), Sub(form)
                 Find(Of ExGcTextBox)(form, "ctxtPriceClass").Text = name.Substring(0, 6)
                 Find(Of ExButton)(form, "btnSearch").PerformClick()
 
@@ -26,13 +26,13 @@ Namespace Forms
                 Assert.Equal("課税", grid.Rows(0).Cells("textBoxCell03").Value)
                 Assert.Equal("距離", grid.Rows(0).Cells("textBoxCell04").Value)
                 Assert.True(Find(Of ExButton)(form, "cbtnDetail").Enabled)
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub RegisteringANewOptionPriceStoresItAfterConfirmation()
             Dim name = Unique("登録")
-            Dim form = Open(New OptionPriceEditForm())
+            Open(New OptionPriceEditForm(), Sub(form)
             Find(Of ExGcTextBox)(form, "ctxtPriceClass").Text = name
             Find(Of ExGcTextBox)(form, "ctxtUnit").Text = "回"
             Find(Of ExGcNumber)(form, "cnumPrice").Value = 2500D
@@ -42,13 +42,14 @@ Namespace Forms
             Assert.Equal(1, CInt(Scalar("select count(*) from m_ryoukin_fuka where ryoukin_shubetsu_mei = @p0 and price = 2500 and unit_name = '回' and regist_operator_id = @p1", name, SignedIn.OperatorId)))
             Assert.Contains(Belmeren.Tools.Utilities.Message.Caption.ConfirmRegister, captions)
             Assert.True(form.IsDisposed OrElse Not form.Visible)
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub ANameAlreadyInUseOrAMissingUnitIsRefused()
             Dim name = Unique("重複")
             Execute("insert into m_ryoukin_fuka (ryoukin_shubetsu_mei, fuka_ryoukin_kubun_id, fuka_suuryou_kubun_id, unit_name, price, sakujo_flg) values (@p0, 1, 1, '回', 100, 0)", name)
-            Using form = Open(New OptionPriceEditForm())
+            Open(New OptionPriceEditForm(), Sub(form)
                 Find(Of ExGcTextBox)(form, "ctxtPriceClass").Text = name
                 Find(Of ExGcNumber)(form, "cnumPrice").Value = 100D
 
@@ -61,7 +62,7 @@ Namespace Forms
 
                 Assert.Equal(1, CInt(Scalar("select count(*) from m_ryoukin_fuka where ryoukin_shubetsu_mei = @p0", name)))
                 Answering(Sub() form.Close(), DialogResult.Yes)
-            End Using
+            End Sub)
         End Sub
 
     End Class

@@ -14,7 +14,7 @@ Namespace Forms
         <Fact>
         Public Sub RegisteringAStandbyPlaceAddsItToTheList()
             Dim name = Unique("待機")
-            Using form = Open(New RiderStandByEditForm())
+            Open(New RiderStandByEditForm(), Sub(form)
                 Find(Of ExGcTextBox)(form, "ctxtStandbyLocate").Text = name
                 Find(Of ExGcTextBox)(form, "ctxtOrderNo").Text = "７"
 
@@ -22,14 +22,14 @@ Namespace Forms
 
                 Assert.Equal(7, CInt(Scalar("select order_no from m_rider_standby where standby_locate = @p0 and sakujo_flg = 0", name)))
                 Answering(Sub() form.Close(), DialogResult.Yes)
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub AStandbyPlaceOfTheSameNameIsRefused()
             Dim name = Unique("待機")
             Execute("insert into m_rider_standby (standby_locate, order_no, sakujo_flg) values (@p0, 1, 0)", name)
-            Using form = Open(New RiderStandByEditForm())
+            Open(New RiderStandByEditForm(), Sub(form)
                 Find(Of ExGcTextBox)(form, "ctxtStandbyLocate").Text = name
 
                 Dim captions = Answering(Sub() Find(Of Button)(form, "cbtnRegist").PerformClick(), DialogResult.OK)
@@ -37,7 +37,7 @@ Namespace Forms
                 Assert.Equal({Belmeren.Tools.Utilities.Message.Caption.ErrorRegister}, captions)
                 Assert.Equal(1, CInt(Scalar("select count(*) from m_rider_standby where standby_locate = @p0", name)))
                 Answering(Sub() form.Close(), DialogResult.Yes)
-            End Using
+            End Sub)
         End Sub
 
     End Class
