@@ -128,10 +128,29 @@ Public NotInheritable Class MySqlFacade
                 adapter.InsertCommand = PrepareBuilt(builder.GetInsertCommand(True))
                 adapter.UpdateCommand = PrepareBuilt(builder.GetUpdateCommand(True))
                 adapter.DeleteCommand = PrepareBuilt(builder.GetDeleteCommand(True))
+                SetNewRowsAdded(table, adapter)
                 Return adapter.Update(table)
             End Using
         End Using
     End Function
+
+    ''' <summary>
+    ''' 読み込んだときにキーが NULL だった変更行 (外部結合で読んだ、書込み先の表にまだない行。例: 顧客の割引で、
+    ''' 割引のないパターンの行) を追加行にする。その行の UPDATE はどの行にも当たらないため、INSERT で書き込む。
+    ''' キーは表の PrimaryKey、なければ書込み先の表の主キー。
+    ''' </summary>
+    Private Shared Sub SetNewRowsAdded(table As DataTable, adapter As MySqlDataAdapter)
+        Dim changed = table.Rows.Cast(Of DataRow)().Where(Function(r) r.RowState = DataRowState.Modified).ToList()
+        If changed.Count = 0 Then Return
+        Dim keys = If(table.PrimaryKey.Length > 0, table.PrimaryKey, adapter.FillSchema(New DataTable(), SchemaType.Source).PrimaryKey).
+            Select(Function(c) c.ColumnName).Where(Function(name) table.Columns.Contains(name)).ToList()
+        For Each row In changed
+            If keys.Any(Function(name) IsDBNull(row(name, DataRowVersion.Original))) Then
+                row.AcceptChanges()
+                row.SetAdded()
+            End If
+        Next
+    End Sub
 
     ''' <summary>
     ''' <see cref="UpdateTable"/> と同じ。
