@@ -40,5 +40,7 @@ namespace Belmeren.Mivetia.Common
         Last = Fixed,
         /// <summary>確定</summary>
         確定 = Fixed,
+        /// <summary>確定の別名: 入金伝票 (入金済) の状態</summary>
+        Receipted = Fixed,
     }
 }

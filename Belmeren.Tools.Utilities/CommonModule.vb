@@ -45,6 +45,19 @@ Public Module CommonModule
     End Function
 
     ''' <summary>
+    ''' 型が数値の型 (整数、浮動小数点、Decimal) のとき True を返す。Nothing と列挙型は False。
+    ''' </summary>
+    Public Function IsNumericType(type As Type) As Boolean
+        If type Is Nothing OrElse type.IsEnum Then Return False
+        Select Case System.Type.GetTypeCode(type)
+            Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32,
+                 TypeCode.Int64, TypeCode.UInt64, TypeCode.Single, TypeCode.Double, TypeCode.Decimal
+                Return True
+        End Select
+        Return False
+    End Function
+
+    ''' <summary>
     ''' メールアドレスとして正しい形か。
     ''' </summary>
     Public Function IsValidEmail(address As String) As Boolean

@@ -40,6 +40,14 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.BillHistorySearchForm()
             Case "3030", "13030"
                 operatable = New Belmeren.dss.Business.BillTotalSearchForm()
+            Case "3060", "14010"
+                operatable = New Belmeren.Mivetia.Bill.ReceiptMoneyWindow()
+            Case "14011"
+                operatable = New Belmeren.Mivetia.Bill.ReceiptGPWindow()
+            Case "3070", "14020"
+                operatable = New Belmeren.Mivetia.Bill.PaymentHistorySummaryWindow()
+            Case "3090", "13040"
+                operatable = New Belmeren.Mivetia.Bill.BillerSearchWindow()
         End Select
         Return operatable
     End Function

@@ -79,7 +79,7 @@ namespace Belmeren.Mivetia.Bill
             DataTable dataTable;
             using (var command = new MySqlCommand(sql.ToString()))
             {
-                command.Parameters.AddWithValue("@customer_type", (int)DenpyouClassification.NYUUKIN);
+                command.Parameters.AddWithValue("@customer_type", (int)SlipTypes.Receipt);
                 command.Parameters.AddWithValue("@begin_date", beginDate);
                 command.Parameters.AddWithValue("@end_date", endDate);
                 // All parameters are always added, even when their condition was not appended.

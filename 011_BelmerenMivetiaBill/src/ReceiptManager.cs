@@ -22,21 +22,21 @@ namespace Belmeren.Mivetia.Bill
         /// </summary>
         private static OrderRegister CreateRegister(Order order, Customer customer)
         {
-            var empty = GetReceiptCustomer(customer, DeliveryOrderNo.INITIAL);
+            var empty = GetReceiptCustomer(customer, DeliveryOrderNo.Account);
 
             var client = new Customer(empty)
             {
-                OrderNo = DeliveryOrderNo.CLIENT,
+                OrderNo = DeliveryOrderNo.Client,
             };
 
             var receipt = new Customer(empty)
             {
-                OrderNo = DeliveryOrderNo.RECEIPT,
+                OrderNo = DeliveryOrderNo.Receipt,
             };
 
             var deliver = new Customer(empty)
             {
-                OrderNo = DeliveryOrderNo.DELIVER_DESTINATION,
+                OrderNo = DeliveryOrderNo.Deliver,
             };
 
             var register = new OrderRegister(order);

@@ -364,7 +364,7 @@ namespace Belmeren.Mivetia.Bill
                 ReceiptId = 0,
                 Status = Common.SlipStatus.Receipted, // 入金済
                 SlipType = SlipTypes.Receipt, // 入金
-                PaymentWay = PaymentWay.Other, // その他
+                PaymentWay = PaymentWay.Receipt, // 入金
                 IsDeleted = false,
                 OrderNote = this.Note,
                 RegistDate = ReceiptDate,

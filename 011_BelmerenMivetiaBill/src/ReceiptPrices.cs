@@ -183,7 +183,7 @@ namespace Belmeren.Mivetia.Bill
                 return;
             }
 
-            if (priceType == KOGITE || priceType == KITTE)
+            if (priceType == ReceiptCash || priceType == ReceiptDraft)
             {
                 if (draftDate == null) draftDate = System.DBNull.Value;
             }
@@ -224,18 +224,18 @@ namespace Belmeren.Mivetia.Bill
 
             // TransferType is stored offset by one as the unit. Clear sets it to 1, which gives a
             // unit of 2.
-            AddChargeRow(table.Rows, FURIKOMI, Transfer, TransferType + 1);
-            AddChargeRow(table.Rows, TESURYO, Fee);
+            AddChargeRow(table.Rows, ReceiptTransfer, Transfer, TransferType + 1);
+            AddChargeRow(table.Rows, ReceiptFee, Fee);
             // Cash and Draft share one draft date and number, so both rows carry the same values
             // when both are entered.
-            AddChargeRow(table.Rows, KOGITE, Cash, 0, DraftDate, DraftNo);
-            AddChargeRow(table.Rows, WARIBIKI, Discount);
-            AddChargeRow(table.Rows, KITTE, Draft, 0, DraftDate, DraftNo);
-            AddChargeRow(table.Rows, SOUSAI, Offset);
-            AddChargeRow(table.Rows, SONOTA, Other);
+            AddChargeRow(table.Rows, ReceiptCash, Cash, 0, DraftDate, DraftNo);
+            AddChargeRow(table.Rows, ReceiptDiscount, Discount);
+            AddChargeRow(table.Rows, ReceiptDraft, Draft, 0, DraftDate, DraftNo);
+            AddChargeRow(table.Rows, ReceiptOffset, Offset);
+            AddChargeRow(table.Rows, ReceiptOther, Other);
             // The total row is always added, even when zero, with a null unit and the negated
             // total. For example, a 3000 transfer plus a 500 fee gives -3500.
-            table.Rows.Add(0, NAIYO, System.DBNull.Value, Total * decimal.MinusOne);
+            table.Rows.Add(0, ReceiptSumTotal, System.DBNull.Value, Total * decimal.MinusOne);
 
             return table;
         }

@@ -1,5 +1,5 @@
 // Stand-in for Infragistics' DataPresenterBase: only the members this program calls. Holds the
-// data, records, field layouts, summaries and selection; no grid is drawn.
+// data, records, field layouts, summaries, selection and active item; no grid is drawn.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -28,6 +28,10 @@ namespace Infragistics.Windows.DataPresenter
         public static readonly DependencyProperty DataSourceProperty =
             DependencyProperty.Register("DataSource", typeof(IEnumerable), typeof(DataPresenterBase),
                 new PropertyMetadata(null, (d, e) => ((DataPresenterBase)d).OnDataSourceChanged((IEnumerable)e.OldValue, (IEnumerable)e.NewValue)));
+
+        public static readonly DependencyProperty ActiveDataItemProperty =
+            DependencyProperty.Register("ActiveDataItem", typeof(object), typeof(DataPresenterBase),
+                new FrameworkPropertyMetadata(null, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault));
 
         private readonly FieldLayoutCollection _fieldLayouts;
         private readonly RecordCollection _records = new RecordCollection();
@@ -60,6 +64,16 @@ namespace Infragistics.Windows.DataPresenter
         public ObservableCollection<object> DataItems
         {
             get { return _dataItems; }
+        }
+
+        /// <summary>
+        /// The data item of the active record, or null. Records made anew drop it when it is no
+        /// longer among the items.
+        /// </summary>
+        public object ActiveDataItem
+        {
+            get { return GetValue(ActiveDataItemProperty); }
+            set { SetValue(ActiveDataItemProperty, value); }
         }
 
         /// <summary>
@@ -293,6 +307,7 @@ namespace Infragistics.Windows.DataPresenter
             }
 
             _records.Reset(records);
+            if (ActiveDataItem != null && !items.Contains(ActiveDataItem)) SetCurrentValue(ActiveDataItemProperty, null);
             _selectedItems.Records.Clear();
             _selectedItems.Cells.Clear();
             CalculateSummaries();

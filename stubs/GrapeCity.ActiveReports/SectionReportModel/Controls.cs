@@ -150,6 +150,9 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>.NET format for the value, such as "#,##0" or "yyyy/MM/dd".</summary>
 		public string OutputFormat { get; set; } = "";
 
+		/// <summary>Culture the value is formatted in (currency sign, separators); the report's when not set.</summary>
+		public CultureInfo CurrencyCulture { get; set; }
+
 		/// <summary>Group a summary is taken over. Kept; no summaries are computed.</summary>
 		public string SummaryGroup { get; set; } = "";
 
@@ -168,7 +171,7 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		private string Format (object value)
 		{
 			if (value == null || value is DBNull) return "";
-			var culture = Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
+			var culture = CurrencyCulture ?? Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
 			if (!string.IsNullOrEmpty (OutputFormat) && value is IFormattable formattable) {
 				return formattable.ToString (OutputFormat, culture);
 			}

@@ -15,6 +15,13 @@ namespace Livet.Messaging
 			Image = image;
 		}
 
+		/// <summary>
+		/// A message without an image.
+		/// </summary>
+		public InformationMessage(string text, string caption, string messageKey) : this(text, caption, MessageBoxImage.None, messageKey)
+		{
+		}
+
 		public string Text { get; set; }
 
 		public string Caption { get; set; }

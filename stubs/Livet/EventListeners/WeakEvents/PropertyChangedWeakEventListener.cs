@@ -7,7 +7,8 @@ namespace Livet.EventListeners.WeakEvents
 {
 	/// <summary>
 	/// Listens weakly to an object's PropertyChanged and runs the handlers added for the changed
-	/// property (all of them when the name is empty, which means every property changed).
+	/// property (all of them when the name is empty, which means every property changed), and
+	/// those added for every property.
 	/// Disposing it stops listening.
 	/// </summary>
 	public sealed class PropertyChangedWeakEventListener : IDisposable
@@ -26,6 +27,15 @@ namespace Livet.EventListeners.WeakEvents
 				h => source.PropertyChanged += h,
 				h => source.PropertyChanged -= h,
 				OnPropertyChanged);
+		}
+
+		/// <summary>
+		/// Listens to source and runs handler for every property change.
+		/// </summary>
+		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler)
+			: this(source)
+		{
+			Add(string.Empty, handler);
 		}
 
 		/// <summary>
@@ -53,8 +63,13 @@ namespace Livet.EventListeners.WeakEvents
 					foreach (var list in _handlers.Values) {
 						toRun.AddRange(list);
 					}
-				} else if (_handlers.TryGetValue(e.PropertyName, out var list)) {
-					toRun.AddRange(list);
+				} else {
+					if (_handlers.TryGetValue(e.PropertyName, out var list)) {
+						toRun.AddRange(list);
+					}
+					if (_handlers.TryGetValue(string.Empty, out var all)) {
+						toRun.AddRange(all);
+					}
 				}
 			}
 			foreach (var handler in toRun) {
