@@ -8,6 +8,8 @@ using Belmeren.Database;
 using Belmeren.dss.Business;
 using Belmeren.Mivetia.Common;
 using Belmeren.Tools.Utilities;
+using ItemDef = Belmeren.dss.Business.ItemDef;
+using SlipTypes = Belmeren.dss.Business.SlipTypes;
 
 namespace Belmeren.Mivetia.Sales
 {
@@ -118,9 +120,9 @@ namespace Belmeren.Mivetia.Sales
                 if ( target1 | target3 )
                     command.Parameters.AddWithValue( "@finish", SlipStatus.Finish );
                 if ( target1 )
-                    command.Parameters.AddWithValue( "@sales", SlipTypes.Sales );
+                    command.Parameters.AddWithValue( "@sales", SlipTypes.BestDiscount );
                 if ( target3 )
-                    command.Parameters.AddWithValue( "@receipt", SlipTypes.Receipts );
+                    command.Parameters.AddWithValue( "@receipt", SlipTypes.Receipt );
                 using ( var mf = MySqlFacade.Create( ConnectionInfo.ConnectionString ) )
                     table = mf.GetDataTable( command );
             }
@@ -177,7 +179,7 @@ namespace Belmeren.Mivetia.Sales
             using ( var command = new MySqlCommand( sql.ToString() ) )
             {
                 command.Parameters.AddWithValue( "@begin_date", beginDate );
-                command.Parameters.AddWithValue( "@pay_way", (int) ItemDef.ItemId.支払方法区分 );
+                command.Parameters.AddWithValue( "@pay_way", (int) ItemDef.ItemId.PayWay );
                 using ( var mf = MySqlFacade.Create( ConnectionInfo.ConnectionString ) )
                     table = mf.GetDataTable( command );
             }
@@ -248,7 +250,7 @@ namespace Belmeren.Mivetia.Sales
             {
                 command.Parameters.AddWithValue( "@kokyaku_code", customerCode );
                 command.Parameters.AddWithValue( "@begin_date", beginDate );
-                command.Parameters.AddWithValue( "@pay_way", (int) ItemDef.ItemId.支払方法区分 );
+                command.Parameters.AddWithValue( "@pay_way", (int) ItemDef.ItemId.PayWay );
                 using ( var mf = MySqlFacade.Create( ConnectionInfo.ConnectionString ) )
                     table = mf.GetDataTable( command );
             }

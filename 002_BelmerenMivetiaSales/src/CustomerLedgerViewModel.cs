@@ -12,7 +12,7 @@ using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Presentation.Windows;
 using System.Windows;
 
-namespace Belmeren.Mivetia.Sales
+namespace Belmeren.Mivetia.Sales.ViewModels
 {
     /// <summary>
     /// VM of the [Customer Ledger] screen.
@@ -562,7 +562,7 @@ namespace Belmeren.Mivetia.Sales
                                                                               ClientInfo.SearchPeriod,
                                                                               ledgers.ToList()))
                 {
-                    Reports.ReportWindow.PrintPreview(report, "得意先台帳発行", OperatorInfo, false);
+                    Belmeren.Mivetia.Reports.ReportWindow.PrintPreview(report, "得意先台帳発行", OperatorInfo, false);
                 }
             }
             catch (Exception ex)

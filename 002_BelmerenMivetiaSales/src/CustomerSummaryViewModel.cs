@@ -6,12 +6,13 @@ using System.Windows;
 using Belmeren.dss.Business;
 using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Reports;
+using Belmeren.Mivetia.Sales.Reports;
 using Belmeren.Mivetia.Windows;
 using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Presentation.Windows;
 using Belmeren.Tools.Utilities;
 
-namespace Belmeren.Mivetia.Sales
+namespace Belmeren.Mivetia.Sales.ViewModels
 {
     /// <summary>
     /// Customer search screen: holds the search conditions in Customer, the result list in

@@ -8,7 +8,7 @@ using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Presentation.Windows;
 using Belmeren.Tools.Utilities;
 
-namespace Belmeren.Mivetia.Sales
+namespace Belmeren.Mivetia.Sales.ViewModels
 {
     /// <summary>
     /// Sales summary screen driven by a single target date.

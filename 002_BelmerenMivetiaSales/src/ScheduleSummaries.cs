@@ -114,10 +114,10 @@ namespace Belmeren.Mivetia.Sales
             buf.AppendLine("		where ");
             switch (searchDataType)
             {
-                case SearchDateType.SeikyuusyoTeisyutuBi:
+                case SearchDateType.Submit:
                     buf.AppendLine("   ds.submit_date <= @end_date");
                     break;
-                case SearchDateType.ShiharaiYoteiBi:
+                case SearchDateType.PayPlan:
                     buf.AppendLine("   ds.pay_plan_date <= @end_date");
                     break;
                 // Any value other than the two known types filters on pay_plan_date, the same as
@@ -142,10 +142,10 @@ namespace Belmeren.Mivetia.Sales
             buf.AppendLine("		where ");
             switch (searchDataType)
             {
-                case SearchDateType.SeikyuusyoTeisyutuBi:
+                case SearchDateType.Submit:
                     buf.AppendLine("   ds.submit_date <= @end_date");
                     break;
-                case SearchDateType.ShiharaiYoteiBi:
+                case SearchDateType.PayPlan:
                     buf.AppendLine("   ds.pay_plan_date <= @end_date");
                     break;
                 default:
@@ -170,10 +170,10 @@ namespace Belmeren.Mivetia.Sales
             buf.AppendLine("				-- 回収予定一覧では、合計残高ではなく指定範囲内の今月利用額合計金額を表示する ");
             switch (searchDataType)
             {
-                case SearchDateType.SeikyuusyoTeisyutuBi:
+                case SearchDateType.Submit:
                     buf.AppendLine("   and ds.submit_date between @begin_date and @end_date");
                     break;
-                case SearchDateType.ShiharaiYoteiBi:
+                case SearchDateType.PayPlan:
                     buf.AppendLine("   and ds.pay_plan_date between @begin_date and @end_date");
                     break;
                 default:
@@ -191,10 +191,10 @@ namespace Belmeren.Mivetia.Sales
             buf.AppendLine("where ");
             switch (searchDataType)
             {
-                case SearchDateType.SeikyuusyoTeisyutuBi:
+                case SearchDateType.Submit:
                     buf.AppendLine("   ds.submit_date between @begin_date and @end_date");
                     break;
-                case SearchDateType.ShiharaiYoteiBi:
+                case SearchDateType.PayPlan:
                     buf.AppendLine("   ds.pay_plan_date between @begin_date and @end_date");
                     break;
                 default:

@@ -59,8 +59,8 @@ namespace Belmeren.Mivetia.Sales {
             this.ScheduleSummaries = new ObservableCollection<ScheduleSummary>();
 
             DateTypes = new ObservableCollection<DateType>();
-            DateTypes.Add(new DateType { Type = SearchDateType.建物_請求予定日, Name = "請求発行日" });
-            DateTypes.Add(new DateType { Type = SearchDateType.建物_支払予定日, Name = "支払予定日" });
+            DateTypes.Add(new DateType { Type = SearchDateType.Submit, Name = "請求発行日" });
+            DateTypes.Add(new DateType { Type = SearchDateType.PayPlan, Name = "支払予定日" });
             // The payment date type is the default; the billing issue date must be picked by hand.
             DateType = DateTypes[1];
         }

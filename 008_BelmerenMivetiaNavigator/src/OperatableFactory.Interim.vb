@@ -48,6 +48,20 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Bill.PaymentHistorySummaryWindow()
             Case "3090", "13040"
                 operatable = New Belmeren.Mivetia.Bill.BillerSearchWindow()
+            Case "3040", "16050"
+                operatable = New Belmeren.Mivetia.Sales.ScheduleSummaryWindow()
+            Case "3050", "16060"
+                operatable = New Belmeren.Mivetia.Sales.UncollectedBalanceSummaryWindow()
+            Case "4010", "16030"
+                operatable = New Belmeren.Mivetia.Sales.BalanceSummaryWindow()
+            Case "4020", "16010"
+                operatable = New Belmeren.Mivetia.Sales.CustomerLedgerWindow()
+            Case "4030", "16020"
+                operatable = New Belmeren.Mivetia.Sales.SalesSummaryWindow()
+            Case "16021"
+                operatable = New Belmeren.Mivetia.Sales.SalesSummary2Window()
+            Case "4031", "16040"
+                operatable = New Belmeren.Mivetia.Sales.CustomerSummaryWindow()
         End Select
         Return operatable
     End Function

@@ -57,6 +57,23 @@ Public NotInheritable Class PatternInfo
         End Set
     End Property
 
+    Private _IsChecked As Boolean
+
+    ''' <summary>
+    ''' 一覧で選ばれている (検索・集計の対象にする) かを取得、設定します。
+    ''' </summary>
+    Public Property IsChecked As Boolean
+        Get
+            Return _IsChecked
+        End Get
+        Set(value As Boolean)
+            If _IsChecked <> value Then
+                _IsChecked = value
+                RaisePropertyChanged("IsChecked")
+            End If
+        End Set
+    End Property
+
     ''' <summary>
     ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。
     ''' </summary>

@@ -104,7 +104,15 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	public enum LineStyle
 	{
 		Solid,
-		Dot
+		Dot,
+		DashDot
+	}
+
+	/// <summary>What a text box with a DataField prints: the record's value, or a total of it.</summary>
+	public enum SummaryType
+	{
+		None,
+		GrandTotal
 	}
 
 	public enum ShapeType

@@ -17,7 +17,7 @@ namespace GrapeCity.ActiveReports
 	/// <summary>
 	/// A report made of sections. <see cref="Run()" /> raises ReportStart and DataInitialize, then
 	/// takes the records of <see cref="DataSource" /> one by one: each control with a DataField takes
-	/// the record's field, group headers and footers are printed where their DataField's value
+	/// the record's field (a grand-total text box adds it to its total), group headers and footers are printed where their DataField's value
 	/// changes, and every section raises Format before it is placed. A section that does not fit
 	/// above the page footer starts a new page (page footer, page header, repeated group headers).
 	/// The pages and the texts on them make <see cref="Document" />.
@@ -142,6 +142,7 @@ namespace GrapeCity.ActiveReports
 			private Detail _detail;
 			private readonly List<GroupHeader> _groupHeaders = new List<GroupHeader> ();
 			private readonly List<GroupFooter> _groupFooters = new List<GroupFooter> ();
+			private readonly Dictionary<SectionReportModel.TextBox, decimal> _grandTotals = new Dictionary<SectionReportModel.TextBox, decimal> ();
 			private Page _page;
 			private float _y;
 			private float _bottom;
@@ -236,7 +237,16 @@ namespace GrapeCity.ActiveReports
 				if (record == null) return;
 				foreach (var section in _report.Sections) {
 					foreach (var control in section.Controls) {
-						if (!string.IsNullOrEmpty (control.DataField)) control.Bind (FieldValue (record, control.DataField));
+						if (string.IsNullOrEmpty (control.DataField)) continue;
+						var value = FieldValue (record, control.DataField);
+						if (control is SectionReportModel.TextBox box && box.SummaryType == SummaryType.GrandTotal) {
+							_grandTotals.TryGetValue (box, out var total);
+							if (value != null) total += Convert.ToDecimal (value, CultureInfo.InvariantCulture);
+							_grandTotals[box] = total;
+							box.Value = total;
+						} else {
+							control.Bind (value);
+						}
 					}
 				}
 			}

@@ -70,6 +70,11 @@ namespace Infragistics.Controls.Editors
         /// </summary>
         public event EventHandler SelectionChanged;
 
+        /// <summary>
+        /// Raised by the drawn drop-down when it closes; no drop-down is drawn here.
+        /// </summary>
+        public event EventHandler DropDownClosed;
+
         private void OnItemsSourceChanged(IEnumerable oldValue, IEnumerable newValue)
         {
             var oldNotify = oldValue as INotifyCollectionChanged;

@@ -136,6 +136,35 @@ namespace Infragistics.Windows.DataPresenter
         public event EventHandler<RecordFilterChangedEventArgs> RecordFilterChanged;
 
         /// <summary>
+        /// A record was made for a data item.
+        /// </summary>
+        public event EventHandler<InitializeRecordEventArgs> InitializeRecord;
+
+        /// <summary>
+        /// A record's IsExpanded was set to false.
+        /// </summary>
+        public event EventHandler<RecordCollapsedEventArgs> RecordCollapsed;
+
+        /// <summary>
+        /// A record's IsExpanded was set to true.
+        /// </summary>
+        public event EventHandler<RecordExpandedEventArgs> RecordExpanded;
+
+        internal void OnRecordExpandedChanged(Record record)
+        {
+            if (record.IsExpanded)
+            {
+                var handler = RecordExpanded;
+                if (handler != null) handler(this, new RecordExpandedEventArgs(record));
+            }
+            else
+            {
+                var handler = RecordCollapsed;
+                if (handler != null) handler(this, new RecordCollapsedEventArgs(record));
+            }
+        }
+
+        /// <summary>
         /// Called once per field layout, when it has taken its fields from the first data item.
         /// </summary>
         protected virtual void OnFieldLayoutInitialized(FieldLayoutInitializedEventArgs args)
@@ -283,6 +312,7 @@ namespace Infragistics.Windows.DataPresenter
             var items = source.Cast<object>().ToList();
             var previous = _records.OfType<DataRecord>().ToList();
             var records = new List<Record>();
+            var made = new List<Record>();
 
             if (items.Count > 0)
             {
@@ -299,7 +329,12 @@ namespace Infragistics.Windows.DataPresenter
                 {
                     var record = previous.FirstOrDefault(r => ReferenceEquals(r.DataItem, item) && r.FieldLayout == layout);
                     if (record != null) previous.Remove(record);
-                    records.Add(record ?? new DataRecord(layout, item));
+                    if (record == null)
+                    {
+                        record = new DataRecord(layout, item);
+                        made.Add(record);
+                    }
+                    records.Add(record);
                 }
                 records = Sort(records, layout);
 
@@ -311,6 +346,12 @@ namespace Infragistics.Windows.DataPresenter
             _selectedItems.Records.Clear();
             _selectedItems.Cells.Clear();
             CalculateSummaries();
+
+            var initializeRecord = InitializeRecord;
+            if (initializeRecord != null)
+            {
+                foreach (var record in made) initializeRecord(this, new InitializeRecordEventArgs(record));
+            }
         }
 
         private static List<Record> Sort(List<Record> records, FieldLayout layout)

@@ -43,6 +43,7 @@ namespace Infragistics.Windows.DataPresenter
         private Visibility _visibility = Visibility.Visible;
         private FieldSettings _settings;
         private Type _dataType;
+        private object _toolTip;
 
         public Field()
         {
@@ -98,6 +99,20 @@ namespace Infragistics.Windows.DataPresenter
                 if (_settings == value) return;
                 _settings = value;
                 OnPropertyChanged("Settings");
+            }
+        }
+
+        /// <summary>
+        /// The tool tip of the field's label.
+        /// </summary>
+        public object ToolTip
+        {
+            get { return _toolTip; }
+            set
+            {
+                if (Equals(_toolTip, value)) return;
+                _toolTip = value;
+                OnPropertyChanged("ToolTip");
             }
         }
 

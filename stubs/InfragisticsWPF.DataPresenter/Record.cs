@@ -31,6 +31,24 @@ namespace Infragistics.Windows.DataPresenter
         /// such rows without its drawn UI, so every record made here is an ordinary one.
         /// </summary>
         public bool IsSpecialRecord { get; internal set; }
+
+        private bool _isExpanded;
+
+        /// <summary>
+        /// Whether the record shows its child records. Setting a new value raises the grid's
+        /// RecordExpanded or RecordCollapsed.
+        /// </summary>
+        public bool IsExpanded
+        {
+            get { return _isExpanded; }
+            set
+            {
+                if (_isExpanded == value) return;
+                _isExpanded = value;
+                var presenter = FieldLayout == null ? null : FieldLayout.Presenter;
+                if (presenter != null) presenter.OnRecordExpandedChanged(this);
+            }
+        }
     }
 
     /// <summary>

@@ -1,5 +1,6 @@
 // Stand-in for Infragistics' summaries (SummaryDefinition, SummaryResult, SummaryCalculator): only the members this program calls.
 using System;
+using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 
@@ -12,6 +13,7 @@ namespace Infragistics.Windows.DataPresenter
     {
         private string _sourceFieldName;
         private string _stringFormat;
+        private IFormatProvider _stringFormatProvider;
         private object _toolTip;
         private SummaryCalculator _calculator;
 
@@ -33,6 +35,15 @@ namespace Infragistics.Windows.DataPresenter
         {
             get { return _stringFormat; }
             set { Set(ref _stringFormat, value, "StringFormat"); }
+        }
+
+        /// <summary>
+        /// The culture or other provider the result is formatted with.
+        /// </summary>
+        public IFormatProvider StringFormatProvider
+        {
+            get { return _stringFormatProvider; }
+            set { Set(ref _stringFormatProvider, value, "StringFormatProvider"); }
         }
 
         /// <summary>
@@ -102,6 +113,29 @@ namespace Infragistics.Windows.DataPresenter
     /// </summary>
     public abstract class SummaryCalculator
     {
+        /// <summary>
+        /// The calculators the drawn grid would offer besides its own, in the order registered.
+        /// </summary>
+        private static readonly List<SummaryCalculator> _registered = new List<SummaryCalculator>();
+
+        /// <summary>
+        /// Offers the calculator under its Name; one registered earlier under that name is replaced.
+        /// </summary>
+        public static void Register(SummaryCalculator calculator)
+        {
+            if (calculator == null) throw new ArgumentNullException("calculator");
+            UnRegister(calculator.Name);
+            _registered.Add(calculator);
+        }
+
+        /// <summary>
+        /// Withdraws the calculator registered under the name; an unknown name does nothing.
+        /// </summary>
+        public static void UnRegister(string name)
+        {
+            _registered.RemoveAll(calculator => calculator.Name == name);
+        }
+
         public abstract string Name { get; }
 
         public abstract string Description { get; }

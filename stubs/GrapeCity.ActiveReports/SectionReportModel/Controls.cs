@@ -153,7 +153,13 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>Culture the value is formatted in (currency sign, separators); the report's when not set.</summary>
 		public CultureInfo CurrencyCulture { get; set; }
 
-		/// <summary>Group a summary is taken over. Kept; no summaries are computed.</summary>
+		/// <summary>
+		/// GrandTotal: the box prints the sum of its DataField over the records read so far in the
+		/// run, instead of the current record's value.
+		/// </summary>
+		public SummaryType SummaryType { get; set; }
+
+		/// <summary>Group a subtotal is taken over. Kept; only grand totals are computed.</summary>
 		public string SummaryGroup { get; set; } = "";
 
 		/// <summary>Field whose distinct values a summary counts. Kept; no summaries are computed.</summary>

@@ -66,6 +66,8 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	/// <summary>Printed once per record.</summary>
 	public sealed class Detail : Section
 	{
+		/// <summary>Whether empty rows fill the page below the last record. Kept; records are printed as they come.</summary>
+		public bool RepeatToFill { get; set; }
 	}
 
 	/// <summary>

@@ -70,6 +70,45 @@ namespace Infragistics.Windows.DataPresenter.Events
     }
 
     /// <summary>
+    /// A record was made for a data item.
+    /// </summary>
+    public class InitializeRecordEventArgs : EventArgs
+    {
+        public InitializeRecordEventArgs(Record record)
+        {
+            Record = record;
+        }
+
+        public Record Record { get; private set; }
+    }
+
+    /// <summary>
+    /// A record was collapsed.
+    /// </summary>
+    public class RecordCollapsedEventArgs : EventArgs
+    {
+        public RecordCollapsedEventArgs(Record record)
+        {
+            Record = record;
+        }
+
+        public Record Record { get; private set; }
+    }
+
+    /// <summary>
+    /// A record was expanded.
+    /// </summary>
+    public class RecordExpandedEventArgs : EventArgs
+    {
+        public RecordExpandedEventArgs(Record record)
+        {
+            Record = record;
+        }
+
+        public Record Record { get; private set; }
+    }
+
+    /// <summary>
     /// A field's filter drop-down is about to open; its entries may still be changed.
     /// </summary>
     public class RecordFilterDropDownOpeningEventArgs : EventArgs

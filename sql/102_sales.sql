@@ -1,0 +1,22 @@
+-- Part 002 (sales: ledgers, sales, balance and collection summaries): the menu entries of its screens,
+-- under their own top menu 16000.
+
+insert ignore into m_menu_element (element_id, button_caption, authorities) values
+	(16000, '売上管理', 4),
+	(16010, '得意先台帳', 4),
+	(16020, '売上集計一覧', 4),
+	(16021, '売上集計一覧(月別)', 4),
+	(16030, '売掛残高一覧', 4),
+	(16040, '顧客一覧', 4),
+	(16050, '回収予定一覧', 4),
+	(16060, '未収金一覧', 4);
+
+insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_id) values
+	(1, 16000, 0, 16, 4),
+	(16, 16010, 1, 0, 50),
+	(16, 16020, 1, 0, 51),
+	(16, 16021, 1, 0, 52),
+	(16, 16030, 1, 0, 53),
+	(16, 16040, 1, 0, 54),
+	(16, 16050, 1, 0, 55),
+	(16, 16060, 1, 0, 56);
