@@ -20,3 +20,8 @@ insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_i
 	(16, 16040, 1, 0, 54),
 	(16, 16050, 1, 0, 55),
 	(16, 16060, 1, 0, 56);
+
+-- Settings the sales screens read: the drivers' title on the customer ledger, and whether the sales summary adds receipts.
+insert ignore into m_system (search_key, value, system_comment) values
+	('DriverJapaneseName', 'ドライバー', 'ドライバーの呼び名（帳票の見出し）'),
+	('ShowDepositAmountInSalesList', '0', '売上集計一覧に入金額を含める');

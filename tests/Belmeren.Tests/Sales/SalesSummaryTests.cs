@@ -1,0 +1,103 @@
+using System;
+using System.Linq;
+using Belmeren.dss.Forms2;
+using Belmeren.Mivetia.Sales;
+using Xunit;
+
+namespace Belmeren.Tests.Sales
+{
+    /// <summary>
+    /// The sales summary (menu 4030/16020): each customer's fixed slips of the period added up per
+    /// delivery pattern, with the tax of the end date's rate, for the patterns and payment ways chosen.
+    /// </summary>
+    [Collection("Database")]
+    public class SalesSummaryTests : IDisposable
+    {
+        public SalesSummaryTests()
+        {
+            SalesData.Prepare();
+        }
+
+        public void Dispose()
+        {
+            SalesData.Clear();
+        }
+
+        /// <summary>The screen as it opens for the signed-in operator: every pattern ticked.</summary>
+        private static SalesSummaryViewModel Open()
+        {
+            var viewModel = new SalesSummaryViewModel { OperatorInfo = new OperatorInfo() };
+            viewModel.Initialize();
+            viewModel.BeginDate = new DateTime(2024, 4, 1);
+            viewModel.EndDate = new DateTime(2024, 5, 31);
+            viewModel.BeginCustomerCode = SalesData.North;
+            viewModel.EndCustomerCode = SalesData.South;
+            return viewModel;
+        }
+
+        private static SalesSummary[] Search(SalesSummaryViewModel viewModel)
+        {
+            viewModel.SearchCommand.Execute();
+            SalesData.WaitWhile(() => viewModel.IsWorking);
+            return viewModel.SalesSummaries.OrderBy(summary => summary.CustomerCode).ToArray();
+        }
+
+        [Fact]
+        public void EachCustomersSlipsAreAddedUpPerPatternWithTheTaxOfTheEndDate()
+        {
+            var viewModel = Open();
+            Assert.True(viewModel.Patterns.Where(pattern => pattern.Name.StartsWith("SLS")).All(pattern => pattern.IsChecked));
+
+            var summaries = Search(viewModel);
+
+            Assert.Equal(new[] { SalesData.North, SalesData.South }, summaries.Select(summary => summary.CustomerCode));
+            var north = summaries[0];
+            // The name is followed by the branch and post lines, empty here.
+            Assert.Equal("北商事\n\n", north.CustomerName);
+            Assert.Equal(2, north.Count);
+            Assert.Equal(30000m, north.Sales);
+            Assert.Equal(3000m, north.Tax);
+            Assert.Equal(500m, north.Advance);
+            Assert.Equal(33500m, north.Total);
+            Assert.Equal(new[] { "SLS一般便", "SLSチャーター便" }, north.Summaries.Select(summary => summary.PatternName));
+            Assert.Equal(new[] { 11000m, 22500m }, north.Summaries.Select(summary => summary.Total));
+            var south = summaries[1];
+            // Two monthly slips and the cash one: 5,000 + 8,000 + 3,000, less the discount of 300.
+            Assert.Equal(3, south.Count);
+            Assert.Equal(16000m, south.Sales);
+            Assert.Equal(-300m, south.Discount);
+            Assert.Equal(1600m, south.Tax);
+            Assert.Equal(17300m, south.Total);
+        }
+
+        [Fact]
+        public void APatternLeftUncheckedDropsItsSlipsButNotTheCustomer()
+        {
+            var viewModel = Open();
+            viewModel.Patterns.Single(pattern => pattern.Name == "SLSチャーター便").IsChecked = false;
+
+            var north = Search(viewModel)[0];
+
+            Assert.Equal(SalesData.North, north.CustomerCode);
+            Assert.Equal(1, north.Count);
+            Assert.Equal(11000m, north.Total);
+            Assert.Equal("SLS一般便", Assert.Single(north.Summaries).PatternName);
+        }
+
+        [Fact]
+        public void CashOnlyLeavesOutTheSlipsBilledMonthly()
+        {
+            var viewModel = Open();
+            viewModel.IsMonthly = false;
+
+            var south = Assert.Single(Search(viewModel));
+
+            Assert.Equal(SalesData.South, south.CustomerCode);
+            Assert.Equal(1, south.Count);
+            Assert.Equal(3300m, south.Total);
+
+            viewModel.IsCash = false;
+            Assert.Empty(Search(viewModel));
+        }
+    }
+}
