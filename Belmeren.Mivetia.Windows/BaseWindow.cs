@@ -84,11 +84,12 @@ namespace Belmeren.Mivetia.Windows
         }
 
         /// <summary>
-        /// MainGrid の縦スクロールバーを常に表示します。MainGrid がまだ描かれていなければ何もしません。
+        /// MainGrid (未設定ならビューモデルの DataPresenter) の縦スクロールバーを常に表示します。
+        /// 一覧がまだ描かれていなければ何もしません。
         /// </summary>
         protected void SetVerticalScrollBarVisibility()
         {
-            var viewer = FindScrollViewer(MainGrid);
+            var viewer = FindScrollViewer(MainGrid ?? (DataContext as BaseViewModel)?.DataPresenter);
             if (viewer != null)
             {
                 viewer.VerticalScrollBarVisibility = ScrollBarVisibility.Visible;
