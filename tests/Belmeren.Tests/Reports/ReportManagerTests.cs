@@ -1,6 +1,5 @@
 using System;
 using System.Data;
-using System.Reflection;
 using Belmeren.dss.Business;
 using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Reports;
@@ -13,17 +12,6 @@ namespace Belmeren.Tests.Reports
 {
     public class ReportManagerTests
     {
-        /// <summary>
-        /// Listens on a messenger the way the window's message trigger does (the trigger itself is
-        /// WPF, which Mono lacks). The receiver must be kept alive by the caller.
-        /// </summary>
-        private static void Listen(InteractionMessenger messenger, Action<InteractionMessage> receiver)
-        {
-            typeof(InteractionMessenger)
-                .GetMethod("Subscribe", BindingFlags.Instance | BindingFlags.NonPublic)
-                .Invoke(messenger, new object[] { receiver });
-        }
-
         /// <summary>
         /// A screen's view model asks its window, by the "PrintPreview" message, to open the
         /// report preview holding the report (here the driver's instruction sheet) and a title
@@ -49,7 +37,7 @@ namespace Belmeren.Tests.Reports
                 received = message as TransitionMessage;
                 title = ((ReportViewModel)received.TransitionViewModel).Title;
             };
-            Listen(viewModel.Messenger, receiver);
+            Messaging.Listen(viewModel.Messenger, receiver);
 
             viewModel.PrintPreviewMessage(report, "請求書印刷");
 
