@@ -147,10 +147,10 @@ Public NotInheritable Class CustomerCodeSearchViewModel
 
     ''' <summary>
     ''' 検索値をコード (IsCode) か顧客名に含む、削除されていない顧客をコード順に読み込みます。
-    ''' 都道府県では絞りません。IsBilled のときは請求のある顧客だけです。
+    ''' 都道府県では絞りません (都道府県 -1: なし)。IsBilled のときは請求のある顧客だけです。
     ''' </summary>
     Public Sub Search()
-        Dim condition As New Customer() With {.PrefectureId = 0}
+        Dim condition As New Customer() With {.PrefectureId = -1}
         If IsCode Then
             condition.Code = SearchValue
         Else

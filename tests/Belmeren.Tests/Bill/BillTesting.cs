@@ -151,7 +151,8 @@ namespace Belmeren.Tests.Bill
 
         /// <summary>
         /// Gives WPF's assemblies as empty stand-ins, so that the classes and methods that name the
-        /// message box enums or the seal image (BitmapImage) load under Mono.
+        /// message box enums or the seal image (BitmapImage, and what Biller.SetSeal calls of it)
+        /// load under Mono.
         /// </summary>
         private static Assembly ResolveWpf(object sender, ResolveEventArgs e)
         {
@@ -175,7 +176,14 @@ namespace Belmeren.Tests.Bill
                     {
                         var builder = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run);
                         var module = builder.DefineDynamicModule("PresentationCore");
-                        module.DefineType("System.Windows.Media.Imaging.BitmapImage", TypeAttributes.Public | TypeAttributes.Class).CreateType();
+                        var cacheOption = module.DefineEnum("System.Windows.Media.Imaging.BitmapCacheOption", TypeAttributes.Public, typeof(int)).CreateType();
+                        var image = module.DefineType("System.Windows.Media.Imaging.BitmapImage", TypeAttributes.Public | TypeAttributes.Class);
+                        image.DefineDefaultConstructor(MethodAttributes.Public);
+                        foreach (var method in new[] { ("BeginInit", Type.EmptyTypes), ("EndInit", Type.EmptyTypes), ("set_StreamSource", new[] { typeof(System.IO.Stream) }), ("set_CacheOption", new[] { cacheOption }) })
+                        {
+                            image.DefineMethod(method.Item1, MethodAttributes.Public, typeof(void), method.Item2).GetILGenerator().Emit(OpCodes.Ret);
+                        }
+                        image.CreateType();
                         s_presentationCore = builder;
                     }
                     return s_presentationCore;
