@@ -1,19 +1,16 @@
--- Part 011 (bill: receipts, payment history, billers): the menu entries of its screens.
--- Receipts and the payment history sit under their own top menu 14000; the billers under the bill menu 13000.
+-- Part 011 (bill: receipts, payment history, billers): the menu entries of its screens, under the bill menu 13000.
 
 insert ignore into m_menu_element (element_id, button_caption, authorities) values
-	(14000, '入金管理', 4),
 	(14010, '入金処理', 4),
 	(14011, '入金処理(初回調整額)', 4),
 	(14020, '入金履歴一覧', 4),
 	(13040, '請求元', 4);
 
 insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_id) values
-	(1, 14000, 0, 14, 3),
-	(14, 14010, 1, 0, 40),
-	(14, 14011, 1, 0, 41),
-	(14, 14020, 1, 0, 42),
-	(13, 13040, 1, 0, 22);
+	(13, 14010, 1, 0, 40),
+	(13, 14011, 1, 0, 41),
+	(13, 14020, 1, 0, 42),
+	(13, 13040, 1, 0, 43);
 
 -- The receiver's name on a slip's stop (Scheduler.Receiver, written by OrderRegister for every receipt slip) is text.
 alter table d_denpyou_kokyaku modify column receipt_person varchar(255) null;

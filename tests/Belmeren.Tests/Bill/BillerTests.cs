@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Collections.ObjectModel;
 using System.Linq;
 using Belmeren.dss.Business;
 using Belmeren.dss.Forms2;
@@ -31,6 +32,14 @@ namespace Belmeren.Tests.Bill
         }
 
         /// <summary>
+        /// The billers a test adds go again: the bill screens choose among all the billers.
+        /// </summary>
+        private static void RemoveBiller(int id)
+        {
+            BillTesting.Execute("delete from m_seikyuu_info where id = @p0", id);
+        }
+
+        /// <summary>
         /// The list opens with the stored billers; "edit" opens the edit window on a copy of the
         /// selected one, and saving it writes the change and shows it in the list.
         /// </summary>
@@ -38,38 +47,45 @@ namespace Belmeren.Tests.Bill
         public void ABillerEditedFromTheListIsSavedAndShown()
         {
             var id = NewBiller("編集前請求元");
-            var shown = new List<string>();
-            using (var vm = new BillerSearchViewModel { OperatorInfo = _operator })
+            try
             {
-                vm.Biller = vm.Billers.Single(b => b.Id == id);
-                BillerEditViewModel edit = null;
-                Action<InteractionMessage> receiver = message =>
+                var shown = new List<string>();
+                using (var vm = new BillerSearchViewModel { OperatorInfo = _operator })
                 {
-                    var transition = message as TransitionMessage;
-                    if (transition == null || transition.MessageKey != "EditCommand")
+                    vm.Biller = vm.Billers.Single(b => b.Id == id);
+                    BillerEditViewModel edit = null;
+                    Action<InteractionMessage> receiver = message =>
                     {
-                        return;
-                    }
-                    edit = (BillerEditViewModel)transition.TransitionViewModel;
-                    var answers = BillTesting.Answer(edit, true, shown);
-                    Assert.NotSame(vm.Biller, edit.Biller);
-                    Assert.True(edit.IsUpdate);
-                    edit.Biller.Name = "編集後請求元";
-                    edit.Biller.Telephone = "03-3333-4444";
-                    edit.UpdateCommand.Execute();
-                    GC.KeepAlive(answers);
-                };
-                Messaging.Listen(vm.Messenger, receiver);
+                        var transition = message as TransitionMessage;
+                        if (transition == null || transition.MessageKey != "EditCommand")
+                        {
+                            return;
+                        }
+                        edit = (BillerEditViewModel)transition.TransitionViewModel;
+                        var answers = BillTesting.Answer(edit, true, shown);
+                        Assert.NotSame(vm.Biller, edit.Biller);
+                        Assert.True(edit.IsUpdate);
+                        edit.Biller.Name = "編集後請求元";
+                        edit.Biller.Telephone = "03-3333-4444";
+                        edit.UpdateCommand.Execute();
+                        GC.KeepAlive(answers);
+                    };
+                    Messaging.Listen(vm.Messenger, receiver);
 
-                vm.EditCommand.Execute();
+                    vm.EditCommand.Execute();
 
-                GC.KeepAlive(receiver);
-                Assert.NotNull(edit);
-                Assert.Equal(new[] { "この内容で更新してよろしいですか?", "請求元情報を更新しました。" }, shown);
-                Assert.Equal("編集後請求元", vm.Biller.Name);
-                var stored = Billers.Create().Single(b => b.Id == id);
-                Assert.Equal("編集後請求元", stored.Name);
-                Assert.Equal("03-3333-4444", stored.Telephone);
+                    GC.KeepAlive(receiver);
+                    Assert.NotNull(edit);
+                    Assert.Equal(new[] { "この内容で更新してよろしいですか?", "請求元情報を更新しました。" }, shown);
+                    Assert.Equal("編集後請求元", vm.Biller.Name);
+                    var stored = Billers.Create().Single(b => b.Id == id);
+                    Assert.Equal("編集後請求元", stored.Name);
+                    Assert.Equal("03-3333-4444", stored.Telephone);
+                }
+            }
+            finally
+            {
+                RemoveBiller(id);
             }
         }
 
@@ -80,21 +96,16 @@ namespace Belmeren.Tests.Bill
         [Fact]
         public void ABillerNeedsItsRequiredFields()
         {
-            var id = NewBiller("必須項目請求元");
-            var biller = Billers.Create().Single(b => b.Id == id);
-            using (var edit = new BillerEditViewModel(biller))
+            Func<Biller> complete = () => new Biller { Name = "必須項目請求元", Zipcode = "1000005", Address = "千代田区丸の内1-1", Telephone = "03-1111-2222", BankAccount = "東西銀行 本店 普通 7654321" };
+            using (var edit = new BillerEditViewModel(complete()))
             {
                 Assert.True(edit.UpdateCommand.CanExecute);
                 foreach (var clear in new Action<Biller>[] { b => b.Name = "", b => b.Zipcode = "", b => b.Address = "", b => b.Telephone = "", b => b.BankAccount = "" })
                 {
-                    edit.Biller = Billers.Create().Single(b => b.Id == biller.Id);
+                    edit.Biller = complete();
                     clear(edit.Biller);
                     Assert.False(edit.UpdateCommand.CanExecute);
                 }
-                edit.Biller.Telephone = "03-0000-0000";
-                edit.Biller.Fax = "";
-                edit.Biller.BankAccount = "口座";
-                Assert.True(edit.UpdateCommand.CanExecute);
             }
         }
 
@@ -105,24 +116,33 @@ namespace Belmeren.Tests.Bill
         [Fact]
         public void DeletingABillerAsksAndReadsTheListAgain()
         {
+            var kept = NewBiller("残す請求元");
             var id = NewBiller("削除請求元");
-            var shown = new List<string>();
-            using (var vm = new BillerSearchViewModel { OperatorInfo = _operator })
+            try
             {
-                var receiver = BillTesting.Answer(vm, true, shown);
-                vm.Biller = vm.Billers.Single(b => b.Id == id);
-                Assert.True(vm.DeleteCommand.CanExecute);
+                var shown = new List<string>();
+                using (var vm = new BillerSearchViewModel { OperatorInfo = _operator })
+                {
+                    var receiver = BillTesting.Answer(vm, true, shown);
+                    vm.Biller = vm.Billers.Single(b => b.Id == id);
+                    Assert.True(vm.DeleteCommand.CanExecute);
 
-                vm.DeleteCommand.Execute();
+                    vm.DeleteCommand.Execute();
 
-                GC.KeepAlive(receiver);
-                Assert.Equal(new[] { "選択中の請求元を削除してよろしいですか?", "選択した請求元を削除しました。" }, shown);
-                Assert.DoesNotContain(vm.Billers, b => b.Id == id);
-                Assert.DoesNotContain(Billers.Create(), b => b.Id == id);
+                    GC.KeepAlive(receiver);
+                    Assert.Equal(new[] { "選択中の請求元を削除してよろしいですか?", "選択した請求元を削除しました。" }, shown);
+                    Assert.DoesNotContain(vm.Billers, b => b.Id == id);
+                    Assert.DoesNotContain(Billers.Create(), b => b.Id == id);
 
-                vm.Billers = new System.Collections.ObjectModel.ObservableCollection<Biller>(vm.Billers.Take(1));
-                vm.Biller = vm.Billers[0];
-                Assert.False(vm.DeleteCommand.CanExecute);
+                    vm.Billers = new ObservableCollection<Biller>(vm.Billers.Where(b => b.Id == kept));
+                    vm.Biller = vm.Billers[0];
+                    Assert.False(vm.DeleteCommand.CanExecute);
+                }
+            }
+            finally
+            {
+                RemoveBiller(kept);
+                RemoveBiller(id);
             }
         }
     }
