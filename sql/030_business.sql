@@ -137,7 +137,7 @@ create table d_denpyou_kokyaku (
 	reserve_flg tinyint not null default 0,
 	arrival_date datetime null,
 	kanryou_date datetime null,
-	receipt_person decimal(15,2) null,
+	receipt_person varchar(255) null,
 	sign_id int null,
 	sex_id int null,
 	primary key (denpyou_id, kokyaku_id, order_no)

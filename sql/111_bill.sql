@@ -11,6 +11,3 @@ insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_i
 	(13, 14011, 1, 0, 41),
 	(13, 14020, 1, 0, 42),
 	(13, 13040, 1, 0, 43);
-
--- The receiver's name on a slip's stop (Scheduler.Receiver, written by OrderRegister for every receipt slip) is text.
-alter table d_denpyou_kokyaku modify column receipt_person varchar(255) null;
