@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Reflection;
 using System.Reflection.Emit;
+using System.Windows.Threading;
 using Belmeren.Database;
 using Belmeren.dss.Forms2;
 using Livet;
@@ -11,8 +12,9 @@ using MySql.Data.MySqlClient;
 namespace Belmeren.Tests.Bill
 {
     /// <summary>
-    /// What the bill part's tests share: WPF's assemblies as empty stand-ins (the view models name
-    /// WPF's message box enums and the biller's seal image), the settings, a signed-in operator,
+    /// What the bill part's tests share (the sales tests use its WPF stand-ins and operator too):
+    /// WPF's assemblies as empty stand-ins (the view models name WPF's message box enums and the
+    /// biller's seal image), the settings, a signed-in operator,
     /// customers with bills, and answers to the view models' questions.
     /// </summary>
     internal static class BillTesting
@@ -152,7 +154,7 @@ namespace Belmeren.Tests.Bill
         /// <summary>
         /// Gives WPF's assemblies as empty stand-ins, so that the classes and methods that name the
         /// message box enums or the seal image (BitmapImage, and what Biller.SetSeal calls of it)
-        /// load under Mono.
+        /// load under Mono; and Application.Current.Dispatcher, which the sales reports read.
         /// </summary>
         private static Assembly ResolveWpf(object sender, ResolveEventArgs e)
         {
@@ -168,6 +170,7 @@ namespace Belmeren.Tests.Bill
                         {
                             module.DefineEnum("System.Windows." + name, TypeAttributes.Public, typeof(int)).CreateType();
                         }
+                        DefineApplication(module);
                         s_presentationFramework = builder;
                     }
                     return s_presentationFramework;
@@ -189,6 +192,30 @@ namespace Belmeren.Tests.Bill
                     return s_presentationCore;
             }
             return null;
+        }
+
+        /// <summary>
+        /// Application, whose Current is made anew on each call with the calling thread's dispatcher
+        /// (WindowsBase, which Mono has): the sales reports take their culture from its thread.
+        /// </summary>
+        private static void DefineApplication(ModuleBuilder module)
+        {
+            var application = module.DefineType("System.Windows.Application", TypeAttributes.Public | TypeAttributes.Class, typeof(DispatcherObject));
+            // DispatcherObject.Dispatcher only looks the thread's dispatcher up, so the constructor makes it.
+            var constructor = application.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, Type.EmptyTypes);
+            var il = constructor.GetILGenerator();
+            il.Emit(OpCodes.Ldarg_0);
+            il.Emit(OpCodes.Call, typeof(DispatcherObject).GetConstructor(BindingFlags.Instance | BindingFlags.NonPublic, null, Type.EmptyTypes, null));
+            il.Emit(OpCodes.Call, typeof(Dispatcher).GetProperty("CurrentDispatcher").GetGetMethod());
+            il.Emit(OpCodes.Pop);
+            il.Emit(OpCodes.Ret);
+            var getCurrent = application.DefineMethod("get_Current",
+                MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.SpecialName | MethodAttributes.HideBySig, application, Type.EmptyTypes);
+            il = getCurrent.GetILGenerator();
+            il.Emit(OpCodes.Newobj, constructor);
+            il.Emit(OpCodes.Ret);
+            application.DefineProperty("Current", PropertyAttributes.None, application, null).SetGetMethod(getCurrent);
+            application.CreateType();
         }
     }
 }

@@ -35,10 +35,16 @@ namespace Belmeren.Tests.Sales
         public static int NorthId { get; private set; }
         public static int SouthId { get; private set; }
 
-        /// <summary>Removes earlier rows, then adds the two customers' two months.</summary>
+        /// <summary>The signed-in operator (division 0001, admin).</summary>
+        public static OperatorInfo Operator { get; private set; }
+
+        /// <summary>
+        /// Removes earlier rows, then adds the two customers' two months. WPF's assemblies come from
+        /// the bill tests' stand-ins (BillTesting), which also sign in.
+        /// </summary>
         public static void Prepare()
         {
-            WpfStandIn.Install();
+            Operator = Bill.BillTesting.Prepare();
             Thread.CurrentThread.CurrentCulture = Japanese;
             Thread.CurrentThread.CurrentUICulture = Japanese;
             Clear();

@@ -1,6 +1,5 @@
 using System;
 using System.Linq;
-using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Sales;
 using Xunit;
 
@@ -26,7 +25,7 @@ namespace Belmeren.Tests.Sales
         /// <summary>The screen as it opens for the signed-in operator: every pattern ticked.</summary>
         private static SalesSummaryViewModel Open()
         {
-            var viewModel = new SalesSummaryViewModel { OperatorInfo = new OperatorInfo() };
+            var viewModel = new SalesSummaryViewModel { OperatorInfo = SalesData.Operator };
             viewModel.Initialize();
             viewModel.BeginDate = new DateTime(2024, 4, 1);
             viewModel.EndDate = new DateTime(2024, 5, 31);
