@@ -69,6 +69,14 @@ namespace Belmeren.Mivetia.Windows
         public DataPresenterBase MainGrid { get; set; }
 
         /// <summary>
+        /// 破棄済みか (Dispose が呼ばれたか) を取得します。
+        /// </summary>
+        public bool IsDisposed
+        {
+            get { return _disposed; }
+        }
+
+        /// <summary>
         /// 画面をモーダルで表示します。
         /// </summary>
         public virtual void ShowWindow(Window parent)

@@ -14,6 +14,8 @@ Public NotInheritable Class OperatableFactory
     Public Shared Function Create(ByVal info As OperatorInfo, ByVal elementNo As String) As IOperatable
         Dim operatable As IOperatable = Nothing
         Select Case elementNo
+            Case "5040", "19030"
+                operatable = New Belmeren.Mivetia.Sys.OperatorEditWindow()
             Case "5050", "19040"
                 operatable = New Belmeren.dss.Business.DriverListWindow()
             Case "5061", "19060"
@@ -22,6 +24,14 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.OptionPriceSearchForm()
             Case "19075"
                 operatable = New Belmeren.dss.Business.MaterialWindow()
+            Case "5080", "19090"
+                operatable = New Belmeren.Mivetia.Sys.SystemWindow()
+            Case "5081", "19091"
+                operatable = New Belmeren.Mivetia.Sys.OperatorListWindow()
+            Case "19092"
+                operatable = New Belmeren.Mivetia.Sys.OperatorAuthoritiesWindow()
+            Case "19093"
+                operatable = New Belmeren.Mivetia.Sys.EasySystemWindow()
             Case "11070"
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"

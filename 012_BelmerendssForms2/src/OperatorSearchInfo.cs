@@ -14,8 +14,8 @@ namespace Belmeren.dss.Forms2
         /// <summary>
         ///     WebAPIのターゲットURI
         /// </summary>
-        private static readonly System.Uri _targetUrl =
-            new System.Uri("http://sys.operator-lookup.example/sys/m_operator_select.php");
+        // The operator service's address is a setting (m_system).
+        private static System.Uri _targetUrl => new System.Uri(SystemInfo.Value("OperatorSelectUrl"));
 
         /// <summary>
         ///     部署ID

@@ -26,7 +26,7 @@ namespace Belmeren.dss.Forms2
         /// Endpoint that receives the operator change as XML; Update posts every request here and
         /// reads Result and ErrMsg from the reply.
         /// </summary>
-        private static readonly Uri _targetUrl = new Uri( "http://sys.operator-service.example/sys/m_operator_update2.php" );
+        private static Uri _targetUrl => new Uri( SystemInfo.Value( "OperatorUpdateUrl" ) );
         private int _DivisionId;
 
         private string _ErrorMessage;

@@ -71,6 +71,12 @@ namespace Belmeren.Mivetia.Sys
 			ViewModel = DataContext as OperatorEditViewModel;
 		}
 
+		private void passwordBox_PasswordChanged( object sender, RoutedEventArgs e )
+		{
+			// A PasswordBox cannot be bound, so its text is handed to the view model here.
+			ViewModel.Password = passwordBox.Password;
+		}
+
 		private void Button_PreviewMouseDown( object sender, MouseButtonEventArgs e )
 		{
 			passwordBox.PasswordChar = ' ';

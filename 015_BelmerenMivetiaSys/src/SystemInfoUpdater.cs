@@ -100,7 +100,7 @@ namespace Belmeren.Mivetia.Sys {
     }
 
     /// <summary>
-    /// An undefined enum value falls back to ThisMonth. The Enum.IsDefined check runs after the
+    /// An undefined enum value falls back to RegistDate. The Enum.IsDefined check runs after the
     /// equality check, so assigning the current value does nothing.
     /// </summary>
     public DefaultAccountDateType DefaultAccountDateType {
@@ -112,7 +112,7 @@ namespace Belmeren.Mivetia.Sys {
         if ( Enum.IsDefined( typeof( DefaultAccountDateType ), value ) ) {
           this._DefaultAccountDateType = value;
         } else {
-          this._DefaultAccountDateType = DefaultAccountDateType.ThisMonth;
+          this._DefaultAccountDateType = DefaultAccountDateType.RegistDate;
         }
       }
     }
@@ -128,7 +128,7 @@ namespace Belmeren.Mivetia.Sys {
     }
 
     /// <summary>
-    /// An undefined enum value falls back to Detail, so an integer cast from the database cannot
+    /// An undefined enum value falls back to Standard, so an integer cast from the database cannot
     /// leave the field out of range.
     /// </summary>
     public DefaultBillReportType DefaultBillReportType {
@@ -140,7 +140,7 @@ namespace Belmeren.Mivetia.Sys {
         if ( Enum.IsDefined( typeof( DefaultBillReportType ), value ) ) {
           this._DefaultBillReportType = value;
         } else {
-          this._DefaultBillReportType = DefaultBillReportType.Detail;
+          this._DefaultBillReportType = DefaultBillReportType.Standard;
         }
       }
     }

@@ -125,7 +125,7 @@ namespace Belmeren.MapServer
         /// Reverses the program's encryption: AES-256 CBC with a key made from the shared pass
         /// phrase by PBKDF2, the IV before the cipher text, in URL-safe Base64 without padding.
         /// </summary>
-        private static string Decrypt(string value)
+        internal static string Decrypt(string value)
         {
             var base64 = value.Replace('-', '+').Replace('_', '/');
             base64 = base64.PadRight(base64.Length + (4 - base64.Length % 4) % 4, '=');

@@ -1,4 +1,4 @@
-// Stand-in for the map, route, area price, tax and news servers: a small HTTP server on 127.0.0.1.
+// Stand-in for the map, route, area price, tax, news and operator servers: a small HTTP server on 127.0.0.1.
 using System;
 using System.Globalization;
 using System.IO;

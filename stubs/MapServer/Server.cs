@@ -11,7 +11,8 @@ namespace Belmeren.MapServer
 {
     /// <summary>
     /// Listens on 127.0.0.1. Map requests go to /map/ (the MapServerURL setting), area price
-    /// requests to /area/ (the AreaPriceURL setting): form posts answered with XML. Tax requests go to
+    /// requests to /area/ (the AreaPriceURL setting) and operator requests to /sys/m_operator_*.php (the
+    /// OperatorSelectUrl and OperatorUpdateUrl settings): form posts answered with XML. Tax requests go to
     /// /sys/ and the news page to /info, asked with a query string.
     /// </summary>
     public sealed class Server : IDisposable
@@ -22,6 +23,7 @@ namespace Belmeren.MapServer
         private readonly AreaService _area;
         private readonly TaxService _tax = new TaxService();
         private readonly NewsService _news = new NewsService();
+        private readonly OperatorService _operator = new OperatorService();
         private readonly Thread _thread;
 
         /// <param name="port">Port on 127.0.0.1.</param>
@@ -123,6 +125,15 @@ namespace Belmeren.MapServer
                 string param;
                 var document = fields.TryGetValue("Param", out param) ? _area.Price(param) : null;
                 return document == null ? null : document.Declaration + Environment.NewLine + document.ToString();
+            }
+            if (path == "/sys/m_operator_select.php" || path == "/sys/m_operator_update2.php")
+            {
+                string param;
+                if (!fields.TryGetValue("Param", out param))
+                {
+                    return null;
+                }
+                return path == "/sys/m_operator_select.php" ? _operator.Select(param) : _operator.Update(param);
             }
             if (path == "/info")
             {

@@ -2183,11 +2183,11 @@ namespace Belmeren.Mivetia.Sys.ViewModels
                 {
                     _DefaultAccountDateTypes = new Dictionary<DefaultAccountDateType, string>()
                     {
-                        { DefaultAccountDateType.Register, "登録日" },
-                        { DefaultAccountDateType.Esteem, "配車日" },
-                        { DefaultAccountDateType.Receipt, "引取予定日" },
-                        { DefaultAccountDateType.ActualReceipt, "引取完了日" },
-                        { DefaultAccountDateType.Deliver, "配送完了日" }
+                        { DefaultAccountDateType.RegistDate, "登録日" },
+                        { DefaultAccountDateType.DeliverDate, "配車日" },
+                        { DefaultAccountDateType.ScheduleReceipt, "引取予定日" },
+                        { DefaultAccountDateType.ReceiptDate, "引取完了日" },
+                        { DefaultAccountDateType.FinishDate, "配送完了日" }
                     };
                 }
                 return _DefaultAccountDateTypes;
@@ -2226,7 +2226,7 @@ namespace Belmeren.Mivetia.Sys.ViewModels
                     _DefaultBillReportTypes = new Dictionary<DefaultBillReportType, String>()
                     {
                         { DefaultBillReportType.Standard, "標準" },
-                        { DefaultBillReportType.AllSpot, "すべての配送先を表示" }
+                        { DefaultBillReportType.AllDeliver, "すべての配送先を表示" }
                     };
                 }
                 return _DefaultBillReportTypes;
@@ -4106,7 +4106,7 @@ namespace Belmeren.Mivetia.Sys.ViewModels
             // DriverComboBoxSortType through SortType.
             ObservableCollection<DriverSortType> sortTypes = new ObservableCollection<DriverSortType>()
             {
-                new DriverSortType() { Name = "ドライバーコード", SortType = DriverComboBoxSortType.Code },
+                new DriverSortType() { Name = "ドライバーコード", SortType = DriverComboBoxSortType.DriverCode },
                 new DriverSortType() { Name = "ドライバー名", SortType = DriverComboBoxSortType.Name },
                 new DriverSortType() { Name = "ドライバー名カナ", SortType = DriverComboBoxSortType.Kana }
             };
