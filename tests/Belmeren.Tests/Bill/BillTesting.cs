@@ -152,7 +152,7 @@ namespace Belmeren.Tests.Bill
         /// <summary>
         /// Gives WPF's assemblies as empty stand-ins, so that the classes and methods that name the
         /// message box enums or the seal image (BitmapImage, and what Biller.SetSeal calls of it)
-        /// load under Mono.
+        /// load under Mono, and the system and operator windows' view models can ask and wait.
         /// </summary>
         private static Assembly ResolveWpf(object sender, ResolveEventArgs e)
         {
@@ -163,11 +163,24 @@ namespace Belmeren.Tests.Bill
                     {
                         var builder = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run);
                         var module = builder.DefineDynamicModule("PresentationFramework");
-                        module.DefineType("System.Windows.Window", TypeAttributes.Public | TypeAttributes.Class).CreateType();
+                        var window = module.DefineType("System.Windows.Window", TypeAttributes.Public | TypeAttributes.Class);
+                        window.DefineMethod("set_Topmost", MethodAttributes.Public, typeof(void), new[] { typeof(bool) }).GetILGenerator().Emit(OpCodes.Ret);
+                        var windowType = window.CreateType();
+                        var enums = new Dictionary<string, Type>();
                         foreach (var name in new[] { "MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions" })
                         {
-                            module.DefineEnum("System.Windows." + name, TypeAttributes.Public, typeof(int)).CreateType();
+                            enums[name] = module.DefineEnum("System.Windows." + name, TypeAttributes.Public, typeof(int)).CreateType();
                         }
+                        // The system settings ask and tell through WPF's message box: a question is
+                        // answered Yes (6), a notice OK (1).
+                        var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+                        foreach (var show in new[] { (new[] { windowType, typeof(string), typeof(string), enums["MessageBoxButton"], enums["MessageBoxImage"], enums["MessageBoxResult"] }, 6), (new[] { windowType, typeof(string), typeof(string) }, 1), (new[] { typeof(string), typeof(string), enums["MessageBoxButton"], enums["MessageBoxImage"] }, 1) })
+                        {
+                            var il = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, enums["MessageBoxResult"], show.Item1).GetILGenerator();
+                            il.Emit(OpCodes.Ldc_I4, show.Item2);
+                            il.Emit(OpCodes.Ret);
+                        }
+                        box.CreateType();
                         s_presentationFramework = builder;
                     }
                     return s_presentationFramework;
@@ -184,6 +197,16 @@ namespace Belmeren.Tests.Bill
                             image.DefineMethod(method.Item1, MethodAttributes.Public, typeof(void), method.Item2).GetILGenerator().Emit(OpCodes.Ret);
                         }
                         image.CreateType();
+                        // The operator edit view model shows a wait cursor while it works.
+                        var cursor = module.DefineType("System.Windows.Input.Cursor", TypeAttributes.Public | TypeAttributes.Class).CreateType();
+                        var cursors = module.DefineType("System.Windows.Input.Cursors", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+                        var wait = cursors.DefineMethod("get_Wait", MethodAttributes.Public | MethodAttributes.Static, cursor, Type.EmptyTypes).GetILGenerator();
+                        wait.Emit(OpCodes.Ldnull);
+                        wait.Emit(OpCodes.Ret);
+                        cursors.CreateType();
+                        var mouse = module.DefineType("System.Windows.Input.Mouse", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+                        mouse.DefineMethod("set_OverrideCursor", MethodAttributes.Public | MethodAttributes.Static, typeof(void), new[] { cursor }).GetILGenerator().Emit(OpCodes.Ret);
+                        mouse.CreateType();
                         s_presentationCore = builder;
                     }
                     return s_presentationCore;
