@@ -26,7 +26,7 @@ insert into m_system (search_key, value) values
     ('RouteConfigCalcMethod', '1'),
     ('RouteConfigFerry', '0'),
     ('RouteConfigStartingPoint', '1'),
-    ('RouteConfigUseTollway', '1'),
+    ('RouteConfigUseTollway', 'True'),
     ('UseVICS', '0'),
     ('ShowUseVICS', '0'),
     ('UseAllowedMinutes', '0'),

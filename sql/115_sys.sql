@@ -109,9 +109,6 @@ insert ignore into m_system (search_key, value) values
 	('WebPriceVisible', 'False'),
 	('WebViewAccountData', '');
 
--- The system window reads the tollway setting as "True"/"False", the form it writes; the other readers
--- take either form.
-update m_system set value = 'True' where search_key = 'RouteConfigUseTollway' and value = '1';
 
 insert ignore into m_menu_element (element_id, button_caption, authorities) values
 	(19092, 'オペレータ権限', 64),

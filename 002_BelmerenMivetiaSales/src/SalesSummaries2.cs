@@ -460,7 +460,7 @@ namespace Belmeren.Mivetia.Sales
 			// positive receipts, fees and offsets.
 			sb.AppendLine("	sum( coalesce(ddr_recept.price, 0) ) * -1 as receipt, ");
 			sb.AppendLine("	sum( coalesce(ddr_fee.price, 0) ) * -1 as fee, ");
-			sb.AppendLine("	sum( coalesce(ddr_offset.price, 0) ) * -1 as offset ");
+			sb.AppendLine("	sum( coalesce(ddr_offset.price, 0) ) * -1 as `offset` ");
 			sb.AppendLine("from m_kokyaku mk ");
 			sb.AppendLine("	/* 入金伝票 */ ");
 			sb.AppendLine("	inner join d_denpyou_kokyaku ddka ");

@@ -38,7 +38,7 @@ namespace Belmeren.Tests.Sales
             return viewModel.Summaries.Where(summary => summary.CustomerCode.StartsWith("SLS")).ToArray();
         }
 
-        [Fact(Skip = "The receipts query's column alias offset is reserved in MariaDB 10.6+; given SQL stays as written.")]
+        [Fact]
         public void EachCustomersMonthRunsFromTheBalanceCarriedToWhatRemains()
         {
             var summaries = Search(new SalesSummary2ViewModel());
