@@ -1,4 +1,4 @@
-// Stand-in for Infragistics' WPF reporting (Report, ReportSettings, EmbeddedVisualReportSection): only the members this program calls.
+// Stand-in for Infragistics' WPF reporting (Report, ReportSettings, EmbeddedVisualReportSection, ReportPagePresenter): only the members this program calls.
 using System.Collections.ObjectModel;
 using System.Windows;
 using System.Windows.Media;
@@ -94,5 +94,14 @@ namespace Infragistics.Windows.Reporting
         }
 
         public DataTemplate PageFooterTemplate { get; set; }
+    }
+
+    /// <summary>
+    /// One printed page of a report; its header and footer templates are shown inside it.
+    /// </summary>
+    public class ReportPagePresenter : System.Windows.Controls.ContentControl
+    {
+        /// <summary>The 1-based number of this page in the whole report.</summary>
+        public int PhysicalPageNumber { get; internal set; }
     }
 }
