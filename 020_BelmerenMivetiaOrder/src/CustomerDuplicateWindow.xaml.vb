@@ -43,13 +43,13 @@ Public NotInheritable Class CustomerDuplicateWindow
         Me.disposedValue = True
     End Sub
 
-    Public Sub Dispose()
+    Public Sub Dispose() Implements IDisposable.Dispose
         ' このコードを変更しないでください。クリーンアップ コードを上の Dispose(ByVal disposing As Boolean) に記述します。
         Dispose(True)
         GC.SuppressFinalize(Me)
     End Sub
 
-    Public Property CloseParent() As Boolean
+    Public Property CloseParent() As Boolean Implements IOperatable.CloseParent
 
 #End Region
 
@@ -103,7 +103,7 @@ Public NotInheritable Class CustomerDuplicateWindow
         Me.Close()
     End Sub
 
-    Public Sub ShowWindow(parent As Window)
+    Public Sub ShowWindow(parent As Window) Implements IOperatable.ShowWindow
         Me.ShowDialog()
     End Sub
 #End Region

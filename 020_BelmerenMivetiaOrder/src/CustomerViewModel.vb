@@ -148,7 +148,7 @@ Public NotInheritable Class CustomerViewModel
     End Property
 
     Private Function GetBackgroundBrush() As SolidColorBrush
-        If CustomerType = Business.CustomerType.Account Then
+        If CustomerType = dss.Business.CustomerType.Account Then
             Return _peachPuff
         End If
         Return _inactiveCaptionText
@@ -285,15 +285,15 @@ Public NotInheritable Class CustomerViewModel
             Return
         End If
         Select Case CustomerType
-            Case Business.CustomerType.Client
+            Case dss.Business.CustomerType.Client
                 SetColorClient()
-            Case Business.CustomerType.Receipt
+            Case dss.Business.CustomerType.Receipt
                 SetColorReceipt()
-            Case Business.CustomerType.Deliver
+            Case dss.Business.CustomerType.Deliver
                 SetColorDeliver()
-            Case Business.CustomerType.StopAt
+            Case dss.Business.CustomerType.StopAt
                 SetColorStopAt()
-            Case Business.CustomerType.Account
+            Case dss.Business.CustomerType.Account
                 SetColorAccount()
         End Select
     End Sub
@@ -304,7 +304,7 @@ Public NotInheritable Class CustomerViewModel
 
     Public Sub New(ByVal operatorInfo As Forms2.OperatorInfo)
         Me.OperatorInfo = operatorInfo
-        Me.Customer = New Business.Customer
+        Me.Customer = New dss.Business.Customer
         ' _IsReadOnly is already False, so this raises nothing, and UpdateCommands does not run
         ' before InitializeCommands has created SearchCommand.
         IsReadOnly = False
@@ -459,9 +459,9 @@ Public NotInheritable Class CustomerViewModel
 
 #Region "Customer 顧客"
 
-    Private _Customer As Business.Customer
+    Private _Customer As dss.Business.Customer
 
-    Public Property Customer As Business.Customer
+    Public Property Customer As dss.Business.Customer
         Get
             If _Customer Is Nothing Then
                 Return Nothing
@@ -473,7 +473,7 @@ Public NotInheritable Class CustomerViewModel
             _Customer.SetOrderNo(Me.CustomerType)
             Return _Customer
         End Get
-        Set(ByVal value As Business.Customer)
+        Set(ByVal value As dss.Business.Customer)
             If Not Object.Equals(_Customer, value) Then
                 ' value?.IsEmpty is Nothing when value is Nothing, and If treats a Nothing
                 ' Boolean? as False, so Nothing on either side falls through to SetCustomer. When
@@ -498,7 +498,7 @@ Public NotInheritable Class CustomerViewModel
                     ' A new Business.Customer built from value is stored, never value itself.
                     ' _Customer is then never the same reference the caller holds, for example the
                     ' requester panel's customer in CopyClient.
-                    value = New Business.Customer(value)
+                    value = New dss.Business.Customer(value)
                 End If
                 Me.SetCustomer(value)
                 Me.SetIsPropertyChanged()
@@ -511,7 +511,7 @@ Public NotInheritable Class CustomerViewModel
     ''' 顧客をＢｕｓｉｎｅｓｓ.Customer型で設定する
     ''' </summary>
     ''' <param name="value"></param>
-    Public Sub SetCustomer(ByVal value As Business.Customer)
+    Public Sub SetCustomer(ByVal value As dss.Business.Customer)
         _Customer = value
         If _Customer Is Nothing Then
             IsLocked = False
@@ -666,13 +666,13 @@ Public NotInheritable Class CustomerViewModel
 
 #Region "CustomerType 顧客種別"
 
-    Private _CustomerType As Business.CustomerType
+    Private _CustomerType As dss.Business.CustomerType
 
-    Public Property CustomerType As Business.CustomerType
+    Public Property CustomerType As dss.Business.CustomerType
         <DebuggerNonUserCode()> Get
             Return _CustomerType
         End Get
-        Set(ByVal value As Business.CustomerType)
+        Set(ByVal value As dss.Business.CustomerType)
             ' Returning on an unchanged type means relay mode and colours are recomputed only on a
             ' real type change.
             If value = _CustomerType Then Exit Property
@@ -680,13 +680,13 @@ Public NotInheritable Class CustomerViewModel
             RaisePropertyChanged("CustomerType")
             ' Receipt and Account choose a relay mode; every other type keeps the mode it had.
             Select Case value
-                Case Business.CustomerType.Receipt
+                Case dss.Business.CustomerType.Receipt
                     If SystemInfo.DontCopyClientToRecipt Then
                         Me.CustomerRelayMode = CustomerRelayMode.None
                     Else
                         Me.CustomerRelayMode = CustomerRelayMode.IsClient
                     End If
-                Case Business.CustomerType.Account
+                Case dss.Business.CustomerType.Account
                     Me.CustomerRelayMode = CustomerRelayMode.IsClientAccount
             End Select
             SetControlColor()
@@ -1327,7 +1327,7 @@ Public NotInheritable Class CustomerViewModel
         Try
             ' When the current customer is already empty, the setter keeps that instance. Packing
             ' count and weight are therefore zeroed below on whichever instance remains.
-            Me.Customer = New Business.Customer
+            Me.Customer = New dss.Business.Customer
             Me.SelectedPacking = Nothing
             Me.Customer.PackingCount = 0
             Me.Customer.Weight = 0
@@ -1335,7 +1335,7 @@ Public NotInheritable Class CustomerViewModel
             ' IsEqualClient. For Account the CustomerRelayMode setter runs as well, so its
             ' notification is raised too. After Clear the mode is always None.
             IsEqualClient = False
-            If Me.CustomerType = Business.CustomerType.Account Then
+            If Me.CustomerType = dss.Business.CustomerType.Account Then
                 Me.CustomerRelayMode = CustomerRelayMode.None
             End If
         Finally
@@ -1371,7 +1371,7 @@ Public NotInheritable Class CustomerViewModel
                 Case CustomerRelayMode.IsClientAccount
                     ' Loads the record whose Id is the requester's AccountId. An empty result
                     ' leaves this panel unchanged.
-                    Dim c As Business.Customer = Business.Customer.Create(ClientViewModel.Customer.AccountId)
+                    Dim c As dss.Business.Customer = dss.Business.Customer.Create(ClientViewModel.Customer.AccountId)
                     If c.IsEmpty Then Exit Sub
                     Me.Customer = c
             End Select
@@ -1440,12 +1440,12 @@ Public NotInheritable Class CustomerViewModel
             0,
             0,
             "Belmeren.Mivetia.Order.CustomerViewModel.Edit")
-        Dim cu As Business.Customer
+        Dim cu As dss.Business.Customer
         If Me.CustomerId = 0 Then
-            cu = New Business.Customer
+            cu = New dss.Business.Customer
             Me.Customer.CopyTo(cu)
         Else
-            cu = Business.Customer.Create(Me.CustomerId)
+            cu = dss.Business.Customer.Create(Me.CustomerId)
         End If
 
         Using w As New CustomerEditForm(cu) With {
@@ -1456,7 +1456,7 @@ Public NotInheritable Class CustomerViewModel
             If w.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 ' After OK the record is reloaded by Id, so edits made in this panel and not yet
                 ' saved are replaced by the stored data.
-                Me.Customer = Business.Customer.Create(Me.CustomerId)
+                Me.Customer = dss.Business.Customer.Create(Me.CustomerId)
                 IsAfterEdit = True
             End If
         End Using
@@ -1550,8 +1550,8 @@ Public NotInheritable Class CustomerViewModel
     ''' Returns a new instance built from the panel's customer and stamped with the panel's type and
     ''' order number, not the panel's own object.
     ''' </summary>
-    Public Function GetCustomer() As Business.Customer
-        Dim cu As New Business.Customer(Me.Customer) With {
+    Public Function GetCustomer() As dss.Business.Customer
+        Dim cu As New dss.Business.Customer(Me.Customer) With {
                 .CustomerType = Me.CustomerType
         }
         cu.SetOrderNo(Me.CustomerType)
@@ -1590,7 +1590,7 @@ Public NotInheritable Class CustomerViewModel
         ' address, name, kana, branch and post edit calls this.
         If Me.Customer Is Nothing OrElse Me.CustomerId = 0 Then Exit Sub
         Me.IsPropertyChanged = False
-        Dim c As Business.Customer = Business.Customer.Create(Me.CustomerId)
+        Dim c As dss.Business.Customer = dss.Business.Customer.Create(Me.CustomerId)
         ' Only these seven fields count as changes. Telephone, Person and Note are not compared,
         ' and their setters do not call this method.
         If Not (Me.Customer.PrefectureName = c.PrefectureName) _

@@ -12,6 +12,7 @@ Imports Livet.Messaging
 Imports Belmeren.dss.Business
 Imports Belmeren.dss.Forms2
 Imports Belmeren.Mivetia.Common
+Imports SlipTypes = Belmeren.dss.Business.SlipTypes
 Imports Belmeren.Tools.Utilities
 Imports Belmeren.Mivetia.Windows
 Imports Belmeren.Tools.Win32

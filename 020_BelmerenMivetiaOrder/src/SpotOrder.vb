@@ -4,6 +4,7 @@ Imports Belmeren.dss.Business
 Imports Belmeren.dss.Map
 Imports Belmeren.Database
 Imports Belmeren.Mivetia.Common
+Imports SlipTypes = Belmeren.dss.Business.SlipTypes
 
 ''' <summary>
 ''' 運送オーダ

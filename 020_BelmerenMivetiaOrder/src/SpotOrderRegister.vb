@@ -6,6 +6,7 @@ Imports Belmeren.Database
 Imports Belmeren.dss.Business
 Imports Belmeren.dss.Forms2
 Imports Belmeren.Mivetia.Common
+Imports SlipTypes = Belmeren.dss.Business.SlipTypes
 Imports Belmeren.Tools.Utilities
 
 Public NotInheritable Class SpotOrderRegister

@@ -172,7 +172,7 @@ Public Class DriverAppointmentWindow
         Next
     End Sub
 
-    Public Sub ShowWindow(parent As System.Windows.Window)
+    Public Sub ShowWindow(parent As System.Windows.Window) Implements IOperatable.ShowWindow
         Me.ShowDialog()
     End Sub
 

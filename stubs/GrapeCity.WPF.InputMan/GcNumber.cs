@@ -1,5 +1,6 @@
-// Stand-in for the WPF InputMan number box: a WPF TextBox that takes only number text and raises TextChanging before each change.
+// Stand-in for the WPF InputMan number box: a WPF TextBox that takes only number text and raises TextChanging before each change; its Value follows the text.
 using System;
+using System.Globalization;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
@@ -23,10 +24,16 @@ namespace GrapeCity.Windows.InputMan
 	/// <summary>
 	/// Number box. Only digits, a leading minus sign and one decimal point can be typed; every typed,
 	/// pasted or deleted change is first offered to <see cref="TextChanging" />. Its template is a Border
-	/// named "Bd" around the text.
+	/// named "Bd" around the text. <see cref="Value" /> and the text follow each other (empty text is no value).
 	/// </summary>
 	public class GcNumber : TextBox
 	{
+		public static readonly DependencyProperty ValueProperty = DependencyProperty.Register (
+			"Value", typeof (decimal?), typeof (GcNumber),
+			new FrameworkPropertyMetadata (null, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, OnValueChanged));
+
+		private bool _syncing;
+
 		public static readonly DependencyProperty MaxValueProperty = DependencyProperty.Register (
 			"MaxValue", typeof (decimal), typeof (GcNumber), new FrameworkPropertyMetadata (999999999m));
 
@@ -46,6 +53,35 @@ namespace GrapeCity.Windows.InputMan
 
 		/// <summary>Raised before the text changes by typing, pasting or deleting.</summary>
 		public event EventHandler<TextChangingEventArgs> TextChanging;
+
+		public decimal? Value {
+			get { return (decimal?)GetValue (ValueProperty); }
+			set { SetValue (ValueProperty, value); }
+		}
+
+		private static void OnValueChanged (DependencyObject d, DependencyPropertyChangedEventArgs e)
+		{
+			var box = (GcNumber)d;
+			if (box._syncing) return;
+			box._syncing = true;
+			box.Text = e.NewValue == null ? "" : ((decimal)e.NewValue).ToString (CultureInfo.InvariantCulture);
+			box._syncing = false;
+		}
+
+		protected override void OnTextChanged (TextChangedEventArgs e)
+		{
+			base.OnTextChanged (e);
+			if (_syncing) return;
+			decimal parsed;
+			decimal? value;
+			if (string.IsNullOrEmpty (Text)) value = null;
+			else if (decimal.TryParse (Text, NumberStyles.Number, CultureInfo.InvariantCulture, out parsed)) value = parsed;
+			else return;
+			if (Nullable.Equals (value, Value)) return;
+			_syncing = true;
+			SetCurrentValue (ValueProperty, value);
+			_syncing = false;
+		}
 
 		public decimal MaxValue {
 			get { return (decimal)GetValue (MaxValueProperty); }

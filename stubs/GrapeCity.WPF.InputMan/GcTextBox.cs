@@ -17,6 +17,9 @@ namespace GrapeCity.Windows.InputMan
 		public static readonly DependencyProperty ImeModeProperty = DependencyProperty.Register (
 			"ImeMode", typeof (System.Windows.Forms.ImeMode), typeof (GcTextBox), new FrameworkPropertyMetadata (System.Windows.Forms.ImeMode.NoControl));
 
+		public static readonly DependencyProperty IsEnglishHankakuImeEnableProperty = DependencyProperty.Register (
+			"IsEnglishHankakuImeEnable", typeof (bool), typeof (GcTextBox), new FrameworkPropertyMetadata (false));
+
 		static GcTextBox ()
 		{
 			DefaultStyleKeyProperty.OverrideMetadata (typeof (GcTextBox), new FrameworkPropertyMetadata (typeof (GcTextBox)));
@@ -26,6 +29,12 @@ namespace GrapeCity.Windows.InputMan
 		public string NullText {
 			get { return (string)GetValue (NullTextProperty); }
 			set { SetValue (NullTextProperty, value); }
+		}
+
+		/// <summary>Whether the IME may stay on in half-width alphanumeric mode; kept for the program, the stand-in drives no IME mode by it.</summary>
+		public bool IsEnglishHankakuImeEnable {
+			get { return (bool)GetValue (IsEnglishHankakuImeEnableProperty); }
+			set { SetValue (IsEnglishHankakuImeEnableProperty, value); }
 		}
 
 		/// <summary>IME state taken on focus: Hiragana, Katakana, On turn the IME on; Off, Disable turn it off.</summary>
