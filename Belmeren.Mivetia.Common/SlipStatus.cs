@@ -2,7 +2,7 @@ namespace Belmeren.Mivetia.Common
 {
     /// <summary>
     /// 伝票の状態 (d_denpyou.denpyou_status) です。値は SQL の直書きと同じ番号です
-    /// (10 未手配、30 配送中、50 完了、60 確定)。別名は同じ状態を指します。
+    /// (10 未手配、20 手配済、30 配送中、50 完了、60 確定)。別名は同じ状態を指します。
     /// </summary>
     public enum SlipStatus
     {
@@ -15,6 +15,9 @@ namespace Belmeren.Mivetia.Common
         Waiting = Accepted,
         /// <summary>受付 (未手配) の別名: ドライバー未割当の予約</summary>
         Reserved = Accepted,
+
+        /// <summary>手配済 (ドライバーを割り当てた)</summary>
+        Arranged = 20,
 
         /// <summary>配送中</summary>
         InLoad = 30,

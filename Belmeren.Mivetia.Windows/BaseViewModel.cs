@@ -25,6 +25,7 @@ namespace Belmeren.Mivetia.Windows
         protected OperatorInfo _OperatorInfo;
 
         private string _Title = "";
+        private string _Message = "";
         private bool _IsWorking;
         private object _DataPresenter;
         private ViewModelCommand _EscCommand;
@@ -80,6 +81,23 @@ namespace Belmeren.Mivetia.Windows
         /// <summary>
         /// 処理中かを取得または設定します。変わるとコマンドの実行可否を更新します。
         /// </summary>
+        /// <summary>
+        /// 処理の進み具合などを画面に表示するメッセージ
+        /// </summary>
+        public string Message
+        {
+            get { return _Message; }
+            set
+            {
+                if (_Message == value)
+                {
+                    return;
+                }
+                _Message = value;
+                RaisePropertyChanged();
+            }
+        }
+
         public bool IsWorking
         {
             get { return _IsWorking; }

@@ -68,11 +68,11 @@ Public Class AdobuteImporter
                             .RowNumber = r.Index + 1,                   'グリッドの行番号
                             .AccountDate = accountDate,
                             .AccountNote = $"オリコン {qty_400}  ケース {qty_750}",
-                            .AccountType = AccountStatus.Completed,     '確定にする
+                            .AccountType = AccountStatus.Account,     '確定にする
                             .ChargeTable = fee.GetTable(),
-                            .SlipType = SlipTypes.Normal,               '通常
+                            .SlipType = SlipTypes.Spot,               '通常
                             .OrderNote = $"オリコン {qty_400}  ケース {qty_750}  {r.Cells(10).Value}",
-                            .PaymentWay = PaymentWay.Plunk,             '一口
+                            .PaymentWay = PaymentWay.MonthlyCharge,             '一口
                             .PatternId = pattern.Id,                    'デフォルト便区分
                             .Client = Customer.Create(r.Cells(2).Value.ToString(), connection)
                         }
@@ -81,17 +81,17 @@ Public Class AdobuteImporter
                     newOrder.Account = New Customer(newOrder.Client) With
                         {
                             .CustomerType = CustomerType.Account,
-                            .OrderNo = DeliveryOrderNo.A
+                            .OrderNo = DeliveryOrderNo.Account
                         }
 
                     ' Receipt is always the fixed customer code "DAISORDC".
                     newOrder.Receipt = Customer.Create("DAISORDC", connection)
                     newOrder.Receipt.CustomerType = CustomerType.Receipt
-                    newOrder.Receipt.OrderNo = DeliveryOrderNo.Zero
+                    newOrder.Receipt.OrderNo = DeliveryOrderNo.Receipt
 
                     newOrder.Deliver = Customer.Create(r.Cells(7).Value.ToString(), connection)
                     newOrder.Deliver.CustomerType = CustomerType.Deliver
-                    newOrder.Deliver.OrderNo = DeliveryOrderNo.KatsuKaitori
+                    newOrder.Deliver.OrderNo = DeliveryOrderNo.Deliver
 
                     newOrder.DeliverScheduler = New Scheduler() With
                         {

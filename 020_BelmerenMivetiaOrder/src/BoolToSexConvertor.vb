@@ -39,7 +39,7 @@ Public Class BoolToSexConvertor
         ElseIf inBool = False Then
             Return Sex.Female
         Else
-            Return Sex.Unknown
+            Return Sex.None
         End If
     End Function
 End Class

@@ -13,8 +13,8 @@ Public Class BoolToSignConvertor
     ''' </summary>
     Public Function Convert(value As Object, targetType As System.Type, parameter As Object, culture As System.Globalization.CultureInfo) As Object Implements IValueConverter.Convert
         Select Case CType(value, SignTypes)
-            Case SignTypes.ON : Return True
-            Case SignTypes.OFF : Return False
+            Case SignTypes.Sign : Return True
+            Case SignTypes.Seal : Return False
             Case Else
                 Return False    'nothing
         End Select
@@ -25,9 +25,9 @@ Public Class BoolToSignConvertor
         ' back.
         Dim inBool = CType(value, Boolean?)
         If inBool = True Then
-            Return SignTypes.ON
+            Return SignTypes.Sign
         ElseIf inBool = False Then
-            Return SignTypes.OFF
+            Return SignTypes.Seal
         Else
             Return SignTypes.NONE
         End If

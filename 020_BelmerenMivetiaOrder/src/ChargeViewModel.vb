@@ -773,7 +773,7 @@ Public NotInheritable Class ChargeViewModel
 
 		' Only ValidEvent.None applies the unit and the rates. With any other event, only the
 		' selected pattern changes.
-		If validEvent = ValidEvent.None Then
+		If validEvent = ValidEvent.Invalid Then
 			Me.SetPatternInfo()
 			Me.SetRate(Me.PatternInfo.Id)
 		End If

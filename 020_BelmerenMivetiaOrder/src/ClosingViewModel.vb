@@ -23,7 +23,7 @@ Public NotInheritable Class ClosingViewModel
     Public Sub New()
 
         ' The customer panel is read-only and shows the 請求先 of the current slip.
-        CustomerViewModel = New CustomerViewModel(Nothing) With {.CustomerType = CustomerType.請求先, .EditState = EditState.Reference, .IsReadOnly = True}
+        CustomerViewModel = New CustomerViewModel(Nothing) With {.CustomerType = CustomerType.Account, .EditState = EditState.Reference, .IsReadOnly = True}
 
         'カーソルコントロール
         Mouse.OverrideCursor = Nothing

@@ -162,7 +162,7 @@ Public NotInheritable Class CustomerControl : Inherits System.Windows.Controls.U
             _ViewModel.SearchCommand.ExecuteAction = New Action(AddressOf CustomerSearch)
 
             'パレット貸出 利用客の場合は電話番号の入力機能を非表示
-            If _ViewModel.CustomerType = dss.Business.CustomerType.Stock AndAlso _ViewModel.EditState = dss.Forms2.EditState.Noraml Then
+            If _ViewModel.CustomerType = dss.Business.CustomerType.Client AndAlso _ViewModel.EditState = dss.Forms2.EditState.Started Then
                 Me.Layout.ColumnDefinitions.Last.Width = New GridLength(44)
             End If
         End If
@@ -181,7 +181,7 @@ Public NotInheritable Class CustomerControl : Inherits System.Windows.Controls.U
         If DesignerProperties.GetIsInDesignMode(Me) = False Then
 
             'Idaten無効の場合
-            If _ViewModel.CustomerType = dss.Business.CustomerType.Mivetia OrElse _ViewModel.CustomerType = dss.Business.CustomerType.Stock Then
+            If _ViewModel.CustomerType = dss.Business.CustomerType.Account OrElse _ViewModel.CustomerType = dss.Business.CustomerType.Client Then
             ElseIf String.IsNullOrEmpty(Me.textAddress.Text) Then
                 '住所が未入力の場合
                 Me.textAddress.Focus()
@@ -221,7 +221,7 @@ Public NotInheritable Class CustomerControl : Inherits System.Windows.Controls.U
             ' This setting overrides the screen's own customer type for the query.
             If SystemInfo.IsSearchCustomerAllType Then
                 'STOCK利用客画面では利用客検索時、依頼者と集荷先も対象にする
-                type = dss.Business.CustomerType.Sql
+                type = dss.Business.CustomerType.All
             End If
 
             Using cmd As MySql.Data.MySqlClient.MySqlCommand = searcher.GetCustomerList(type)

@@ -33,7 +33,7 @@ Public NotInheritable Class CustomerValidator
     ''' 編集種別
     ''' </summary>
     ''' <remarks></remarks>
-    Public Property EditType As EditType = EditType.None
+    Public Property EditType As EditType = EditType.Add
 
     ''' <summary>
     ''' 住所入力なし
@@ -67,7 +67,7 @@ Public NotInheritable Class CustomerValidator
     Public ReadOnly Property ErrorMessage As String
         Get
             'レジ誘導の場合
-            If _customer.CustomerType = CustomerType.Alternative Then
+            If _customer.CustomerType = CustomerType.StopAt Then
                 'n番目を付加する
                 Dim message = String.Format("{0:d}番目の", _customer.OrderNo)
 
@@ -116,7 +116,7 @@ Public NotInheritable Class CustomerValidator
         If SystemInfo.HasInstance AndAlso Not SystemInfo.IsValidateDeliverInfo Then
             If _customer.CustomerType = CustomerType.Receipt OrElse _
                _customer.CustomerType = CustomerType.Deliver OrElse _
-               _customer.CustomerType = CustomerType.Alternative Then
+               _customer.CustomerType = CustomerType.StopAt Then
                 Return True '設定により検証をしない
             End If
         End If
@@ -142,7 +142,7 @@ Public NotInheritable Class CustomerValidator
     ''' <remarks></remarks>
     Private Function ValidateAddress() As Boolean
         ' An address is only required while editing; with EditType.None this check always passes.
-        If _EditType = EditType.None Then Return True
+        If _EditType = EditType.Add Then Return True
         If IsValidateUpdateCustomerInfo = False Then Return True
         ' Address and SubAddress are joined, so a value in either one is enough.
         If String.IsNullOrEmpty(_customer.Address & _customer.SubAddress) Then
@@ -182,7 +182,7 @@ Public NotInheritable Class CustomerValidator
     ''' <remarks></remarks>
     Private Function ValidateName() As Boolean
         ' A new entry needs a name even when the RequiredCustomerName setting is off.
-        If _requiredCustomerName OrElse _EditType = EditType.NewEdit Then
+        If _requiredCustomerName OrElse _EditType = EditType.Modify Then
             If String.IsNullOrEmpty(_customer.Name) Then
                 SetErrorMessage("顧客名")
 
@@ -205,7 +205,7 @@ Public NotInheritable Class CustomerValidator
         If Not IsValidateUpdateCustomerInfo Then Return True
 
         '必須チェック
-        If _EditType = EditType.NewEdit OrElse _
+        If _EditType = EditType.Modify OrElse _
            _customer.CustomerType = CustomerType.Account OrElse _
            _customer.CustomerType = CustomerType.Client Then
 

@@ -178,7 +178,7 @@ Public NotInheritable Class CustomerViewModel
     Private Sub SetColorClient()
         ' A read-only requester panel greys telephone, kana and name. The address keeps the
         ' background SetControlColor gave it.
-        If _EditState = EditState.ReadOnly Then
+        If _EditState = EditState.Reference Then
             TelBackground = _inactiveCaptionText
             TelForeground = SystemColors.WindowTextBrush
             KanaBackground = _inactiveCaptionText
@@ -212,7 +212,7 @@ Public NotInheritable Class CustomerViewModel
             NameForeground = _firebrick
         Else
             ' In Quick entry the name is marked required even when RequiredCustomerName is off.
-            If _EditType = EditType.Quick Then
+            If _EditType = EditType.Modify Then
                 NameBackground = _peachPuff
                 NameForeground = _firebrick
             Else
@@ -235,7 +235,7 @@ Public NotInheritable Class CustomerViewModel
     End Sub
 
     Private Sub SetColorReceipt()
-        If _EditState = EditState.ReadOnly Then
+        If _EditState = EditState.Reference Then
             KanaBackground = _inactiveCaptionText
             KanaForeground = SystemColors.WindowTextBrush
             NameBackground = _inactiveCaptionText
@@ -247,7 +247,7 @@ Public NotInheritable Class CustomerViewModel
     End Sub
 
     Private Sub SetColorStopAt()
-        If _EditState = EditState.ReadOnly Then
+        If _EditState = EditState.Reference Then
             AddressBackground = _inactiveCaptionText
             AddressForeground = SystemColors.WindowTextBrush
             KanaBackground = _inactiveCaptionText
@@ -276,7 +276,7 @@ Public NotInheritable Class CustomerViewModel
         OtherBackground = GetBackgroundBrush()
         ' Quick entry overrides the per-type rules. Name, address and telephone are always marked
         ' required, and kana follows RequiredCustomerKana.
-        If _EditType = EditType.Quick Then
+        If _EditType = EditType.Modify Then
             SetColorCustomerName()
             AddressBackground = _peachPuff
             AddressForeground = _firebrick
@@ -364,7 +364,7 @@ Public NotInheritable Class CustomerViewModel
     ''' EditState raises no notification and does not repaint. Set it before CustomerType so the
     ''' colours follow it.
     ''' </summary>
-    Private _EditState As EditState = EditState.Create
+    Private _EditState As EditState = EditState.Started
 
     Public Property EditState As EditState
         <DebuggerNonUserCode()> Get
@@ -379,7 +379,7 @@ Public NotInheritable Class CustomerViewModel
     ''' EditType raises no notification and does not repaint. Set it before CustomerType so the
     ''' colours follow it.
     ''' </summary>
-    Private _EditType As Forms2.EditType = Forms2.EditType.Omakase
+    Private _EditType As Forms2.EditType = Forms2.EditType.Add
 
     Public Property EditType As Forms2.EditType
         <DebuggerNonUserCode()> Get

@@ -153,7 +153,7 @@ Public NotInheritable Class DriverAppointmentViewModel
                 SetTitle()
                 ' Drivers is sorted by name, so when an empty-name entry is present it comes first
                 ' and Drivers(0) selects it.
-                Drivers = Dss.Business.Drivers.Create(OperatorInfo, DriverAciveType.No, True, False).OrderBy(Function(d) d.Name)
+                Drivers = Dss.Business.Drivers.Create(OperatorInfo, DriverAciveType.Active, True, False).OrderBy(Function(d) d.Name)
                 ' Resources and calendars are appended to the existing collections and nothing
                 ' here clears them, so each non-null assignment adds another set.
                 SetCalenders()

@@ -53,7 +53,7 @@ Public NotInheritable Class DriverControlViewModel
         ' stays 0 and IsEnabledAgreedOnOrder stays False.
         If SystemInfo.HasInstance Then
             Me.OperatorInfo = operatorInfo
-            Drivers = Global.Belmeren.dss.Business.Drivers.Create(_OperatorInfo, DriverAciveType.Enabled, True, False)
+            Drivers = Global.Belmeren.dss.Business.Drivers.Create(_OperatorInfo, DriverAciveType.Active, True, False)
             Payment = 0
             ' Copied once here, so a later change in SystemInfo does not reach this view
             ' model.

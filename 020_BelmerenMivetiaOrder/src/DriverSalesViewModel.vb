@@ -147,7 +147,7 @@ Public NotInheritable Class DriverSalesViewModel
             SetTitle()
 
             'ドライバーのセットアップ
-            Me.Drivers = dss.Business.Drivers.Create(OperatorInfo, dss.Business.DriverAciveType.Live, False, False)
+            Me.Drivers = dss.Business.Drivers.Create(OperatorInfo, dss.Business.DriverAciveType.Active, False, False)
 
             Me.IsPrintable = False
 

@@ -351,7 +351,7 @@ Public Class HomeDeliveryViewModel
             Me.SetViewModels(Me._OperatorInfo)
             Me.SetPatterns(Me._OperatorInfo)
             Me.Drivers = dss.Business.Drivers.Create(Me._OperatorInfo, _
-                DriverAciveType.Unknown, True, False)
+                DriverAciveType.Active, True, False)
 
             If Me.IsNewly Then
                 Me.RegistName = Me._OperatorInfo.OperatorName
@@ -731,7 +731,7 @@ Public Class HomeDeliveryViewModel
             ' Driver assignments are read fresh for the original slip id, not taken from the
             ' on-screen list.
             order.Drivers = OrderDrivers.Create(Me._Origin.伝票ID)
-            order.Status = SlipStatus.Accepted_HomeDelivery
+            order.Status = SlipStatus.Accepted
 
             If order.UpdateHomeDelivery(Me.OperatorInfo.OperatorId) Then
                 ' SHMessageBoxCheck shows the message with a "don't show again" check box. The
@@ -1082,7 +1082,7 @@ L01:
         Try
             Dim order = Me.GetOrder()
 
-            order.Status = SlipStatus.Accepted_HomeDelivery
+            order.Status = SlipStatus.Accepted
 
             If order.RegisterHomeDelivery(Me.OperatorInfo.OperatorId) Then
                 NativeMethods.SHMessageBoxCheck(IntPtr.Zero, _
@@ -1227,7 +1227,7 @@ L01:
                              Where d.DriverId = Id
 
                 Dim manager As New DeliverManager(Me.OperatorInfo, orderId, _
-                                                     SlipStatus.Accepted_HomeDelivery, _
+                                                     SlipStatus.Accepted, _
                                                      Id, updateDate) With _
                     {.Deliveries = target}
 
@@ -1280,11 +1280,11 @@ L01:
                     .Deliver = CommonModule.DeepCopy(Me.ClientViewModel.Customer)
                 }
 
-        order.Deliver.OrderNo = DeliveryOrderNo.No9
+        order.Deliver.OrderNo = DeliveryOrderNo.Deliver
         order.DeliverScheduler = Me.ScheduleViewModel.Scheduler
 
         order.Receipt = CommonModule.DeepCopy(Me.ClientViewModel.Customer)
-        order.Receipt.OrderNo = DeliveryOrderNo.No0
+        order.Receipt.OrderNo = DeliveryOrderNo.Receipt
         order.ReceiptScheduler = Me.ScheduleViewModel.Scheduler
 
         order.Account = Me.AccountViewModel.Customer
@@ -1416,12 +1416,12 @@ L01:
     Private Sub SetViewModels(info As OperatorInfo)
         Me.ClientViewModel = New CustomerViewModel(info) With _
             {
-                .CustomerType = CustomerType.Original
+                .CustomerType = CustomerType.Client
             }
 
         Me.AccountViewModel = New CustomerViewModel(info) With _
             {
-                .CustomerType = CustomerType.Spot,
+                .CustomerType = CustomerType.Account,
                 .CustomerRelayMode = CustomerRelayMode.IsClientAccount
             }
 
@@ -1481,8 +1481,8 @@ L01:
         ' The schedule is read-only here and starts at the server's current time.
         Me.ScheduleViewModel = New ScheduleViewModel With _
             {
-                .DeliveryOrderNo = DeliveryOrderNo.No9,
-                .EditStatus = EditState.ReadOnly,
+                .DeliveryOrderNo = DeliveryOrderNo.Deliver,
+                .EditStatus = EditState.Reference,
                 .Schedule = ServerDate.Now
             }
     End Sub

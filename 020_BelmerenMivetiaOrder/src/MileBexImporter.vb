@@ -55,7 +55,7 @@ Public Class MileBexImporter
                             .RowNumber = row.Index + 1,
                             .AccountDate = accnount,
                             .AccountNote = row.Cells(1).Value?.ToString(),
-                            .AccountType = AccountStatus.Reciept,
+                            .AccountType = AccountStatus.Receipt,
                             .ChargeTable = orderCharge.GetTable(),
                             .OrderNote = $"{row.Cells(8).Value} : {row.Cells(6).Value:0} x {row.Cells(5).Value:0}"
                     }
@@ -94,12 +94,12 @@ Public Class MileBexImporter
                         ' Receipt, the first stop, and Account, the billing entry, are both
                         ' built from the same client customer.
                         newOrder.Receipt = New Customer(newOrder.Client) With {
-                               .CustomerType = CustomerType.ShipSender,
-                               .OrderNo = DeliveryOrderNo.First
+                               .CustomerType = CustomerType.Receipt,
+                               .OrderNo = DeliveryOrderNo.Receipt
                            }
                         newOrder.Account = New Customer(newOrder.Client) With {
                                .CustomerType = CustomerType.Account,
-                               .OrderNo = DeliveryOrderNo.Billing
+                               .OrderNo = DeliveryOrderNo.Account
                            }
                         ' 搬入先の指定
                         Dim name = row.Cells(4).Value.ToString().Trim()
@@ -118,9 +118,9 @@ Public Class MileBexImporter
                         End If
                         newOrder.Deliver = New Customer() With
                         {
-                            .CustomerType = CustomerType.Store,
+                            .CustomerType = CustomerType.Deliver,
                             .Name = name,
-                            .OrderNo = DeliveryOrderNo.Last,
+                            .OrderNo = DeliveryOrderNo.Deliver,
                             .PrefectureId = pref.Id,
                             .SubAddress = subAddress
                         }

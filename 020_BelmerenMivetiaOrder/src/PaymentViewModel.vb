@@ -335,13 +335,13 @@ Public NotInheritable Class PaymentViewModel
         If Me.IsCash Then
             paymentWay = dss.Business.PaymentWay.Cash
         ElseIf Me.IsMonthlyCharge Then
-            paymentWay = dss.Business.PaymentWay.Monthly
+            paymentWay = dss.Business.PaymentWay.MonthlyCharge
         ElseIf Me.IsMonthlyCollect Then
             paymentWay = dss.Business.PaymentWay.MonthlyCollect
         ElseIf Me.IsCredit Then
             paymentWay = dss.Business.PaymentWay.Credit
         ElseIf Me.IsDeferredCharge Then
-            paymentWay = dss.Business.PaymentWay.Furikae
+            paymentWay = dss.Business.PaymentWay.DeferredCharge
         Else
             paymentWay = dss.Business.PaymentWay.Cash
         End If
@@ -383,7 +383,7 @@ Public NotInheritable Class PaymentViewModel
             ' Only the monthly option that matches the current method stays enabled. For
             ' example, with Monthly, IsMonthlyChargeEnabled is True and
             ' IsMonthlyCollectEnabled is False. With Cash or Credit, both are False.
-            Me.IsMonthlyChargeEnabled = Me.PaymentWay = dss.Business.PaymentWay.Monthly
+            Me.IsMonthlyChargeEnabled = Me.PaymentWay = dss.Business.PaymentWay.MonthlyCharge
             Me.IsMonthlyCollectEnabled = Me.PaymentWay = dss.Business.PaymentWay.MonthlyCollect
 
         End If
@@ -398,12 +398,12 @@ Public NotInheritable Class PaymentViewModel
 
             Case dss.Business.PaymentWay.MonthlyCollect
                 Me.IsMonthlyCollect = True
-            Case dss.Business.PaymentWay.Monthly
+            Case dss.Business.PaymentWay.MonthlyCharge
                 Me.IsMonthlyCharge = True
             Case dss.Business.PaymentWay.Credit
                 Me.IsCredit = True
 
-            Case dss.Business.PaymentWay.Furikae
+            Case dss.Business.PaymentWay.DeferredCharge
                 Me.IsDeferredCharge = True
 
             ' Values not listed above, None included, select Cash.

@@ -70,15 +70,15 @@ Public Class QuavetoImporter
                         ' The billing account is looked up from the client's AccountId, not
                         ' read from the sheet.
                         Dim account = Customer.Create(cnc, client.AccountId)
-                        account.CustomerType = CustomerType.SpotAccount
+                        account.CustomerType = CustomerType.Account
                         account.OrderNo = DeliveryOrderNo.Account
                         newOrder.Account = account
 
                         ' Column C must match a prefecture name exactly. With no match, First
                         ' throws instead of taking the message-and-stop path.
                         Dim shipper As Customer = New Customer With {
-                            .CustomerType = CustomerType.Shipper,
-                            .OrderNo = DeliveryOrderNo.Shipper,
+                            .CustomerType = CustomerType.Receipt,
+                            .OrderNo = DeliveryOrderNo.Receipt,
                             .PrefectureId = prefectures.First(Function(p) p.Name = GetCellString(cells, 2)).Id,
                             .Address = GetCellString(cells, 3),
                             .SubAddress = GetCellString(cells, 4),
@@ -99,8 +99,8 @@ Public Class QuavetoImporter
                                                                           .FinishDate = receiptDate}
 
                         Dim receiver As Customer = New Customer With {
-                            .CustomerType = CustomerType.Receiver,
-                            .OrderNo = DeliveryOrderNo.Receiver,
+                            .CustomerType = CustomerType.Deliver,
+                            .OrderNo = DeliveryOrderNo.Deliver,
                             .PrefectureId = prefectures.First(Function(p) p.Name = GetCellString(cells, 13)).Id,
                             .Address = GetCellString(cells, 14),
                             .SubAddress = GetCellString(cells, 15),
@@ -162,7 +162,7 @@ Public Class QuavetoImporter
                             .DeliveryStateBeginDate = newDate,
                             .OrderNo = 0,
                             .OrderStateBeginDate = newDate,
-                            .OrderStatus = SlipStatus.Complete,
+                            .OrderStatus = SlipStatus.Finished,
                             .Sales = If(Equals(cells(26).Value, ""), 0D, CDec(cells(26).Value)),
                             .Rate = If(Equals(cells(27).Value, ""), 0D, CDec(cells(27).Value)),
                             .Agreed = If(Equals(cells(28).Value, ""), 0D, CDec(cells(28).Value)),
@@ -188,8 +188,8 @@ Public Class QuavetoImporter
 
 
                         newOrder.AccountDate = orderDate
-                        newOrder.AccountType = AccountStatus.SpotAccount
-                        newOrder.PaymentWay = PaymentWay.Uriagetoshime
+                        newOrder.AccountType = AccountStatus.Account
+                        newOrder.PaymentWay = PaymentWay.MonthlyCharge
                         newOrder.PatternId = pattern.Id
                         newOrder.CarNumber = GetCellString(cells, 32)
                         newOrder.CarNumber2 = GetCellString(cells, 33)

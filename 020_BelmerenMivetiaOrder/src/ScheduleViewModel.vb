@@ -26,7 +26,7 @@ Public NotInheritable Class ScheduleViewModel
         Me.Scheduler = New Scheduler
         Me.Reserves = SystemInfo.Reserves
         ' Assigning DeliveryOrderNo also fills Caption and both tooltips.
-        Me.DeliveryOrderNo = DeliveryOrderNo.Pickup
+        Me.DeliveryOrderNo = DeliveryOrderNo.Receipt
     End Sub
 
     ''' <summary>
@@ -126,11 +126,11 @@ Public NotInheritable Class ScheduleViewModel
             ' Any value other than Pickup and Deliver19 gets the generic caption. Change is raised
             ' even when the same value is assigned again.
             Select Case value
-                Case DeliveryOrderNo.Pickup
+                Case DeliveryOrderNo.Receipt
                     Me.Caption = "引予定"
                     Me.ToolTipMinutes = "現在時刻の何分後に引き取るか設定します。"
                     Me.ToolTipSchedule = "引取予定時刻を表示/設定します。"
-                Case DeliveryOrderNo.Deliver19
+                Case DeliveryOrderNo.Deliver
                     Me.Caption = "届予定"
                     Me.ToolTipMinutes = "現在時刻の何分後に配送するか設定します。"
                     Me.ToolTipSchedule = "配送予定時刻を表示/設定します。"
@@ -158,12 +158,12 @@ Public NotInheritable Class ScheduleViewModel
                 ' Insert clears both dates. Update keeps the dates on screen but resets the Has
                 ' flags, so Scheduler returns them as Nothing until they are assigned again.
                 Select Case value
-                    Case EditState.Insert
+                    Case EditState.Started
                         Me.Schedule = Nothing
                         Me.Finish = Nothing
                         Me.HasSchedule = False
                         Me.HasFinish = False
-                    Case EditState.Update
+                    Case EditState.Edit
                         Me.HasSchedule = False
                         Me.HasFinish = False
                 End Select

@@ -110,7 +110,7 @@ Public Class DalvenexImporter
 		'------------------------------------------------------------------------------------
 		If Not sheet.GetRegion("A1:AE1000").Any Then Return
 		'------------------------------------------------------------------------------------
-		Using con = Global.Belmeren.dss.Business.MySqlFacade.Create(Database.ConnectionInfo.ConnectionString)
+		Using con = Global.Belmeren.Database.MySqlFacade.Create(Database.ConnectionInfo.ConnectionString)
 			' Counts only the orders added, not the rows read.
 			Dim count As Integer = 0
 			'------------------------------------------------------------------------------------
@@ -163,13 +163,13 @@ Public Class DalvenexImporter
 					Exit For
 				End If
 				Dim info = New SpotOrder With {.IsChecked = True, .RowNumber = row.Index + 1}
-				clientInfo.CustomerType = CustomerType.取引先
-				clientInfo.OrderNo = DeliveryOrderNo.依頼主
+				clientInfo.CustomerType = CustomerType.Client
+				clientInfo.OrderNo = DeliveryOrderNo.Client
 				info.Client = clientInfo
 				'------------------------------------------------------------------------------------
 				Dim accountInfo As Customer = Customer.Create(con, clientInfo.AccountId)
-				accountInfo.CustomerType = CustomerType.マスター
-				accountInfo.OrderNo = DeliveryOrderNo.請求先
+				accountInfo.CustomerType = CustomerType.Account
+				accountInfo.OrderNo = DeliveryOrderNo.Account
 				info.Account = accountInfo
 				'------------------------------------------------------------------------------------
 				Dim loadingUnitPref = GetCellString(record, 8)
@@ -179,8 +179,8 @@ Public Class DalvenexImporter
 					Exit For
 				End If
 				Dim loadingUnitInfo = New Customer With {
-					.CustomerType = CustomerType.顧客単位,
-					.OrderNo = DeliveryOrderNo.積込,
+					.CustomerType = CustomerType.Receipt,
+					.OrderNo = DeliveryOrderNo.Receipt,
 					.PrefectureId = prefs.First(Function(p As Prefecture) p.Name = loadingUnitPref).Id,
 					.Address = GetCellString(record, 9),
 					.Name = GetCellString(record, 10),
@@ -199,8 +199,8 @@ Public Class DalvenexImporter
 					Exit For
 				End If
 				Dim unloadingUnitInfo = New Customer With {
-					.CustomerType = CustomerType.委託先,
-					.OrderNo = DeliveryOrderNo.降し,
+					.CustomerType = CustomerType.Deliver,
+					.OrderNo = DeliveryOrderNo.Deliver,
 					.PrefectureId = prefs.First(Function(p As Prefecture) p.Name = unloadingUnitPref).Id,
 					.Address = GetCellString(record, 13),
 					.Name = GetCellString(record, 14),
@@ -256,8 +256,8 @@ Public Class DalvenexImporter
 				chargeInfo.PriceBase = sales
 				info.ChargeTable = chargeInfo.GetTable
 				info.AccountDate = accountDate.GetValueOrDefault.Date
-				info.AccountType = AccountStatus.売上済
-				info.PaymentWay = PaymentWay.振込済
+				info.AccountType = AccountStatus.Account
+				info.PaymentWay = PaymentWay.MonthlyCharge
 				info.PatternId = pattern.Id
 				info.OrderNote = GetCellString(record, 20)
 				info.AccountNote = GetCellString(record, 19)
@@ -294,16 +294,16 @@ Public Class CalveBexImporter
 		Dim pattern = Belmeren.dss.Business.PatternInfos.Create(OperatorInfo, False).First
 		Dim prefs = Belmeren.dss.Forms2.SystemInfo.PrefectureCollection
 		'------------------------------------------------------------------------------------
-		Using con = Global.Belmeren.dss.Business.MySqlFacade.Create(Database.ConnectionInfo.ConnectionString)
+		Using con = Global.Belmeren.Database.MySqlFacade.Create(Database.ConnectionInfo.ConnectionString)
 			' Client and billing customer are fixed codes for every row, and they are loaded
 			' once, before the loop.
 			Dim clientInfo As Customer = Customer.Create("00000001", con)
-			clientInfo.CustomerType = CustomerType.取引先
-			clientInfo.OrderNo = DeliveryOrderNo.依頼主
+			clientInfo.CustomerType = CustomerType.Client
+			clientInfo.OrderNo = DeliveryOrderNo.Client
 			'------------------------------------------------------------------------------------
 			Dim accountInfo As Customer = Customer.Create("00000003", con)
-			accountInfo.CustomerType = CustomerType.マスター
-			accountInfo.OrderNo = DeliveryOrderNo.請求先
+			accountInfo.CustomerType = CustomerType.Account
+			accountInfo.OrderNo = DeliveryOrderNo.Account
 			'------------------------------------------------------------------------------------
 			Dim count As Integer = 0
 			'------------------------------------------------------------------------------------
@@ -328,16 +328,16 @@ Public Class CalveBexImporter
 						.RowNumber = row.Index + 1,
 						.AccountDate = accountDate,
 						.AccountNote = row.Cells(1).Value?.ToString,
-						.AccountType = AccountStatus.売上済,
+						.AccountType = AccountStatus.Account,
 						.ChargeTable = chargeInfo.GetTable,
-						.PaymentWay = PaymentWay.振込済,
+						.PaymentWay = PaymentWay.MonthlyCharge,
 						.PatternId = pattern.Id,
 						.OrderNote = $"{row.Cells(10).Value} : {row.Cells(21).Value}",
 						.Client = clientInfo,
 						.Receipt = Customer.Create(row.Cells(35).Value.ToString, con)
 						}
-					info.Receipt.CustomerType = CustomerType.顧客単位
-					info.Receipt.OrderNo = DeliveryOrderNo.積込
+					info.Receipt.CustomerType = CustomerType.Receipt
+					info.Receipt.OrderNo = DeliveryOrderNo.Receipt
 					info.Account = accountInfo
 					'------------------------------------------------------------------------------------
 					Dim sCompany As String = row.Cells(5).Value.ToString.Trim
@@ -354,9 +354,9 @@ Public Class CalveBexImporter
 					' row.
 					If deliverInfo.IsEmpty Then
 						deliverInfo.Code = deliverCode
-						deliverInfo.CustomerType = CustomerType.委託先
+						deliverInfo.CustomerType = CustomerType.Deliver
 						deliverInfo.Name = sCompany
-						deliverInfo.OrderNo = DeliveryOrderNo.降し
+						deliverInfo.OrderNo = DeliveryOrderNo.Deliver
 						deliverInfo.PrefectureId = deliverPref.Id
 						deliverInfo.SubAddress = sRemark
 					End If

@@ -15,7 +15,7 @@ Public NotInheritable Class SpotOrder
     Public Sub New()
         ' The factory value replaces the field's initial 15 on every construction.
         RouteConfig = RouteConfigFactory.Create.ToBitFlag
-        Status = SlipStatus.Order
+        Status = SlipStatus.Accepted
     End Sub
 
     ''' <summary>
@@ -96,7 +96,7 @@ Public NotInheritable Class SpotOrder
             RaisePropertyChanged("AccountType")
         End Set
     End Property
-    Private _AccountType As AccountStatus = AccountStatus.Billing
+    Private _AccountType As AccountStatus = AccountStatus.Client
 
     ''' <summary>
     ''' 基本重量
@@ -657,7 +657,7 @@ Public NotInheritable Class SpotOrder
         Me._Account = Nothing
         Me._AccountDate = Nothing
         Me._AccountNote = ""
-        Me._AccountType = AccountStatus.Billing
+        Me._AccountType = AccountStatus.Client
         Me._BranchId = Nothing
         Me._ChargeTable = Nothing
         Me._Client = Nothing
@@ -678,7 +678,7 @@ Public NotInheritable Class SpotOrder
         ' After Clear the driver notice is on, whereas a newly built order starts with it off.
         Me.IsDriverNotice = True
         Me._RouteConfig = RouteConfigFactory.Create.ToBitFlag
-        Me.Status = SlipStatus.Order
+        Me.Status = SlipStatus.Accepted
         Me._StopatTable = Nothing
         Me.Tag1 = False
         Me._Tag2 = Nothing
@@ -802,7 +802,7 @@ Public NotInheritable Class SpotOrder
         discount = DataRowExtension.ToDecimal(dr, "discount")
         orderInfo.ChargeTable = DataTableFactory.CreateRegularCharge(slipType, price, discount)
 
-        account.CustomerType = CustomerType.Billing
+        account.CustomerType = CustomerType.Account
         account.OrderNo = customerTypeBilling
         account.Person = dr("account_tantousha_mei").ToString()
 
@@ -810,7 +810,7 @@ Public NotInheritable Class SpotOrder
         client.OrderNo = customerTypeClient
         client.Person = dr("client_tantousha_mei").ToString()
 
-        deliver.CustomerType = CustomerType.Deliever
+        deliver.CustomerType = CustomerType.Deliver
         deliver.OrderNo = customerTypeDeliver
         deliver.Person = dr("deliver_tantousha_mei").ToString()
 
@@ -869,7 +869,7 @@ Public NotInheritable Class SpotOrder
         orderInfo.IsDriverNotice = DataRowExtension.ToBool(dr, "rider_tsuuchi_flg")
         orderInfo.PatternId = DataRowExtension.ToInt32(dr, "pattern_id")
         ' Orders built from a regular delivery are always billed, replacing the Cash default.
-        orderInfo.PaymentWay = PaymentWay.Billing
+        orderInfo.PaymentWay = PaymentWay.MonthlyCharge
         orderInfo.SlipType = DataRowExtension.ToInt32(dr, "teikibin_shubetu_id")
         orderInfo.OrderNote = dr("denpyou_bikou").ToString()
         orderInfo.AccountNote = dr("seikyuu_bikou").ToString()
@@ -943,7 +943,7 @@ Public NotInheritable Class SpotOrder
             .DeliveryStateBeginDate = [date],
             .OrderNo = 0, 'Not contains another driver
             .OrderStateBeginDate = [date],
-            .OrderStatus = SlipStatus.Order,
+            .OrderStatus = SlipStatus.Accepted,
             .Sales = sales,
             .Rate = If(sales > 0, (agreed / sales) * 100, 100),
             .Agreed = agreed,

@@ -255,7 +255,7 @@ Public NotInheritable Class SpotOrderRegister
         sql.AppendLine("	tel, ")
         sql.AppendLine("	tachiyori_kubun_id, ")
         sql.AppendLine("	yotei_date, ")
-        If Order.Status = SlipStatus.Receipt Then
+        If Order.Status = SlipStatus.Finished Then
             If schdule?.ScheduledDate.HasValue Then
                 sql.AppendLine("	kanryou_date, ")
             End If
@@ -288,7 +288,7 @@ Public NotInheritable Class SpotOrderRegister
         If schdule IsNot Nothing AndAlso schdule.ScheduledDate.HasValue Then
             sql.AppendLine("	@yotei_date as yotei_date,")
         Else
-            If customer.OrderNo = DeliveryOrderNo.Zero Then
+            If customer.OrderNo = DeliveryOrderNo.Receipt Then
                 sql.AppendLine("	date_add( ")
                 sql.AppendLine("		NOW(), ")
                 sql.AppendLine("		INTERVAL ")
@@ -297,7 +297,7 @@ Public NotInheritable Class SpotOrderRegister
                 sql.AppendLine("		where search_key = 'DefReceiptSchduleMinuits') ")
                 sql.AppendLine("		MINUTE ")
                 sql.AppendLine("	) as yotei_date, ")
-            ElseIf customer.OrderNo = DeliveryOrderNo.Nineteen Then
+            ElseIf customer.OrderNo = DeliveryOrderNo.Deliver Then
                 '回数が19だったら(予定日がスライドする)
 
                 '配送予定日を取得し、設定値の時間を加算する
@@ -310,7 +310,7 @@ Public NotInheritable Class SpotOrderRegister
                 sql.AppendLine("   		    	yotei_date ")
                 sql.AppendLine("		    from  d_denpyou_kokyaku ")
                 sql.AppendLine("		    where denpyou_id = @denpyou_id ")
-                sql.AppendFormat("		    and   order_no   = {0} LIMIT 1), ", Convert.ToInt32(DeliveryOrderNo.Zero))
+                sql.AppendFormat("		    and   order_no   = {0} LIMIT 1), ", Convert.ToInt32(DeliveryOrderNo.Receipt))
                 sql.AppendLine()
                 sql.AppendLine("		NOW() ), ")
 
@@ -328,7 +328,7 @@ Public NotInheritable Class SpotOrderRegister
 
         '完了日
         'スライドフラグOn って完了したとき
-        If Order.Status = SlipStatus.Receipt Then
+        If Order.Status = SlipStatus.Finished Then
             If schdule?.ScheduledDate.HasValue Then
                 sql.AppendLine("	@kanryou_date as kanryou_date, ")
 
@@ -358,7 +358,7 @@ Public NotInheritable Class SpotOrderRegister
 
         '完了日
         'スライドフラグOn って完了したとき
-        If Order.Status = SlipStatus.Receipt Then
+        If Order.Status = SlipStatus.Finished Then
             If schdule?.ScheduledDate.HasValue Then
                 cmd.Parameters.AddWithValue("@kanryou_date", schdule.FinishDate)
 
@@ -432,7 +432,7 @@ Public NotInheritable Class SpotOrderRegister
         sql.AppendLine("	regist_operator_id, ")
         sql.AppendLine("	update_date , ")
         sql.AppendLine("	update_operator_id, ")
-        If Order.AccountDate.HasValue OrElse SystemInfo.DefaultAccountDateType = DefaultAccountDateType.No OrElse SystemInfo.DefaultAccountDateType = DefaultAccountDateType.Reserve Then
+        If Order.AccountDate.HasValue OrElse SystemInfo.DefaultAccountDateType = DefaultAccountDateType.RegistDate OrElse SystemInfo.DefaultAccountDateType = DefaultAccountDateType.ScheduleReceipt Then
             sql.AppendLine("	account_date , ")
         End If
         If Order.RegularId <> 0 Then
@@ -469,10 +469,10 @@ Public NotInheritable Class SpotOrderRegister
         If Order.AccountDate.HasValue Then
             sql.AppendLine("	@account_date, ")
         Else
-            If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.No Then
+            If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.RegistDate Then
                 'default accountdate = now()
                 sql.AppendLine("	now() , ")
-            ElseIf SystemInfo.DefaultAccountDateType = DefaultAccountDateType.Reserve Then
+            ElseIf SystemInfo.DefaultAccountDateType = DefaultAccountDateType.ScheduleReceipt Then
                 sql.AppendLine("	@account_date, ")
             End If
 
@@ -507,7 +507,7 @@ Public NotInheritable Class SpotOrderRegister
         If Order.AccountDate.HasValue Then
             cmd.Parameters.AddWithValue("@account_date", Order.AccountDate)
         Else
-            If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.Reserve Then
+            If SystemInfo.DefaultAccountDateType = DefaultAccountDateType.ScheduleReceipt Then
                 If Order.ReceiptScheduler.ScheduledDate.HasValue Then
                     cmd.Parameters.AddWithValue("@account_date", Order.ReceiptScheduler.ScheduledDate)
                 End If
@@ -796,7 +796,7 @@ Public NotInheritable Class SpotOrderRegister
 
                         ' ドライバーを設定します。
                         If driverId <> 0 Then
-                            Order.Status = SlipStatus.Driver
+                            Order.Status = SlipStatus.Arranged
 
                             Order.SetOrderDriver(db, driverId, orderDate, price, agreed)
                         End If
@@ -894,7 +894,7 @@ Public NotInheritable Class SpotOrderRegister
 
                     PriceOptions.Update(Order.PriceOptions, db, Order.OrderId)
 
-                    If Order.Status = SlipStatus.Receipt AndAlso Order.Drivers IsNot Nothing AndAlso Order.Drivers.Count > 0 Then
+                    If Order.Status = SlipStatus.Finished AndAlso Order.Drivers IsNot Nothing AndAlso Order.Drivers.Count > 0 Then
                         Call UpdateDriver(db)
                     End If
 
@@ -954,7 +954,7 @@ Public NotInheritable Class SpotOrderRegister
             PriceOptions.Update(Order.PriceOptions, db, Order.OrderId)
 
             If Order.Drivers IsNot Nothing AndAlso Order.Drivers.Count > 0 Then
-                If Order.Status = SlipStatus.Receipt Then
+                If Order.Status = SlipStatus.Finished Then
                     Call UpdateDriver(db)
                 ElseIf isRegistOrderSameTimeDeliverer Then
                     Call UpdateDriver(db)
@@ -1269,7 +1269,7 @@ Public NotInheritable Class SpotOrderRegister
             Case SlipTypes.Spot
                 header = SystemInfo.Value("OrderHeadSpot")
 
-            Case SlipTypes.Regular, SlipTypes.RegularSpot
+            Case SlipTypes.Regular, SlipTypes.RegularMonthly
                 header = SystemInfo.Value("OrderHeadReguler")
 
             Case SlipTypes.HomeDelivery
@@ -1313,12 +1313,12 @@ Public NotInheritable Class SpotOrderRegister
                 customer.StopAtType = StopAtType.Deliver
 
             Case CustomerType.Stopat
-                If customer.StopAtType = StopAtType.Empty Then
-                    customer.StopAtType = StopAtType.Major
+                If customer.StopAtType = StopAtType.None Then
+                    customer.StopAtType = StopAtType.Both
                 End If
 
             Case Else
-                customer.StopAtType = StopAtType.Major
+                customer.StopAtType = StopAtType.Both
         End Select
 
         ' 伝票への顧客登録
@@ -1326,7 +1326,7 @@ Public NotInheritable Class SpotOrderRegister
 
         If SystemInfo.UsePackingAndWeight Then
             Select Case customer.OrderNo
-                Case DeliveryOrderNo.Zero To DeliveryOrderNo.Ten, DeliveryOrderNo.Nineteen
+                Case DeliveryOrderNo.Receipt To DeliveryOrderNo.StopAt10, DeliveryOrderNo.Deliver
                     db.ExecuteNonQuery(InsertOrderCustomerPacking(customer))
             End Select
         End If
@@ -1446,7 +1446,7 @@ Public NotInheritable Class SpotOrderRegister
             If customer.Fixed Then
                 rowCount = 1
             Else
-                If Order.Status = SlipStatus.Account OrElse Order.Status = SlipStatus.Receipt Then
+                If Order.Status = SlipStatus.Fixed OrElse Order.Status = SlipStatus.Finished Then
                     customer.Fixed = True
                 End If
                 rowCount = db.ExecuteNonQuery(OrderUpdater.GetUpdateCustomer(customer, operatorId, Order.AccountInfo))
@@ -1484,7 +1484,7 @@ Public NotInheritable Class SpotOrderRegister
             If customer.Fixed Then
                 rowCount = 1
             Else
-                If Order.Status = SlipStatus.Account OrElse Order.Status = SlipStatus.Receipt Then
+                If Order.Status = SlipStatus.Fixed OrElse Order.Status = SlipStatus.Finished Then
                     customer.Fixed = True
                 End If
                 rowCount = db.ExecuteNonQuery(OrderUpdater.GetUpdateCustomer(customer, operatorId))
@@ -1531,7 +1531,7 @@ Public NotInheritable Class SpotOrderRegister
 
     Private Function UpdateCustomers(db As MySqlFacade, operatorId As Integer) As Boolean
         Select Case Order.SlipType
-            Case SlipTypes.TakeOut, SlipTypes.Delivery
+            Case SlipTypes.Receipt, SlipTypes.BestDiscount
                 Return True
         End Select
 
@@ -1555,8 +1555,8 @@ Public NotInheritable Class SpotOrderRegister
 
         ' 請求先を更新。
         If Not Order.Account.Fixed AndAlso Order.AccountInfo IsNot Nothing Then
-            If Order.AccountInfo.PaymentWay = PaymentWay.Empty Then
-                Order.AccountInfo.PaymentWay = PaymentWay.Pull
+            If Order.AccountInfo.PaymentWay = PaymentWay.None Then
+                Order.AccountInfo.PaymentWay = PaymentWay.Cash
             End If
 
             result = UpdateAccount(db, Order.Account, operatorId)
@@ -1569,11 +1569,11 @@ Public NotInheritable Class SpotOrderRegister
 
     Private Function UpdateDriver(db As MySqlFacade) As Boolean
         Select Case Order.SlipType
-            Case SlipTypes.TakeOut, SlipTypes.Delivery
+            Case SlipTypes.Receipt, SlipTypes.BestDiscount
                 Return True
         End Select
 
-        If Order.Status = SlipStatus.Undefined AndAlso Order.Drivers Is Nothing Then
+        If Order.Status = SlipStatus.Reserved AndAlso Order.Drivers Is Nothing Then
             Return True
         End If
 
@@ -1583,7 +1583,7 @@ Public NotInheritable Class SpotOrderRegister
 
         Dim result As Boolean = Order.Drivers.Delete(db)
 
-        If Order.Status <> SlipStatus.Undefined OrElse Order.SlipType = SlipTypes.OneToOneTime OrElse Order.SlipType = SlipTypes.OneToFiveTIme Then
+        If Order.Status <> SlipStatus.Reserved OrElse Order.SlipType = SlipTypes.Charter OrElse Order.SlipType = SlipTypes.CharterMonthly Then
             result = Order.Drivers.Update(db)
         End If
 

@@ -489,15 +489,15 @@ Public NotInheritable Class StopAtControlViewModel
         ' Only the exact string "男" maps to Man, so anything else, including an empty value,
         ' becomes Woman; this must match what SetRowFromScheduler writes.
         If row.Item("sex").ToString = "男" Then
-            scheduler.Sex = ItemDef.Sex.Man
+            scheduler.Sex = ItemDef.Sex.Male
         Else
-            scheduler.Sex = ItemDef.Sex.Woman
+            scheduler.Sex = ItemDef.Sex.Female
         End If
         ' Only "サイン" maps to Sign, and every other value becomes Hanko.
         If row.Item("sign_").ToString = "サイン" Then
             scheduler.Sign = ItemDef.SignTypes.Sign
         Else
-            scheduler.Sign = ItemDef.SignTypes.Hanko
+            scheduler.Sign = ItemDef.SignTypes.Seal
         End If
         Return scheduler
     End Function
@@ -662,7 +662,7 @@ Public NotInheritable Class StopAtControlViewModel
         row.Item("receiver") = scheduler.Receiver
         ' These strings are what GetSchedulerFromRow compares against, so both places must
         ' change together.
-        If scheduler.Sex = ItemDef.Sex.Man Then
+        If scheduler.Sex = ItemDef.Sex.Male Then
             row.Item("sex") = "男"
         Else
             row.Item("sex") = "女"

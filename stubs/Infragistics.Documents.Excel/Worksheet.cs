@@ -2,6 +2,8 @@
 using System;
 using System.Collections;
 using System.Collections.Generic;
+using System.Globalization;
+using System.Text.RegularExpressions;
 
 namespace Infragistics.Documents.Excel
 {
@@ -53,6 +55,68 @@ namespace Infragistics.Documents.Excel
         public string Name { get; private set; }
 
         public WorksheetRowCollection Rows { get; private set; }
+
+        /// <summary>
+        /// A1 形式の範囲 ("B2:P200") の領域を返します。
+        /// </summary>
+        public WorksheetRegion GetRegion(string address)
+        {
+            var parts = address.Split(':');
+            int firstRow, firstColumn, lastRow, lastColumn;
+            ParseCell(parts[0], out firstRow, out firstColumn);
+            ParseCell(parts.Length > 1 ? parts[1] : parts[0], out lastRow, out lastColumn);
+            return new WorksheetRegion(this, firstRow, firstColumn, lastRow, lastColumn);
+        }
+
+        private static void ParseCell(string reference, out int row, out int column)
+        {
+            var match = Regex.Match(reference.Trim().ToUpperInvariant(), "^\\$?([A-Z]+)\\$?([0-9]+)$");
+            if (!match.Success) throw new ArgumentException("Not a cell reference: " + reference, "reference");
+            column = 0;
+            foreach (var c in match.Groups[1].Value) column = column * 26 + (c - 'A' + 1);
+            column--;
+            row = int.Parse(match.Groups[2].Value, CultureInfo.InvariantCulture) - 1;
+        }
+    }
+
+    /// <summary>
+    /// ワークシートの矩形の領域です。列挙すると、領域の中の値のあるセルを行、列の順に返します。
+    /// </summary>
+    public class WorksheetRegion : IEnumerable<WorksheetCell>
+    {
+        private readonly Worksheet _sheet;
+
+        internal WorksheetRegion(Worksheet sheet, int firstRow, int firstColumn, int lastRow, int lastColumn)
+        {
+            _sheet = sheet;
+            FirstRow = firstRow;
+            FirstColumn = firstColumn;
+            LastRow = lastRow;
+            LastColumn = lastColumn;
+        }
+
+        public int FirstRow { get; private set; }
+        public int FirstColumn { get; private set; }
+        public int LastRow { get; private set; }
+        public int LastColumn { get; private set; }
+
+        public IEnumerator<WorksheetCell> GetEnumerator()
+        {
+            foreach (var row in _sheet.Rows)
+            {
+                if (row.Index < FirstRow || row.Index > LastRow) continue;
+                foreach (var cell in row.Cells)
+                {
+                    if (cell.ColumnIndex >= FirstColumn && cell.ColumnIndex <= LastColumn && cell.Value != null)
+                        yield return cell;
+                }
+            }
+        }
+
+        IEnumerator IEnumerable.GetEnumerator()
+        {
+            return GetEnumerator();
+        }
     }
 
     /// <summary>
@@ -102,7 +166,8 @@ namespace Infragistics.Documents.Excel
             Cells = new WorksheetCellCollection();
         }
 
-        internal int Index { get; private set; }
+        /// <summary>行番号 (0 から)</summary>
+        public int Index { get; private set; }
 
         public WorksheetCellCollection Cells { get; private set; }
     }
@@ -156,5 +221,30 @@ namespace Infragistics.Documents.Excel
         internal int ColumnIndex { get; private set; }
 
         public object Value { get; set; }
+
+        /// <summary>読み込んだファイルでのセルの表示形式 (無ければ null)</summary>
+        internal string NumberFormat { get; set; }
+
+        /// <summary>
+        /// セルに表示される文字列を返します。値が無ければ空文字列、日付は表示形式に時刻があれば時刻まで
+        /// (時刻だけの形式なら時刻だけ)、数値は一般の形式です。
+        /// </summary>
+        public string GetText()
+        {
+            if (Value == null) return "";
+            if (Value is DateTime)
+            {
+                var date = (DateTime)Value;
+                var format = (NumberFormat ?? "").ToLowerInvariant();
+                var hasTime = format.Contains("h") || format.Contains("s") || (format.Length == 0 && date.TimeOfDay != TimeSpan.Zero);
+                var hasDate = format.Contains("y") || format.Contains("d") || (format.Contains("m") && !format.Contains("h")) || format.Length == 0;
+                if (hasTime && !hasDate) return date.ToString("H:mm", CultureInfo.InvariantCulture);
+                if (hasTime) return date.ToString("yyyy/MM/dd H:mm", CultureInfo.InvariantCulture);
+                return date.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture);
+            }
+            if (Value is bool) return (bool)Value ? "TRUE" : "FALSE";
+            if (Value is IFormattable) return ((IFormattable)Value).ToString(null, CultureInfo.InvariantCulture);
+            return Value.ToString();
+        }
     }
 }
