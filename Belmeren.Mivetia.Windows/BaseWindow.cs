@@ -25,7 +25,7 @@ namespace Belmeren.Mivetia.Windows
         protected LivetCompositeDisposable _compositeDisposable = new LivetCompositeDisposable();
 
         private readonly InteractionMessageTrigger _closeTrigger;
-        private OperatorInfo _operatorInfo;
+        protected OperatorInfo _operatorInfo;
         private bool _isClosed;
         private bool _disposed;
 
@@ -62,6 +62,14 @@ namespace Belmeren.Mivetia.Windows
         /// 閉じたあとで親画面 (ナビゲータ) も閉じるかを取得または設定します。
         /// </summary>
         public virtual bool CloseParent { get; set; }
+
+        /// <summary>
+        /// Dispose が済んだか。
+        /// </summary>
+        protected bool IsDisposed
+        {
+            get { return _disposed; }
+        }
 
         /// <summary>
         /// 縦スクロールバーを常に表示する一覧を取得または設定します。

@@ -133,4 +133,21 @@ Public Module CommonModule
         Return DeepCopy(source)
     End Function
 
+    ''' <summary>
+    ''' 2 つのオブジェクトを直列化した内容が同じかを返す。両方 Nothing なら True、片方だけ Nothing なら False。
+    ''' 型は直列化できる (Serializable) こと。
+    ''' </summary>
+    Public Function SerializedEqual(Of T)(x As T, y As T) As Boolean
+        If x Is Nothing OrElse y Is Nothing Then Return x Is Nothing AndAlso y Is Nothing
+        Return Serialize(x).SequenceEqual(Serialize(y))
+    End Function
+
+    Private Function Serialize(value As Object) As Byte()
+        Using stream As New IO.MemoryStream()
+            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            formatter.Serialize(stream, value)
+            Return stream.ToArray()
+        End Using
+    End Function
+
 End Module

@@ -64,6 +64,25 @@ Public Module ConverterModule
         End Try
     End Function
 
+    ''' <summary>
+    ''' 値を書式 (例 "yyyyMMdd") どおりの日時として読めるか。数値 (20240131 など) は文字列にして読む。
+    ''' </summary>
+    Public Function IsDateTime(value As Object, format As String) As Boolean
+        Return ToDateTime(value, format).HasValue
+    End Function
+
+    ''' <summary>
+    ''' 値を書式 (例 "yyyyMMdd") どおりの日時に変換する。日時の値はそのまま、読めなければ Nothing。
+    ''' </summary>
+    Public Function ToDateTime(value As Object, format As String) As DateTime?
+        If IsEmpty(value) Then Return Nothing
+        If TypeOf value Is DateTime Then Return DirectCast(value, DateTime)
+        Dim text = Convert.ToString(value, CultureInfo.InvariantCulture).Trim()
+        Dim result As DateTime
+        If DateTime.TryParseExact(text, format, CultureInfo.InvariantCulture, DateTimeStyles.None, result) Then Return result
+        Return Nothing
+    End Function
+
     Private Function IsEmpty(value As Object) As Boolean
         Return value Is Nothing OrElse Convert.IsDBNull(value) OrElse
             (TypeOf value Is String AndAlso String.IsNullOrWhiteSpace(DirectCast(value, String)))

@@ -12,6 +12,7 @@ Namespace Message
         Public Const ConfirmSubmit As String = "発行確認"
         Public Const ConfirmUpdate As String = "更新確認"
         Public Const ErrorDatabase As String = "データベースエラー"
+        Public Const ErrorNormal As String = "エラー"
         Public Const ErrorPrint As String = "印刷エラー"
         Public Const ErrorRegister As String = "登録エラー"
         Public Const ErrorSendMail As String = "メール送信エラー"

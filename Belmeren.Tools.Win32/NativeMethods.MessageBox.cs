@@ -16,6 +16,20 @@ namespace Belmeren.Tools.Win32
             MB_YESNO = 0x00000004,
         }
 
+        /// <summary>チェックボックス付きメッセージボックスのボタン (MB_ 値)。</summary>
+        public enum SHMB_BUTTON
+        {
+            /// <summary>[OK] と「今後このメッセージを表示しない」。</summary>
+            CheckAndOK = 0x00000000,
+        }
+
+        /// <summary>チェックボックス付きメッセージボックスのアイコン (MB_ICON 値)。</summary>
+        public enum SHMB_ICON
+        {
+            /// <summary>アイコンなし。</summary>
+            None = 0x00000000,
+        }
+
         /// <summary>メッセージボックスで押されたボタン。</summary>
         public enum MessageBoxReturnValue
         {

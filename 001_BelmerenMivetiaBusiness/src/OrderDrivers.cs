@@ -178,6 +178,41 @@ namespace Belmeren.dss.Business
         }
 
         /// <summary>
+        /// 集配参加者を配分順位に設定（その順位の行があれば書き換え、なければ追加。配分順位 0 は不可）
+        /// </summary>
+        /// <param name="driver">設定する集配参加者</param>
+        /// <param name="orderNo">配分順位</param>
+        public void SetDriver(OrderDriver driver, int orderNo)
+        {
+            if (orderNo == 0)
+                throw new System.ArgumentException("配送順序に 0 は設定できません。");
+
+            DataRow row = _Table.Rows.Cast<DataRow>().FirstOrDefault(r => r.ToInt32("rider_order_no") == orderNo);
+            if (row == null)
+            {
+                row = _Table.NewRow();
+                row["denpyou_id"] = _OrderId;
+                row["rider_order_no"] = orderNo;
+                _Table.Rows.Add(row);
+            }
+
+            row["rider_id"] = driver.DriverId;
+            row["rider_status"] = (int)driver.OrderStatus;
+            row["sales"] = driver.Sales.GetValueOrDefault();
+            row["agreed_value"] = driver.Agreed.GetValueOrDefault();
+            row["rate"] = driver.Rate.GetValueOrDefault();
+            row["extra_charge1"] = driver.Extra1.GetValueOrDefault();
+            row["extra_charge2"] = driver.Extra2.GetValueOrDefault();
+            row["extra_charge3"] = driver.Extra3.GetValueOrDefault();
+            row["extra_charge4"] = driver.Extra4.GetValueOrDefault();
+            row["advance"] = driver.Advance.GetValueOrDefault();
+            row["denpyou_status_begin_date"] = driver.OrderStateBeginDate ?? DBNull.Value;
+            row["delivery_status_begin_date"] = driver.DeliveryStateBeginDate ?? DBNull.Value;
+            row["delivery_date"] = driver.DeliverDate ?? DBNull.Value;
+            driver.OrderNo = orderNo;
+        }
+
+        /// <summary>
         /// orderId 毎に登録されているレコードを抽出する
         /// </summary>
         /// <param name="orderId"></param>

@@ -67,7 +67,7 @@ Public NotInheritable Class DriverAppointments
             ' The date is passed as a parameter and not concatenated into the SQL.
             mySqlCommand.Parameters.AddWithValue("@selected_date", selectedDate)
             'MySqlCommand取得
-            Using mySqlFacade = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            Using mySqlFacade = Belmeren.Database.MySqlFacade.Create(ConnectionInfo.ConnectionString)
                 _table = mySqlFacade.GetDataTable(mySqlCommand)
             End Using
         End Using

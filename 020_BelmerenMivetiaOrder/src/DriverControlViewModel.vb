@@ -236,10 +236,10 @@ Public NotInheritable Class DriverControlViewModel
             Dim driverCode = Me.DriverCode
             ' The manager is built for a slip in QUOTED status, and DeliverSpot below asks it
             ' to move the slip to CONTRACTED.
-            Dim slipManager As New DeliverManager(_OperatorInfo, orderId, SlipStatus.QUOTED, driverCode, addressFrom, addressTo, updateDate) With {
+            Dim slipManager As New DeliverManager(_OperatorInfo, orderId, SlipStatus.Accepted, driverCode, addressFrom, addressTo, updateDate) With {
                 .Payment = Payment
             }
-            Dim ok = slipManager.DeliverSpot(SlipStatus.CONTRACTED, True)
+            Dim ok = slipManager.DeliverSpot(SlipStatus.Arranged, True)
             ' The confirmation appears only on success; a failed DeliverSpot returns without a
             ' message from this method.
             If ok Then

@@ -180,7 +180,7 @@ Public NotInheritable Class DriverWindowViewModel
 
         Dim update As Boolean = False
         Try
-            Using frm As New RiderDetailForm
+            Using frm As New DriverEditWindow
                 frm.OperatorInfo = OperatorInfo
                 frm.DriverId = DataItem("rider_id")
                 frm.ShowDialog()
@@ -374,7 +374,7 @@ Public NotInheritable Class DriverWindowViewModel
         ' A Topmost owner keeps the message above the other open windows.
         MessageBox.Show(New Window With {.Topmost = True},
             String.Format("エラーが発生しました。{0}{1}", vbCrLf, ex.Message),
-            Message.Caption.ErrorNormal, MessageBoxButton.OK, MessageBoxImage.Error)
+            Belmeren.Tools.Utilities.Message.Caption.ErrorNormal, MessageBoxButton.OK, MessageBoxImage.Error)
     End Sub
 
 #End Region

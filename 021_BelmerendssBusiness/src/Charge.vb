@@ -16,6 +16,7 @@ Imports Belmeren.Tools.Utilities
 ''' 値引 (請求先値引・値引) は正の額で保持し、料金表には負の額で書き込みます。
 ''' </remarks>
 Public NotInheritable Class Charge
+    Implements IDisposable
 
     ''' <summary>料金パターンの単価 (料金区分ごと)。</summary>
     Private ReadOnly _rates As New Dictionary(Of PriceTypes, Rate)
@@ -54,6 +55,27 @@ Public NotInheritable Class Charge
 
     ''' <summary>請求先値引を変えたときに <see cref="ValueChanged"/> を発生するかを取得、設定します。</summary>
     Public Property UseRaiseEventCustomerDiscount As Boolean
+
+    Private WithEvents _homeDeliveries As New ObservableCollection(Of HomeDelivery)
+
+    ''' <summary>
+    ''' 宅配便の明細を取得、設定します。明細の金額 (Total) の合計が宅配料金 (その他料金) になります。
+    ''' </summary>
+    Public Property HomeDeliveries As ObservableCollection(Of HomeDelivery)
+        Get
+            Return _homeDeliveries
+        End Get
+        Set(value As ObservableCollection(Of HomeDelivery))
+            For Each item In _homeDeliveries
+                RemoveHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+            Next
+            _homeDeliveries = If(value, New ObservableCollection(Of HomeDelivery))
+            For Each item In _homeDeliveries
+                AddHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+            Next
+            SetHomeDeliveryPrice()
+        End Set
+    End Property
 
     ''' <summary>付帯料金の一覧を取得、設定します。</summary>
     Public Property PriceOptions As ObservableCollection(Of PriceOption)
@@ -506,6 +528,64 @@ Public NotInheritable Class Charge
     End Sub
 
     ''' <summary>
+    ''' 基準日 (なければ今日) の消費税率を設定します。
+    ''' </summary>
+    Public Sub SetTaxRate(accountDate As Date?)
+        SetTaxRate(accountDate, New Date?())
+    End Sub
+
+    ''' <summary>
+    ''' 基準日 (なければ今日) の消費税率を設定します。接続は呼び出し元のものです (税率は税率の設定から読みます)。
+    ''' </summary>
+    Public Sub SetTaxRate(accountDate As Date?, db As MySqlFacade)
+        SetTaxRate(accountDate, New Date?())
+    End Sub
+
+    ''' <summary>
+    ''' 今の消費税率で消費税と合計を計算し直します。
+    ''' </summary>
+    Public Sub SetTax()
+        Calculate()
+        RaiseEvent ValueChanged(Me, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' 宅配便の明細の変更を追うのをやめ、明細を外します。
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each item In _homeDeliveries
+            RemoveHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+        Next
+        _homeDeliveries = New ObservableCollection(Of HomeDelivery)
+    End Sub
+
+    Private Sub OnHomeDeliveriesChanged(sender As Object, e As Specialized.NotifyCollectionChangedEventArgs) Handles _homeDeliveries.CollectionChanged
+        If e.OldItems IsNot Nothing Then
+            For Each item As HomeDelivery In e.OldItems
+                RemoveHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+            Next
+        End If
+        If e.NewItems IsNot Nothing Then
+            For Each item As HomeDelivery In e.NewItems
+                AddHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+            Next
+        End If
+        SetHomeDeliveryPrice()
+    End Sub
+
+    Private Sub OnHomeDeliveryChanged(sender As Object, e As ComponentModel.PropertyChangedEventArgs)
+        If e.PropertyName = "Total" Then SetHomeDeliveryPrice()
+    End Sub
+
+    ''' <summary>
+    ''' 宅配便の明細があれば、その金額の合計を宅配料金 (その他料金) にします。
+    ''' </summary>
+    Private Sub SetHomeDeliveryPrice()
+        If _homeDeliveries.Count = 0 Then Return
+        PriceOther = _homeDeliveries.Sum(Function(h) h.Total)
+    End Sub
+
+    ''' <summary>
     ''' 伝票 (<see cref="OrderId"/>) の請求基準日・登録日時から消費税率を設定します。
     ''' </summary>
     Public Sub SetTaxRate()
@@ -570,6 +650,7 @@ Public NotInheritable Class Charge
                 Next
             End Using
         End Using
+        If SystemInfo.HasInstance Then HomeDeliveries = Belmeren.dss.Business.HomeDeliveries.Create(db, OrderId)
         RaiseEvent ValueChanged(Me, EventArgs.Empty)
     End Sub
 

@@ -46,6 +46,27 @@ Public Class DriverEditWindow
     ''' The driver's lock flag is cleared only after the first render, and only when a driver is
     ''' loaded.
     ''' </summary>
+    ''' <summary>
+    ''' 編集するドライバーの ID (ビューモデルの DriverId)。
+    ''' </summary>
+    Public Property DriverId As Integer
+        Get
+            Return Me._viewModel.DriverId
+        End Get
+        Set(value As Integer)
+            Me._viewModel.DriverId = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' 登録または削除したか (ビューモデルの IsUpdate)。
+    ''' </summary>
+    Public ReadOnly Property IsUpdate As Boolean
+        Get
+            Return Me._viewModel.IsUpdate
+        End Get
+    End Property
+
     Protected Overrides Sub OnContentRendered(e As EventArgs)
         MyBase.OnContentRendered(e)
 

@@ -40,6 +40,17 @@ Public NotInheritable Class PatternInfo
         End Get
     End Property
 
+    ''' <summary>
+    ''' 距離で料金を計算するパターン (計算タイプが直線距離・ルート・ハイブリッド) かを取得します。
+    ''' </summary>
+    Public ReadOnly Property IsDistance As Boolean
+        Get
+            Return CalculateType = Map.CalculateType.StraightDistance OrElse
+                   CalculateType = Map.CalculateType.Route OrElse
+                   CalculateType = Map.CalculateType.Hybrid
+        End Get
+    End Property
+
     Private _HasDistance As Boolean
 
     ''' <summary>

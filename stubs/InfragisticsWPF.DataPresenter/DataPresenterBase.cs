@@ -55,6 +55,14 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// The scrolling of the record area: its ScrollOwner is the grid's scroll viewer.
+        /// </summary>
+        public DataPresenterScrollInfo ScrollInfo
+        {
+            get { return new DataPresenterScrollInfo(this); }
+        }
+
+        /// <summary>
         /// Items shown while no DataSource is set.
         /// </summary>
         public ObservableCollection<object> DataItems

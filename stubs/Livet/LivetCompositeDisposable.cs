@@ -29,6 +29,19 @@ namespace Livet
 			item.Dispose();
 		}
 
+		/// <summary>Disposes the objects held so far and forgets them; later objects are held again.</summary>
+		public void Clear()
+		{
+			List<IDisposable> items;
+			lock (_lock) {
+				items = new List<IDisposable>(_items);
+				_items.Clear();
+			}
+			foreach (var item in items) {
+				item.Dispose();
+			}
+		}
+
 		public IEnumerator<IDisposable> GetEnumerator()
 		{
 			lock (_lock) {

@@ -9,5 +9,13 @@ namespace Infragistics.Windows.Reporting
     /// </summary>
     public class XamReportPreview : Control
     {
+        /// <summary>The report last given to <see cref="GeneratePreview" />.</summary>
+        public Report Report { get; private set; }
+
+        /// <summary>Takes the report to preview (the stand-in draws no pages).</summary>
+        public void GeneratePreview(Report report, bool showPrintDialog, bool showPageSetup)
+        {
+            Report = report;
+        }
     }
 }

@@ -27,5 +27,10 @@ namespace Livet.Commands
 		{
 			_execute(parameter == null ? default(T) : (T)parameter);
 		}
+
+		public void Execute(T parameter)
+		{
+			_execute(parameter);
+		}
 	}
 }

@@ -1,5 +1,6 @@
 // Stand-in for Livet's PropertyChangedWeakEventListener: only the members this program calls.
 using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 
@@ -10,7 +11,7 @@ namespace Livet.EventListeners.WeakEvents
 	/// property (all of them when the name is empty, which means every property changed).
 	/// Disposing it stops listening.
 	/// </summary>
-	public sealed class PropertyChangedWeakEventListener : IDisposable
+	public sealed class PropertyChangedWeakEventListener : IEnumerable<KeyValuePair<string, List<PropertyChangedEventHandler>>>, IDisposable
 	{
 		private readonly Dictionary<string, List<PropertyChangedEventHandler>> _handlers = new Dictionary<string, List<PropertyChangedEventHandler>>();
 		private readonly object _lock = new object();
@@ -31,6 +32,31 @@ namespace Livet.EventListeners.WeakEvents
 		/// <summary>
 		/// Runs handler whenever the named property changes.
 		/// </summary>
+		/// <summary>Listens to every property change of the source with one handler.</summary>
+		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler)
+			: this(source)
+		{
+			Add(handler);
+		}
+
+		/// <summary>Adds a handler for every property change.</summary>
+		public void Add(PropertyChangedEventHandler handler)
+		{
+			Add(string.Empty, handler);
+		}
+
+		public IEnumerator<KeyValuePair<string, List<PropertyChangedEventHandler>>> GetEnumerator()
+		{
+			lock (_lock) {
+				return new List<KeyValuePair<string, List<PropertyChangedEventHandler>>>(_handlers).GetEnumerator();
+			}
+		}
+
+		IEnumerator IEnumerable.GetEnumerator()
+		{
+			return GetEnumerator();
+		}
+
 		public void Add(string propertyName, PropertyChangedEventHandler handler)
 		{
 			if (handler == null) {
@@ -53,8 +79,13 @@ namespace Livet.EventListeners.WeakEvents
 					foreach (var list in _handlers.Values) {
 						toRun.AddRange(list);
 					}
-				} else if (_handlers.TryGetValue(e.PropertyName, out var list)) {
-					toRun.AddRange(list);
+				} else {
+					if (_handlers.TryGetValue(e.PropertyName, out var list)) {
+						toRun.AddRange(list);
+					}
+					if (_handlers.TryGetValue(string.Empty, out var all)) {
+						toRun.AddRange(all);
+					}
 				}
 			}
 			foreach (var handler in toRun) {
