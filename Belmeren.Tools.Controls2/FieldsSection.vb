@@ -1,9 +1,79 @@
 Imports System.Configuration
+Imports System.Windows
+Imports Infragistics.Windows.DataPresenter
 
 ''' <summary>
-''' 一覧画面の表示項目を保存する構成セクションの基本クラスです。項目は派生クラスが ConfigurationProperty で宣言します。
+''' 一覧画面の表示項目 (項目ごとの表示・非表示) を保存する構成セクションの基本クラスです。
+''' 派生クラスごとに、その型の名前のセクションとして利用者の構成ファイルに保存します。
 ''' </summary>
 Public MustInherit Class FieldsSection
     Inherits ConfigurationSection
+
+    ''' <summary>
+    ''' 表示項目 ("項目名=Visible;項目名=Collapsed;..." の形)
+    ''' </summary>
+    <ConfigurationProperty("fields", DefaultValue:="")>
+    Public Property Fields As String
+        Get
+            Return CStr(Me("fields"))
+        End Get
+        Set(value As String)
+            Me("fields") = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' 項目の今の表示・非表示を "項目名=Visible;項目名=Collapsed;..." の文字列にします。
+    ''' </summary>
+    Public Shared Function GetDefaultFieldsInfo(fields As FieldCollection) As String
+        Return String.Join(";", fields.Select(Function(f) f.Name & "=" & f.Visibility.ToString()))
+    End Function
+
+    ''' <summary>
+    ''' GetDefaultFieldsInfo の文字列のとおりに項目の表示・非表示を戻します。文字列にない項目はそのままです。
+    ''' </summary>
+    Public Shared Sub SetFieldsFromDefaultString(fields As FieldCollection, info As String)
+        If String.IsNullOrEmpty(info) Then Return
+        For Each pair In info.Split(";"c)
+            Dim parts = pair.Split("="c)
+            If parts.Length <> 2 Then Continue For
+            Dim field = fields.FirstOrDefault(Function(f) f.Name = parts(0))
+            Dim visibility As Visibility
+            If field IsNot Nothing AndAlso [Enum].TryParse(parts(1), visibility) Then
+                field.Visibility = visibility
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' 利用者の構成ファイルに保存した T のセクションの表示項目を項目に当てます。保存がなければ何もしません。
+    ''' </summary>
+    Public Shared Sub SetFieldsFromConfigSection(Of T As {FieldsSection, New})(fields As FieldCollection)
+        Dim config = OpenConfiguration()
+        Dim section = TryCast(config.GetSection(GetType(T).Name), T)
+        If section IsNot Nothing Then
+            SetFieldsFromDefaultString(fields, section.Fields)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 項目の表示・非表示を利用者の構成ファイルの T のセクションに保存します。
+    ''' </summary>
+    Public Shared Sub SaveFieldsFromConfigSection(Of T As {FieldsSection, New})(fields As FieldCollection)
+        Dim config = OpenConfiguration()
+        Dim name = GetType(T).Name
+        Dim section = TryCast(config.GetSection(name), T)
+        If section Is Nothing Then
+            section = New T()
+            section.SectionInformation.AllowExeDefinition = ConfigurationAllowExeDefinition.MachineToLocalUser
+            config.Sections.Add(name, section)
+        End If
+        section.Fields = GetDefaultFieldsInfo(fields)
+        config.Save(ConfigurationSaveMode.Modified)
+    End Sub
+
+    Private Shared Function OpenConfiguration() As System.Configuration.Configuration
+        Return ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal)
+    End Function
 
 End Class

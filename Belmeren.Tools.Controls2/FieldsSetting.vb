@@ -1,6 +1,45 @@
+Imports System.IO
+Imports System.Xml.Serialization
+Imports Infragistics.Windows.DataPresenter
+
 ''' <summary>
-''' 一覧画面の表示項目を XML ファイルに保存する設定の基本クラスです。項目は派生クラスがプロパティで宣言します。
+''' 一覧画面の表示項目 (項目ごとの表示・非表示) を XML ファイルに保存する設定の基本クラスです。
+''' ファイルは配置されたアプリケーションのデータフォルダーに置きます。
 ''' </summary>
 Public MustInherit Class FieldsSetting
+
+    ''' <summary>
+    ''' 表示項目 ("項目名=Visible;項目名=Collapsed;..." の形)
+    ''' </summary>
+    Public Property Fields As String = ""
+
+    ''' <summary>
+    ''' ファイル fileName に保存した表示項目を項目に当てます。ファイルがなければ何もしません。
+    ''' </summary>
+    Public Shared Sub SetFieldsFromSetting(Of T As {FieldsSetting, New})(fields As FieldCollection, fileName As String)
+        Dim path = GetPath(fileName)
+        If Not File.Exists(path) Then Return
+        Using stream = File.OpenRead(path)
+            Dim setting = DirectCast(New XmlSerializer(GetType(T)).Deserialize(stream), T)
+            FieldsSection.SetFieldsFromDefaultString(fields, setting.Fields)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 項目の表示・非表示をファイル fileName に保存します。
+    ''' </summary>
+    Public Shared Sub SaveFieldsFromSetting(Of T As {FieldsSetting, New})(fields As FieldCollection, fileName As String)
+        Dim setting As New T With {.Fields = FieldsSection.GetDefaultFieldsInfo(fields)}
+        Using stream = File.Create(GetPath(fileName))
+            Call New XmlSerializer(GetType(T)).Serialize(stream, setting)
+        End Using
+    End Sub
+
+    Private Shared Function GetPath(fileName As String) As String
+        Dim folder = If(System.Deployment.Application.ApplicationDeployment.IsNetworkDeployed,
+                        System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory,
+                        AppDomain.CurrentDomain.BaseDirectory)
+        Return Path.Combine(folder, fileName)
+    End Function
 
 End Class

@@ -13,6 +13,7 @@ Public Class OrderHistroyWindow
 
 #Region "Declaration"
     Private ReadOnly _viewModel As OrderHistoryViewModel
+    Private _defaultFieldsInfo As String
 #End Region
 
 #Region "Constructors"

@@ -50,5 +50,15 @@ namespace Infragistics.Windows.DataPresenter
         {
             get { return _currentFields; }
         }
+
+        private readonly ObservableCollection<FieldChooserFilter> _fieldFilters = new ObservableCollection<FieldChooserFilter>();
+
+        /// <summary>
+        /// The categories the chooser offers; each picks its fields.
+        /// </summary>
+        public ObservableCollection<FieldChooserFilter> FieldFilters
+        {
+            get { return _fieldFilters; }
+        }
     }
 }

@@ -1,6 +1,7 @@
 // Stand-in for Infragistics' RecordFilter and the sort descriptions of a field layout: only the members this program calls.
 using System.Collections.ObjectModel;
 using System.ComponentModel;
+using Infragistics.Windows.Controls;
 
 namespace Infragistics.Windows.DataPresenter
 {
@@ -10,15 +11,36 @@ namespace Infragistics.Windows.DataPresenter
     /// </summary>
     public class RecordFilter
     {
+        private readonly ConditionGroup _conditions = new ConditionGroup();
+        private string _fieldName;
+
         public RecordFilter(Field field)
         {
             Field = field;
+        }
+
+        /// <summary>A filter of the field named by <see cref="FieldName" />.</summary>
+        public RecordFilter()
+        {
         }
 
         /// <summary>
         /// フィルター対象のフィールドを取得します。
         /// </summary>
         public Field Field { get; private set; }
+
+        /// <summary>Name of the filtered field.</summary>
+        public string FieldName
+        {
+            get { return Field != null ? Field.Name : _fieldName; }
+            set { _fieldName = value; }
+        }
+
+        /// <summary>Conditions a record's value of the field must meet.</summary>
+        public ConditionGroup Conditions
+        {
+            get { return _conditions; }
+        }
 
         /// <summary>
         /// Applies the filter's pending conditions: the grid's summaries are calculated again over
