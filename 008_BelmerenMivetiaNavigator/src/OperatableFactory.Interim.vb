@@ -20,12 +20,24 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.DeliverPatternWindow()
             Case "5062", "19070"
                 operatable = New Belmeren.dss.Business.OptionPriceSearchForm()
+            Case "5063", "19072"
+                operatable = New Belmeren.Mivetia.Order.HomeDeliveryMasterWindow()
+            Case "19073"
+                operatable = New Belmeren.Mivetia.Order.HomeDeliveryDriverWindow()
+            Case "19074"
+                operatable = New Belmeren.Mivetia.Order.HomeDeliveryCustomerWindow()
             Case "19075"
                 operatable = New Belmeren.dss.Business.MaterialWindow()
+            Case "11012"
+                operatable = New Belmeren.Mivetia.Order.HomeDeliveryWindow(True)
+            Case "11060"
+                operatable = New Belmeren.Mivetia.Order.OrderGenerateWindow()
             Case "11070"
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"
                 operatable = New Belmeren.dss.Business.DeliveryForm()
+            Case "2011", "12011"
+                operatable = New Belmeren.Mivetia.Order.DriverWindow()
             Case "2012", "12012"
                 operatable = New Belmeren.dss.Business.DriverAttendWindow()
             Case "2014", "12014"
@@ -40,6 +52,10 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.BillHistorySearchForm()
             Case "3030", "13030"
                 operatable = New Belmeren.dss.Business.BillTotalSearchForm()
+            Case "3031", "13031"
+                operatable = New Belmeren.Mivetia.Order.SumTotalWindow()
+            Case "4060", "15030"
+                operatable = New Belmeren.Mivetia.Order.DriverOrderWindow()
         End Select
         Return operatable
     End Function
