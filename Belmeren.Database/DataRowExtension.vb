@@ -53,6 +53,14 @@ Public Module DataRowExtension
         Return Convert.ToDateTime(value)
     End Function
 
+    ''' <summary>列番号の列値を DateTime で返す。DBNull は DateTime.MinValue。</summary>
+    <Extension>
+    Public Function ToDateTime(row As DataRow, columnIndex As Integer) As DateTime
+        Dim value = row(columnIndex)
+        If Convert.IsDBNull(value) Then Return DateTime.MinValue
+        Return Convert.ToDateTime(value)
+    End Function
+
     ''' <summary>列値を Nullable(Of DateTime) で返す。DBNull は Nothing。</summary>
     <Extension>
     Public Function ToNullableDateTime(row As DataRow, columnName As String) As DateTime?
