@@ -56,6 +56,14 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order.SumTotalWindow()
             Case "4060", "15030"
                 operatable = New Belmeren.Mivetia.Order.DriverOrderWindow()
+            Case "3060", "14010"
+                operatable = New Belmeren.Mivetia.Bill.ReceiptMoneyWindow()
+            Case "14011"
+                operatable = New Belmeren.Mivetia.Bill.ReceiptGPWindow()
+            Case "3070", "14020"
+                operatable = New Belmeren.Mivetia.Bill.PaymentHistorySummaryWindow()
+            Case "3090", "13040"
+                operatable = New Belmeren.Mivetia.Bill.BillerSearchWindow()
         End Select
         Return operatable
     End Function

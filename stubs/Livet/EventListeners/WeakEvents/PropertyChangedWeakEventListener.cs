@@ -8,7 +8,8 @@ namespace Livet.EventListeners.WeakEvents
 {
 	/// <summary>
 	/// Listens weakly to an object's PropertyChanged and runs the handlers added for the changed
-	/// property (all of them when the name is empty, which means every property changed).
+	/// property (all of them when the name is empty, which means every property changed), and
+	/// those added for every property.
 	/// Disposing it stops listening.
 	/// </summary>
 	public sealed class PropertyChangedWeakEventListener : IEnumerable<KeyValuePair<string, List<PropertyChangedEventHandler>>>, IDisposable
@@ -27,6 +28,15 @@ namespace Livet.EventListeners.WeakEvents
 				h => source.PropertyChanged += h,
 				h => source.PropertyChanged -= h,
 				OnPropertyChanged);
+		}
+
+		/// <summary>
+		/// Listens to source and runs handler for every property change.
+		/// </summary>
+		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler)
+			: this(source)
+		{
+			Add(string.Empty, handler);
 		}
 
 		/// <summary>
