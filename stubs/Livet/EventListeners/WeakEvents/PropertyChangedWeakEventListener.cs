@@ -39,16 +39,6 @@ namespace Livet.EventListeners.WeakEvents
 			Add(string.Empty, handler);
 		}
 
-		/// <summary>
-		/// Runs handler whenever the named property changes.
-		/// </summary>
-		/// <summary>Listens to every property change of the source with one handler.</summary>
-		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler)
-			: this(source)
-		{
-			Add(handler);
-		}
-
 		/// <summary>Adds a handler for every property change.</summary>
 		public void Add(PropertyChangedEventHandler handler)
 		{
@@ -67,6 +57,9 @@ namespace Livet.EventListeners.WeakEvents
 			return GetEnumerator();
 		}
 
+		/// <summary>
+		/// Runs handler whenever the named property changes.
+		/// </summary>
 		public void Add(string propertyName, PropertyChangedEventHandler handler)
 		{
 			if (handler == null) {
