@@ -2,12 +2,14 @@ namespace Belmeren.Mivetia.Common
 {
     /// <summary>
     /// 伝票の状態 (d_denpyou.denpyou_status) です。値は SQL の直書きと同じ番号です
-    /// (10 未手配、30 配送中、50 完了、60 確定)。別名は同じ状態を指します。
+    /// (10 未手配、20 手配済、30 荷受、40 配送中、50 完了、60 確定)。別名は同じ状態を指します。
     /// </summary>
     public enum SlipStatus
     {
         /// <summary>未設定</summary>
         NULL = 0,
+        /// <summary>未設定の別名</summary>
+        None = NULL,
 
         /// <summary>受付 (未手配)</summary>
         Accepted = 10,
@@ -15,9 +17,27 @@ namespace Belmeren.Mivetia.Common
         Waiting = Accepted,
         /// <summary>受付 (未手配) の別名: ドライバー未割当の予約</summary>
         Reserved = Accepted,
+        /// <summary>受付 (未手配) の別名</summary>
+        Accept = Accepted,
+
+        /// <summary>手配済 (配車済: ドライバーを割り当てた)</summary>
+        Arrange = 20,
+        /// <summary>手配済の別名: 配車済</summary>
+        Delivered = Arrange,
+        /// <summary>手配済の別名: 配車する</summary>
+        Dispatch = Arrange,
 
         /// <summary>配送中</summary>
         InLoad = 30,
+        /// <summary>荷受 (30) の別名: 積込を終えた</summary>
+        Close = InLoad,
+
+        /// <summary>配送中 (40): 出発した</summary>
+        Depart = 40,
+        /// <summary>配送中 (40) の別名: 稼働中</summary>
+        Active = Depart,
+        /// <summary>配送中 (40) の別名: ドライバーに渡した</summary>
+        Release = Depart,
 
         /// <summary>完了</summary>
         Finished = 50,
@@ -27,6 +47,12 @@ namespace Belmeren.Mivetia.Common
         Resulted = Finished,
         /// <summary>完了</summary>
         完了 = Finished,
+        /// <summary>完了の別名</summary>
+        Complete = Finished,
+        /// <summary>完了の別名: 完了した配送</summary>
+        Closed = Finished,
+        /// <summary>完了の別名: 帰着した</summary>
+        Return = Finished,
 
         /// <summary>確定 (締め完了)</summary>
         Fixed = 60,

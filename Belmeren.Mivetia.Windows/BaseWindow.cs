@@ -24,6 +24,11 @@ namespace Belmeren.Mivetia.Windows
         /// </summary>
         protected LivetCompositeDisposable _compositeDisposable = new LivetCompositeDisposable();
 
+        /// <summary>
+        /// 一覧の列の初期表示状態 (列情報の文字列)。列設定の初期化で戻す先です。
+        /// </summary>
+        protected string _defaultFieldsInfo;
+
         private readonly InteractionMessageTrigger _closeTrigger;
         private OperatorInfo _operatorInfo;
         private bool _isClosed;

@@ -133,4 +133,12 @@ Public Module CommonModule
         Return DeepCopy(source)
     End Function
 
+    ''' <summary>
+    ''' 二つのオブジェクトを丸ごと (参照先のオブジェクト・コレクションも) 比べ、保存される中身が同じなら True を返す。
+    ''' イベントの購読 (デリゲート) は比べない。
+    ''' </summary>
+    Public Function SerializedEqual(Of T)(x As T, y As T) As Boolean
+        Return DeepComparer.AreEqual(x, y, New HashSet(Of Tuple(Of Object, Object))(PairComparer.Instance))
+    End Function
+
 End Module

@@ -37,4 +37,12 @@ Public Module DateTimeExtension
         Return value.Value.DateEnd()
     End Function
 
+    ''' <summary>
+    ''' 二つの日付が同じ年の同じ月なら True を返す。
+    ''' </summary>
+    <Extension>
+    Public Function EqualsYearMonth(value As DateTime, other As DateTime) As Boolean
+        Return value.Year = other.Year AndAlso value.Month = other.Month
+    End Function
+
 End Module

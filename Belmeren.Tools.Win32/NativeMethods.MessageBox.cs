@@ -25,6 +25,22 @@ namespace Belmeren.Tools.Win32
             No = 7,
         }
 
+        /// <summary>メッセージボックスのボタンの種類 (uType の MB_ 値)。</summary>
+        public enum MB_SuType : uint
+        {
+            /// <summary>[OK]。</summary>
+            MB_OK = 0x00000000,
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>メッセージボックスで押されたボタンの ID。</summary>
+        public enum MB_Result
+        {
+            /// <summary>[いいえ]。</summary>
+            IDNO = 7,
+        }
+
         /// <summary>
         /// 「今後このメッセージを表示しない」の答えを保存するキー (HKEY_CURRENT_USER の下)。
         /// </summary>
@@ -59,6 +75,14 @@ namespace Belmeren.Tools.Win32
                 if (dialog.DoNotShowAgain && !string.IsNullOrEmpty(pszRegVal)) Suppress(pszRegVal, dialog.Result);
                 return dialog.Result;
             }
+        }
+
+        /// <summary>
+        /// <see cref="SHMessageBoxCheck(IntPtr, string, string, int, int, string)"/> with the MB_ value given unsigned.
+        /// </summary>
+        public static int SHMessageBoxCheck(IntPtr hwnd, string pszText, string pszTitle, uint uType, int iDefault, string pszRegVal)
+        {
+            return SHMessageBoxCheck(hwnd, pszText, pszTitle, unchecked((int)uType), iDefault, pszRegVal);
         }
 
         private static bool IsSuppressed(string name)

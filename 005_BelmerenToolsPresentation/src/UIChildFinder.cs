@@ -33,7 +33,7 @@ namespace Belmeren.Tools.Presentation
         /// non-empty childName, it must also be a FrameworkElement with that Name. A null or empty
         /// childName takes the first element of the type.
         /// </summary>
-        public static DependencyObject? FindChild(this DependencyObject reference, Type childType, string? childName)
+        public static DependencyObject? FindChild(this DependencyObject reference, Type childType, string? childName = null)
         {
             DependencyObject? foundChild = null;
             if (reference != null)

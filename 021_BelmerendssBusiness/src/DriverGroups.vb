@@ -84,6 +84,25 @@ Public NotInheritable Class DriverGroups
         End Using
     End Sub
 
+    ''' <summary>
+    ''' 選択 (IsChecked) されたグループの ID をカンマ区切りで返します。画面の設定に保存し、<see cref="SetSelectedGroups"/> で戻します。
+    ''' </summary>
+    Public Shared Function GetSelectedGroups(groups As IEnumerable(Of DriverGroup)) As String
+        If groups Is Nothing Then Return String.Empty
+        Return String.Join(",", groups.Where(Function(g) g.IsChecked).Select(Function(g) g.GroupId))
+    End Function
+
+    ''' <summary>
+    ''' <see cref="GetSelectedGroups"/> が返した ID のグループだけを選択します。保存された選択がない (空の) ときは何も変えません。
+    ''' </summary>
+    Public Shared Sub SetSelectedGroups(groups As IEnumerable(Of DriverGroup), selectedGroups As String)
+        If groups Is Nothing OrElse String.IsNullOrEmpty(selectedGroups) Then Return
+        Dim ids = selectedGroups.Split(","c).Select(Function(id) id.Trim()).ToList()
+        For Each group In groups
+            group.IsChecked = ids.Contains(group.GroupId.ToString())
+        Next
+    End Sub
+
     Private Shared Function GetQuery(statement As String) As String
         Dim sql As New StringBuilder
         DbModule.SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod)

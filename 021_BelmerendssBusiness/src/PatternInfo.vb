@@ -60,6 +60,35 @@ Public NotInheritable Class PatternInfo
     ''' <summary>
     ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。
     ''' </summary>
+    Private _IsChecked As Boolean
+
+    ''' <summary>
+    ''' 選択されているかどうか。<see cref="IsLocked"/> の間は変更を知らせず、後で <see cref="RaiseIsChecked"/> でまとめて知らせます。
+    ''' </summary>
+    Public Property IsChecked As Boolean
+        Get
+            Return _IsChecked
+        End Get
+        Set(value As Boolean)
+            If _IsChecked <> value Then
+                _IsChecked = value
+                If Not IsLocked Then RaisePropertyChanged("IsChecked")
+            End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' True の間は IsChecked の変更を知らせません (選択の一覧を開いている間など)。
+    ''' </summary>
+    Public Property IsLocked As Boolean
+
+    ''' <summary>
+    ''' IsChecked の変更を知らせます。
+    ''' </summary>
+    Public Sub RaiseIsChecked()
+        RaisePropertyChanged("IsChecked")
+    End Sub
+
     Public Shared Function Create(id As Integer) As PatternInfo
         Using db As MySqlFacade = MySqlFacade.Create(ConnectionInfo.ConnectionString)
             Using command = GetPatternQuery(id)

@@ -43,4 +43,23 @@ Public NotInheritable Class PatternInfos
         comboBox.DataSource = Create(info, hasBlank)
     End Sub
 
+    ''' <summary>
+    ''' 選択 (IsChecked) されたパターンの ID をカンマ区切りで返します。画面の設定に保存し、<see cref="SetSelectedInfos"/> で戻します。
+    ''' </summary>
+    Public Shared Function GetSelectedInfos(patterns As IEnumerable(Of PatternInfo)) As String
+        If patterns Is Nothing Then Return String.Empty
+        Return String.Join(",", patterns.Where(Function(p) p.IsChecked).Select(Function(p) p.Id))
+    End Function
+
+    ''' <summary>
+    ''' <see cref="GetSelectedInfos"/> が返した ID のパターンだけを選択します。保存された選択がない (空の) ときは何も変えません。
+    ''' </summary>
+    Public Shared Sub SetSelectedInfos(patterns As IEnumerable(Of PatternInfo), selectedInfos As String)
+        If patterns Is Nothing OrElse String.IsNullOrEmpty(selectedInfos) Then Return
+        Dim ids = selectedInfos.Split(","c).Select(Function(id) id.Trim()).ToList()
+        For Each pattern In patterns
+            pattern.IsChecked = ids.Contains(pattern.Id.ToString())
+        Next
+    End Sub
+
 End Class

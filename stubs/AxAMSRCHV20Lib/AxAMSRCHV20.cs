@@ -106,6 +106,14 @@ namespace AxAMSRCHV20Lib
         }
 
         /// <summary>
+        /// <see cref="PlaceNameList"/> as C# callers of the indexed property name it.
+        /// </summary>
+        public string get_PlaceNameList(int index)
+        {
+            return PlaceNameList(index);
+        }
+
+        /// <summary>
         /// Finds the places one level below a known place. Their full names are then read through
         /// <see cref="PlaceNameList"/>.
         /// </summary>

@@ -66,9 +66,24 @@ namespace Infragistics.Controls.Editors
         }
 
         /// <summary>
+        /// Whether more than one item can be selected.
+        /// </summary>
+        public bool AllowMultipleSelection { get; set; }
+
+        /// <summary>
+        /// Whether each item shows a check box for its selection.
+        /// </summary>
+        public Visibility CheckBoxVisibility { get; set; } = Visibility.Collapsed;
+
+        /// <summary>
         /// The selection changed.
         /// </summary>
         public event EventHandler SelectionChanged;
+
+        /// <summary>
+        /// Raised by the drawn drop-down when it closes; no drop-down is drawn here.
+        /// </summary>
+        public event EventHandler DropDownClosed;
 
         private void OnItemsSourceChanged(IEnumerable oldValue, IEnumerable newValue)
         {

@@ -102,6 +102,18 @@ namespace Infragistics.Windows.DataPresenter
     /// </summary>
     public abstract class SummaryCalculator
     {
+        private static readonly System.Collections.Generic.Dictionary<string, SummaryCalculator> _registered = new System.Collections.Generic.Dictionary<string, SummaryCalculator>();
+
+        /// <summary>
+        /// Makes a calculator known by its Name to the summaries the grids build; a later one of
+        /// the same name takes its place.
+        /// </summary>
+        public static void Register(SummaryCalculator calculator)
+        {
+            if (calculator == null) throw new ArgumentNullException("calculator");
+            lock (_registered) _registered[calculator.Name ?? string.Empty] = calculator;
+        }
+
         public abstract string Name { get; }
 
         public abstract string Description { get; }

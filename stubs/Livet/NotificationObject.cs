@@ -2,6 +2,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Linq.Expressions;
 using System.Runtime.CompilerServices;
 
 namespace Livet
@@ -27,6 +28,21 @@ namespace Livet
 		/// Stores value in source and raises PropertyChanged, only when the two differ.
 		/// Returns whether the value changed.
 		/// </summary>
+		/// <summary>
+		/// Raises PropertyChanged for the property the expression reads, e.g. () => Name.
+		/// </summary>
+		protected void RaisePropertyChanged<T>(Expression<Func<T>> propertyExpression)
+		{
+			if (propertyExpression == null) {
+				throw new ArgumentNullException(nameof(propertyExpression));
+			}
+			var member = propertyExpression.Body as MemberExpression;
+			if (member == null) {
+				throw new NotSupportedException("The expression must read a property.");
+			}
+			RaisePropertyChanged(member.Member.Name);
+		}
+
 		protected bool RaisePropertyChangedIfSet<T>(ref T source, T value, [CallerMemberName] string propertyName = "")
 		{
 			return RaisePropertyChangedIfSet(ref source, value, null, propertyName);

@@ -10,17 +10,33 @@ namespace Livet.Commands
 	public sealed class ListenerCommand<T> : ICommand
 	{
 		private readonly Action<T> _execute;
+		private readonly Func<bool> _canExecute;
 
-		public ListenerCommand(Action<T> execute)
+		public ListenerCommand(Action<T> execute) : this(execute, null)
+		{
+		}
+
+		public ListenerCommand(Action<T> execute, Func<bool> canExecute)
 		{
 			_execute = execute ?? throw new ArgumentNullException(nameof(execute));
+			_canExecute = canExecute;
 		}
 
 		public event EventHandler CanExecuteChanged;
 
+		public bool CanExecute
+		{
+			get { return _canExecute == null || _canExecute(); }
+		}
+
+		public void RaiseCanExecuteChanged()
+		{
+			CanExecuteChangedRaiser.Raise(this, CanExecuteChanged);
+		}
+
 		bool ICommand.CanExecute(object parameter)
 		{
-			return true;
+			return CanExecute;
 		}
 
 		void ICommand.Execute(object parameter)

@@ -13,8 +13,20 @@ namespace Livet.EventListeners.WeakEvents
 	public sealed class PropertyChangedWeakEventListener : IDisposable
 	{
 		private readonly Dictionary<string, List<PropertyChangedEventHandler>> _handlers = new Dictionary<string, List<PropertyChangedEventHandler>>();
+		private readonly List<PropertyChangedEventHandler> _allHandlers = new List<PropertyChangedEventHandler>();
 		private readonly object _lock = new object();
 		private readonly LivetWeakEventListener<PropertyChangedEventHandler, PropertyChangedEventArgs> _listener;
+
+		/// <summary>
+		/// Listens to every change of the source's properties with one handler.
+		/// </summary>
+		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler) : this(source)
+		{
+			if (handler == null) {
+				throw new ArgumentNullException(nameof(handler));
+			}
+			_allHandlers.Add(handler);
+		}
 
 		public PropertyChangedWeakEventListener(INotifyPropertyChanged source)
 		{
@@ -49,6 +61,7 @@ namespace Livet.EventListeners.WeakEvents
 		{
 			var toRun = new List<PropertyChangedEventHandler>();
 			lock (_lock) {
+				toRun.AddRange(_allHandlers);
 				if (string.IsNullOrEmpty(e.PropertyName)) {
 					foreach (var list in _handlers.Values) {
 						toRun.AddRange(list);

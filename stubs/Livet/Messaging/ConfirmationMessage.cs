@@ -1,0 +1,33 @@
+// Stand-in for Livet's ConfirmationMessage: only the members this program calls.
+using System.Windows;
+
+namespace Livet.Messaging
+{
+	/// <summary>
+	/// A question for the user. The view's action answers it through Response: true for Yes or
+	/// OK, false for No, null while unanswered or cancelled.
+	/// </summary>
+	public class ConfirmationMessage : InteractionMessage
+	{
+		public ConfirmationMessage(string text, string caption, MessageBoxImage image, MessageBoxButton button, MessageBoxResult defaultResult, string messageKey) : base(messageKey)
+		{
+			Text = text;
+			Caption = caption;
+			Image = image;
+			Button = button;
+			DefaultResult = defaultResult;
+		}
+
+		public string Text { get; set; }
+
+		public string Caption { get; set; }
+
+		public MessageBoxImage Image { get; set; }
+
+		public MessageBoxButton Button { get; set; }
+
+		public MessageBoxResult DefaultResult { get; set; }
+
+		public bool? Response { get; set; }
+	}
+}
