@@ -81,6 +81,16 @@ namespace Infragistics.Controls.Editors
         public event EventHandler SelectionChanged;
 
         /// <summary>
+        /// The property of each data item whose value the items show.
+        /// </summary>
+        public string DisplayMemberPath { get; set; }
+
+        /// <summary>
+        /// Raised by the drawn drop-down before it opens (cancellable); no drop-down is drawn here.
+        /// </summary>
+        public event EventHandler<System.ComponentModel.CancelEventArgs> DropDownOpening;
+
+        /// <summary>
         /// Raised by the drawn drop-down when it closes; no drop-down is drawn here.
         /// </summary>
         public event EventHandler DropDownClosed;

@@ -29,6 +29,10 @@ namespace Infragistics.Windows.DataPresenter
             DependencyProperty.Register("DataSource", typeof(IEnumerable), typeof(DataPresenterBase),
                 new PropertyMetadata(null, (d, e) => ((DataPresenterBase)d).OnDataSourceChanged((IEnumerable)e.OldValue, (IEnumerable)e.NewValue)));
 
+        public static readonly DependencyProperty ActiveDataItemProperty =
+            DependencyProperty.Register("ActiveDataItem", typeof(object), typeof(DataPresenterBase),
+                new FrameworkPropertyMetadata(null, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault));
+
         private readonly FieldLayoutCollection _fieldLayouts;
         private readonly RecordCollection _records = new RecordCollection();
         private readonly ObservableCollection<object> _dataItems = new ObservableCollection<object>();
@@ -52,6 +56,16 @@ namespace Infragistics.Windows.DataPresenter
         {
             get { return (IEnumerable)GetValue(DataSourceProperty); }
             set { SetValue(DataSourceProperty, value); }
+        }
+
+        /// <summary>
+        /// The data item of the active (current) record; set by the drawn grid when the user
+        /// moves to a record, or by the program.
+        /// </summary>
+        public object ActiveDataItem
+        {
+            get { return GetValue(ActiveDataItemProperty); }
+            set { SetValue(ActiveDataItemProperty, value); }
         }
 
         /// <summary>

@@ -829,7 +829,7 @@ namespace Belmeren.Mivetia.Gantt.Models {
 			// Only modified rows of the Delivery type get their contract amount recomputed from
 			// sales and Rate. Other types keep the amount they were given.
 			var deliveries = this._Deliveries.Where(d =>
-				d.DeliverType==Common.DeliverType.Delivery&&d.IsModified);
+				d.DeliverType==DeliverType.Delivery&&d.IsModified);
 			foreach (var delivery in deliveries) {
 				delivery.Contract
 					= CommonModule.GetNumericFloor(delivery.Sales, this.Rate);
@@ -953,8 +953,8 @@ namespace Belmeren.Mivetia.Gantt.Models {
 				= deliveries
 				.FirstOrDefault(d
 					=> !d.IsClosed
-					&&d.DeliverType!=Common.DeliverType.Charter
-					&&d.DeliverType!=Common.DeliverType.Client);
+					&&d.DeliverType!=DeliverType.Charter
+					&&d.DeliverType!=DeliverType.Client);
 			// An empty car number is ignored, so a previous vehicle stays rather than being
 			// blanked.
 			if (delivery!=null&&!string.IsNullOrEmpty(delivery.CarNumber)) {
@@ -975,8 +975,8 @@ namespace Belmeren.Mivetia.Gantt.Models {
 				= deliveries
 				.FirstOrDefault(d
 					=> !d.IsClosed
-					&&d.DeliverType!=Common.DeliverType.Charter
-					&&d.DeliverType!=Common.DeliverType.Client);
+					&&d.DeliverType!=DeliverType.Charter
+					&&d.DeliverType!=DeliverType.Client);
 			if (delivery!=null&&!string.IsNullOrEmpty(delivery.CarNumber2)) {
 				if (this.Vehicle2!=delivery.CarNumber2) {
 					this.Vehicle2 = delivery.CarNumber2;

@@ -36,6 +36,9 @@ namespace Belmeren.Mivetia.Gantt.Models
         Deliver = 1,
         Charter = 2,
         Client = 3,
+        // The names other files of the part call the same kinds by.
+        Collect = Receipt,
+        Delivery = Deliver,
     }
 
     public enum DisplayDeliverInfo : int

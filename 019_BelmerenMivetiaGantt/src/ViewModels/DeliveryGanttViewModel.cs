@@ -24,6 +24,7 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
     using Belmeren.Mivetia.Gantt.Models;
     using Belmeren.Mivetia.Windows;
     using Belmeren.Tools.Utilities;
+    using Driver = Belmeren.Mivetia.Gantt.Models.Driver;
 
     /// <summary>
     /// 配送ガントチャートのビューモデルクラスです。

@@ -27,6 +27,7 @@ using System.Windows.Media;
 using System.Windows.Threading;
 using System.Xml;
 using System.Xml.Serialization;
+using Driver = Belmeren.Mivetia.Gantt.Models.Driver;
 using ColorConverter = System.Windows.Media.ColorConverter;
 
 namespace Belmeren.Mivetia.Gantt.ViewModels

@@ -22,6 +22,7 @@ using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Utilities;
 using MySql.Data.MySqlClient;
 using System.Threading.Tasks;
+using Driver = Belmeren.dss.Business.Driver;
 
 namespace Belmeren.Mivetia.Gantt.ViewModels
 {

@@ -21,6 +21,8 @@ using Belmeren.Tools.Utilities;
 using System.Threading.Tasks;
 using System.Windows.Input;
 using System.Collections.ObjectModel;
+using Driver = Belmeren.dss.Business.Driver;
+using Drivers = Belmeren.dss.Business.Drivers;
 
 namespace Belmeren.Mivetia.Gantt.ViewModels
 {

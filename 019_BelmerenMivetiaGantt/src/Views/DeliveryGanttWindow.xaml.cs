@@ -18,6 +18,7 @@ using Belmeren.Mivetia.Windows;
 using Belmeren.dss.Forms2;
 using System.Windows;
 using Belmeren.dss.Business;
+using Driver = Belmeren.Mivetia.Gantt.Models.Driver;
 
 
 namespace Belmeren.Mivetia.Gantt.Views

@@ -22,6 +22,7 @@ using System.Linq;
 using System.Windows.Threading;
 using System.Collections.ObjectModel;
 using Belmeren.Tools.Win32;
+using Driver = Belmeren.Mivetia.Gantt.Models.Driver;
 
 namespace Belmeren.Mivetia.Gantt.Views
 {
