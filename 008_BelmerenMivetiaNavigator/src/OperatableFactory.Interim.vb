@@ -34,6 +34,20 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.DriverGroupWindow()
             Case "2016", "12016"
                 operatable = New Belmeren.dss.Business.TrafficInfoWindow()
+            Case "12040"
+                operatable = New Belmeren.Mivetia.Gantt.Views.DeliveryGanttWindow()
+            Case "12041"
+                operatable = New Belmeren.Mivetia.Gantt.Views.DeliveryWeekGanttWindow()
+            Case "12042"
+                operatable = New Belmeren.Mivetia.Gantt.Views.DeliveryWeekGanttWindow()
+            Case "12050"
+                operatable = New Belmeren.Mivetia.Gantt.Views.AreaListWindow()
+            Case "12110"
+                operatable = New Belmeren.Mivetia.Gantt.Views.OperationIdMatcningWindow()
+            Case "12111"
+                operatable = New Belmeren.Mivetia.Gantt.Views.ContactTableWindow
+            Case "12112"
+                operatable = New Belmeren.Mivetia.Gantt.Views.SubcontractWindow()
             Case "3010", "13010"
                 operatable = New Belmeren.dss.Business.BillSearchForm()
             Case "3020", "13020"

@@ -51,10 +51,16 @@ Public NotInheritable Class DeliverManager
     Public Property Vehicle2 As String = ""
 
     ''' <summary>
-    ''' 伝票の状態を <see cref="Status"/> にします。ほかで更新されていたときは False です。
+    ''' 伝票の状態を <see cref="Status"/> にします。ドライバーのいない (<see cref="DriverId"/> が 0 の) 伝票は配車を外し、
+    ''' 配送者を消して未手配 (受付) に戻します。ほかで更新されていたときは何もせず False です。
     ''' </summary>
     Public Function UpdateOrderStatus(db As MySqlFacade) As Boolean
-        Return UpdateOrder(db, Status)
+        If DriverId <> 0 Then Return UpdateOrder(db, Status)
+        If Not UpdateOrder(db, SlipStatus.Accepted) Then Return False
+        Using cmd = DeliveryUpdater.GetDeleteDeliver(OrderId)
+            db.ExecuteNonQuery(cmd)
+        End Using
+        Return True
     End Function
 
     ''' <summary>
