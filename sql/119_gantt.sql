@@ -1,6 +1,8 @@
 -- Part 019 (delivery gantt, areas, contacts): the tables its screens read and write, and the menu rows that open them.
 
--- 配送エリア: an area, the address prefixes it takes in and leaves out, and the drivers it is given to.
+-- 配送エリア: an area, the address prefixes it takes in and leaves out, and the drivers it is given to. The area's
+-- rows follow it when it is renamed (the screen renames the area, then rewrites its addresses under the new name)
+-- and go with it when it is deleted (the screen deletes only the area row).
 create table if not exists m_delivery_area (
 	area_name varchar(255) not null,
 	area_summary text null,
@@ -10,19 +12,22 @@ create table if not exists m_delivery_area (
 create table if not exists m_delivery_area_address (
 	area_name varchar(255) not null,
 	address varchar(255) not null,
-	primary key (area_name, address)
+	primary key (area_name, address),
+	foreign key (area_name) references m_delivery_area (area_name) on update cascade on delete cascade
 );
 
 create table if not exists m_delivery_area_exclusion (
 	area_name varchar(255) not null,
 	address varchar(255) not null,
-	primary key (area_name, address)
+	primary key (area_name, address),
+	foreign key (area_name) references m_delivery_area (area_name) on update cascade on delete cascade
 );
 
 create table if not exists m_delivery_area_driver (
 	area_name varchar(255) not null,
 	driver_id int not null,
-	primary key (area_name, driver_id)
+	primary key (area_name, driver_id),
+	foreign key (area_name) references m_delivery_area (area_name) on update cascade on delete cascade
 );
 
 -- 車種 (the contact sheet shows the vehicle's type by name).

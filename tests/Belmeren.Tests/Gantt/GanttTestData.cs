@@ -71,8 +71,8 @@ namespace Belmeren.Tests.Gantt
             Run("insert into d_denpyou (id, denpyou_code, denpyou_status, denpyou_shubetsu_id, pattern_id, update_date) values (@p0, @p1, @p2, 100, 1, '2024-01-01 09:00:00')",
                 id, "SP" + id, driverId == 0 ? 10 : 20);
             Run("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id, juusho2) values (@p0, @p1, -1, '元請商事', 13, '中央区銀座1-1')", id, id);
-            Run("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id, juusho2, yotei_date) values (@p0, @p1, 0, '集荷商店', 13, @p2, @p3)", id, id + 1, receiptAddress, when);
-            Run("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id, juusho2, yotei_date) values (@p0, @p1, 19, '配達商店', 13, @p2, @p3)", id, id + 2, deliverAddress, when.AddHours(1));
+            Run("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id, juusho2, juusho3, yotei_date) values (@p0, @p1, 0, '集荷商店', 13, @p2, '', @p3)", id, id + 1, receiptAddress, when);
+            Run("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id, juusho2, juusho3, yotei_date) values (@p0, @p1, 19, '配達商店', 13, @p2, '', @p3)", id, id + 2, deliverAddress, when.AddHours(1));
             if (driverId != 0) Run("insert into d_denpyou_rider (denpyou_id, rider_id, rider_order_no) values (@p0, @p1, 1)", id, driverId);
             return id;
         }

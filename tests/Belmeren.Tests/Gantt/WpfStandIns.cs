@@ -1,0 +1,88 @@
+using System;
+using System.Reflection;
+using System.Reflection.Emit;
+
+namespace Belmeren.Tests.Gantt
+{
+    /// <summary>
+    /// Gives WPF's assemblies, which Mono lacks, as stand-ins holding only what the gantt's view
+    /// models and models name on the paths the tests run: the base classes of the data grid a view
+    /// model keeps (Control down to Visual), the message box enums of a confirmation, and a message
+    /// box whose Show answers None without showing anything (named in error branches the tests do
+    /// not take).
+    /// </summary>
+    internal static class WpfStandIns
+    {
+        private static readonly object _lock = new object();
+        private static bool _installed;
+        private static AssemblyBuilder _core;
+        private static AssemblyBuilder _framework;
+
+        public static void Install()
+        {
+            lock (_lock)
+            {
+                if (_installed) return;
+                _installed = true;
+                AppDomain.CurrentDomain.AssemblyResolve += Resolve;
+            }
+        }
+
+        private static Assembly Resolve(object sender, ResolveEventArgs e)
+        {
+            lock (_lock)
+            {
+                switch (new AssemblyName(e.Name).Name)
+                {
+                    case "PresentationCore":
+                        return _core ?? (_core = BuildCore());
+                    case "PresentationFramework":
+                        return _framework ?? (_framework = BuildFramework());
+                }
+                return null;
+            }
+        }
+
+        private static AssemblyBuilder BuildCore()
+        {
+            var assembly = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run);
+            var module = assembly.DefineDynamicModule("PresentationCore");
+            var visual = DefineClass(module, "System.Windows.Media.Visual", typeof(System.Windows.DependencyObject));
+            DefineClass(module, "System.Windows.UIElement", visual);
+            return assembly;
+        }
+
+        private static AssemblyBuilder BuildFramework()
+        {
+            var assembly = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run);
+            var module = assembly.DefineDynamicModule("PresentationFramework");
+            var uiElement = Type.GetType("System.Windows.UIElement, PresentationCore", true);
+            var element = DefineClass(module, "System.Windows.FrameworkElement", uiElement);
+            DefineClass(module, "System.Windows.Controls.Control", element);
+            DefineEnum(module, "MessageBoxButton", "OK", 0, "OKCancel", 1, "YesNoCancel", 3, "YesNo", 4);
+            DefineEnum(module, "MessageBoxImage", "None", 0, "Question", 32, "Exclamation", 48, "Information", 64);
+            var result = DefineEnum(module, "MessageBoxResult", "None", 0, "OK", 1, "Cancel", 2, "Yes", 6, "No", 7);
+            var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.Abstract);
+            var show = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, result, new[] { typeof(string), typeof(string) });
+            var il = show.GetILGenerator();
+            il.Emit(OpCodes.Ldc_I4_0);
+            il.Emit(OpCodes.Ret);
+            box.CreateType();
+            return assembly;
+        }
+
+        private static Type DefineClass(ModuleBuilder module, string name, Type parent)
+        {
+            var type = module.DefineType(name, TypeAttributes.Public | TypeAttributes.Class, parent);
+            type.DefineDefaultConstructor(MethodAttributes.Public);
+            return type.CreateType();
+        }
+
+        private static Type DefineEnum(ModuleBuilder module, string name, params object[] literals)
+        {
+            var type = module.DefineEnum("System.Windows." + name, TypeAttributes.Public, typeof(int));
+            for (var i = 0; i < literals.Length; i += 2) type.DefineLiteral((string)literals[i], literals[i + 1]);
+            return type.CreateType();
+        }
+    }
+}
