@@ -7,9 +7,9 @@ namespace Belmeren.Tests.Gantt
     /// <summary>
     /// Gives WPF's assemblies, which Mono lacks, as stand-ins holding only what the gantt's view
     /// models and models name on the paths the tests run: the base classes of the data grid a view
-    /// model keeps (Control down to Visual), the message box enums of a confirmation, and a message
-    /// box whose Show answers None without showing anything (named in error branches the tests do
-    /// not take).
+    /// model keeps (Control down to Visual), the message box enums of a confirmation, a message box
+    /// whose Show answers None without showing anything (named in error branches the tests do not
+    /// take), and the value converter interface (of the time converter a CSV import uses).
     /// </summary>
     internal static class WpfStandIns
     {
@@ -59,15 +59,24 @@ namespace Belmeren.Tests.Gantt
             var uiElement = Type.GetType("System.Windows.UIElement, PresentationCore", true);
             var element = DefineClass(module, "System.Windows.FrameworkElement", uiElement);
             DefineClass(module, "System.Windows.Controls.Control", element);
-            DefineEnum(module, "MessageBoxButton", "OK", 0, "OKCancel", 1, "YesNoCancel", 3, "YesNo", 4);
-            DefineEnum(module, "MessageBoxImage", "None", 0, "Question", 32, "Exclamation", 48, "Information", 64);
+            var button = DefineEnum(module, "MessageBoxButton", "OK", 0, "OKCancel", 1, "YesNoCancel", 3, "YesNo", 4);
+            var image = DefineEnum(module, "MessageBoxImage", "None", 0, "Question", 32, "Exclamation", 48, "Information", 64);
             var result = DefineEnum(module, "MessageBoxResult", "None", 0, "OK", 1, "Cancel", 2, "Yes", 6, "No", 7);
             var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.Abstract);
-            var show = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, result, new[] { typeof(string), typeof(string) });
-            var il = show.GetILGenerator();
-            il.Emit(OpCodes.Ldc_I4_0);
-            il.Emit(OpCodes.Ret);
+            foreach (var parameters in new[] { new[] { typeof(string), typeof(string) }, new[] { typeof(string), typeof(string), button, image } })
+            {
+                var il = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, result, parameters).GetILGenerator();
+                il.Emit(OpCodes.Ldc_I4_0);
+                il.Emit(OpCodes.Ret);
+            }
             box.CreateType();
+            var converter = module.DefineType("System.Windows.Data.IValueConverter", TypeAttributes.Public | TypeAttributes.Interface | TypeAttributes.Abstract);
+            foreach (var name in new[] { "Convert", "ConvertBack" })
+            {
+                converter.DefineMethod(name, MethodAttributes.Public | MethodAttributes.Abstract | MethodAttributes.Virtual | MethodAttributes.HideBySig | MethodAttributes.NewSlot,
+                    typeof(object), new[] { typeof(object), typeof(Type), typeof(object), typeof(System.Globalization.CultureInfo) });
+            }
+            converter.CreateType();
             return assembly;
         }
 
