@@ -22,8 +22,6 @@ namespace Belmeren.Mivetia.Common
 
         /// <summary>手配済 (配車済: ドライバーを割り当てた)</summary>
         Arrange = 20,
-        /// <summary>手配済の別名: 配車済</summary>
-        Delivered = Arrange,
         /// <summary>手配済の別名: 配車する</summary>
         Dispatch = Arrange,
 
@@ -47,8 +45,8 @@ namespace Belmeren.Mivetia.Common
         Resulted = Finished,
         /// <summary>完了</summary>
         完了 = Finished,
-        /// <summary>完了の別名</summary>
-        Complete = Finished,
+        /// <summary>完了の別名: 配達完了</summary>
+        Delivered = Finished,
         /// <summary>完了の別名: 完了した配送</summary>
         Closed = Finished,
         /// <summary>完了の別名: 帰着した</summary>
@@ -66,5 +64,7 @@ namespace Belmeren.Mivetia.Common
         Last = Fixed,
         /// <summary>確定</summary>
         確定 = Fixed,
+        /// <summary>確定の別名: 完了 (確定済み)</summary>
+        Complete = Fixed,
     }
 }
