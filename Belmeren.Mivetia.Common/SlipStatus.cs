@@ -66,5 +66,7 @@ namespace Belmeren.Mivetia.Common
         確定 = Fixed,
         /// <summary>確定の別名: 完了 (確定済み)</summary>
         Complete = Fixed,
+        /// <summary>確定の別名: 入金伝票 (入金済) の状態</summary>
+        Receipted = Fixed,
     }
 }

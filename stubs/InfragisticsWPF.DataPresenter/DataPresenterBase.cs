@@ -1,5 +1,5 @@
 // Stand-in for Infragistics' DataPresenterBase: only the members this program calls. Holds the
-// data, records, field layouts, summaries and selection; no grid is drawn.
+// data, records, field layouts, summaries, selection and active item; no grid is drawn.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -59,21 +59,21 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
-        /// The data item of the active (current) record; set by the drawn grid when the user
-        /// moves to a record, or by the program.
-        /// </summary>
-        public object ActiveDataItem
-        {
-            get { return GetValue(ActiveDataItemProperty); }
-            set { SetValue(ActiveDataItemProperty, value); }
-        }
-
-        /// <summary>
         /// Items shown while no DataSource is set.
         /// </summary>
         public ObservableCollection<object> DataItems
         {
             get { return _dataItems; }
+        }
+
+        /// <summary>
+        /// The data item of the active record, or null. Records made anew drop it when it is no
+        /// longer among the items.
+        /// </summary>
+        public object ActiveDataItem
+        {
+            get { return GetValue(ActiveDataItemProperty); }
+            set { SetValue(ActiveDataItemProperty, value); }
         }
 
         /// <summary>
@@ -307,6 +307,7 @@ namespace Infragistics.Windows.DataPresenter
             }
 
             _records.Reset(records);
+            if (ActiveDataItem != null && !items.Contains(ActiveDataItem)) SetCurrentValue(ActiveDataItemProperty, null);
             _selectedItems.Records.Clear();
             _selectedItems.Cells.Clear();
             CalculateSummaries();

@@ -4,12 +4,18 @@ using System.Windows;
 namespace Livet.Messaging
 {
 	/// <summary>
-	/// A question for the user. The view's action answers it through Response: true for Yes or
-	/// OK, false for No, null while unanswered or cancelled.
+	/// Asks the view to put a question in a message box. Response is true for Yes or OK, false for
+	/// No, and null when the question was cancelled or no view answered it.
 	/// </summary>
 	public class ConfirmationMessage : InteractionMessage
 	{
-		public ConfirmationMessage(string text, string caption, MessageBoxImage image, MessageBoxButton button, MessageBoxResult defaultResult, string messageKey) : base(messageKey)
+		public ConfirmationMessage(string text, string caption, string messageKey)
+			: this(text, caption, MessageBoxImage.None, MessageBoxButton.OK, MessageBoxResult.OK, messageKey)
+		{
+		}
+
+		public ConfirmationMessage(string text, string caption, MessageBoxImage image, MessageBoxButton button,
+			MessageBoxResult defaultResult, string messageKey) : base(messageKey)
 		{
 			Text = text;
 			Caption = caption;

@@ -1,4 +1,4 @@
-// Stand-in for Livet's ConfirmationDialogInteractionMessageAction: asks a ConfirmationMessage in a message box.
+// Stand-in for Livet's ConfirmationDialogInteractionMessageAction: answers a ConfirmationMessage with a message box.
 using System.Windows;
 using Livet.Messaging;
 using Microsoft.Xaml.Behaviors;
@@ -6,8 +6,8 @@ using Microsoft.Xaml.Behaviors;
 namespace Livet.Behaviors.Messaging
 {
 	/// <summary>
-	/// Shows the message's question and puts the answer in its Response: true for Yes or OK,
-	/// false for No, null for Cancel.
+	/// Shows the message's question in a message box owned by the element's window and puts the
+	/// answer in the message's Response: true for Yes or OK, false for No, null otherwise.
 	/// </summary>
 	public class ConfirmationDialogInteractionMessageAction : TriggerAction<FrameworkElement>
 	{

@@ -7,26 +7,15 @@ namespace Livet.EventListeners.WeakEvents
 {
 	/// <summary>
 	/// Listens weakly to an object's PropertyChanged and runs the handlers added for the changed
-	/// property (all of them when the name is empty, which means every property changed).
+	/// property (all of them when the name is empty, which means every property changed), and
+	/// those added for every property.
 	/// Disposing it stops listening.
 	/// </summary>
 	public sealed class PropertyChangedWeakEventListener : IDisposable
 	{
 		private readonly Dictionary<string, List<PropertyChangedEventHandler>> _handlers = new Dictionary<string, List<PropertyChangedEventHandler>>();
-		private readonly List<PropertyChangedEventHandler> _allHandlers = new List<PropertyChangedEventHandler>();
 		private readonly object _lock = new object();
 		private readonly LivetWeakEventListener<PropertyChangedEventHandler, PropertyChangedEventArgs> _listener;
-
-		/// <summary>
-		/// Listens to every change of the source's properties with one handler.
-		/// </summary>
-		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler) : this(source)
-		{
-			if (handler == null) {
-				throw new ArgumentNullException(nameof(handler));
-			}
-			_allHandlers.Add(handler);
-		}
 
 		public PropertyChangedWeakEventListener(INotifyPropertyChanged source)
 		{
@@ -38,6 +27,15 @@ namespace Livet.EventListeners.WeakEvents
 				h => source.PropertyChanged += h,
 				h => source.PropertyChanged -= h,
 				OnPropertyChanged);
+		}
+
+		/// <summary>
+		/// Listens to source and runs handler for every property change.
+		/// </summary>
+		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler)
+			: this(source)
+		{
+			Add(string.Empty, handler);
 		}
 
 		/// <summary>
@@ -61,13 +59,17 @@ namespace Livet.EventListeners.WeakEvents
 		{
 			var toRun = new List<PropertyChangedEventHandler>();
 			lock (_lock) {
-				toRun.AddRange(_allHandlers);
 				if (string.IsNullOrEmpty(e.PropertyName)) {
 					foreach (var list in _handlers.Values) {
 						toRun.AddRange(list);
 					}
-				} else if (_handlers.TryGetValue(e.PropertyName, out var list)) {
-					toRun.AddRange(list);
+				} else {
+					if (_handlers.TryGetValue(e.PropertyName, out var list)) {
+						toRun.AddRange(list);
+					}
+					if (_handlers.TryGetValue(string.Empty, out var all)) {
+						toRun.AddRange(all);
+					}
 				}
 			}
 			foreach (var handler in toRun) {
