@@ -1,7 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Reflection;
-using System.Reflection.Emit;
 using Belmeren.Database;
 using Belmeren.dss.Forms2;
 using Livet;
@@ -11,15 +9,13 @@ using MySql.Data.MySqlClient;
 namespace Belmeren.Tests.Bill
 {
     /// <summary>
-    /// What the bill part's tests share: WPF's assemblies as empty stand-ins (the view models name
-    /// WPF's message box enums and the biller's seal image), the settings, a signed-in operator,
+    /// What the bill part's tests share: WPF's assemblies as stand-ins (WpfStandIns: the view models
+    /// name WPF's message box enums and the biller's seal image), the settings, a signed-in operator,
     /// customers with bills, and answers to the view models' questions.
     /// </summary>
     internal static class BillTesting
     {
         private static readonly Random s_random = new Random();
-        private static Assembly s_presentationFramework;
-        private static Assembly s_presentationCore;
         private static OperatorInfo s_operator;
 
         /// <summary>
@@ -32,7 +28,7 @@ namespace Belmeren.Tests.Bill
             {
                 return s_operator;
             }
-            AppDomain.CurrentDomain.AssemblyResolve += ResolveWpf;
+            WpfStandIns.Install();
             using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
             {
                 SystemInfo.Reset(db);
@@ -147,48 +143,6 @@ namespace Belmeren.Tests.Bill
             {
                 return s_random.Next(1, 99999999);
             }
-        }
-
-        /// <summary>
-        /// Gives WPF's assemblies as empty stand-ins, so that the classes and methods that name the
-        /// message box enums or the seal image (BitmapImage, and what Biller.SetSeal calls of it)
-        /// load under Mono.
-        /// </summary>
-        private static Assembly ResolveWpf(object sender, ResolveEventArgs e)
-        {
-            switch (new AssemblyName(e.Name).Name)
-            {
-                case "PresentationFramework":
-                    if (s_presentationFramework == null)
-                    {
-                        var builder = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run);
-                        var module = builder.DefineDynamicModule("PresentationFramework");
-                        module.DefineType("System.Windows.Window", TypeAttributes.Public | TypeAttributes.Class).CreateType();
-                        foreach (var name in new[] { "MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions" })
-                        {
-                            module.DefineEnum("System.Windows." + name, TypeAttributes.Public, typeof(int)).CreateType();
-                        }
-                        s_presentationFramework = builder;
-                    }
-                    return s_presentationFramework;
-                case "PresentationCore":
-                    if (s_presentationCore == null)
-                    {
-                        var builder = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run);
-                        var module = builder.DefineDynamicModule("PresentationCore");
-                        var cacheOption = module.DefineEnum("System.Windows.Media.Imaging.BitmapCacheOption", TypeAttributes.Public, typeof(int)).CreateType();
-                        var image = module.DefineType("System.Windows.Media.Imaging.BitmapImage", TypeAttributes.Public | TypeAttributes.Class);
-                        image.DefineDefaultConstructor(MethodAttributes.Public);
-                        foreach (var method in new[] { ("BeginInit", Type.EmptyTypes), ("EndInit", Type.EmptyTypes), ("set_StreamSource", new[] { typeof(System.IO.Stream) }), ("set_CacheOption", new[] { cacheOption }) })
-                        {
-                            image.DefineMethod(method.Item1, MethodAttributes.Public, typeof(void), method.Item2).GetILGenerator().Emit(OpCodes.Ret);
-                        }
-                        image.CreateType();
-                        s_presentationCore = builder;
-                    }
-                    return s_presentationCore;
-            }
-            return null;
         }
     }
 }
