@@ -74,6 +74,14 @@ namespace Belmeren.Mivetia.Windows
         public DataPresenterBase MainGrid { get; set; }
 
         /// <summary>
+        /// 破棄済みか (Dispose が呼ばれたか) を取得します。
+        /// </summary>
+        public bool IsDisposed
+        {
+            get { return _disposed; }
+        }
+
+        /// <summary>
         /// 画面をモーダルで表示します。
         /// </summary>
         public virtual void ShowWindow(Window parent)
@@ -89,11 +97,12 @@ namespace Belmeren.Mivetia.Windows
         }
 
         /// <summary>
-        /// MainGrid の縦スクロールバーを常に表示します。MainGrid がまだ描かれていなければ何もしません。
+        /// MainGrid (未設定ならビューモデルの DataPresenter) の縦スクロールバーを常に表示します。
+        /// 一覧がまだ描かれていなければ何もしません。
         /// </summary>
         protected void SetVerticalScrollBarVisibility()
         {
-            var viewer = FindScrollViewer(MainGrid);
+            var viewer = FindScrollViewer(MainGrid ?? (DataContext as BaseViewModel)?.DataPresenter);
             if (viewer != null)
             {
                 viewer.VerticalScrollBarVisibility = ScrollBarVisibility.Visible;

@@ -57,13 +57,10 @@ Public NotInheritable Class PatternInfo
         End Set
     End Property
 
-    ''' <summary>
-    ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。
-    ''' </summary>
     Private _IsChecked As Boolean
 
     ''' <summary>
-    ''' 選択されているかどうか。<see cref="IsLocked"/> の間は変更を知らせず、後で <see cref="RaiseIsChecked"/> でまとめて知らせます。
+    ''' 一覧で選ばれている (検索・集計の対象にする) かを取得、設定します。
     ''' </summary>
     Public Property IsChecked As Boolean
         Get
@@ -78,7 +75,7 @@ Public NotInheritable Class PatternInfo
     End Property
 
     ''' <summary>
-    ''' True の間は IsChecked の変更を知らせません (選択の一覧を開いている間など)。
+    ''' True の間は IsChecked の変更を知らせません (選択の一覧を開いている間など)。後で <see cref="RaiseIsChecked"/> でまとめて知らせます。
     ''' </summary>
     Public Property IsLocked As Boolean
 
@@ -89,6 +86,9 @@ Public NotInheritable Class PatternInfo
         RaisePropertyChanged("IsChecked")
     End Sub
 
+    ''' <summary>
+    ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。
+    ''' </summary>
     Public Shared Function Create(id As Integer) As PatternInfo
         Using db As MySqlFacade = MySqlFacade.Create(ConnectionInfo.ConnectionString)
             Using command = GetPatternQuery(id)

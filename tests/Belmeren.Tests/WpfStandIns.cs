@@ -1,17 +1,21 @@
 using System;
+using System.Collections.Generic;
+using System.Globalization;
 using System.Reflection;
 using System.Reflection.Emit;
+using System.Windows.Threading;
 
 namespace Belmeren.Tests
 {
     /// <summary>
     /// Gives WPF's assemblies, which Mono lacks, as stand-ins holding only what the view models and
-    /// models name on the paths the tests run: Window (which IOperatable names), the base classes of
-    /// the data grid a view model keeps (Control down to Visual), the message box enums of a
-    /// confirmation, a message box whose Show answers None without showing anything (named in error
-    /// branches the tests do not take), the value converter interface (of the time converter a CSV
-    /// import uses) and the biller's seal image (BitmapImage and what Biller.SetSeal calls of it).
-    /// Call Install from a test class's constructor, before any such type is touched.
+    /// models name on the paths the tests run: Window (which IOperatable names; Topmost settable),
+    /// the base classes of the data grid a view model keeps (Control down to Visual), the message
+    /// box enums and a message box whose Show answers a question Yes and a notice OK without showing
+    /// anything, the value converter interface (of the time converter a CSV import uses), the
+    /// biller's seal image (BitmapImage and what Biller.SetSeal calls of it), the wait cursor
+    /// (Mouse.OverrideCursor, Cursors.Wait) and Application.Current with the calling thread's
+    /// dispatcher. Call Install from a test class's constructor, before any such type is touched.
     /// </summary>
     internal static class WpfStandIns
     {
@@ -51,6 +55,7 @@ namespace Belmeren.Tests
             var module = assembly.DefineDynamicModule("PresentationCore");
             var visual = DefineClass(module, "System.Windows.Media.Visual", typeof(System.Windows.DependencyObject));
             DefineClass(module, "System.Windows.UIElement", visual);
+
             var cacheOption = module.DefineEnum("System.Windows.Media.Imaging.BitmapCacheOption", TypeAttributes.Public, typeof(int)).CreateType();
             var image = module.DefineType("System.Windows.Media.Imaging.BitmapImage", TypeAttributes.Public | TypeAttributes.Class);
             image.DefineDefaultConstructor(MethodAttributes.Public);
@@ -59,6 +64,17 @@ namespace Belmeren.Tests
                 image.DefineMethod(method.Item1, MethodAttributes.Public, typeof(void), method.Item2).GetILGenerator().Emit(OpCodes.Ret);
             }
             image.CreateType();
+
+            // View models show a wait cursor while they work.
+            var cursor = module.DefineType("System.Windows.Input.Cursor", TypeAttributes.Public | TypeAttributes.Class).CreateType();
+            var cursors = module.DefineType("System.Windows.Input.Cursors", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+            var wait = cursors.DefineMethod("get_Wait", MethodAttributes.Public | MethodAttributes.Static, cursor, Type.EmptyTypes).GetILGenerator();
+            wait.Emit(OpCodes.Ldnull);
+            wait.Emit(OpCodes.Ret);
+            cursors.CreateType();
+            var mouse = module.DefineType("System.Windows.Input.Mouse", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+            mouse.DefineMethod("set_OverrideCursor", MethodAttributes.Public | MethodAttributes.Static, typeof(void), new[] { cursor }).GetILGenerator().Emit(OpCodes.Ret);
+            mouse.CreateType();
             return assembly;
         }
 
@@ -66,30 +82,64 @@ namespace Belmeren.Tests
         {
             var assembly = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run);
             var module = assembly.DefineDynamicModule("PresentationFramework");
+            var window = module.DefineType("System.Windows.Window", TypeAttributes.Public | TypeAttributes.Class);
+            window.DefineMethod("set_Topmost", MethodAttributes.Public, typeof(void), new[] { typeof(bool) }).GetILGenerator().Emit(OpCodes.Ret);
+            var windowType = window.CreateType();
             var uiElement = Type.GetType("System.Windows.UIElement, PresentationCore", true);
-            module.DefineType("System.Windows.Window", TypeAttributes.Public | TypeAttributes.Class).CreateType();
             var element = DefineClass(module, "System.Windows.FrameworkElement", uiElement);
             DefineClass(module, "System.Windows.Controls.Control", element);
+
             var button = DefineEnum(module, "MessageBoxButton", "OK", 0, "OKCancel", 1, "YesNoCancel", 3, "YesNo", 4);
             var image = DefineEnum(module, "MessageBoxImage", "None", 0, "Question", 32, "Exclamation", 48, "Information", 64);
             var result = DefineEnum(module, "MessageBoxResult", "None", 0, "OK", 1, "Cancel", 2, "Yes", 6, "No", 7);
             DefineEnum(module, "MessageBoxOptions", "None", 0);
-            var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.Abstract);
-            foreach (var parameters in new[] { new[] { typeof(string), typeof(string) }, new[] { typeof(string), typeof(string), button, image } })
+            // A question is answered Yes (6), a notice OK (1).
+            var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+            foreach (var show in new[] {
+                (new[] { windowType, typeof(string), typeof(string), button, image, result }, 6),
+                (new[] { windowType, typeof(string), typeof(string) }, 1),
+                (new[] { typeof(string), typeof(string), button, image }, 1),
+                (new[] { typeof(string), typeof(string) }, 1) })
             {
-                var il = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, result, parameters).GetILGenerator();
-                il.Emit(OpCodes.Ldc_I4_0);
+                var il = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, result, show.Item1).GetILGenerator();
+                il.Emit(OpCodes.Ldc_I4, show.Item2);
                 il.Emit(OpCodes.Ret);
             }
             box.CreateType();
+
             var converter = module.DefineType("System.Windows.Data.IValueConverter", TypeAttributes.Public | TypeAttributes.Interface | TypeAttributes.Abstract);
             foreach (var name in new[] { "Convert", "ConvertBack" })
             {
                 converter.DefineMethod(name, MethodAttributes.Public | MethodAttributes.Abstract | MethodAttributes.Virtual | MethodAttributes.HideBySig | MethodAttributes.NewSlot,
-                    typeof(object), new[] { typeof(object), typeof(Type), typeof(object), typeof(System.Globalization.CultureInfo) });
+                    typeof(object), new[] { typeof(object), typeof(Type), typeof(object), typeof(CultureInfo) });
             }
             converter.CreateType();
+            DefineApplication(module);
             return assembly;
+        }
+
+        /// <summary>
+        /// Application, whose Current is made anew on each call with the calling thread's dispatcher
+        /// (WindowsBase, which Mono has): the sales reports take their culture from its thread.
+        /// </summary>
+        private static void DefineApplication(ModuleBuilder module)
+        {
+            var application = module.DefineType("System.Windows.Application", TypeAttributes.Public | TypeAttributes.Class, typeof(DispatcherObject));
+            // DispatcherObject.Dispatcher only looks the thread's dispatcher up, so the constructor makes it.
+            var constructor = application.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, Type.EmptyTypes);
+            var il = constructor.GetILGenerator();
+            il.Emit(OpCodes.Ldarg_0);
+            il.Emit(OpCodes.Call, typeof(DispatcherObject).GetConstructor(BindingFlags.Instance | BindingFlags.NonPublic, null, Type.EmptyTypes, null));
+            il.Emit(OpCodes.Call, typeof(Dispatcher).GetProperty("CurrentDispatcher").GetGetMethod());
+            il.Emit(OpCodes.Pop);
+            il.Emit(OpCodes.Ret);
+            var getCurrent = application.DefineMethod("get_Current",
+                MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.SpecialName | MethodAttributes.HideBySig, application, Type.EmptyTypes);
+            il = getCurrent.GetILGenerator();
+            il.Emit(OpCodes.Newobj, constructor);
+            il.Emit(OpCodes.Ret);
+            application.DefineProperty("Current", PropertyAttributes.None, application, null).SetGetMethod(getCurrent);
+            application.CreateType();
         }
 
         private static Type DefineClass(ModuleBuilder module, string name, Type parent)

@@ -1,4 +1,4 @@
-// Stand-in for Infragistics' WPF reporting (Report, its settings and sections): only the members this program uses.
+// Stand-in for Infragistics' WPF reporting (Report, ReportSettings, EmbeddedVisualReportSection): only the members this program calls.
 using System.Collections.ObjectModel;
 using System.Windows;
 using System.Windows.Media;
@@ -6,26 +6,77 @@ using System.Windows.Media;
 namespace Infragistics.Windows.Reporting
 {
     /// <summary>
-    /// How content wider than a page is split over pages.
+    /// How columns wider than a page are laid out.
     /// </summary>
     public enum HorizontalPaginationMode
     {
-        Scale,
-        Mosaic,
+        /// <summary>The columns go on to further pages beside the first.</summary>
+        Mosaic = 0,
+        /// <summary>The columns are scaled down to fit the page width.</summary>
+        Scale = 1,
     }
 
     /// <summary>
-    /// The orientation of a report's pages.
+    /// The direction of the printed page.
     /// </summary>
     public enum PageOrientation
     {
-        Portrait,
-        Landscape,
+        Portrait = 0,
+        Landscape = 1,
     }
 
     /// <summary>
-    /// A report: its page settings, its sections and the template of each page's footer. The
-    /// preview lays the sections out; no pages are drawn by this stand-in.
+    /// A part of a report: what it prints.
+    /// </summary>
+    public abstract class ReportSection
+    {
+    }
+
+    /// <summary>
+    /// A section that prints an element shown on screen (a grid, for example).
+    /// </summary>
+    public class EmbeddedVisualReportSection : ReportSection
+    {
+        public EmbeddedVisualReportSection(Visual sourceVisual)
+        {
+            SourceVisual = sourceVisual;
+        }
+
+        /// <summary>
+        /// The element printed.
+        /// </summary>
+        public Visual SourceVisual { get; private set; }
+    }
+
+    /// <summary>
+    /// The page settings of a report.
+    /// </summary>
+    public class ReportSettings
+    {
+        public ReportSettings()
+        {
+            HorizontalPaginationMode = HorizontalPaginationMode.Mosaic;
+            PageOrientation = PageOrientation.Portrait;
+        }
+
+        public HorizontalPaginationMode HorizontalPaginationMode { get; set; }
+
+        /// <summary>
+        /// The page margins, in device-independent pixels.
+        /// </summary>
+        public Thickness Margin { get; set; }
+
+        public PageOrientation PageOrientation { get; set; }
+
+        /// <summary>
+        /// Whether the print dialog lets the user choose a page range.
+        /// </summary>
+        public bool UserPageRangeEnabled { get; set; }
+    }
+
+    /// <summary>
+    /// A report made of sections, with its page settings and the template printed at the foot of
+    /// each page.
     /// </summary>
     public class Report
     {
@@ -43,42 +94,5 @@ namespace Infragistics.Windows.Reporting
         }
 
         public DataTemplate PageFooterTemplate { get; set; }
-    }
-
-    /// <summary>
-    /// The page settings of a report.
-    /// </summary>
-    public class ReportSettings
-    {
-        public HorizontalPaginationMode HorizontalPaginationMode { get; set; }
-
-        public Thickness Margin { get; set; }
-
-        public PageOrientation PageOrientation { get; set; }
-
-        /// <summary>
-        /// Whether the print dialog lets the user choose a range of pages.
-        /// </summary>
-        public bool UserPageRangeEnabled { get; set; }
-    }
-
-    /// <summary>
-    /// One part of a report.
-    /// </summary>
-    public abstract class ReportSection
-    {
-    }
-
-    /// <summary>
-    /// A section that prints an element of a window as it is shown.
-    /// </summary>
-    public class EmbeddedVisualReportSection : ReportSection
-    {
-        public EmbeddedVisualReportSection(Visual source)
-        {
-            SourceVisual = source;
-        }
-
-        public Visual SourceVisual { get; private set; }
     }
 }

@@ -9,8 +9,8 @@ using MySql.Data.MySqlClient;
 namespace Belmeren.Tests.Bill
 {
     /// <summary>
-    /// What the bill part's tests share: WPF's assemblies as stand-ins (WpfStandIns: the view models
-    /// name WPF's message box enums and the biller's seal image), the settings, a signed-in operator,
+    /// What the bill part's tests share (the sales tests use its operator too): WPF's assemblies as
+    /// stand-ins (WpfStandIns), the settings, a signed-in operator,
     /// customers with bills, and answers to the view models' questions.
     /// </summary>
     internal static class BillTesting
