@@ -1,4 +1,6 @@
+using System.Collections.ObjectModel;
 using System.ComponentModel;
+using System.Data;
 using System.Reflection;
 using System.Runtime.CompilerServices;
 using System.Text;
@@ -129,6 +131,32 @@ namespace Belmeren.Mivetia.Common
         private void OnPropertyChanged([CallerMemberName] string propertyName = "")
         {
             PropertyChanged?.Invoke(this, new PropertyChangedEventArgs(propertyName));
+        }
+    }
+
+    /// <summary>
+    /// 荷姿の一覧です。
+    /// </summary>
+    public static class Packings
+    {
+        /// <summary>
+        /// 削除されていない荷姿を ID 順に読みます。
+        /// </summary>
+        public static ObservableCollection<Packing> Create()
+        {
+            var query = new StringBuilder();
+            DbModule.SetMethodAndDatabaseName(query, MethodBase.GetCurrentMethod());
+            query.AppendLine("select packing_id, packing_name from m_packing where sakujo_flg = 0 order by packing_id ");
+            var result = new ObservableCollection<Packing>();
+            using (var command = new MySqlCommand(query.ToString()))
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                foreach (DataRow row in db.GetDataTable(command).Rows)
+                {
+                    result.Add(new Packing(row["packing_name"].ToString()) { Id = System.Convert.ToInt32(row["packing_id"]) });
+                }
+            }
+            return result;
         }
     }
 }

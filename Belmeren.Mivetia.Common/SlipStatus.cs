@@ -20,10 +20,12 @@ namespace Belmeren.Mivetia.Common
         /// <summary>受付 (未手配) の別名</summary>
         Accept = Accepted,
 
-        /// <summary>手配済 (配車済: ドライバーを割り当てた)</summary>
-        Arrange = 20,
+        /// <summary>手配済 (ドライバーを割り当てた)</summary>
+        Arranged = 20,
+        /// <summary>手配済の別名</summary>
+        Arrange = Arranged,
         /// <summary>手配済の別名: 配車する</summary>
-        Dispatch = Arrange,
+        Dispatch = Arranged,
 
         /// <summary>配送中</summary>
         InLoad = 30,

@@ -30,7 +30,7 @@ namespace Belmeren.Mivetia.Windows
         protected string _defaultFieldsInfo;
 
         private readonly InteractionMessageTrigger _closeTrigger;
-        private OperatorInfo _operatorInfo;
+        protected OperatorInfo _operatorInfo;
         private bool _isClosed;
         private bool _disposed;
 

@@ -1,121 +1,169 @@
-' Dispatch of one order (伝票): its status, its driver and the vehicles it runs with.
+' Dispatch of an order to a driver: the order's driver rows, its status, and the drivers' home-delivery lines.
 Imports System.Text
 Imports MySql.Data.MySqlClient
-Imports Belmeren.Database
 Imports Belmeren.dss.Forms2
 Imports Belmeren.Mivetia.Common
 
 ''' <summary>
-''' 一つの伝票の配車 (状態・ドライバー・車両) を更新します。
+''' 伝票をドライバーに配車します。伝票は作ったときの更新日時 (updateDate) のままであることを確かめてから書き換えます。
 ''' </summary>
-''' <remarks>
-''' 更新は読み込んだときの伝票の更新日時 (<see cref="UpdateDate"/>) と今の更新日時が同じときだけ行い、
-''' ほかで更新されていた伝票は変えずに False を返します。更新すると伝票の更新日時は今になります。
-''' </remarks>
 Public NotInheritable Class DeliverManager
 
     Private ReadOnly _info As OperatorInfo
+    Private ReadOnly _orderId As Integer
+    Private ReadOnly _status As SlipStatus
+    Private ReadOnly _driverCode As String
+    Private ReadOnly _driverId As Integer
+    Private ReadOnly _addressFrom As String
+    Private ReadOnly _addressTo As String
+    Private ReadOnly _updateDate As Date
 
-    ''' <param name="info">操作する作業者</param>
-    ''' <param name="orderId">伝票 ID</param>
-    ''' <param name="status">伝票の状態</param>
-    ''' <param name="driverId">ドライバー ID (m_rider.id)</param>
-    ''' <param name="updateDate">伝票を読み込んだときの更新日時</param>
-    Public Sub New(info As OperatorInfo, orderId As Integer, status As SlipStatus, driverId As Integer, updateDate As DateTime)
+    ''' <summary>
+    ''' ドライバーコードで配車します。status は伝票の今の状態です。
+    ''' </summary>
+    Public Sub New(info As OperatorInfo, orderId As Integer, status As SlipStatus, driverCode As String,
+                   addressFrom As String, addressTo As String, updateDate As Date)
         _info = info
-        Me.OrderId = orderId
-        Me.Status = status
-        Me.DriverId = driverId
-        Me.UpdateDate = updateDate
+        _orderId = orderId
+        _status = status
+        _driverCode = driverCode
+        _addressFrom = addressFrom
+        _addressTo = addressTo
+        _updateDate = updateDate
     End Sub
 
-    Public ReadOnly Property OrderId As Integer
+    ''' <summary>
+    ''' ドライバーIDで配車します (宅配便の明細を割り込ませるとき)。status は伝票の今の状態です。
+    ''' </summary>
+    Public Sub New(info As OperatorInfo, orderId As Integer, status As SlipStatus, driverId As Integer, updateDate As Date)
+        _info = info
+        _orderId = orderId
+        _status = status
+        _driverId = driverId
+        _updateDate = updateDate
+    End Sub
 
-    Public ReadOnly Property Status As SlipStatus
+    ''' <summary>ドライバーへの支払額 (見積額)</summary>
+    Public Property Payment As Decimal
 
-    Public ReadOnly Property DriverId As Integer
+    ''' <summary>このドライバーの宅配便明細</summary>
+    Public Property Deliveries As IEnumerable(Of DriverDelivery)
 
     ''' <summary>
-    ''' 伝票を読み込んだときの更新日時
+    ''' 伝票をドライバーコードのドライバーに配車します。伝票のドライバーをこのドライバー一人 (配分順位 1、支払額 Payment) にし、
+    ''' 伝票の状態を newStatus にします。notice はドライバーへ通知するかです。伝票が updateDate の後に書き換えられていたとき、
+    ''' ドライバーコードがマスタにないときは何もせず False です。
     ''' </summary>
-    Public Property UpdateDate As DateTime
+    Public Function DeliverSpot(newStatus As SlipStatus, notice As Boolean) As Boolean
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            db.BeginTransaction()
+            Try
+                Dim driverId = GetDriverId(db, _driverCode)
+                If driverId = 0 OrElse Not IsUnchanged(db) Then
+                    db.Rollback()
+                    Return False
+                End If
 
-    ''' <summary>
-    ''' 使用車両 (車番)
-    ''' </summary>
+                Dim sql As New StringBuilder()
+                SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
+                sql.AppendLine("delete from d_denpyou_rider where denpyou_id = @denpyou_id; ")
+                sql.AppendLine("insert into d_denpyou_rider ")
+                sql.AppendLine("    (denpyou_id, rider_id, rider_order_no, rider_status, sales, agreed_value, rate, ")
+                sql.AppendLine("     denpyou_status_begin_date, delivery_status_begin_date) ")
+                sql.AppendLine("select @denpyou_id, @rider_id, 1, @status, ")
+                sql.AppendLine("    coalesce((select price from d_denpyou_ryoukin where denpyou_id = @denpyou_id and ryoukin_kubun_id = @sales_type), 0), ")
+                sql.AppendLine("    @payment, 100, now(), now(); ")
+                sql.AppendLine("update d_denpyou set ")
+                sql.AppendLine("    denpyou_status = @status, ")
+                sql.AppendLine("    rider_tsuuchi_flg = @notice, ")
+                sql.AppendLine("    update_date = now(), ")
+                sql.AppendLine("    update_operator_id = @operator_id ")
+                sql.AppendLine("where id = @denpyou_id; ")
+                Using command As New MySqlCommand(sql.ToString())
+                    command.Parameters.AddWithValue("@denpyou_id", _orderId)
+                    command.Parameters.AddWithValue("@rider_id", driverId)
+                    command.Parameters.AddWithValue("@status", CInt(newStatus))
+                    command.Parameters.AddWithValue("@sales_type", CInt(PriceTypes.SalesSubtotalTF))
+                    command.Parameters.AddWithValue("@payment", Payment)
+                    command.Parameters.AddWithValue("@notice", notice)
+                    command.Parameters.AddWithValue("@operator_id", OperatorId)
+                    db.ExecuteNonQuery(command)
+                End Using
+                db.Commit()
+                Return True
+            Catch
+                db.Rollback()
+                Throw
+            End Try
+        End Using
+    End Function
+
+    ''' <summary>使用車両 (車番)</summary>
     Public Property Vehicle1 As String = ""
 
-    ''' <summary>
-    ''' 使用車両2 (荷台の車番)
-    ''' </summary>
+    ''' <summary>使用車両2 (荷台の車番)</summary>
     Public Property Vehicle2 As String = ""
 
     ''' <summary>
-    ''' 伝票の状態を <see cref="Status"/> にします。ドライバーのいない (<see cref="DriverId"/> が 0 の) 伝票は配車を外し、
-    ''' 配送者を消して未手配 (受付) に戻します。ほかで更新されていたときは何もせず False です。
+    ''' 伝票の状態を、作ったときの状態 (status) にします。ドライバーのいない (driverId が 0 の) 伝票は配車を外し、
+    ''' 配送者を消して受付に戻します。呼び出し元の接続で書きます。伝票が updateDate の後に書き換えられていたときは
+    ''' 何もせず False です。
     ''' </summary>
     Public Function UpdateOrderStatus(db As MySqlFacade) As Boolean
-        If DriverId <> 0 Then Return UpdateOrder(db, Status)
-        If Not UpdateOrder(db, SlipStatus.Accepted) Then Return False
-        Using cmd = DeliveryUpdater.GetDeleteDeliver(OrderId)
-            db.ExecuteNonQuery(cmd)
-        End Using
+        If Not IsUnchanged(db) Then Return False
+        If _driverId = 0 Then
+            Using command = DeliveryUpdater.GetDeleteDeliver(_orderId)
+                db.ExecuteNonQuery(command)
+            End Using
+        End If
+        SetOrderStatus(db, If(_driverId = 0, SlipStatus.Accepted, _status))
         Return True
     End Function
 
     ''' <summary>
-    ''' 伝票にドライバー (配送者の 1 人目) を割り当て、伝票の状態を <paramref name="status"/> にします。
-    ''' 割り当て済みのドライバーの売上・下払はそのまま残ります。
+    ''' 伝票をドライバー ID のドライバーに配車します。配分順位 1 の配送者をこのドライバーにし (売上・支払額はそのまま)、
+    ''' 伝票の状態を newStatus にします。isSendMail ならドライバーに配車指示メールを送り、isUpdateNumber なら伝票の
+    ''' 使用車両を Vehicle1・Vehicle2 にします。呼び出し元の接続で書きます。伝票が updateDate の後に書き換えられて
+    ''' いたときは何もせず False です。
     ''' </summary>
-    ''' <param name="status">配車後の伝票の状態</param>
-    ''' <param name="isSendMail">True ならドライバーに配車指示メールを送ります。</param>
-    ''' <param name="isUpdateNumber">True なら伝票の使用車両を <see cref="Vehicle1"/>・<see cref="Vehicle2"/> にします。</param>
-    ''' <returns>ほかで更新されていた伝票は変えずに False。</returns>
-    Public Function DeliverSpot(db As MySqlFacade, status As SlipStatus, isSendMail As Boolean, isUpdateNumber As Boolean) As Boolean
-        If Not UpdateOrder(db, status) Then Return False
+    Public Function DeliverSpot(db As MySqlFacade, newStatus As SlipStatus, isSendMail As Boolean, isUpdateNumber As Boolean) As Boolean
+        If Not IsUnchanged(db) Then Return False
 
-        Using cmd As New MySqlCommand(GetQuery("insert into d_denpyou_rider (denpyou_id, rider_id, rider_order_no) values (@denpyou_id, @rider_id, 1) " &
-                                               "on duplicate key update rider_id = values(rider_id); "))
-            cmd.Parameters.AddWithValue("@denpyou_id", OrderId)
-            cmd.Parameters.AddWithValue("@rider_id", DriverId)
-            db.ExecuteNonQuery(cmd)
-        End Using
-
+        Dim sql As New StringBuilder()
+        SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
+        sql.AppendLine("insert into d_denpyou_rider (denpyou_id, rider_id, rider_order_no) values (@denpyou_id, @rider_id, 1) ")
+        sql.AppendLine("on duplicate key update rider_id = values(rider_id); ")
         If isUpdateNumber Then
-            Using cmd As New MySqlCommand(GetQuery("insert into d_denpyou_number (denpyou_id, number, number2, driver_id) values (@denpyou_id, @number, @number2, @driver_id) " &
-                                                   "on duplicate key update number = values(number), number2 = values(number2), driver_id = values(driver_id); "))
-                cmd.Parameters.AddWithValue("@denpyou_id", OrderId)
-                cmd.Parameters.AddWithValue("@number", If(Vehicle1, ""))
-                cmd.Parameters.AddWithValue("@number2", If(Vehicle2, ""))
-                cmd.Parameters.AddWithValue("@driver_id", DriverId)
-                db.ExecuteNonQuery(cmd)
-            End Using
+            sql.AppendLine("insert into d_denpyou_number (denpyou_id, number, number2, driver_id) values (@denpyou_id, @number, @number2, @rider_id) ")
+            sql.AppendLine("on duplicate key update number = values(number), number2 = values(number2), driver_id = values(driver_id); ")
         End If
+        Using command As New MySqlCommand(sql.ToString())
+            command.Parameters.AddWithValue("@denpyou_id", _orderId)
+            command.Parameters.AddWithValue("@rider_id", _driverId)
+            command.Parameters.AddWithValue("@number", If(Vehicle1, ""))
+            command.Parameters.AddWithValue("@number2", If(Vehicle2, ""))
+            db.ExecuteNonQuery(command)
+        End Using
+        SetOrderStatus(db, newStatus)
 
         If isSendMail Then Return SendDeliveryMail(db)
         Return True
     End Function
 
     ''' <summary>
-    ''' 伝票の状態を変え、更新日時を今にします。読み込んだ後にほかで更新されていれば何もせず False です。
+    ''' 伝票の状態を status にし、更新日時を今にします。
     ''' </summary>
-    Private Function UpdateOrder(db As MySqlFacade, status As SlipStatus) As Boolean
-        Dim now As DateTime
-        Using cmd As New MySqlCommand(GetQuery("select now(); "))
-            now = CDate(db.ExecuteScalar(cmd))
+    Private Sub SetOrderStatus(db As MySqlFacade, status As SlipStatus)
+        Dim sql As New StringBuilder()
+        SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
+        sql.AppendLine("update d_denpyou set denpyou_status = @status, update_date = now(), update_operator_id = @operator_id where id = @denpyou_id; ")
+        Using command As New MySqlCommand(sql.ToString())
+            command.Parameters.AddWithValue("@status", CInt(status))
+            command.Parameters.AddWithValue("@operator_id", OperatorId)
+            command.Parameters.AddWithValue("@denpyou_id", _orderId)
+            db.ExecuteNonQuery(command)
         End Using
-        Using cmd As New MySqlCommand(GetQuery("update d_denpyou set denpyou_status = @denpyou_status, update_date = @now, update_operator_id = @operator_id " &
-                                               "where id = @denpyou_id and update_date = @update_date; "))
-            cmd.Parameters.AddWithValue("@denpyou_status", CInt(status))
-            cmd.Parameters.AddWithValue("@now", now)
-            cmd.Parameters.AddWithValue("@operator_id", If(_info Is Nothing, 0, _info.OperatorId))
-            cmd.Parameters.AddWithValue("@denpyou_id", OrderId)
-            cmd.Parameters.AddWithValue("@update_date", UpdateDate)
-            If db.ExecuteNonQuery(cmd) <> 1 Then Return False
-        End Using
-        UpdateDate = now
-        Return True
-    End Function
+    End Sub
 
     ''' <summary>
     ''' ドライバーの携帯メールに伝票の配車指示を送ります。
@@ -123,22 +171,100 @@ Public NotInheritable Class DeliverManager
     Private Function SendDeliveryMail(db As MySqlFacade) As Boolean
         Dim code As String
         Dim mail As String
-        Using cmd As New MySqlCommand(GetQuery("select coalesce(denpyou_code, '') from d_denpyou where id = @denpyou_id; "))
-            cmd.Parameters.AddWithValue("@denpyou_id", OrderId)
-            code = Convert.ToString(db.ExecuteScalar(cmd))
+        Using command As New MySqlCommand("select coalesce(denpyou_code, '') from d_denpyou where id = @denpyou_id; ")
+            command.Parameters.AddWithValue("@denpyou_id", _orderId)
+            code = Convert.ToString(db.ExecuteScalar(command))
         End Using
-        Using cmd As New MySqlCommand(GetQuery("select coalesce(cellular_mail, '') from m_rider where id = @rider_id; "))
-            cmd.Parameters.AddWithValue("@rider_id", DriverId)
-            mail = Convert.ToString(db.ExecuteScalar(cmd))
+        Using command As New MySqlCommand("select coalesce(cellular_mail, '') from m_rider where id = @rider_id; ")
+            command.Parameters.AddWithValue("@rider_id", _driverId)
+            mail = Convert.ToString(db.ExecuteScalar(command))
         End Using
-        Return New Sender(If(_info Is Nothing, 0, _info.DivisionId), DriverId, mail).SendDeliveryMail(db, OrderId, code, 0)
+        Return New Sender(If(_info Is Nothing, 0, _info.DivisionId), _driverId, mail).SendDeliveryMail(db, _orderId, code, 0)
     End Function
 
-    Private Shared Function GetQuery(statement As String) As String
-        Dim sql As New StringBuilder
-        DbModule.SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod)
-        sql.AppendLine(statement)
-        Return sql.ToString()
+    ''' <summary>
+    ''' このドライバーの宅配便明細 (Deliveries) を伝票に書き、前の明細と置き換えます。ドライバーがまだ伝票の
+    ''' ドライバーでなければ、次の配分順位に加えます (支払額は明細の金額の合計)。
+    ''' </summary>
+    Public Sub InterruptHomeDelivery()
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            db.BeginTransaction()
+            Try
+                DriverDeliveries.Delete(db, _orderId, _driverId)
+                Dim total As Decimal = 0D
+                If Deliveries IsNot Nothing Then
+                    For Each item In Deliveries
+                        DriverDeliveries.Insert(db, _orderId, item)
+                        total += item.Total
+                    Next
+                End If
+
+                Dim sql As New StringBuilder()
+                SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
+                sql.AppendLine("insert into d_denpyou_rider ")
+                sql.AppendLine("    (denpyou_id, rider_id, rider_order_no, rider_status, agreed_value, rate, ")
+                sql.AppendLine("     denpyou_status_begin_date, delivery_status_begin_date) ")
+                sql.AppendLine("select @denpyou_id, @rider_id, ")
+                sql.AppendLine("    coalesce((select max(rider_order_no) from d_denpyou_rider where denpyou_id = @denpyou_id), 0) + 1, ")
+                sql.AppendLine("    @status, @payment, 100, now(), now() ")
+                sql.AppendLine("from dual ")
+                sql.AppendLine("where not exists (select * from d_denpyou_rider where denpyou_id = @denpyou_id and rider_id = @rider_id); ")
+                Using command As New MySqlCommand(sql.ToString())
+                    command.Parameters.AddWithValue("@denpyou_id", _orderId)
+                    command.Parameters.AddWithValue("@rider_id", _driverId)
+                    command.Parameters.AddWithValue("@status", CInt(_status))
+                    command.Parameters.AddWithValue("@payment", total)
+                    db.ExecuteNonQuery(command)
+                End Using
+                db.Commit()
+            Catch
+                db.Rollback()
+                Throw
+            End Try
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' 伝票のドライバー (外注先) への支払額を price にします。呼び出し元のトランザクションの中で書きます。
+    ''' </summary>
+    Public Shared Sub UpdateSubcontract(db As MySqlFacade, orderId As Integer, price As Decimal, operatorId As Integer)
+        Dim sql As New StringBuilder()
+        SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
+        sql.AppendLine("update d_denpyou_rider set agreed_value = @price where denpyou_id = @denpyou_id; ")
+        sql.AppendLine("update d_denpyou set update_date = now(), update_operator_id = @operator_id where id = @denpyou_id; ")
+        Using command As New MySqlCommand(sql.ToString())
+            command.Parameters.AddWithValue("@denpyou_id", orderId)
+            command.Parameters.AddWithValue("@price", price)
+            command.Parameters.AddWithValue("@operator_id", operatorId)
+            db.ExecuteNonQuery(command)
+        End Using
+    End Sub
+
+    Private ReadOnly Property OperatorId As Integer
+        Get
+            Return If(_info Is Nothing, 0, _info.OperatorId)
+        End Get
+    End Property
+
+    Private Shared Function GetDriverId(db As MySqlFacade, driverCode As String) As Integer
+        Using command As New MySqlCommand("select id from m_rider where rider_code = @rider_code limit 1; ")
+            command.Parameters.AddWithValue("@rider_code", driverCode)
+            Dim value = db.ExecuteScalar(command)
+            Return If(value Is Nothing OrElse IsDBNull(value), 0, CInt(value))
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' 伝票の更新日時が、このマネージャーを作ったときのもの (秒まで) と同じか。
+    ''' </summary>
+    Private Function IsUnchanged(db As MySqlFacade) As Boolean
+        Using command As New MySqlCommand("select update_date from d_denpyou where id = @id for update; ")
+            command.Parameters.AddWithValue("@id", _orderId)
+            Dim value = db.ExecuteScalar(command)
+            If value Is Nothing OrElse IsDBNull(value) Then Return False
+            Dim current = CDate(value)
+            Return current.AddTicks(-(current.Ticks Mod TimeSpan.TicksPerSecond)) = _updateDate.AddTicks(-(_updateDate.Ticks Mod TimeSpan.TicksPerSecond))
+        End Using
     End Function
 
 End Class

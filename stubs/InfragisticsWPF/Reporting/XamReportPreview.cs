@@ -5,21 +5,17 @@ namespace Infragistics.Windows.Reporting
 {
     /// <summary>
     /// Report preview area. The report renderer is not part of this stand-in; the element only
-    /// takes its place in the window's layout and keeps the report it was asked to preview.
+    /// takes its place in the window's layout.
     /// </summary>
     public class XamReportPreview : Control
     {
-        /// <summary>
-        /// The report last given to GeneratePreview.
-        /// </summary>
-        private Report _report;
+        /// <summary>The report last given to <see cref="GeneratePreview" />.</summary>
+        public Report Report { get; private set; }
 
-        /// <summary>
-        /// Takes the report to preview. No pages are drawn here.
-        /// </summary>
+        /// <summary>Takes the report to preview (the stand-in draws no pages). The parameter names are those the callers name.</summary>
         public void GeneratePreview(Report report, bool isUpdateReportSection, bool resetToFirstPage)
         {
-            _report = report;
+            Report = report;
         }
     }
 }

@@ -1,5 +1,6 @@
 // Stand-in for Livet's PropertyChangedWeakEventListener: only the members this program calls.
 using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 
@@ -11,7 +12,7 @@ namespace Livet.EventListeners.WeakEvents
 	/// those added for every property.
 	/// Disposing it stops listening.
 	/// </summary>
-	public sealed class PropertyChangedWeakEventListener : IDisposable
+	public sealed class PropertyChangedWeakEventListener : IEnumerable<KeyValuePair<string, List<PropertyChangedEventHandler>>>, IDisposable
 	{
 		private readonly Dictionary<string, List<PropertyChangedEventHandler>> _handlers = new Dictionary<string, List<PropertyChangedEventHandler>>();
 		private readonly object _lock = new object();
@@ -36,6 +37,24 @@ namespace Livet.EventListeners.WeakEvents
 			: this(source)
 		{
 			Add(string.Empty, handler);
+		}
+
+		/// <summary>Adds a handler for every property change.</summary>
+		public void Add(PropertyChangedEventHandler handler)
+		{
+			Add(string.Empty, handler);
+		}
+
+		public IEnumerator<KeyValuePair<string, List<PropertyChangedEventHandler>>> GetEnumerator()
+		{
+			lock (_lock) {
+				return new List<KeyValuePair<string, List<PropertyChangedEventHandler>>>(_handlers).GetEnumerator();
+			}
+		}
+
+		IEnumerator IEnumerable.GetEnumerator()
+		{
+			return GetEnumerator();
 		}
 
 		/// <summary>
