@@ -98,6 +98,90 @@ Public NotInheritable Class DeliverManager
         End Using
     End Function
 
+    ''' <summary>使用車両 (車番)</summary>
+    Public Property Vehicle1 As String = ""
+
+    ''' <summary>使用車両2 (荷台の車番)</summary>
+    Public Property Vehicle2 As String = ""
+
+    ''' <summary>
+    ''' 伝票の状態を、作ったときの状態 (status) にします。ドライバーのいない (driverId が 0 の) 伝票は配車を外し、
+    ''' 配送者を消して受付に戻します。呼び出し元の接続で書きます。伝票が updateDate の後に書き換えられていたときは
+    ''' 何もせず False です。
+    ''' </summary>
+    Public Function UpdateOrderStatus(db As MySqlFacade) As Boolean
+        If Not IsUnchanged(db) Then Return False
+        If _driverId = 0 Then
+            Using command = DeliveryUpdater.GetDeleteDeliver(_orderId)
+                db.ExecuteNonQuery(command)
+            End Using
+        End If
+        SetOrderStatus(db, If(_driverId = 0, SlipStatus.Accepted, _status))
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' 伝票をドライバー ID のドライバーに配車します。配分順位 1 の配送者をこのドライバーにし (売上・支払額はそのまま)、
+    ''' 伝票の状態を newStatus にします。isSendMail ならドライバーに配車指示メールを送り、isUpdateNumber なら伝票の
+    ''' 使用車両を Vehicle1・Vehicle2 にします。呼び出し元の接続で書きます。伝票が updateDate の後に書き換えられて
+    ''' いたときは何もせず False です。
+    ''' </summary>
+    Public Function DeliverSpot(db As MySqlFacade, newStatus As SlipStatus, isSendMail As Boolean, isUpdateNumber As Boolean) As Boolean
+        If Not IsUnchanged(db) Then Return False
+
+        Dim sql As New StringBuilder()
+        SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
+        sql.AppendLine("insert into d_denpyou_rider (denpyou_id, rider_id, rider_order_no) values (@denpyou_id, @rider_id, 1) ")
+        sql.AppendLine("on duplicate key update rider_id = values(rider_id); ")
+        If isUpdateNumber Then
+            sql.AppendLine("insert into d_denpyou_number (denpyou_id, number, number2, driver_id) values (@denpyou_id, @number, @number2, @rider_id) ")
+            sql.AppendLine("on duplicate key update number = values(number), number2 = values(number2), driver_id = values(driver_id); ")
+        End If
+        Using command As New MySqlCommand(sql.ToString())
+            command.Parameters.AddWithValue("@denpyou_id", _orderId)
+            command.Parameters.AddWithValue("@rider_id", _driverId)
+            command.Parameters.AddWithValue("@number", If(Vehicle1, ""))
+            command.Parameters.AddWithValue("@number2", If(Vehicle2, ""))
+            db.ExecuteNonQuery(command)
+        End Using
+        SetOrderStatus(db, newStatus)
+
+        If isSendMail Then Return SendDeliveryMail(db)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' 伝票の状態を status にし、更新日時を今にします。
+    ''' </summary>
+    Private Sub SetOrderStatus(db As MySqlFacade, status As SlipStatus)
+        Dim sql As New StringBuilder()
+        SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
+        sql.AppendLine("update d_denpyou set denpyou_status = @status, update_date = now(), update_operator_id = @operator_id where id = @denpyou_id; ")
+        Using command As New MySqlCommand(sql.ToString())
+            command.Parameters.AddWithValue("@status", CInt(status))
+            command.Parameters.AddWithValue("@operator_id", OperatorId)
+            command.Parameters.AddWithValue("@denpyou_id", _orderId)
+            db.ExecuteNonQuery(command)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' ドライバーの携帯メールに伝票の配車指示を送ります。
+    ''' </summary>
+    Private Function SendDeliveryMail(db As MySqlFacade) As Boolean
+        Dim code As String
+        Dim mail As String
+        Using command As New MySqlCommand("select coalesce(denpyou_code, '') from d_denpyou where id = @denpyou_id; ")
+            command.Parameters.AddWithValue("@denpyou_id", _orderId)
+            code = Convert.ToString(db.ExecuteScalar(command))
+        End Using
+        Using command As New MySqlCommand("select coalesce(cellular_mail, '') from m_rider where id = @rider_id; ")
+            command.Parameters.AddWithValue("@rider_id", _driverId)
+            mail = Convert.ToString(db.ExecuteScalar(command))
+        End Using
+        Return New Sender(If(_info Is Nothing, 0, _info.DivisionId), _driverId, mail).SendDeliveryMail(db, _orderId, code, 0)
+    End Function
+
     ''' <summary>
     ''' このドライバーの宅配便明細 (Deliveries) を伝票に書き、前の明細と置き換えます。ドライバーがまだ伝票の
     ''' ドライバーでなければ、次の配分順位に加えます (支払額は明細の金額の合計)。
