@@ -15,4 +15,38 @@ namespace Belmeren.Tools.Win32
         /// <summary>[いいえ] が押された。</summary>
         public const int IDNO = 7;
     }
+
+    /// <summary>
+    /// メッセージボックスのボタンの種類 (Win32 の MB_ 値)。
+    /// </summary>
+    public static class MB
+    {
+        /// <summary>[OK] ボタン。</summary>
+        public const int OK = 0x00000000;
+
+        /// <summary>[はい] [いいえ] ボタン。</summary>
+        public const int YESNO = 0x00000004;
+    }
+
+    /// <summary>
+    /// メッセージボックスのボタンの種類 (Win32 の MB_ 値)。
+    /// </summary>
+    public enum MsgBox
+    {
+        /// <summary>[OK] ボタンだけ。</summary>
+        OKOnly = 0x00000000,
+        /// <summary>[はい] [いいえ] ボタン。</summary>
+        YesNo = 0x00000004,
+    }
+
+    /// <summary>
+    /// メッセージボックスで押されたボタン (Win32 の ID 値)。
+    /// </summary>
+    public enum MsgButton
+    {
+        /// <summary>[キャンセル] (または閉じるボタン)。</summary>
+        Cancel = 2,
+        /// <summary>[いいえ]。</summary>
+        No = 7,
+    }
 }

@@ -55,6 +55,38 @@ namespace Belmeren.Tools.Win32
             IDNO = 7,
         }
 
+        /// <summary>SHMessageBoxCheck の uType に渡すボタンの種類 (MB_ 値)。</summary>
+        public static class MSGBOXPARAMS
+        {
+            /// <summary>[OK]。</summary>
+            public const int MB_OK = 0x00000000;
+            /// <summary>[はい] [いいえ]。</summary>
+            public const int MB_YESNO = 0x00000004;
+        }
+
+        /// <summary>チェックボックス付きメッセージボックスのボタンの種類 (MB_ 値)。</summary>
+        public enum SHMB
+        {
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>メッセージボックスで押されたボタン (ID 値)。</summary>
+        public enum AnswerValue
+        {
+            /// <summary>[はい]。</summary>
+            ID_YES = 6,
+        }
+
+        /// <summary>[キャンセル] (または閉じるボタン) が押された。</summary>
+        public const int ID_CANCEL = 2;
+
+        /// <summary>[はい] が押された。</summary>
+        public const int ID_YES = 6;
+
+        /// <summary>[いいえ] が押された。</summary>
+        public const int ID_NO = 7;
+
         /// <summary>
         /// 「今後このメッセージを表示しない」の答えを保存するキー (HKEY_CURRENT_USER の下)。
         /// </summary>

@@ -50,6 +50,8 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order.DriverWindow()
             Case "2012", "12012"
                 operatable = New Belmeren.dss.Business.DriverAttendWindow()
+            Case "2013", "12013"
+                operatable = New Belmeren.Mivetia.Vehicles2.VehicleSearchWindow()
             Case "2014", "12014"
                 operatable = New Belmeren.dss.Business.WithBillSettingWindow()
             Case "2015", "12015"

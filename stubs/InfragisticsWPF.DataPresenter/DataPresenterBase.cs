@@ -47,6 +47,8 @@ namespace Infragistics.Windows.DataPresenter
             {
                 if (DataSource == null) RefreshRecords();
             };
+            _selectedItems.Records.CollectionChanged += (s, e) => OnSelectedItemsChanged();
+            _selectedItems.Cells.CollectionChanged += (s, e) => OnSelectedItemsChanged();
         }
 
         /// <summary>
@@ -147,6 +149,17 @@ namespace Infragistics.Windows.DataPresenter
         /// A record was made for a data item.
         /// </summary>
         public event EventHandler<InitializeRecordEventArgs> InitializeRecord;
+
+        /// <summary>
+        /// The selected records or cells changed.
+        /// </summary>
+        public event EventHandler<SelectedItemsChangedEventArgs> SelectedItemsChanged;
+
+        private void OnSelectedItemsChanged()
+        {
+            var handler = SelectedItemsChanged;
+            if (handler != null) handler(this, new SelectedItemsChangedEventArgs());
+        }
 
         /// <summary>
         /// A record's IsExpanded was set to false.

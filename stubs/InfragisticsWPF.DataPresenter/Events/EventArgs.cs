@@ -149,4 +149,11 @@ namespace Infragistics.Windows.DataPresenter.Events
 
         public SummaryResult SummaryResult { get; private set; }
     }
+
+    /// <summary>
+    /// The selected records or cells changed.
+    /// </summary>
+    public class SelectedItemsChangedEventArgs : EventArgs
+    {
+    }
 }
