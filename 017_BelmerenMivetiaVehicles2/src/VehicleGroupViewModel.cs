@@ -82,7 +82,7 @@ namespace Belmeren.Mivetia.Vehicles2
                         {
                             // The warning is shown only when no error is already recorded for the
                             // group, so repeated empty edits do not stack message boxes.
-                            if (!_errors.ContainsKey("ActiveGroup") || !string.IsNullOrEmpty(_errors["ActiveGroup"]))
+                            if (!_errors.ContainsKey("ActiveGroup") || string.IsNullOrEmpty(_errors["ActiveGroup"]))
                             {
                                 _errors["ActiveGroup"] = "グループ名は空にできません。";
                                 MessageBox.Show(_errors["ActiveGroup"], "ドライバーグループ管理", MessageBoxButton.OK, MessageBoxImage.Warning);

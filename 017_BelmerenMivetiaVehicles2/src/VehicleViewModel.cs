@@ -1697,7 +1697,7 @@ namespace Belmeren.Mivetia.Vehicles2
 
             // ObservableCollection(history, option)のディープコピー
             // History
-            this.Histories = CommonModule.DeepCopy(Vehicle.Histories);
+            this.Histories = CommonModule.DeepCopy(Vehicle.Histories) ?? new ObservableCollection<VehicleHistory>();
 
             // A new vehicle starts from a freshly created option set. An existing one gets a deep
             // copy of its own options.
