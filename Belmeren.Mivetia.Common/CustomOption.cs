@@ -19,6 +19,33 @@ namespace Belmeren.Mivetia.Common
         private JObject _values = new JObject();
 
         /// <summary>
+        /// 高速道路の利用を荷主が指定したかどうか (キー "IsHighwayClient") を取得・設定します。
+        /// </summary>
+        public bool IsHighwayClient
+        {
+            get { return GetBool("IsHighwayClient"); }
+            set { _values["IsHighwayClient"] = value; }
+        }
+
+        /// <summary>
+        /// 夜間に高速道路を使うかどうか (キー "IsHighwayNight") を取得・設定します。
+        /// </summary>
+        public bool IsHighwayNight
+        {
+            get { return GetBool("IsHighwayNight"); }
+            set { _values["IsHighwayNight"] = value; }
+        }
+
+        /// <summary>
+        /// 真偽値の設定を読みます。ないキーや真偽値でない値は false です。
+        /// </summary>
+        private bool GetBool(string key)
+        {
+            var token = _values[key];
+            return token != null && token.Type == JTokenType.Boolean && token.Value<bool>();
+        }
+
+        /// <summary>
         /// すべての設定値を消去します。
         /// </summary>
         public void Clear()

@@ -37,4 +37,12 @@ Public Module DateTimeExtension
         Return value.Value.DateEnd()
     End Function
 
+    ''' <summary>
+    ''' この日付に、time の時刻 (時・分・秒) を付けた日時を返す。
+    ''' </summary>
+    <Extension>
+    Public Function TimeJoin(value As DateTime, time As DateTime) As DateTime
+        Return value.Date.Add(time.TimeOfDay)
+    End Function
+
 End Module

@@ -12,6 +12,7 @@ using Belmeren.dss.Map;
 using System.Diagnostics;
 using Belmeren.Database;
 using MySql.Data.MySqlClient;
+using SlipTypes = Belmeren.dss.Business.SlipTypes;
 
 namespace Belmeren.Mivetia.Delivery
 {
