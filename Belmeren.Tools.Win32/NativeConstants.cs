@@ -12,6 +12,9 @@ namespace Belmeren.Tools.Win32
         /// <summary>[キャンセル] が押された。</summary>
         public const int IDCANCEL = 2;
 
+        /// <summary>[はい] が押された。</summary>
+        public const int IDYES = 6;
+
         /// <summary>[いいえ] が押された。</summary>
         public const int IDNO = 7;
     }

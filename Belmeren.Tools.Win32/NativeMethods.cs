@@ -18,6 +18,30 @@ namespace Belmeren.Tools.Win32
     {
         #region Window
 
+        /// <summary>ウィンドウの点滅の指定 (FlashWindowEx の引数)。</summary>
+        public struct FLASHWINFO
+        {
+            /// <summary>この構造体の大きさ。</summary>
+            public uint cbSize;
+            /// <summary>点滅させるウィンドウ。</summary>
+            public IntPtr hwnd;
+            /// <summary>点滅のさせ方。</summary>
+            public uint dwFlags;
+            /// <summary>点滅の回数。</summary>
+            public uint uCount;
+            /// <summary>点滅の間隔 (ミリ秒)。</summary>
+            public uint dwTimeout;
+        }
+
+        /// <summary>
+        /// ウィンドウを点滅させて注意を引く。点滅は描かず、呼ぶ前にそのフォームがアクティブだったかを返す
+        /// (Windows Forms のフォームでないハンドルは false)。
+        /// </summary>
+        public static bool FlashWindowEx(ref FLASHWINFO pwfi)
+        {
+            return Control.FromHandle(pwfi.hwnd) is Form form && Form.ActiveForm == form;
+        }
+
         /// <summary>拡張ウィンドウスタイルの位置。</summary>
         public const int GWL_EXSTYLE = -20;
 

@@ -125,13 +125,13 @@ namespace Belmeren.Mivetia.Delivery
                             // when a driver is entered.
                             var lsnr = new PropertyChangedWeakEventListener(item, (sender, e) =>
                             {
-                                if (e.PropertyName == nameof(TDelivery.IsChecked))
+                                if (e.PropertyName == nameof(Delivery.IsChecked))
                                 {
                                     OnChangeIsChecked(new EventArgs());
                                     if(_checkeds.ContainsKey(item.OrderId))
                                         _checkeds[item.OrderId] = item.IsChecked;
                                 }
-                                if (e.PropertyName == nameof(TDelivery.DriverInput))
+                                if (e.PropertyName == nameof(Delivery.DriverInput))
                                     OnChangeIsModified(new EventArgs());
                             });
                             CompositeDisposable?.Add(lsnr);
@@ -223,6 +223,21 @@ namespace Belmeren.Mivetia.Delivery
                 RaiseCanExecuteChanged();
             }
         }
+        /// <summary>
+        /// 処理中に画面に重ねて表示する文言を取得または設定します。
+        /// </summary>
+        public string OverlayText
+        {
+            get => _OverlayText;
+            set
+            {
+                if (_OverlayText == value)
+                    return;
+                _OverlayText = value;
+                RaisePropertyChanged();
+            }
+        }
+        private string _OverlayText;
         public ObservableCollection<TDelivery> OriginDeliveries
         {
             [DebuggerNonUserCode] get => _OriginDeliveries;

@@ -222,19 +222,19 @@ namespace Belmeren.Mivetia.Delivery
 				switch (priceType)
 				{
 					// 基本料 = 売上
-					case PriceTypes.DefaultPrice:
+					case PriceTypes.SalesSubtotalTF:
 						report.Sales = row.ToDecimal("price");
 						break;
 					// 高速代
-					case PriceTypes.Tollway:
+					case PriceTypes.SalesTollway:
 						report.Tallway = row.ToDecimal("price");
 						break;
 					// 立替経費
-					case PriceTypes.Advance:
+					case PriceTypes.AdvanceSubtotalTF:
 						report.Advance = row.ToDecimal("price");
 						break;
 					// 消費税
-					case PriceTypes.Tax:
+					case PriceTypes.SalesTax:
 						report.Tax = row.ToDecimal("price");
 						break;
 					// 割引額

@@ -37,8 +37,8 @@ namespace Belmeren.Mivetia.Delivery
                 var customers = LightweightCustomers.Create(delivery.OrderId);
                 // Stops that are not SendOnly go to the loading (receipt) section, and SendOnly
                 // stops go to the delivery section. Every stop lands in exactly one of the two.
-                var receiptCustomers = customers.Where(c => c.StopAtType != StopAtType.SendOnly);
-                var deliverCustomers = customers.Where(c => c.StopAtType == StopAtType.SendOnly);
+                var receiptCustomers = customers.Where(c => c.StopAtType != StopAtType.Deliver);
+                var deliverCustomers = customers.Where(c => c.StopAtType == StopAtType.Deliver);
 
                 // A separate print call is made for each delivery, so N deliveries give N sheets.
                 ReportWindow.Print(new RequestTransportReport

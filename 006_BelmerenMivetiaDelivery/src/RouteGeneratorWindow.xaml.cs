@@ -43,7 +43,7 @@ namespace Belmeren.Mivetia.Delivery
 			}
 
 			mapControl.Initialize();
-			mapControl.SetEditState(EditState.Viewing);
+			mapControl.SetEditState(EditState.Reference);
 
 			MapSearch();
 
@@ -93,7 +93,7 @@ namespace Belmeren.Mivetia.Delivery
 
 			try
 			{
-				mapControl.SetCalculateType(CalculateType.OpenLocationalRailwayGeneral, 4);
+				mapControl.SetCalculateType(CalculateType.Route, 4);
 				mapControl.RouteConfig = RouteConfigFactory.Create();
 
 				var days = _viewModel.Instruction.Schedules

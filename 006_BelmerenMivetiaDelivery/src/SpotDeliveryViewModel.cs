@@ -481,15 +481,15 @@ namespace Belmeren.Mivetia.Delivery
             // format type leaves both unchanged.
             switch (SystemInfo.DeliverySpotScheduleFormat)
             {
-                case DateTimeFormatType.Timestamp:
+                case DateTimeFormatType.Time:
                     ScheduleFormat = "HH:mm";
                     ScheduleMask = "{time}";
                     break;
-                case DateTimeFormatType.DateTime:
+                case DateTimeFormatType.Date:
                     ScheduleFormat = "MM/dd";
                     ScheduleMask = "mm/dd";
                     break;
-                case DateTimeFormatType.DateTimeAll:
+                case DateTimeFormatType.DateTime:
                     ScheduleFormat = "MM/dd HH:mm";
                     ScheduleMask = "mm/dd hh:mm";
                     break;

@@ -21,6 +21,13 @@ Partial Public Class CharterOrderForm
 
     Private _taxRate As Decimal
 
+    ''' <summary>表示する伝票 (Current) の ID (伝票がなければ 0)</summary>
+    Public ReadOnly Property OrderId As Integer
+        Get
+            Return If(Current Is Nothing, 0, Current.伝票ID)
+        End Get
+    End Property
+
 #Region " 読み込み "
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)

@@ -121,6 +121,7 @@ Partial Public Class DelivererReport
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        AddDriverControls()
 
         Me.PageSettings.Gutter = 0  'ページ間の余白
     End Sub

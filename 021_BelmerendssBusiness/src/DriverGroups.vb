@@ -98,4 +98,23 @@ Public NotInheritable Class DriverGroups
         cmd.Parameters.AddWithValue("@is_seeking_car", group.IsSeekingCar)
     End Sub
 
+    ''' <summary>
+    ''' 選ばれているグループの ID を、設定に保存する文字列 (コンマ区切り) にします。
+    ''' </summary>
+    Public Shared Function GetSelectedGroups(groups As IEnumerable(Of DriverGroup)) As String
+        If groups Is Nothing Then Return String.Empty
+        Return String.Join(",", groups.Where(Function(g) g.IsChecked).Select(Function(g) g.GroupId.ToString()))
+    End Function
+
+    ''' <summary>
+    ''' 設定に保存した文字列 (コンマ区切りの ID) のグループだけを選びます。空の文字列では選択を変えません。
+    ''' </summary>
+    Public Shared Sub SetSelectedGroups(groups As IEnumerable(Of DriverGroup), selected As String)
+        If groups Is Nothing OrElse String.IsNullOrEmpty(selected) Then Return
+        Dim ids = selected.Split(","c).Select(Function(id) id.Trim()).ToList()
+        For Each group In groups
+            group.IsChecked = ids.Contains(group.GroupId.ToString())
+        Next
+    End Sub
+
 End Class

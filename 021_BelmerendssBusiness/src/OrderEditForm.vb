@@ -25,6 +25,13 @@ Public NotInheritable Class OrderEditForm
     Private ReadOnly _txtNoteOrder As New TextBox() With {.Name = "txtNoteOrder", .Multiline = True, .Height = 44, .Dock = DockStyle.Fill}
     Private ReadOnly _txtNoteAccount As New TextBox() With {.Name = "txtNoteAccount", .Multiline = True, .Height = 44, .Dock = DockStyle.Fill}
 
+    ''' <summary>開いている伝票の ID</summary>
+    Public ReadOnly Property OrderId As Integer
+        Get
+            Return _orderId
+        End Get
+    End Property
+
     ''' <summary>伝票 ID の伝票を開きます。</summary>
     Public Sub New(ByVal orderId As Integer, ByVal operatorInfo As OperatorInfo)
         _orderId = orderId

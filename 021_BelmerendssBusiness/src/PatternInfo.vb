@@ -60,6 +60,47 @@ Public NotInheritable Class PatternInfo
     ''' <summary>
     ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。
     ''' </summary>
+    Private _IsChecked As Boolean
+
+    ''' <summary>
+    ''' 一覧で選ばれている (表示する) パターンかどうか
+    ''' </summary>
+    Public Property IsChecked As Boolean
+        Get
+            Return _IsChecked
+        End Get
+        Set(value As Boolean)
+            If _IsChecked <> value Then
+                _IsChecked = value
+                RaisePropertyChanged("IsChecked")
+            End If
+        End Set
+    End Property
+
+    Private _IsLocked As Boolean
+
+    ''' <summary>
+    ''' 選択を一括で変えている間ではないかどうか (一括の前に外し、後で付けます)
+    ''' </summary>
+    Public Property IsLocked As Boolean
+        Get
+            Return _IsLocked
+        End Get
+        Set(value As Boolean)
+            If _IsLocked <> value Then
+                _IsLocked = value
+                RaisePropertyChanged("IsLocked")
+            End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' 選択が変わったことを (値が同じでも) 知らせます。
+    ''' </summary>
+    Public Sub RaiseIsChecked()
+        RaisePropertyChanged("IsChecked")
+    End Sub
+
     Public Shared Function Create(id As Integer) As PatternInfo
         Using db As MySqlFacade = MySqlFacade.Create(ConnectionInfo.ConnectionString)
             Using command = GetPatternQuery(id)

@@ -43,4 +43,23 @@ Public NotInheritable Class PatternInfos
         comboBox.DataSource = Create(info, hasBlank)
     End Sub
 
+    ''' <summary>
+    ''' 選ばれているパターンの ID を、設定に保存する文字列 (コンマ区切り) にします。
+    ''' </summary>
+    Public Shared Function GetSelectedInfos(patterns As IEnumerable(Of PatternInfo)) As String
+        If patterns Is Nothing Then Return String.Empty
+        Return String.Join(",", patterns.Where(Function(p) p.IsChecked).Select(Function(p) p.Id.ToString()))
+    End Function
+
+    ''' <summary>
+    ''' 設定に保存した文字列 (コンマ区切りの ID) のパターンだけを選びます。空の文字列では選択を変えません。
+    ''' </summary>
+    Public Shared Sub SetSelectedInfos(patterns As IEnumerable(Of PatternInfo), selected As String)
+        If patterns Is Nothing OrElse String.IsNullOrEmpty(selected) Then Return
+        Dim ids = selected.Split(","c).Select(Function(id) id.Trim()).ToList()
+        For Each pattern In patterns
+            pattern.IsChecked = ids.Contains(pattern.Id.ToString())
+        Next
+    End Sub
+
 End Class

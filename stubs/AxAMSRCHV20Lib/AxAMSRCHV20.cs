@@ -61,6 +61,28 @@ namespace AxAMSRCHV20Lib
         }
 
         /// <summary>
+        /// Name of the place nearest to the map coordinates.
+        /// </summary>
+        public bool GetPlaceNameByBearing(string x, string y, ref string placeName)
+        {
+            if (!SearchServerUsed)
+            {
+                return false;
+            }
+            var answer = MapServerClient.Post(SearchServerURL, "search/name",
+                "user", SearchServerUserID,
+                "password", SearchServerPassword,
+                "x", x,
+                "y", y);
+            if (!MapServerClient.IsOk(answer))
+            {
+                return false;
+            }
+            placeName = (string)answer.Element("Name");
+            return true;
+        }
+
+        /// <summary>
         /// The place one level above; false for a prefecture or an unknown name.
         /// </summary>
         public bool GetUpperPlaceName(string placeName, ref string upperPlaceName)

@@ -3,6 +3,7 @@ using System;
 using System.Collections;
 using System.Collections.ObjectModel;
 using System.Collections.Specialized;
+using System.ComponentModel;
 using System.Windows;
 using System.Windows.Controls;
 
@@ -64,6 +65,58 @@ namespace Infragistics.Controls.Editors
         {
             get { return _selectedItems; }
         }
+
+        /// <summary>
+        /// 選択されたデータ項目 (複数のときは最初のもの) を取得・設定します。設定すると選択はその項目だけになり、
+        /// null では選択がなくなります。
+        /// </summary>
+        public object SelectedItem
+        {
+            get { return _selectedItems.Count == 0 ? null : _selectedItems[0]; }
+            set
+            {
+                if (_selectedItems.Count == 1 && Equals(_selectedItems[0], value)) return;
+                _selectedItems.Clear();
+                if (value != null) _selectedItems.Add(value);
+            }
+        }
+
+        /// <summary>
+        /// Whether the drop-down is open. Opening raises DropDownOpening first, whose handlers may
+        /// cancel it; closing raises DropDownClosed. No drop-down is drawn.
+        /// </summary>
+        public bool IsDropDownOpen
+        {
+            get { return _isDropDownOpen; }
+            set
+            {
+                if (_isDropDownOpen == value) return;
+                if (value)
+                {
+                    var args = new CancelEventArgs();
+                    DropDownOpening?.Invoke(this, args);
+                    if (args.Cancel) return;
+                    _isDropDownOpen = true;
+                }
+                else
+                {
+                    _isDropDownOpen = false;
+                    DropDownClosed?.Invoke(this, EventArgs.Empty);
+                }
+            }
+        }
+
+        private bool _isDropDownOpen;
+
+        /// <summary>
+        /// The drop-down is about to open; a handler may cancel it.
+        /// </summary>
+        public event EventHandler<CancelEventArgs> DropDownOpening;
+
+        /// <summary>
+        /// The drop-down closed.
+        /// </summary>
+        public event EventHandler DropDownClosed;
 
         /// <summary>
         /// The selection changed.
@@ -135,6 +188,11 @@ namespace Infragistics.Controls.Editors
         }
 
         internal XamComboEditor Owner { get; set; }
+
+        /// <summary>
+        /// 選べる (押せる) 項目かどうかを取得・設定します。
+        /// </summary>
+        public bool IsEnabled { get; set; } = true;
 
         /// <summary>
         /// データ項目を取得します。

@@ -153,6 +153,25 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// The XML of SaveCustomizations(); the flag asks for every kind of customization, which
+        /// is all this stand-in keeps anyway.
+        /// </summary>
+        public string SaveCustomizations(bool allCustomizations)
+        {
+            return SaveCustomizations();
+        }
+
+        /// <summary>
+        /// Applies XML made by SaveCustomizations, leaving out the kinds of customization named by
+        /// ignored (None applies all of them). Malformed text throws XmlException.
+        /// </summary>
+        public void LoadCustomizations(string customizations, CustomizationType ignored)
+        {
+            if (ignored == CustomizationType.All) return;
+            LoadCustomizations(customizations);
+        }
+
+        /// <summary>
         /// Writes the XML of SaveCustomizations to the stream.
         /// </summary>
         public void SaveCustomizations(Stream stream)
@@ -184,11 +203,13 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
-        /// Puts every initialized layout's fields back in the order and visibility they had
-        /// when the layout was initialized.
+        /// For All, puts every initialized layout's fields back in the order and visibility they
+        /// had when the layout was initialized.
         /// </summary>
         public void ClearCustomizations(CustomizationType customizations)
         {
+            // Field extents are not kept (no grid is drawn), so only All has anything to clear.
+            if (customizations != CustomizationType.All) return;
             foreach (var layout in _fieldLayouts) layout.ClearCustomizations();
         }
 
@@ -235,6 +256,32 @@ namespace Infragistics.Windows.DataPresenter
         #endregion
 
         #region Records and summaries
+
+        /// <summary>
+        /// The records shown in the grid's view. No grid is drawn and nothing scrolls out of
+        /// view, so these are all the records (header records are never made).
+        /// </summary>
+        public Record[] GetRecordsInView(bool recordsInViewOnly)
+        {
+            return _records.ToArray();
+        }
+
+        /// <summary>
+        /// The data record showing dataItem, or null.
+        /// </summary>
+        public DataRecord GetRecordFromDataItem(object dataItem, bool recursive)
+        {
+            return _records.OfType<DataRecord>().FirstOrDefault(r => Equals(r.DataItem, dataItem));
+        }
+
+        /// <summary>
+        /// Scrolls record into view: every record is in view here, so this only tells whether the
+        /// record is one of this grid's.
+        /// </summary>
+        public bool BringRecordIntoView(Record record)
+        {
+            return record != null && _records.Contains(record);
+        }
 
         /// <summary>
         /// While XAML sets the grid up, records wait, so that field layouts declared in XAML are

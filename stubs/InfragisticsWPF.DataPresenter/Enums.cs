@@ -15,8 +15,12 @@ namespace Infragistics.Windows.DataPresenter
     /// </summary>
     public enum CustomizationType
     {
+        /// <summary>No customization.</summary>
+        None,
         /// <summary>Field positions and visibility.</summary>
         All,
+        /// <summary>Field widths and heights.</summary>
+        FieldExtent,
     }
 
     /// <summary>

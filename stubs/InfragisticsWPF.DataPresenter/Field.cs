@@ -69,6 +69,12 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// Whether the user may hide the field (null: as the grid allows). Kept for the field
+        /// chooser; no column header is drawn here.
+        /// </summary>
+        public AllowFieldHiding? AllowHiding { get; set; }
+
+        /// <summary>
         /// 表示状態を取得・設定します。
         /// </summary>
         public Visibility Visibility

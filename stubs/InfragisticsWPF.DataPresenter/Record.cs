@@ -19,6 +19,22 @@ namespace Infragistics.Windows.DataPresenter
         internal FieldLayout FieldLayout { get; private set; }
 
         /// <summary>
+        /// レコードを表示しているデータプレゼンターを取得します。
+        /// </summary>
+        public DataPresenterBase DataPresenter
+        {
+            get { return FieldLayout == null ? null : FieldLayout.Presenter; }
+        }
+
+        /// <summary>
+        /// Position of the record among its presenter's records (display order), or -1.
+        /// </summary>
+        public int Index
+        {
+            get { return DataPresenter == null ? -1 : DataPresenter.Records.IndexOf(this); }
+        }
+
+        /// <summary>
         /// データ項目を表すレコードかどうかを取得します。
         /// </summary>
         public bool IsDataRecord

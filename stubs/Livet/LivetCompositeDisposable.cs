@@ -41,6 +41,22 @@ namespace Livet
 			return GetEnumerator();
 		}
 
+		/// <summary>
+		/// Disposes the objects held so far and lets go of them; objects added later are held
+		/// as before.
+		/// </summary>
+		public void Clear()
+		{
+			List<IDisposable> items;
+			lock (_lock) {
+				items = new List<IDisposable>(_items);
+				_items.Clear();
+			}
+			foreach (var item in items) {
+				item.Dispose();
+			}
+		}
+
 		public void Dispose()
 		{
 			List<IDisposable> items;

@@ -38,6 +38,19 @@ namespace Belmeren.MapServer
         }
 
         /// <summary>
+        /// The full name of the lowest-level place nearest to the coordinates.
+        /// </summary>
+        public XElement NameAt(string x, string y)
+        {
+            if (string.IsNullOrEmpty(x) || string.IsNullOrEmpty(y))
+            {
+                return Answer(false);
+            }
+            var place = _places.Nearest(Geo.FromCoordinate(y), Geo.FromCoordinate(x));
+            return Answer(true, new XElement("Name", place.FullName));
+        }
+
+        /// <summary>
         /// Whether the name is a known place, maybe without its prefecture, and with nothing after it.
         /// </summary>
         public XElement IsKnown(string name)

@@ -162,6 +162,13 @@ namespace Belmeren.MapServer
             {
                 answer = _search.Bearing(name);
             }
+            else if (path.EndsWith("/search/name", StringComparison.Ordinal))
+            {
+                string x, y;
+                fields.TryGetValue("x", out x);
+                fields.TryGetValue("y", out y);
+                answer = _search.NameAt(x, y);
+            }
             else if (path.EndsWith("/route", StringComparison.Ordinal))
             {
                 answer = _route.Compute(fields);

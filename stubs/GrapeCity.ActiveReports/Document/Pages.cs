@@ -63,8 +63,21 @@ namespace GrapeCity.ActiveReports.Document.Section
 	}
 
 	/// <summary>The pages of a document.</summary>
-	public sealed class PagesCollection : Collection<Page>
+	public sealed class PagesCollection : Collection<Page>, ICloneable
 	{
+		/// <summary>Appends the pages, in their order.</summary>
+		public void AddRange (IEnumerable<Page> pages)
+		{
+			foreach (var page in pages.ToList ()) Add (page);
+		}
+
+		/// <summary>A new collection holding the same pages.</summary>
+		public object Clone ()
+		{
+			var copy = new PagesCollection ();
+			copy.AddRange (this);
+			return copy;
+		}
 	}
 }
 

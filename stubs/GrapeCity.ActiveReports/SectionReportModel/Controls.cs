@@ -15,6 +15,9 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	{
 		public string Name { get; set; } = "";
 
+		/// <summary>Any value the program keeps with the control.</summary>
+		public object Tag { get; set; }
+
 		public float Left { get; set; }
 
 		public float Top { get; set; }
@@ -156,6 +159,9 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>Group a summary is taken over. Kept; no summaries are computed.</summary>
 		public string SummaryGroup { get; set; } = "";
 
+		/// <summary>Whether the text is shrunk to fit the box. Kept; text is not measured.</summary>
+		public bool ShrinkToFit { get; set; }
+
 		/// <summary>Field whose distinct values a summary counts. Kept; no summaries are computed.</summary>
 		public string DistinctField { get; set; } = "";
 
@@ -206,6 +212,9 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	public class ReportInfo : TextControl
 	{
 		public string FormatString { get; set; } = "{PageNumber} / {PageCount}";
+
+		/// <summary>Group the page numbers are counted in. Kept; pages are counted over the whole report.</summary>
+		public string SummaryGroup { get; set; } = "";
 
 		internal string Write (int pageNumber, int pageCount, DateTime runTime)
 		{

@@ -66,6 +66,8 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	/// <summary>Printed once per record.</summary>
 	public sealed class Detail : Section
 	{
+		/// <summary>Whether empty details fill the rest of the page. Kept; only records are printed.</summary>
+		public bool RepeatToFill { get; set; }
 	}
 
 	/// <summary>

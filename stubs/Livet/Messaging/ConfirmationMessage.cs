@@ -14,6 +14,11 @@ namespace Livet.Messaging
 		{
 		}
 
+		public ConfirmationMessage(string text, string caption, MessageBoxImage image, MessageBoxButton button, string messageKey)
+			: this(text, caption, image, button, MessageBoxResult.None, messageKey)
+		{
+		}
+
 		public ConfirmationMessage(string text, string caption, MessageBoxImage image, MessageBoxButton button,
 			MessageBoxResult defaultResult, string messageKey) : base(messageKey)
 		{
