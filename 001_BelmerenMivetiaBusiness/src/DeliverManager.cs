@@ -12,7 +12,8 @@ using Belmeren.Mivetia.Common;
 namespace Belmeren.dss.Business
 {
     /// <summary>
-    /// 一件の伝票の配車 (ドライバーの割り当て)、状態の変更、取消、削除と配車メールを扱います。
+    /// 一件の伝票の配車 (ドライバーの割り当て)、状態の変更、取消、削除と配車メールを扱います。割り当てた
+    /// ドライバーの状態 (d_denpyou_rider.rider_status) は伝票の状態に合わせます。
     /// 伝票は読み込んだときの更新日時 (UpdateDate) で照合し、その後ほかの操作者が更新していれば
     /// 何も書かずに false を返します。
     /// </summary>
@@ -93,8 +94,12 @@ namespace Belmeren.dss.Business
             {
                 return false;
             }
-            db.ExecuteNonQuery(CreateCommand(
-                "update d_denpyou_rider set denpyou_status_begin_date = now() where denpyou_id = @denpyou_id; "));
+            using (var command = CreateCommand(
+                "update d_denpyou_rider set rider_status = @status, denpyou_status_begin_date = now() where denpyou_id = @denpyou_id; "))
+            {
+                command.Parameters.AddWithValue("@status", (int)_status);
+                db.ExecuteNonQuery(command);
+            }
             return true;
         }
 
@@ -112,6 +117,7 @@ namespace Belmeren.dss.Business
                 {
                     return false;
                 }
+                StampCompletion(db);
                 SetPrice(db, 11, price);
                 SetPrice(db, 19, price);
                 SetPrice(db, 41, tax);
@@ -162,8 +168,13 @@ namespace Belmeren.dss.Business
                 {
                     return false;
                 }
-                db.ExecuteNonQuery(CreateCommand(
-                    "update d_denpyou_rider set denpyou_status_begin_date = now(), delivery_date = now() where denpyou_id = @denpyou_id; "));
+                using (var command = CreateCommand(
+                    "update d_denpyou_rider set rider_status = @status, denpyou_status_begin_date = now(), delivery_date = now() where denpyou_id = @denpyou_id; "))
+                {
+                    command.Parameters.AddWithValue("@status", (int)SlipStatus.Finish);
+                    db.ExecuteNonQuery(command);
+                }
+                StampCompletion(db);
                 return true;
             });
         }
@@ -306,16 +317,17 @@ namespace Belmeren.dss.Business
                 var query = new StringBuilder();
                 DbModule.SetMethodAndDatabaseName(query, MethodBase.GetCurrentMethod());
                 query.AppendLine("insert into d_denpyou_rider ");
-                query.AppendLine("	(denpyou_id, rider_id, rider_order_no, agreed_value, denpyou_status_begin_date, delivery_status_begin_date) ");
-                query.AppendLine("values (@denpyou_id, @rider_id, 1, @agreed_value, now(), now()) ");
+                query.AppendLine("	(denpyou_id, rider_id, rider_order_no, agreed_value, rider_status, denpyou_status_begin_date, delivery_status_begin_date) ");
+                query.AppendLine("values (@denpyou_id, @rider_id, 1, @agreed_value, @status, now(), now()) ");
                 query.AppendLine("on duplicate key update ");
-                query.AppendLine("	rider_id = @rider_id, ");
+                query.AppendLine("	rider_id = @rider_id, rider_status = @status, ");
                 query.AppendLine("	agreed_value = if(@agreed_value = 0, agreed_value, @agreed_value), ");
                 query.AppendLine("	denpyou_status_begin_date = now(), delivery_status_begin_date = now(); ");
                 using (var command = CreateCommand(query.ToString()))
                 {
                     command.Parameters.AddWithValue("@rider_id", _driverId);
                     command.Parameters.AddWithValue("@agreed_value", Payment);
+                    command.Parameters.AddWithValue("@status", (int)status);
                     db.ExecuteNonQuery(command);
                 }
                 return true;
@@ -379,6 +391,15 @@ namespace Belmeren.dss.Business
                 command.Parameters.AddWithValue("@update_date", UpdateDate);
                 return db.ExecuteNonQuery(command) == 1;
             }
+        }
+
+        /// <summary>
+        /// 荷届先の完了日時がまだなければ、今を完了日時にします (取消・終了した伝票はその日の完了分に並びます)。
+        /// </summary>
+        private void StampCompletion(MySqlFacade db)
+        {
+            db.ExecuteNonQuery(CreateCommand(
+                "update d_denpyou_kokyaku set kanryou_date = coalesce(kanryou_date, now()) where denpyou_id = @denpyou_id and order_no = 19; "));
         }
 
         /// <summary>

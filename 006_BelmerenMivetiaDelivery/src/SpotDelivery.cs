@@ -755,12 +755,13 @@ namespace Belmeren.Mivetia.Delivery
             if (OrderType != dss.Business.SlipTypes.Spot) return;
             if (Status >= SlipStatus.COMPLETE) return;
             var brushColor = ColorConverter.ConvertFromString(color);
-            // The brush is built on the UI thread so it belongs to the UI dispatcher; when no
-            // dispatcher is set, nothing happens.
-            Livet.DispatcherHelper.UIDispatcher?.Invoke(() =>
+            // The brush is built on the UI thread so it belongs to the UI dispatcher (through the
+            // Delegate overload of Invoke, which Mono's dispatcher also has); when no dispatcher
+            // is set, nothing happens.
+            Livet.DispatcherHelper.UIDispatcher?.Invoke((Delegate)new Action(() =>
             {
                 this.PatternColor = new SolidColorBrush((Color)brushColor);
-            });
+            }));
         }
 
         #endregion パブリックメソッド

@@ -26,6 +26,9 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"
                 operatable = New Belmeren.dss.Business.DeliveryForm()
+            Case "12020"
+                Dim w = New Belmeren.Mivetia.Delivery.DeliveryWindow()
+                operatable = w
             Case "2012", "12012"
                 operatable = New Belmeren.dss.Business.DriverAttendWindow()
             Case "2014", "12014"
@@ -34,6 +37,14 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.dss.Business.DriverGroupWindow()
             Case "2016", "12016"
                 operatable = New Belmeren.dss.Business.TrafficInfoWindow()
+            Case "12091"
+                operatable = New Belmeren.Mivetia.Delivery.CompleteOrderWindow()
+            Case "12301"
+                operatable = New Belmeren.Mivetia.Delivery.ReportCreateWindow()
+            Case "12302"
+                operatable = New Belmeren.Mivetia.Delivery.ReportListWindow()
+            Case "12303"
+                operatable = New Belmeren.Mivetia.Delivery.PlaceListWindow()
             Case "3010", "13010"
                 operatable = New Belmeren.dss.Business.BillSearchForm()
             Case "3020", "13020"

@@ -30,8 +30,9 @@ Public NotInheritable Class RequestTransportViewModel
 
             Dim transporter = RequestTranporter.Create(value)
             If transporter Is Nothing Then
-                transporter = New RequestTranporter With {.ReportTitle = "配車指示書", .Sender = If(OperatorInfo Is Nothing, "", OperatorInfo.Sender)}
-                transporter.SetOrderData(value)
+                ' Setting the order id reads the order's data (SetOrderData) into the new request.
+                transporter = New RequestTranporter With {.ReportTitle = "配車指示書", .Sender = If(OperatorInfo Is Nothing, "", OperatorInfo.Sender), .IssueDate = Date.Today}
+                transporter.OrderId = value
             End If
             RequestTranporter = transporter
             ReceiptDate = transporter.ReceiptDate
