@@ -57,13 +57,10 @@ Public NotInheritable Class PatternInfo
         End Set
     End Property
 
-    ''' <summary>
-    ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。
-    ''' </summary>
     Private _IsChecked As Boolean
 
     ''' <summary>
-    ''' 一覧で選ばれている (表示する) パターンかどうか
+    ''' 一覧で選ばれている (検索・集計の対象にする) かを取得、設定します。
     ''' </summary>
     Public Property IsChecked As Boolean
         Get
@@ -101,6 +98,9 @@ Public NotInheritable Class PatternInfo
         RaisePropertyChanged("IsChecked")
     End Sub
 
+    ''' <summary>
+    ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。
+    ''' </summary>
     Public Shared Function Create(id As Integer) As PatternInfo
         Using db As MySqlFacade = MySqlFacade.Create(ConnectionInfo.ConnectionString)
             Using command = GetPatternQuery(id)

@@ -1,4 +1,4 @@
-// Stand-in for Infragistics' WPF reporting (Report, its settings and sections): holds what the program sets for the preview; nothing is laid out or printed.
+// Stand-in for Infragistics' WPF reporting (Report, ReportSettings, EmbeddedVisualReportSection): only the members this program calls.
 using System.Collections.ObjectModel;
 using System.Windows;
 using System.Windows.Media;
@@ -6,60 +6,77 @@ using System.Windows.Media;
 namespace Infragistics.Windows.Reporting
 {
     /// <summary>
-    /// How content wider than a page is split over pages.
+    /// How columns wider than a page are laid out.
     /// </summary>
     public enum HorizontalPaginationMode
     {
-        Mosaic,
+        /// <summary>The columns go on to further pages beside the first.</summary>
+        Mosaic = 0,
+        /// <summary>The columns are scaled down to fit the page width.</summary>
+        Scale = 1,
     }
 
     /// <summary>
-    /// Orientation of the report's pages.
+    /// The direction of the printed page.
     /// </summary>
     public enum PageOrientation
     {
-        Portrait,
+        Portrait = 0,
+        Landscape = 1,
     }
 
     /// <summary>
-    /// Page settings of a report.
-    /// </summary>
-    public class ReportSettings
-    {
-        public HorizontalPaginationMode HorizontalPaginationMode { get; set; }
-
-        public Thickness Margin { get; set; }
-
-        public PageOrientation PageOrientation { get; set; }
-
-        public bool UserPageRangeEnabled { get; set; }
-    }
-
-    /// <summary>
-    /// A part of a report.
+    /// A part of a report: what it prints.
     /// </summary>
     public abstract class ReportSection
     {
     }
 
     /// <summary>
-    /// A section that prints a visual element of the screen (for example a grid).
+    /// A section that prints an element shown on screen (a grid, for example).
     /// </summary>
     public class EmbeddedVisualReportSection : ReportSection
     {
-        public EmbeddedVisualReportSection(Visual visual)
+        public EmbeddedVisualReportSection(Visual sourceVisual)
         {
-            Visual = visual;
+            SourceVisual = sourceVisual;
         }
 
         /// <summary>
-        /// 印刷する要素を取得します。
+        /// The element printed.
         /// </summary>
-        public Visual Visual { get; private set; }
+        public Visual SourceVisual { get; private set; }
     }
 
     /// <summary>
-    /// A report made of sections, with its page settings and page footer.
+    /// The page settings of a report.
+    /// </summary>
+    public class ReportSettings
+    {
+        public ReportSettings()
+        {
+            HorizontalPaginationMode = HorizontalPaginationMode.Mosaic;
+            PageOrientation = PageOrientation.Portrait;
+        }
+
+        public HorizontalPaginationMode HorizontalPaginationMode { get; set; }
+
+        /// <summary>
+        /// The page margins, in device-independent pixels.
+        /// </summary>
+        public Thickness Margin { get; set; }
+
+        public PageOrientation PageOrientation { get; set; }
+
+        /// <summary>
+        /// Whether the print dialog lets the user choose a page range.
+        /// </summary>
+        public bool UserPageRangeEnabled { get; set; }
+    }
+
+    /// <summary>
+    /// A report made of sections, with its page settings and the template printed at the foot of
+    /// each page.
     /// </summary>
     public class Report
     {

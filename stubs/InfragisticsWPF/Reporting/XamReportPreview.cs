@@ -4,23 +4,22 @@ using System.Windows.Controls;
 namespace Infragistics.Windows.Reporting
 {
     /// <summary>
-    /// Report preview area. The report renderer is not part of this stand-in; the element takes
-    /// its place in the window's layout and keeps the report it is given.
+    /// Report preview area. The report renderer is not part of this stand-in; the element only
+    /// takes its place in the window's layout and keeps the report it was asked to preview.
     /// </summary>
     public class XamReportPreview : Control
     {
         /// <summary>
-        /// 表示しているレポートを取得します。
+        /// The report last given to GeneratePreview.
         /// </summary>
-        public Report Report { get; private set; }
+        private Report _report;
 
         /// <summary>
-        /// Takes the report to preview. The renderer is not part of this stand-in, so the pages
-        /// are not laid out and the two options of the preview are not used.
+        /// Takes the report to preview. No pages are drawn here.
         /// </summary>
-        public void GeneratePreview(Report report, bool option1, bool option2)
+        public void GeneratePreview(Report report, bool isUpdateReportSection, bool resetToFirstPage)
         {
-            Report = report;
+            _report = report;
         }
     }
 }

@@ -1,49 +1,25 @@
 using System;
-using System.Reflection;
-using System.Reflection.Emit;
-using Belmeren.Database;
 using Belmeren.dss.Forms2;
-using MySql.Data.MySqlClient;
 
 namespace Belmeren.Tests.Delivery
 {
     /// <summary>
-    /// Seeds orders, drivers and vehicles for the delivery tests, and lets the delivery classes load
-    /// under Mono: their fields and error paths name WPF types (a slip's pattern brush, message boxes),
-    /// and Mono has no WPF, so PresentationCore and PresentationFramework are given as empty types
-    /// whose members throw if ever run (the tests never reach them).
+    /// Seeds orders, drivers and patterns for the delivery tests. The delivery classes name WPF
+    /// types (a slip's pattern brush, message boxes), which the bill tests' stand-ins give under
+    /// Mono, with the signed-in operator.
     /// </summary>
     internal static class DeliveryTesting
     {
-        private static AssemblyBuilder s_core;
-        private static AssemblyBuilder s_framework;
-
-        static DeliveryTesting()
-        {
-            AppDomain.CurrentDomain.AssemblyResolve += ResolveWpf;
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString)) SystemInfo.Reset(db);
-        }
-
-        private static OperatorInfo s_operator;
-
         /// <summary>Call first in each test class's constructor.</summary>
         public static void Prepare()
         {
+            Bill.BillTesting.Prepare();
         }
 
         /// <summary>The first sign-in's operator (division 0001, admin).</summary>
         public static OperatorInfo SignedIn
         {
-            get
-            {
-                if (s_operator == null)
-                {
-                    var manager = new Belmeren.Mivetia.LoginManager { Division = "0001", UserId = "admin", Password = "admin" };
-                    if (!manager.Authenticate()) throw new InvalidOperationException(manager.ErrorMessage);
-                    s_operator = manager.OperatorInfo;
-                }
-                return s_operator;
-            }
+            get { return Bill.BillTesting.Prepare(); }
         }
 
         /// <summary>A short unique text for names and codes.</summary>
@@ -54,24 +30,12 @@ namespace Belmeren.Tests.Delivery
 
         public static object Scalar(string sql, params object[] values)
         {
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
-            using (var command = Command(sql, values))
-                return db.ExecuteScalar(command);
+            return Bill.BillTesting.Read(sql, values);
         }
 
-        public static int Execute(string sql, params object[] values)
+        public static void Execute(string sql, params object[] values)
         {
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
-            using (var command = Command(sql, values))
-                return db.ExecuteNonQuery(command);
-        }
-
-        /// <summary>Parameters @p0, @p1, … take the values in order.</summary>
-        private static MySqlCommand Command(string sql, object[] values)
-        {
-            var command = new MySqlCommand(sql);
-            for (var i = 0; i < values.Length; i++) command.Parameters.AddWithValue("@p" + i, values[i]);
-            return command;
+            Bill.BillTesting.Execute(sql, values);
         }
 
         /// <summary>
@@ -124,70 +88,5 @@ namespace Belmeren.Tests.Delivery
 
         /// <summary>The update date the seeded orders are loaded with.</summary>
         public static readonly DateTime SeededUpdateDate = new DateTime(2024, 1, 2, 3, 4, 5);
-
-        private static Assembly ResolveWpf(object sender, ResolveEventArgs e)
-        {
-            switch (new AssemblyName(e.Name).Name)
-            {
-                case "PresentationCore":
-                    return s_core ?? (s_core = BuildCore());
-                case "PresentationFramework":
-                    return s_framework ?? (s_framework = BuildFramework());
-            }
-            return null;
-        }
-
-        private static AssemblyBuilder BuildCore()
-        {
-            var assembly = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run);
-            var module = assembly.DefineDynamicModule("PresentationCore");
-            var color = module.DefineType("System.Windows.Media.Color", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.SequentialLayout, typeof(ValueType)).CreateType();
-            var brush = module.DefineType("System.Windows.Media.Brush", TypeAttributes.Public | TypeAttributes.Class);
-            Throwing(brush.DefineMethod("Freeze", MethodAttributes.Public, typeof(void), Type.EmptyTypes));
-            var brushType = brush.CreateType();
-            var solid = module.DefineType("System.Windows.Media.SolidColorBrush", TypeAttributes.Public | TypeAttributes.Class, brushType);
-            Throwing(solid.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, new[] { color }));
-            solid.CreateType();
-            var converter = module.DefineType("System.Windows.Media.ColorConverter", TypeAttributes.Public | TypeAttributes.Class);
-            Throwing(converter.DefineMethod("ConvertFromString", MethodAttributes.Public | MethodAttributes.Static, typeof(object), new[] { typeof(string) }));
-            converter.CreateType();
-            var visibility = module.DefineEnum("System.Windows.Visibility", TypeAttributes.Public, typeof(int));
-            visibility.DefineLiteral("Visible", 0);
-            visibility.DefineLiteral("Hidden", 1);
-            visibility.DefineLiteral("Collapsed", 2);
-            visibility.CreateType();
-            return assembly;
-        }
-
-        private static AssemblyBuilder BuildFramework()
-        {
-            var assembly = AppDomain.CurrentDomain.DefineDynamicAssembly(new AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run);
-            var module = assembly.DefineDynamicModule("PresentationFramework");
-            module.DefineType("System.Windows.Window", TypeAttributes.Public | TypeAttributes.Class).CreateType();
-            var enums = new System.Collections.Generic.Dictionary<string, Type>();
-            foreach (var name in new[] { "MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions" })
-                enums[name] = module.DefineEnum("System.Windows." + name, TypeAttributes.Public, typeof(int)).CreateType();
-            var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Class);
-            Throwing(box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, enums["MessageBoxResult"],
-                new[] { typeof(string), typeof(string), enums["MessageBoxButton"], enums["MessageBoxImage"], enums["MessageBoxResult"], enums["MessageBoxOptions"] }));
-            box.CreateType();
-            return assembly;
-        }
-
-        private static void Throwing(MethodBuilder method)
-        {
-            Throw(method.GetILGenerator());
-        }
-
-        private static void Throwing(ConstructorBuilder constructor)
-        {
-            Throw(constructor.GetILGenerator());
-        }
-
-        private static void Throw(ILGenerator il)
-        {
-            il.Emit(OpCodes.Newobj, typeof(NotSupportedException).GetConstructor(Type.EmptyTypes));
-            il.Emit(OpCodes.Throw);
-        }
     }
 }
