@@ -239,24 +239,15 @@ namespace Belmeren.dss.Business
 
         /// <summary>
         /// 伝票の求車を、求車先のドライバーグループ、車番、車格 (number2)、下払、高速料金と備考で書き換えます。
-        /// 選ばれなかったグループの求車は削除の印を付け、選ばれたグループはまだ送っていない求車になります。
+        /// 選ばれなかったグループの求車は削除の印を付けます。選ばれたグループの求車は、生きていればメールを送ったかを
+        /// そのまま持ち、削除されていた (または新しい) ものはまだ送っていない求車になります。
         /// </summary>
         public static void UpdateSeekingCar(MySqlFacade db, int orderId, IEnumerable<int> groups, string number, string number2,
             decimal price, bool isTollway, decimal tollwayPrice, string note, int operatorId)
         {
             var query = new StringBuilder();
-            DbModule.SetMethodAndDatabaseName(query, MethodBase.GetCurrentMethod());
-            query.AppendLine("update d_denpyou_seeking_car ");
-            query.AppendLine("set is_deleted = 1, updated_at = now(), updated_operator_id = @operator_id ");
-            query.AppendLine("where denpyou_id = @denpyou_id; ");
-            using (var command = new MySqlCommand(query.ToString()))
-            {
-                command.Parameters.AddWithValue("@denpyou_id", orderId);
-                command.Parameters.AddWithValue("@operator_id", operatorId);
-                db.ExecuteNonQuery(command);
-            }
-
-            foreach (var group in groups)
+            var groupIds = groups.ToList();
+            foreach (var group in groupIds)
             {
                 query.Clear();
                 DbModule.SetMethodAndDatabaseName(query, MethodBase.GetCurrentMethod());
@@ -282,6 +273,27 @@ namespace Belmeren.dss.Business
                     command.Parameters.AddWithValue("@operator_id", operatorId);
                     db.ExecuteNonQuery(command);
                 }
+            }
+
+            query.Clear();
+            DbModule.SetMethodAndDatabaseName(query, MethodBase.GetCurrentMethod());
+            query.AppendLine("update d_denpyou_seeking_car ");
+            query.AppendLine("set is_deleted = 1, updated_at = now(), updated_operator_id = @operator_id ");
+            query.AppendLine("where denpyou_id = @denpyou_id and is_deleted = 0");
+            if (groupIds.Any())
+            {
+                query.AppendLine("	and target_driver_group_id not in (" + string.Join(", ", groupIds.Select((g, i) => "@group" + i)) + ")");
+            }
+            query.AppendLine("; ");
+            using (var command = new MySqlCommand(query.ToString()))
+            {
+                command.Parameters.AddWithValue("@denpyou_id", orderId);
+                command.Parameters.AddWithValue("@operator_id", operatorId);
+                for (var i = 0; i < groupIds.Count; i++)
+                {
+                    command.Parameters.AddWithValue("@group" + i, groupIds[i]);
+                }
+                db.ExecuteNonQuery(command);
             }
 
             query.Clear();
