@@ -75,6 +75,43 @@ namespace Belmeren.Tests.Delivery
         }
 
         [Fact]
+        public void TheCreateScreenHandsTheRouteScreenTheSheetAndRefusesATakenPeriod()
+        {
+            var viewModel = new ReportCreateViewModel { OperatorInfo = SignedIn };
+            viewModel.BeginDate = DateTime.Today.AddHours(8);
+            viewModel.EndDate = DateTime.Today.AddDays(1).AddHours(18);
+            viewModel.SelectedDriver = Belmeren.dss.Business.Driver.Create(_driverId);
+            viewModel.StartPlace = viewModel.EndPlace = "本社車庫";
+            viewModel.DefaultLoadingAndUnloadingTime = 20;
+            RouteGeneratorViewModel route = null;
+            var shown = new System.Collections.Generic.List<string>();
+            Action<Livet.Messaging.InteractionMessage> receiver = message =>
+            {
+                route = (message as Livet.Messaging.TransitionMessage)?.TransitionViewModel as RouteGeneratorViewModel ?? route;
+                var information = message as Livet.Messaging.InformationMessage;
+                if (information != null) shown.Add(information.Text);
+            };
+            Messaging.Listen(viewModel.Messenger, receiver);
+
+            Assert.True(viewModel.CanCreate());
+            viewModel.Create();
+
+            Assert.NotNull(route);
+            Assert.Equal("指示 六郎", route.Instruction.DriverName);
+            Assert.Equal(20, route.DefaultLoadingAndUnloadingTime);
+            Assert.Equal(DateTime.Today.AddHours(9).AddMinutes(20), route.Instruction.Schedules[1].DepartureTime);
+            Assert.Equal("本社車庫", route.Instruction.Schedules.Last().Note);
+
+            route.Instruction.Regist(SignedIn.OperatorId);
+            route = null;
+            viewModel.Create();
+
+            Assert.Null(route);
+            Assert.Equal("運行指示書は指定期間で作成済みです。", Assert.Single(shown));
+            GC.KeepAlive(receiver);
+        }
+
+        [Fact]
         public void ARegisteredSheetIsListedWithItsStopsAndBlocksAnotherForTheSamePeriod()
         {
             var instruction = NewInstruction();
