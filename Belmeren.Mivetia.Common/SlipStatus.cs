@@ -42,13 +42,16 @@ namespace Belmeren.Mivetia.Common
         /// <summary>求車中の別名: 求車を受けた</summary>
         [Description("求車中")]
         Received = SeekingCar,
-        /// <summary>手配済</summary>
+        /// <summary>手配済 (ドライバーを割り当てた)</summary>
         [Description("手配済")]
-        Arrange = 20,
-        /// <summary>手配の別名: 配車 (配車で移る状態)</summary>
+        Arranged = 20,
+        /// <summary>手配済の別名</summary>
+        [Description("手配済")]
+        Arrange = Arranged,
+        /// <summary>手配済の別名: 配車 (配車で移る状態)</summary>
         [Description("手配済")]
         DELIVERY = Arrange,
-        /// <summary>手配の別名: これより後の伝票は車番をすぐ保存する</summary>
+        /// <summary>手配済の別名: これより後の伝票は車番をすぐ保存する</summary>
         [Description("手配済")]
         ARRIVE = Arrange,
         /// <summary>予約</summary>

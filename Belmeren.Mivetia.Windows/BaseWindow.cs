@@ -25,7 +25,7 @@ namespace Belmeren.Mivetia.Windows
         protected LivetCompositeDisposable _compositeDisposable = new LivetCompositeDisposable();
 
         private readonly InteractionMessageTrigger _closeTrigger;
-        private OperatorInfo _operatorInfo;
+        protected OperatorInfo _operatorInfo;
         private bool _isClosed;
         private bool _disposed;
 

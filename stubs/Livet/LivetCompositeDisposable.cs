@@ -29,22 +29,7 @@ namespace Livet
 			item.Dispose();
 		}
 
-		public IEnumerator<IDisposable> GetEnumerator()
-		{
-			lock (_lock) {
-				return new List<IDisposable>(_items).GetEnumerator();
-			}
-		}
-
-		IEnumerator IEnumerable.GetEnumerator()
-		{
-			return GetEnumerator();
-		}
-
-		/// <summary>
-		/// Disposes the objects held so far and lets go of them; objects added later are held
-		/// as before.
-		/// </summary>
+		/// <summary>Disposes the objects held so far and forgets them; later objects are held again.</summary>
 		public void Clear()
 		{
 			List<IDisposable> items;
@@ -55,6 +40,18 @@ namespace Livet
 			foreach (var item in items) {
 				item.Dispose();
 			}
+		}
+
+		public IEnumerator<IDisposable> GetEnumerator()
+		{
+			lock (_lock) {
+				return new List<IDisposable>(_items).GetEnumerator();
+			}
+		}
+
+		IEnumerator IEnumerable.GetEnumerator()
+		{
+			return GetEnumerator();
 		}
 
 		public void Dispose()

@@ -1,5 +1,6 @@
 // Stand-in for Livet's PropertyChangedWeakEventListener: only the members this program calls.
 using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 
@@ -11,7 +12,7 @@ namespace Livet.EventListeners.WeakEvents
 	/// those added for every property.
 	/// Disposing it stops listening.
 	/// </summary>
-	public sealed class PropertyChangedWeakEventListener : IDisposable, IEnumerable<KeyValuePair<string, List<PropertyChangedEventHandler>>>
+	public sealed class PropertyChangedWeakEventListener : IEnumerable<KeyValuePair<string, List<PropertyChangedEventHandler>>>, IDisposable
 	{
 		private readonly Dictionary<string, List<PropertyChangedEventHandler>> _handlers = new Dictionary<string, List<PropertyChangedEventHandler>>();
 		private readonly object _lock = new object();
@@ -38,12 +39,22 @@ namespace Livet.EventListeners.WeakEvents
 			Add(string.Empty, handler);
 		}
 
-		/// <summary>
-		/// Runs handler on every property change.
-		/// </summary>
+		/// <summary>Adds a handler for every property change.</summary>
 		public void Add(PropertyChangedEventHandler handler)
 		{
 			Add(string.Empty, handler);
+		}
+
+		public IEnumerator<KeyValuePair<string, List<PropertyChangedEventHandler>>> GetEnumerator()
+		{
+			lock (_lock) {
+				return new List<KeyValuePair<string, List<PropertyChangedEventHandler>>>(_handlers).GetEnumerator();
+			}
+		}
+
+		IEnumerator IEnumerable.GetEnumerator()
+		{
+			return GetEnumerator();
 		}
 
 		/// <summary>
@@ -83,22 +94,6 @@ namespace Livet.EventListeners.WeakEvents
 			foreach (var handler in toRun) {
 				handler(sender, e);
 			}
-		}
-
-		/// <summary>
-		/// The handlers by property name (empty for every property), so that handlers can be
-		/// given in a collection initializer.
-		/// </summary>
-		public IEnumerator<KeyValuePair<string, List<PropertyChangedEventHandler>>> GetEnumerator()
-		{
-			lock (_lock) {
-				return new List<KeyValuePair<string, List<PropertyChangedEventHandler>>>(_handlers).GetEnumerator();
-			}
-		}
-
-		System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator()
-		{
-			return GetEnumerator();
 		}
 
 		public void Dispose()
