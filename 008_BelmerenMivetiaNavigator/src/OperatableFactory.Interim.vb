@@ -46,6 +46,9 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"
                 operatable = New Belmeren.dss.Business.DeliveryForm()
+            Case "12020"
+                Dim w = New Belmeren.Mivetia.Delivery.DeliveryWindow()
+                operatable = w
             Case "2011", "12011"
                 operatable = New Belmeren.Mivetia.Order.DriverWindow()
             Case "2012", "12012"
@@ -70,6 +73,14 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Gantt.Views.ContactTableWindow
             Case "12112"
                 operatable = New Belmeren.Mivetia.Gantt.Views.SubcontractWindow()
+            Case "12091"
+                operatable = New Belmeren.Mivetia.Delivery.CompleteOrderWindow()
+            Case "12301"
+                operatable = New Belmeren.Mivetia.Delivery.ReportCreateWindow()
+            Case "12302"
+                operatable = New Belmeren.Mivetia.Delivery.ReportListWindow()
+            Case "12303"
+                operatable = New Belmeren.Mivetia.Delivery.PlaceListWindow()
             Case "3010", "13010"
                 operatable = New Belmeren.dss.Business.BillSearchForm()
             Case "3020", "13020"

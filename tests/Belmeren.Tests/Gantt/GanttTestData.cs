@@ -68,7 +68,7 @@ namespace Belmeren.Tests.Gantt
         public static int NewOrder(DateTime when, int driverId = 0, string receiptAddress = "千代田区丸の内1-1", string deliverAddress = "港区芝公園4-2")
         {
             var id = NewId();
-            Run("insert into d_denpyou (id, denpyou_code, denpyou_status, denpyou_shubetsu_id, pattern_id, update_date) values (@p0, @p1, @p2, 100, 1, '2024-01-01 09:00:00')",
+            Run("insert into d_denpyou (id, denpyou_code, denpyou_status, denpyou_shubetsu_id, pattern_id, touroku_date, update_date) values (@p0, @p1, @p2, 100, 1, '2024-01-01 09:00:00', '2024-01-01 09:00:00')",
                 id, "SP" + id, driverId == 0 ? 10 : 20);
             Run("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id, juusho2) values (@p0, @p1, -1, '元請商事', 13, '中央区銀座1-1')", id, id);
             Run("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id, juusho2, juusho3, yotei_date) values (@p0, @p1, 0, '集荷商店', 13, @p2, '', @p3)", id, id + 1, receiptAddress, when);
