@@ -24,8 +24,17 @@ namespace Belmeren.Mivetia.Windows
         /// </summary>
         protected LivetCompositeDisposable _compositeDisposable = new LivetCompositeDisposable();
 
+        /// <summary>
+        /// オペレータ情報 (ビューモデルがまだないときに受け取ったもの)
+        /// </summary>
+        protected OperatorInfo _OperatorInfo;
+
+        /// <summary>
+        /// 一覧の既定の表示項目 (FieldsSection.GetDefaultFieldsInfo の文字列)
+        /// </summary>
+        protected string _defaultFieldsInfo;
+
         private readonly InteractionMessageTrigger _closeTrigger;
-        private OperatorInfo _operatorInfo;
         private bool _isClosed;
         private bool _disposed;
 
@@ -45,11 +54,11 @@ namespace Belmeren.Mivetia.Windows
             get
             {
                 var viewModel = DataContext as BaseViewModel;
-                return viewModel != null ? viewModel.OperatorInfo : _operatorInfo;
+                return viewModel != null ? viewModel.OperatorInfo : _OperatorInfo;
             }
             set
             {
-                _operatorInfo = value;
+                _OperatorInfo = value;
                 var viewModel = DataContext as BaseViewModel;
                 if (viewModel != null)
                 {
@@ -119,9 +128,9 @@ namespace Belmeren.Mivetia.Windows
             _closeTrigger.Messenger = viewModel?.Messenger;
             // Operator info given before the view model existed is handed on to it.
             var baseViewModel = e.NewValue as BaseViewModel;
-            if (baseViewModel != null && _operatorInfo != null && baseViewModel.OperatorInfo == null)
+            if (baseViewModel != null && _OperatorInfo != null && baseViewModel.OperatorInfo == null)
             {
-                baseViewModel.OperatorInfo = _operatorInfo;
+                baseViewModel.OperatorInfo = _OperatorInfo;
             }
         }
 

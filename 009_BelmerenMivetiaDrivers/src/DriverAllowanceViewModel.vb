@@ -168,7 +168,7 @@ Public NotInheritable Class DriverAllowanceViewModel
                     SelectedGroup = Groups.First
                     ' OriginDrivers keeps the full driver list, and Drivers is narrowed from
                     ' it whenever the group changes.
-                    OriginDrivers = dss.Business.Drivers.Create(_OperatorInfo, DriverAciveType.未指定, True, False)
+                    OriginDrivers = dss.Business.Drivers.Create(_OperatorInfo, DriverAciveType.All, True, False)
                     Drivers = OriginDrivers
                 End If
             End If

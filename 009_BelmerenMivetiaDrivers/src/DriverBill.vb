@@ -308,9 +308,9 @@ Partial Public NotInheritable Class DriverBill
                     al.Price = Math.Ceiling(ContractSubtotal * al.SubjectPercent / 100.0D)
                 Case CalculateSubjectType.SalesSubtotal
                     al.Price = Math.Ceiling(SalesSubtotal * al.SubjectPercent / 100.0D)
-                ' StableAmount items keep the Price they already carry, so no rounding is applied
+                ' Fixed-amount items (None) keep the Price they already carry, so no rounding is applied
                 ' to them.
-                Case CalculateSubjectType.StableAmount
+                Case CalculateSubjectType.None
             End Select
         Next
         ' Both lists are deferred Where queries over OriginAllowances, not copies. They are
@@ -333,7 +333,7 @@ Partial Public NotInheritable Class DriverBill
                     al.Price = Math.Ceiling(ContractSubtotal * al.SubjectPercent / 100.0D)
                 Case CalculateSubjectType.SalesSubtotal
                     al.Price = Math.Ceiling(SalesSubtotal * al.SubjectPercent / 100.0D)
-                Case CalculateSubjectType.StableAmount
+                Case CalculateSubjectType.None
             End Select
         Next
         AdvanceAllowances = OriginAllowances.Where(Function(a) a.IsTax = False)

@@ -1215,11 +1215,11 @@ Partial Public NotInheritable Class DriverBillHistory
 
 
         '小計追加処理 '13/08/07
-        If Me.DriverType = DriverType.BaseHourly Then
-            ' The subtotal label depends on DriverType. Any type other than BaseHourly and
-            ' Commission gets the taxable-subtotal label.
+        If Me.DriverType = DriverType.Salary Then
+            ' The subtotal label depends on DriverType. Any type other than Salary and
+            ' Remuneration gets the taxable-subtotal label.
             result.Add(New KeyValuePair(Of String, Object)("給与小計", Me.SubTotal))
-        ElseIf Me.DriverType = DriverType.Commission Then
+        ElseIf Me.DriverType = DriverType.Remuneration Then
             result.Add(New KeyValuePair(Of String, Object)("報酬小計", Me.SubTotal))
         Else
             result.Add(New KeyValuePair(Of String, Object)("課税額小計", Me.SubTotal))
@@ -1264,7 +1264,7 @@ Partial Public NotInheritable Class DriverBillHistory
 
         ' Only these two types show a tax row. For them the total is labelled as an invoice
         ' amount, and for every other type as a payment amount.
-        If (Me.DriverType = DriverType.Contract OrElse Me.DriverType = DriverType.GuideCommission) Then
+        If (Me.DriverType = DriverType.Corporation OrElse Me.DriverType = DriverType.Individual) Then
             If (Me.IsTaxInclude = True) Then
                 ' With tax included, the string TaxIncludeValue is listed under the same
                 ' TaxLabel instead of the SalesTax amount.
@@ -1315,7 +1315,7 @@ Partial Public NotInheritable Class DriverBillHistory
         End If
 
         ' 20140801 内報金額追加
-        If Me.DriverType = DriverType.Contract OrElse Me.DriverType = DriverType.GuideCommission Then
+        If Me.DriverType = DriverType.Corporation OrElse Me.DriverType = DriverType.Individual Then
             result.Add(New KeyValuePair(Of String, Object)("請求金額", Me.Total))
         Else
             result.Add(New KeyValuePair(Of String, Object)("支払金額", Me.Total))

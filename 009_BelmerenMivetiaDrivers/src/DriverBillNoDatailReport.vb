@@ -94,12 +94,12 @@ Public NotInheritable Class DriverBillNoDatailReport
         txtDriverAddress.Value = $"{_driver.Zipcode}{vbCrLf}{_driver.Address}{vbCrLf}{_driver.SubAddress}".Trim
         txtCharge.Value = _Bill.Total
         ' Only these two driver types get payment wording. All others keep the billing text.
-        If _driver.DriverType = DriverType.プロドライバー Then
+        If _driver.DriverType = DriverType.Salary Then
             Me.lblContractBase2.Text = "基本給"
-        ElseIf _driver.DriverType = DriverType.兼業 Then
+        ElseIf _driver.DriverType = DriverType.Remuneration Then
             Me.lblContractBase2.Text = "役員報酬"
         End If
-        If _driver.DriverType = DriverType.プロドライバー OrElse _driver.DriverType = DriverType.兼業 Then
+        If _driver.DriverType = DriverType.Salary OrElse _driver.DriverType = DriverType.Remuneration Then
             Me.lblSumAgreedValue2.Text = "売上手当"
             Me.lblTotal2.Text = "支払金額合計"
             Me.lblCharge.Text = "支払金額合計"

@@ -372,7 +372,7 @@ Public NotInheritable Class DriverBillReport
 
         ' This runs last in SetHeader, so for these driver types the payment wording replaces the
         ' title, the bill line, including the 御中 addressee, and the tax label set above.
-        If _driver.DriverType = DriverType.委託 OrElse _driver.DriverType = DriverType.業務委託 Then
+        If _driver.DriverType = DriverType.Salary OrElse _driver.DriverType = DriverType.Remuneration Then
             lblBill.Text = "下記の通りお支払いいたします"
             lblCharge.Text = "支払金額合計"
             lblTaxIn.Text = ""

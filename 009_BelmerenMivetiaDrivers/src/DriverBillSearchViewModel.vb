@@ -25,7 +25,7 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
         ' Without a system info instance, the driver and group lists and both selections stay
         ' Nothing.
         If dss.Forms2.SystemInfo.HasInstance Then
-            OriginDrivers = dss.Business.Drivers.Create(_OperatorInfo, dss.Business.DriverAciveType.MadeBillSimeJust, True, False)
+            OriginDrivers = dss.Business.Drivers.Create(_OperatorInfo, dss.Business.DriverAciveType.All, True, False)
             Drivers = OriginDrivers
             ' First() throws if Create returns no drivers, so at least one entry is required.
             SelectedDriver = Drivers.First()

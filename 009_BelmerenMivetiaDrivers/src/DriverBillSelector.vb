@@ -425,7 +425,7 @@ Public MustInherit Class DriverBillSelector
         Select Case SystemInfo.TaxRoundType
             Case RoundType.Floor
                 sql.AppendLine("	floor( ")
-            Case RoundType.Ceiling
+            Case RoundType.Ceil
                 sql.AppendLine("	ceil( ")
             Case RoundType.Round
                 sql.AppendLine("	round( ")
@@ -478,7 +478,7 @@ Public MustInherit Class DriverBillSelector
         Select Case SystemInfo.TaxRoundType
             Case RoundType.Floor
                 sql.AppendLine("	+ floor( ")
-            Case RoundType.Ceiling
+            Case RoundType.Ceil
                 sql.AppendLine("	+ ceil( ")
             Case RoundType.Round
                 sql.AppendLine("	+ round( ")

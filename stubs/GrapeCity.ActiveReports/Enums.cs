@@ -6,7 +6,8 @@ namespace GrapeCity.ActiveReports
 	public enum BorderLineStyle
 	{
 		None,
-		Solid
+		Solid,
+		Dot
 	}
 
 	/// <summary>Space inside a control, in points.</summary>
@@ -80,6 +81,12 @@ namespace GrapeCity.ActiveReports.Document.Section
 		Portrait,
 		Landscape
 	}
+
+	public enum WrapMode
+	{
+		NoWrap,
+		WordWrap
+	}
 }
 
 namespace GrapeCity.ActiveReports.Document.Drawing
@@ -125,6 +132,21 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	{
 		None,
 		OnPage
+	}
+
+	/// <summary>What a text box sums: nothing, its group's records or all records.</summary>
+	public enum SummaryType
+	{
+		None,
+		SubTotal,
+		GrandTotal
+	}
+
+	public enum SummaryRunning
+	{
+		None,
+		Group,
+		All
 	}
 
 	public enum BarCodeStyle

@@ -1,4 +1,4 @@
-// Stand-in for the section report engine: Run walks the data source, raising the report and section events and laying sections out on pages; nothing is drawn.
+// Stand-in for the section report engine: Run walks the data source, raising the report and section events, summing summary boxes and laying sections out on pages; nothing is drawn.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -18,7 +18,8 @@ namespace GrapeCity.ActiveReports
 	/// A report made of sections. <see cref="Run()" /> raises ReportStart and DataInitialize, then
 	/// takes the records of <see cref="DataSource" /> one by one: each control with a DataField takes
 	/// the record's field, group headers and footers are printed where their DataField's value
-	/// changes, and every section raises Format before it is placed. A section that does not fit
+	/// changes, summary text boxes (SummaryType) take the running sum of their field, and every
+	/// section raises Format before it is placed. A section that does not fit
 	/// above the page footer starts a new page (page footer, page header, repeated group headers).
 	/// The pages and the texts on them make <see cref="Document" />.
 	/// </summary>
@@ -182,6 +183,7 @@ namespace GrapeCity.ActiveReports
 				_report.DataInitialize?.Invoke (_report, EventArgs.Empty);
 				var records = _report.Records ();
 
+				ResetSums (null);
 				StartPage ();
 				PrintSection (_reportHeader);
 				object[] keys = null;
@@ -189,6 +191,7 @@ namespace GrapeCity.ActiveReports
 					var newKeys = _groupHeaders.Select (h => FieldValue (record, h.DataField)).ToArray ();
 					if (keys != null) CloseGroups (FirstChange (keys, newKeys));
 					keys = newKeys;
+					for (var i = _openGroups; i < _groupHeaders.Count; i++) ResetSums (_groupHeaders[i].Name);
 					BindAll (record);
 					for (var i = _openGroups; i < _groupHeaders.Count; i++) {
 						PrintSection (_groupHeaders[i]);
@@ -236,7 +239,25 @@ namespace GrapeCity.ActiveReports
 				if (record == null) return;
 				foreach (var section in _report.Sections) {
 					foreach (var control in section.Controls) {
-						if (!string.IsNullOrEmpty (control.DataField)) control.Bind (FieldValue (record, control.DataField));
+						if (string.IsNullOrEmpty (control.DataField)) continue;
+						var value = FieldValue (record, control.DataField);
+						if (control is SectionReportModel.TextBox box && box.SummaryType != SummaryType.None) {
+							if (value != null && decimal.TryParse (Convert.ToString (value, CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out var number)) box.Sum += number;
+							box.Value = box.Sum;
+						} else {
+							control.Bind (value);
+						}
+					}
+				}
+			}
+
+			/// <summary>Starts again the sums of the SubTotal boxes of the group that begins (all sums when group is null).</summary>
+			private void ResetSums (string group)
+			{
+				foreach (var section in _report.Sections) {
+					foreach (var control in section.Controls) {
+						if (!(control is SectionReportModel.TextBox box) || box.SummaryType == SummaryType.None) continue;
+						if (group == null || (box.SummaryType == SummaryType.SubTotal && box.SummaryGroup == group)) box.Sum = 0m;
 					}
 				}
 			}

@@ -55,6 +55,21 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// 全フィールドの既定の設定を取得・設定します。
+        /// </summary>
+        public FieldSettings FieldSettings { get; set; }
+
+        /// <summary>
+        /// フィールドレイアウトの既定の設定を取得・設定します。
+        /// </summary>
+        public FieldLayoutSettings FieldLayoutSettings { get; set; }
+
+        /// <summary>
+        /// 選択中のレコードをデータの現在項目と揃えるかを取得・設定します。
+        /// </summary>
+        public bool? IsSynchronizedWithCurrentItem { get; set; }
+
+        /// <summary>
         /// Items shown while no DataSource is set.
         /// </summary>
         public ObservableCollection<object> DataItems
@@ -120,6 +135,11 @@ namespace Infragistics.Windows.DataPresenter
         /// Raised by the drawn grid's filter row when a filter's conditions change.
         /// </summary>
         public event EventHandler<RecordFilterChangedEventArgs> RecordFilterChanged;
+
+        /// <summary>
+        /// A record was made for a data item (records kept from before are not raised again).
+        /// </summary>
+        public event EventHandler<InitializeRecordEventArgs> InitializeRecord;
 
         /// <summary>
         /// Called once per field layout, when it has taken its fields from the first data item.
@@ -269,6 +289,7 @@ namespace Infragistics.Windows.DataPresenter
             var items = source.Cast<object>().ToList();
             var previous = _records.OfType<DataRecord>().ToList();
             var records = new List<Record>();
+            var created = new List<Record>();
 
             if (items.Count > 0)
             {
@@ -285,7 +306,12 @@ namespace Infragistics.Windows.DataPresenter
                 {
                     var record = previous.FirstOrDefault(r => ReferenceEquals(r.DataItem, item) && r.FieldLayout == layout);
                     if (record != null) previous.Remove(record);
-                    records.Add(record ?? new DataRecord(layout, item));
+                    else
+                    {
+                        record = new DataRecord(layout, item);
+                        created.Add(record);
+                    }
+                    records.Add(record);
                 }
                 records = Sort(records, layout);
 
@@ -296,6 +322,12 @@ namespace Infragistics.Windows.DataPresenter
             _selectedItems.Records.Clear();
             _selectedItems.Cells.Clear();
             CalculateSummaries();
+
+            var initializeRecord = InitializeRecord;
+            if (initializeRecord != null)
+            {
+                foreach (var record in created) initializeRecord(this, new InitializeRecordEventArgs(record));
+            }
         }
 
         private static List<Record> Sort(List<Record> records, FieldLayout layout)

@@ -26,4 +26,12 @@ namespace Infragistics.Windows.DataPresenter
     {
         SameAsDataPresenter,
     }
+
+    /// <summary>
+    /// Whether the user may move fields.
+    /// </summary>
+    public enum AllowFieldMoving
+    {
+        Default,
+    }
 }

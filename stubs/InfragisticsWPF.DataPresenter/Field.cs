@@ -57,7 +57,17 @@ namespace Infragistics.Windows.DataPresenter
         /// <summary>
         /// 所属するフィールドレイアウトを取得します。
         /// </summary>
-        internal FieldLayout Owner { get; set; }
+        public FieldLayout Owner { get; internal set; }
+
+        /// <summary>
+        /// 見出しを取得・設定します。
+        /// </summary>
+        public object Label { get; set; }
+
+        /// <summary>
+        /// 幅を取得・設定します。NaN は自動です。
+        /// </summary>
+        public double Width { get; set; } = double.NaN;
 
         /// <summary>
         /// Type of the bound property, known once the layout has met a data item; object until then.

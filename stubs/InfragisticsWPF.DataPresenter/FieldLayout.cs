@@ -4,12 +4,14 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Windows;
+using System.Windows.Markup;
 
 namespace Infragistics.Windows.DataPresenter
 {
     /// <summary>
     /// Describes how records are shown: their fields, summaries, filters and sort order.
     /// </summary>
+    [ContentProperty("Fields")]
     public class FieldLayout
     {
         private readonly FieldCollection _fields;

@@ -1,4 +1,4 @@
-// Stand-in for Infragistics' FieldSettings: only the members this program calls.
+// Stand-in for Infragistics' FieldSettings and FieldLayoutSettings: only the members this program calls.
 using System.Windows;
 
 namespace Infragistics.Windows.DataPresenter
@@ -18,5 +18,23 @@ namespace Infragistics.Windows.DataPresenter
         public bool? AllowLabelVirtualization { get; set; }
 
         public bool? ForceCellVirtualization { get; set; }
+
+        /// <summary>
+        /// フィルター行を出すかを取得・設定します。
+        /// </summary>
+        public bool? AllowRecordFiltering { get; set; }
+
+        /// <summary>
+        /// セルの表示スタイルを取得・設定します。
+        /// </summary>
+        public Style CellValuePresenterStyle { get; set; }
+    }
+
+    /// <summary>
+    /// Settings of a field layout. Unset values mean the grid's default.
+    /// </summary>
+    public class FieldLayoutSettings
+    {
+        public AllowFieldMoving AllowFieldMoving { get; set; }
     }
 }

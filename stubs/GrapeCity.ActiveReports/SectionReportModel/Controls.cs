@@ -89,6 +89,18 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		public Color RightColor { get; set; } = Color.Black;
 
 		public Color BottomColor { get; set; } = Color.Black;
+
+		/// <summary>Sets the style of all four lines; reads the left one.</summary>
+		public BorderLineStyle Style {
+			get { return LeftStyle; }
+			set { LeftStyle = TopStyle = RightStyle = BottomStyle = value; }
+		}
+
+		/// <summary>Sets the colour of all four lines; reads the left one.</summary>
+		public Color Color {
+			get { return LeftColor; }
+			set { LeftColor = TopColor = RightColor = BottomColor = value; }
+		}
 	}
 
 	/// <summary>Base of the controls that show text in a style.</summary>
@@ -150,11 +162,36 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>.NET format for the value, such as "#,##0" or "yyyy/MM/dd".</summary>
 		public string OutputFormat { get; set; } = "";
 
-		/// <summary>Group a summary is taken over. Kept; no summaries are computed.</summary>
+		/// <summary>Name of the group header whose start begins a SubTotal again; empty for the whole report.</summary>
 		public string SummaryGroup { get; set; } = "";
 
 		/// <summary>Field whose distinct values a summary counts. Kept; no summaries are computed.</summary>
 		public string DistinctField { get; set; } = "";
+
+		/// <summary>
+		/// A SubTotal or GrandTotal box shows the sum of its DataField over the records read so far:
+		/// since its SummaryGroup's header last started (or the report started), or over the whole
+		/// report for GrandTotal.
+		/// </summary>
+		public SummaryType SummaryType { get; set; }
+
+		/// <summary>Where the running sum starts again. Kept; the sum follows SummaryType and SummaryGroup.</summary>
+		public SummaryRunning SummaryRunning { get; set; }
+
+		/// <summary>Culture the value is written in; null for the report's.</summary>
+		public CultureInfo Culture { get; set; }
+
+		/// <summary>Culture of currency values. Kept; Culture writes the value.</summary>
+		public CultureInfo CurrencyCulture { get; set; }
+
+		/// <summary>Whether the text shrinks to fit its box. Kept.</summary>
+		public bool ShrinkToFit { get; set; }
+
+		/// <summary>How long text wraps. Kept.</summary>
+		public Document.Section.WrapMode WrapMode { get; set; }
+
+		/// <summary>The running sum of a summary box.</summary>
+		internal decimal Sum { get; set; }
 
 		internal override string PrintedText {
 			get { return _text; }
@@ -168,7 +205,7 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		private string Format (object value)
 		{
 			if (value == null || value is DBNull) return "";
-			var culture = Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
+			var culture = Culture ?? Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
 			if (!string.IsNullOrEmpty (OutputFormat) && value is IFormattable formattable) {
 				return formattable.ToString (OutputFormat, culture);
 			}
@@ -314,6 +351,20 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		public string MicroQRCodeOptions { get; set; }
 
 		public string QRCodeOptions { get; set; }
+
+		public string Code128Options { get; set; }
+
+		public string Code49Options { get; set; }
+
+		public string GS1CompositeOptions { get; set; }
+
+		public string MaxiCodeOptions { get; set; }
+
+		public string MicroPDF417Options { get; set; }
+
+		public string PDF417Options { get; set; }
+
+		public string RssExpandedStackedOptions { get; set; }
 
 		internal override string PrintedText {
 			get { return Text; }

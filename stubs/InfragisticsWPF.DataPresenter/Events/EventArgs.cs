@@ -110,4 +110,17 @@ namespace Infragistics.Windows.DataPresenter.Events
 
         public SummaryResult SummaryResult { get; private set; }
     }
+
+    /// <summary>
+    /// A record was made for a data item.
+    /// </summary>
+    public class InitializeRecordEventArgs : EventArgs
+    {
+        public InitializeRecordEventArgs(Record record)
+        {
+            Record = record;
+        }
+
+        public Record Record { get; private set; }
+    }
 }

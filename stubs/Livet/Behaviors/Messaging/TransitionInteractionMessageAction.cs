@@ -21,6 +21,18 @@ namespace Livet.Behaviors.Messaging
 			set { SetValue(WindowTypeProperty, value); }
 		}
 
+		public static readonly DependencyProperty ModeProperty =
+			DependencyProperty.Register("Mode", typeof(TransitionMode), typeof(TransitionInteractionMessageAction), new PropertyMetadata(TransitionMode.UnKnown));
+
+		/// <summary>
+		/// Modal, or UnKnown (the default): either way the window is shown as a dialog.
+		/// </summary>
+		public TransitionMode Mode
+		{
+			get { return (TransitionMode)GetValue(ModeProperty); }
+			set { SetValue(ModeProperty, value); }
+		}
+
 		protected override void Invoke(object parameter)
 		{
 			var message = parameter as TransitionMessage;
