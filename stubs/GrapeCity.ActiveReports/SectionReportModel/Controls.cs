@@ -162,6 +162,9 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>.NET format for the value, such as "#,##0" or "yyyy/MM/dd".</summary>
 		public string OutputFormat { get; set; } = "";
 
+		/// <summary>Culture the value is formatted in (currency sign, separators); the report's when not set.</summary>
+		public CultureInfo CurrencyCulture { get; set; }
+
 		/// <summary>Name of the group header whose start begins a SubTotal again; empty for the whole report.</summary>
 		public string SummaryGroup { get; set; } = "";
 
@@ -178,11 +181,8 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>Where the running sum starts again. Kept; the sum follows SummaryType and SummaryGroup.</summary>
 		public SummaryRunning SummaryRunning { get; set; }
 
-		/// <summary>Culture the value is written in; null for the report's.</summary>
+		/// <summary>Culture the value is written in; null for CurrencyCulture or the report's.</summary>
 		public CultureInfo Culture { get; set; }
-
-		/// <summary>Culture of currency values. Kept; Culture writes the value.</summary>
-		public CultureInfo CurrencyCulture { get; set; }
 
 		/// <summary>Whether the text shrinks to fit its box. Kept.</summary>
 		public bool ShrinkToFit { get; set; }
@@ -205,7 +205,7 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		private string Format (object value)
 		{
 			if (value == null || value is DBNull) return "";
-			var culture = Culture ?? Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
+			var culture = Culture ?? CurrencyCulture ?? Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
 			if (!string.IsNullOrEmpty (OutputFormat) && value is IFormattable formattable) {
 				return formattable.ToString (OutputFormat, culture);
 			}
