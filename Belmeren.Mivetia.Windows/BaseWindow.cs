@@ -25,16 +25,15 @@ namespace Belmeren.Mivetia.Windows
         protected LivetCompositeDisposable _compositeDisposable = new LivetCompositeDisposable();
 
         /// <summary>
-        /// オペレータ情報 (ビューモデルがまだないときに受け取ったもの)
-        /// </summary>
-        protected OperatorInfo _OperatorInfo;
-
-        /// <summary>
-        /// 一覧の既定の表示項目 (FieldsSection.GetDefaultFieldsInfo の文字列)
+        /// 一覧の列の初期表示状態 (列情報の文字列)。列設定の初期化で戻す先です。
         /// </summary>
         protected string _defaultFieldsInfo;
 
         private readonly InteractionMessageTrigger _closeTrigger;
+        /// <summary>
+        /// オペレータ情報 (ビューモデルがまだないときに受け取ったもの)
+        /// </summary>
+        protected OperatorInfo _OperatorInfo;
         private bool _isClosed;
         private bool _disposed;
 

@@ -1,123 +1,122 @@
 Imports System.Configuration
-Imports System.Globalization
 Imports System.Windows
 Imports Infragistics.Windows.DataPresenter
 
 ''' <summary>
 ''' 一覧画面の表示項目を保存する構成セクションの基本クラスです。項目は派生クラスが ConfigurationProperty で宣言します。
-''' 列情報は 1 列ずつ「名前|表示状態|幅|位置;」と書いた文字列です。
 ''' </summary>
+''' <remarks>
+''' 列情報は列ごとに「名前|表示状態|行|列;」を連ねた文字列です (例: "Code|Visible|0|0;Name|Collapsed|0|1;")。
+''' </remarks>
 Public MustInherit Class FieldsSection
     Inherits ConfigurationSection
 
     ''' <summary>
-    ''' 列情報 (GetFieldInfoString をつないだ文字列)
+    ''' 列情報 (表示状態と並び) を取得・設定します。
     ''' </summary>
     <ConfigurationProperty("FieldInfos", DefaultValue:="")>
-    Public Property FieldInfos() As String
+    Public Property FieldInfos As String
         Get
-            Return CType(Me("FieldInfos"), String)
+            Return CStr(Me("FieldInfos"))
         End Get
-        Set(ByVal value As String)
+        Set(value As String)
             Me("FieldInfos") = value
         End Set
     End Property
 
     ''' <summary>
-    ''' 1 列の情報「名前|表示状態|幅|位置;」を返す。
+    ''' 列の今の表示状態と並びを列情報の文字列で返します。画面の初期状態を覚えておき、<see cref="SetFieldsFromDefaultString"/> で戻すのに使います。
     ''' </summary>
-    Public Shared Function GetFieldInfoString(ByVal field As Field) As String
-        Dim position As Integer = If(field.Owner Is Nothing, -1, field.Owner.Fields.IndexOf(field))
-        Return String.Join("|", field.Name, field.Visibility.ToString(), field.Width.ToString("R", CultureInfo.InvariantCulture), position.ToString(CultureInfo.InvariantCulture)) & ";"
-    End Function
-
-    ''' <summary>
-    ''' 全列の情報 (画面を開いたときの既定の並び) を返す。
-    ''' </summary>
-    Public Shared Function GetDefaultFieldsInfo(ByVal fields As FieldCollection) As String
-        Dim fieldInfos As String = ""
-        For Each f As Field In fields
-            fieldInfos &= GetFieldInfoString(f)
+    Public Shared Function GetDefaultFieldsInfo(fields As FieldCollection) As String
+        Dim infos As New Text.StringBuilder()
+        For column As Integer = 0 To fields.Count - 1
+            infos.AppendFormat("{0}|{1}|{2}|{3};", fields(column).Name, fields(column).Visibility, 0, column)
         Next
-        Return fieldInfos
+        Return infos.ToString()
     End Function
 
     ''' <summary>
-    ''' 列情報 (名前, 表示状態, 幅, 位置) を列に当てる。読めない値は当てない。
+    ''' 1 列の列情報「名前|表示状態|行|列;」を返します。
     ''' </summary>
-    Public Shared Sub SetField(ByVal field As Field, ByVal info As String())
+    Public Shared Function GetFieldInfoString(field As Field) As String
+        Dim column As Integer = If(field.Owner Is Nothing, 0, field.Owner.Fields.IndexOf(field))
+        Return String.Format("{0}|{1}|{2}|{3};", field.Name, field.Visibility, 0, column)
+    End Function
+
+    ''' <summary>
+    ''' 1 列の列情報 (名前, 表示状態, 行, 列) を列に当てます: 表示状態と、列の位置 (範囲外は末尾)。
+    ''' </summary>
+    Public Shared Sub SetField(field As Field, info As String())
         Dim visibility As Visibility
-        If [Enum].TryParse(info(1), visibility) Then
-            field.Visibility = visibility
-        End If
-        Dim width As Double
-        If Double.TryParse(info(2), NumberStyles.Float Or NumberStyles.AllowThousands, CultureInfo.InvariantCulture, width) Then
-            field.Width = width
-        End If
-        Dim position As Integer
-        If field.Owner IsNot Nothing AndAlso Integer.TryParse(info(3), position) Then
+        If [Enum].TryParse(info(1), visibility) Then field.Visibility = visibility
+        Dim column As Integer
+        If field.Owner IsNot Nothing AndAlso Integer.TryParse(info(3), column) Then
             Dim fields As FieldCollection = field.Owner.Fields
-            If position >= 0 AndAlso position < fields.Count Then
-                fields.Move(fields.IndexOf(field), position)
-            End If
+            Dim oldIndex As Integer = fields.IndexOf(field)
+            Dim newIndex As Integer = Math.Max(0, Math.Min(column, fields.Count - 1))
+            If oldIndex <> newIndex Then fields.Move(oldIndex, newIndex)
         End If
     End Sub
 
     ''' <summary>
-    ''' 構成ファイルから型の名前のセクションを得る。なければ加える (保存すると書かれる)。構成ファイルがなければ Nothing。
+    ''' 構成の型名のセクションを返します。構成がないか、セクションが宣言されていなければ Nothing です。
     ''' </summary>
-    Public Shared Function GetSection(Of T As {FieldsSection, New})(ByVal config As Configuration) As T
-        If config Is Nothing Then
-            Return Nothing
-        End If
-        Dim name As String = GetType(T).Name
-        Dim section As T = TryCast(config.GetSection(name), T)
-        If section Is Nothing Then
-            section = New T()
-            config.Sections.Add(name, section)
-        End If
-        Return section
+    Public Shared Function GetSection(Of T As FieldsSection)(config As Configuration) As T
+        Return FindSection(Of T)(config)
     End Function
 
     ''' <summary>
-    ''' 列の情報をアプリケーション構成ファイルのセクションに保存する。
+    ''' 列情報の文字列を列に当てます: 表示状態と、列の位置 (範囲外は末尾)。列にない名前と、値の足りない項目は飛ばします。空の文字列は何もしません。
     ''' </summary>
-    Public Shared Sub SaveFieldsFromConfigSection(Of T As {FieldsSection, New})(ByVal fields As FieldCollection)
-        Try
-            Dim config As Configuration = Belmeren.Tools.Utilities.ConfigurationExpress.GetConfiguration()
-            Dim section As T = GetSection(Of T)(config)
-            If section Is Nothing Then
-                Return
-            End If
-            section.FieldInfos = GetDefaultFieldsInfo(fields)
-            config.Save(ConfigurationSaveMode.Modified)
-        Catch ex As ConfigurationErrorsException
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' アプリケーション構成ファイルのセクションに保存した列の情報を列に当てる。その名前の列がない情報は捨てる。
-    ''' </summary>
-    Public Shared Sub SetFieldsFromConfigSection(Of T As {FieldsSection, New})(ByVal fields As FieldCollection)
-        Try
-            Dim section As T = GetSection(Of T)(Belmeren.Tools.Utilities.ConfigurationExpress.GetConfiguration())
-            If section IsNot Nothing Then
-                SetFields(fields, section.FieldInfos)
-            End If
-        Catch ex As ConfigurationErrorsException
-        End Try
-    End Sub
-
-    Friend Shared Sub SetFields(ByVal fields As FieldCollection, ByVal fieldInfos As String)
-        If String.IsNullOrEmpty(fieldInfos) Then
-            Return
-        End If
-        For Each info As String In fieldInfos.Split(";"c)
-            Dim values As String() = info.Split("|"c)
-            If values.Length >= 4 AndAlso fields.IndexOf(values(0)) <> -1 Then
-                SetField(fields(values(0)), values)
+    Public Shared Sub SetFieldsFromDefaultString(fields As FieldCollection, fieldInfos As String)
+        If String.IsNullOrEmpty(fieldInfos) Then Return
+        For Each entry As String In fieldInfos.Split(";"c)
+            Dim info As String() = entry.Split("|"c)
+            If info.Length < 4 Then Continue For
+            Dim field As Field = fields.FirstOrDefault(Function(f) f.Name = info(0))
+            If field Is Nothing Then Continue For
+            Dim visibility As Visibility
+            If [Enum].TryParse(info(1), visibility) Then field.Visibility = visibility
+            Dim column As Integer
+            If Integer.TryParse(info(3), column) Then
+                Dim oldIndex As Integer = fields.IndexOf(field)
+                Dim newIndex As Integer = Math.Max(0, Math.Min(column, fields.Count - 1))
+                If oldIndex <> newIndex Then fields.Move(oldIndex, newIndex)
             End If
         Next
     End Sub
+
+    ''' <summary>
+    ''' アプリケーション構成ファイルの型名のセクションに保存された列情報を列に当てます。セクションがなければ何もしません。
+    ''' </summary>
+    Public Shared Sub SetFieldsFromConfigSection(Of T As FieldsSection)(fields As FieldCollection)
+        Dim section As T = FindSection(Of T)(OpenConfiguration())
+        If section Is Nothing Then Return
+        SetFieldsFromDefaultString(fields, section.FieldInfos)
+    End Sub
+
+    ''' <summary>
+    ''' 列の表示状態と並びをアプリケーション構成ファイルの型名のセクションに保存します。セクションがなければ何もしません。
+    ''' </summary>
+    Public Shared Sub SaveFieldsFromConfigSection(Of T As FieldsSection)(fields As FieldCollection)
+        Dim config As Configuration = OpenConfiguration()
+        Dim section As T = FindSection(Of T)(config)
+        If section Is Nothing Then Return
+        section.FieldInfos = GetDefaultFieldsInfo(fields)
+        config.Save(ConfigurationSaveMode.Modified)
+    End Sub
+
+    Private Shared Function FindSection(Of T As FieldsSection)(config As Configuration) As T
+        If config Is Nothing Then Return Nothing
+        Return TryCast(config.GetSection(GetType(T).Name), T)
+    End Function
+
+    Private Shared Function OpenConfiguration() As Configuration
+        Try
+            Return ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
+        Catch ex As ConfigurationErrorsException
+            Return Nothing
+        End Try
+    End Function
 
 End Class

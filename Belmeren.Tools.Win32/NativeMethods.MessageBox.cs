@@ -25,6 +25,9 @@ namespace Belmeren.Tools.Win32
             No = 7,
         }
 
+        /// <summary>警告アイコン (uType の MB_ICONWARNING)。</summary>
+        public const int MB_ICONWARNING = 0x00000030;
+
         /// <summary>
         /// 「今後このメッセージを表示しない」の答えを保存するキー (HKEY_CURRENT_USER の下)。
         /// </summary>

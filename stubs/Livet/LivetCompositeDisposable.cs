@@ -41,6 +41,21 @@ namespace Livet
 			return GetEnumerator();
 		}
 
+		/// <summary>
+		/// Disposes the items held so far and forgets them; later items are held as before.
+		/// </summary>
+		public void Clear()
+		{
+			List<IDisposable> items;
+			lock (_lock) {
+				items = new List<IDisposable>(_items);
+				_items.Clear();
+			}
+			foreach (var item in items) {
+				item.Dispose();
+			}
+		}
+
 		public void Dispose()
 		{
 			List<IDisposable> items;

@@ -9,5 +9,17 @@ namespace Infragistics.Windows.Reporting
     /// </summary>
     public class XamReportPreview : Control
     {
+        /// <summary>
+        /// The report last given to GeneratePreview.
+        /// </summary>
+        public Report Report { get; private set; }
+
+        /// <summary>
+        /// Takes the report to preview; its pages are not rendered by this stand-in.
+        /// </summary>
+        public void GeneratePreview(Report report, bool isUpdateReportSection, bool resetToFirstPage)
+        {
+            Report = report;
+        }
     }
 }
