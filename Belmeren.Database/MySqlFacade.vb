@@ -191,6 +191,17 @@ Public NotInheritable Class MySqlFacade
 #End Region
 
     ''' <summary>
+    ''' 接続を閉じる。確定していないトランザクションは取り消される。
+    ''' </summary>
+    Public Sub Close()
+        Try
+            Rollback()
+        Finally
+            _connection.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' 接続を閉じて破棄する。確定していないトランザクションは取り消される。
     ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose

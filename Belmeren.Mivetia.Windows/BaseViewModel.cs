@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.Linq;
 using Infragistics.Windows.DataPresenter;
 using Livet;
@@ -17,7 +18,7 @@ namespace Belmeren.Mivetia.Windows
     /// Mono (WPF なし) でも動くよう、WPF の型はフィールドに持たず、DataPresenter プロパティを
     /// 呼んだときにだけ読み込まれます。
     /// </remarks>
-    public class BaseViewModel : ViewModel
+    public class BaseViewModel : ViewModel, IDataErrorInfo
     {
         /// <summary>
         /// オペレータ情報
@@ -40,6 +41,25 @@ namespace Belmeren.Mivetia.Windows
         public string Error
         {
             get { return string.Join(Environment.NewLine, _errors.Values.Where(message => !string.IsNullOrEmpty(message))); }
+        }
+
+        /// <summary>
+        /// プロパティの入力エラーのメッセージ。エラーがなければ Nothing。
+        /// </summary>
+        /// <remarks>Named ErrorOf so that Visual Basic's locals called item are not taken for it.</remarks>
+        [System.Runtime.CompilerServices.IndexerName("ErrorOf")]
+        public string this[string columnName]
+        {
+            get
+            {
+                string message;
+                return _errors.TryGetValue(columnName, out message) ? message : null;
+            }
+        }
+
+        string IDataErrorInfo.this[string columnName]
+        {
+            get { return this[columnName]; }
         }
 
         /// <summary>

@@ -19,7 +19,7 @@ namespace Belmeren.Tools.Presentation
         /// <typeparam name="T">使用する型。</typeparam>
         /// <param name="presenter">DataPresenter のインスタンス。</param>
         /// <returns>フィルター条件を適用して別処理で使用しているならそれを返却します。</returns>
-        public static IEnumerable<T> GetFilteredInItems<T>(DataPresenterBase presenter)
+        public static IEnumerable<T> GetFilteredInItems<T>(this DataPresenterBase presenter)
         {
             // The query is deferred, so filter state is read when the caller enumerates it, not
             // when this method returns. Non-data records are skipped, and a null IsFilteredOut

@@ -564,7 +564,7 @@ Public NotInheritable Class DriverAllowanceViewModel
 
                 ' Unlike the all-driver path, this writes to the store at once for this driver
                 ' only. It does not wait for the Update command.
-                BillAllowances.Update(_originBillAllowances, driverId)
+                Mivetia.Drivers.BillAllowances.Update(BillAllowances, _originBillAllowances, driverId)
                 If bills.Any Then NativeMethods.SHMessageBoxCheck(WindowHelper.GetCurrentWindowHandle, "ドライバー手当を作成しました。", "ドライバー手当管理", 0, 0, "Belmeren.dss.Business.DriverAllowanceViewModel.GenelateDriver")
 
             Finally
@@ -647,7 +647,7 @@ Public NotInheritable Class DriverAllowanceViewModel
                 ' Nothing as the driver id applies the update to all drivers. In locked mode,
                 ' only the parent's driver is written.
                 If IsDriverLocked Then driverId = SelectedDriver.DriverId
-                BillAllowances.Update(_originBillAllowances, driverId)
+                Mivetia.Drivers.BillAllowances.Update(BillAllowances, _originBillAllowances, driverId)
 
                 If IsDriverLocked Then
                     ' After saving, the list is reloaded from the store, and the parent bill

@@ -59,6 +59,14 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// 表示中のレコード (フィルターで外れていないもの) を取得します。
+        /// </summary>
+        public ReadOnlyCollection<Record> ViewableRecords
+        {
+            get { return _records.Where(r => !(r is DataRecord d && d.IsFilteredOut == true)).ToList().AsReadOnly(); }
+        }
+
+        /// <summary>
         /// 全フィールドの既定の設定を取得・設定します。
         /// </summary>
         public FieldSettings FieldSettings { get; set; }

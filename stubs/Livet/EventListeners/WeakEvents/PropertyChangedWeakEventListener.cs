@@ -11,7 +11,7 @@ namespace Livet.EventListeners.WeakEvents
 	/// those added for every property.
 	/// Disposing it stops listening.
 	/// </summary>
-	public sealed class PropertyChangedWeakEventListener : IDisposable
+	public sealed class PropertyChangedWeakEventListener : IDisposable, IEnumerable<KeyValuePair<string, List<PropertyChangedEventHandler>>>
 	{
 		private readonly Dictionary<string, List<PropertyChangedEventHandler>> _handlers = new Dictionary<string, List<PropertyChangedEventHandler>>();
 		private readonly object _lock = new object();
@@ -34,6 +34,14 @@ namespace Livet.EventListeners.WeakEvents
 		/// </summary>
 		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler)
 			: this(source)
+		{
+			Add(string.Empty, handler);
+		}
+
+		/// <summary>
+		/// Runs handler for every property change.
+		/// </summary>
+		public void Add(PropertyChangedEventHandler handler)
 		{
 			Add(string.Empty, handler);
 		}
@@ -80,6 +88,21 @@ namespace Livet.EventListeners.WeakEvents
 		public void Dispose()
 		{
 			_listener.Dispose();
+		}
+
+		/// <summary>
+		/// The handlers by property name (empty for every property), so that handlers can be given in a collection initializer.
+		/// </summary>
+		public IEnumerator<KeyValuePair<string, List<PropertyChangedEventHandler>>> GetEnumerator()
+		{
+			lock (_lock) {
+				return new List<KeyValuePair<string, List<PropertyChangedEventHandler>>>(_handlers).GetEnumerator();
+			}
+		}
+
+		System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator()
+		{
+			return GetEnumerator();
 		}
 	}
 }
