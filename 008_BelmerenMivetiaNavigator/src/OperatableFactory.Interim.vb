@@ -48,6 +48,18 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Bill.PaymentHistorySummaryWindow()
             Case "3090", "13040"
                 operatable = New Belmeren.Mivetia.Bill.BillerSearchWindow()
+            Case "4040", "15010"
+                operatable = New Belmeren.Mivetia.Drivers.DriverBillSearchWindow()
+            Case "4041", "15011"
+                operatable = New Belmeren.Mivetia.Drivers.DriverBillSearchWindow()
+            Case "4050", "15020"
+                operatable = New Belmeren.Mivetia.Drivers.DriverBillHistoryListWindow()
+            Case "4051", "15021"
+                operatable = New Belmeren.Mivetia.Drivers.DriverBillHistoryListWindow()
+            Case "15040"
+                operatable = New Belmeren.Mivetia.Drivers.DriverAllowanceWindow()
+            Case "15050"
+                operatable = New Belmeren.Mivetia.Drivers.AllowanceListWindow()
         End Select
         Return operatable
     End Function

@@ -48,7 +48,6 @@ Public Class DriverAllowanceWindow
         MyBase.OnClosing(e)
 
         SaveSettings()
-        AddListeners()
     End Sub
 
     Protected Overrides Sub OnContentRendered(e As EventArgs)
@@ -62,6 +61,7 @@ Public Class DriverAllowanceWindow
                 .OperatorInfo = OperatorInfo}
             _viewModel = CType(Me.DataContext, DriverAllowanceViewModel)
             _viewModel.DataPresenter = XamDataGrid1
+            AddListeners()
         End If
 
         ' The defaults must be captured before SetSettings overwrites the fields with the
