@@ -175,15 +175,20 @@ Namespace Forms
         End Function
 
         ''' <summary>
-        ''' WPF's MessageBox.Show (caption, text, buttons, image[, default]) as the map's route search calls it: it
-        ''' throws with the caption and text, so a message the code shows fails the test that reaches it.
+        ''' WPF's MessageBox.Show (text[, caption[, buttons[, image[, default]]]]) as the map's route search and the
+        ''' drivers' allowances call it: it throws with the caption and text, so a message the code shows fails the
+        ''' test that reaches it.
         ''' </summary>
         Private Sub DefineMessageBox(ByVal moduleBuilder As ModuleBuilder, ByVal enums As Dictionary(Of String, Type))
             Dim box = moduleBuilder.DefineType("System.Windows.MessageBox", TypeAttributes.Public Or TypeAttributes.Class Or TypeAttributes.Sealed)
-            Dim shortForm = {GetType(String), GetType(String), enums("MessageBoxButton"), enums("MessageBoxImage")}
-            For Each parameters In {shortForm, shortForm.Concat({enums("MessageBoxResult")}).ToArray()}
-                Dim il = box.DefineMethod("Show", MethodAttributes.Public Or MethodAttributes.Static, enums("MessageBoxResult"), parameters).GetILGenerator()
-                il.Emit(OpCodes.Ldarg_1)
+            Dim longForm = {GetType(String), GetType(String), enums("MessageBoxButton"), enums("MessageBoxImage"), enums("MessageBoxResult")}
+            For count = 1 To longForm.Length
+                Dim il = box.DefineMethod("Show", MethodAttributes.Public Or MethodAttributes.Static, enums("MessageBoxResult"), longForm.Take(count).ToArray()).GetILGenerator()
+                If count = 1 Then
+                    il.Emit(OpCodes.Ldstr, "")
+                Else
+                    il.Emit(OpCodes.Ldarg_1)
+                End If
                 il.Emit(OpCodes.Ldstr, ": ")
                 il.Emit(OpCodes.Ldarg_0)
                 il.Emit(OpCodes.Call, GetType(String).GetMethod("Concat", {GetType(String), GetType(String), GetType(String)}))

@@ -1,0 +1,84 @@
+Imports System.Threading
+Imports Belmeren.Mivetia.Common
+Imports Belmeren.Mivetia.Drivers
+Imports Belmeren.Tests.VB.Forms
+Imports Xunit
+
+Namespace Drivers
+
+    ''' <summary>
+    ''' The drivers' bill search (menu 4040/15010): a period's finished slips, one bill per driver with its totals,
+    ''' and the bill the submit window issues from it.
+    ''' </summary>
+    <Collection("Database")>
+    Public Class DriverBillSearchTests
+        Implements IDisposable
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            DriverData.Restore()
+        End Sub
+
+        Private Shared Function Search() As DriverBillSearchViewModel
+            Dim viewModel As New DriverBillSearchViewModel With {.OperatorInfo = FormTesting.SignedIn, .BeginDate = DriverData.BeginDate, .EndDate = DriverData.EndDate}
+            viewModel.SearchCommand.Execute()
+            Assert.True(SpinWait.SpinUntil(Function() Not viewModel.IsWorking, 30000))
+            Return viewModel
+        End Function
+
+        <Fact>
+        Public Sub SearchingThePeriodGivesEachDriverOneBillOfTheSlipsDrivenInIt()
+            DriverData.Prepare()
+            Dim rider = DriverData.AddDriver("DRV01", "下払一郎")
+            DriverData.AddSalary(rider, 50000D)
+            DriverData.AddSlip("RPT-D001", rider, #5/10/2024#, 12000D, 8000D, extra1:=500D)
+            DriverData.AddSlip("RPT-D002", rider, #5/20/2024#, 15000D, 10000D, advance:=700D)
+            DriverData.AddSlip("RPT-D003", rider, #6/2/2024#, 9000D, 6000D)
+
+            Using viewModel = Search()
+                Dim bill = viewModel.Bills.Single(Function(b) b.DriverCode = "DRV01")
+                Assert.Equal({50000D, 18000D, 500D, 700D}, {bill.ContractBase, bill.AgreedTotal, bill.Extra1, bill.Advance})
+                ' 50,000 + 18,000 + 500 taxed at 10% (6,850), then the advance.
+                Assert.Equal({68500D, 6850D, 76050D}, {bill.SubTotal, bill.SalesTax, bill.Total})
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub IssuingTheBillRecordsItWithItsSlipsSoTheNextSearchLeavesThemOut()
+            DriverData.Prepare()
+            Dim rider = DriverData.AddDriver("DRV02", "下払二郎")
+            Dim slip = DriverData.AddSlip("RPT-D011", rider, #5/12/2024#, 20000D, 14000D)
+            DriverData.AddAllowance(rider, "DRV燃料手当", True, 0D, 3000D)
+            Dim bills = DriverData.SearchBills()
+
+            ' What the search window's detail command hands the submit window, and what its issue command registers.
+            Using viewModel As New DriverBillSubmitViewModel With {.Bill = bills.Single(), .Bills = bills, .Driver = Belmeren.dss.Business.Driver.Create(rider), .OperatorInfo = FormTesting.SignedIn}
+                Assert.Equal({"RPT-D011"}, viewModel.Details.Select(Function(d) d.OrderCode))
+                Assert.Equal("01 / 01", viewModel.PageCaption)
+                ' 14,000 and the taxed allowance of 3,000, tax 1,700.
+                Assert.Equal(18700D, viewModel.Bill.Total)
+                Assert.True(New DriverBillRegister(viewModel.Bill).Regist(FormTesting.SignedIn.OperatorId))
+            End Using
+
+            Dim billId = CInt(FormTesting.Scalar("select id from d_seikyuu_rider where rider_id = @p0 and sakujo_flg = 0", rider))
+            Assert.Equal(slip, CInt(FormTesting.Scalar("select denpyou_id from d_seikyuu_rider_to_denpyou where rider_seikyuu_id = @p0", billId)))
+            Assert.Equal(3000D, CDec(FormTesting.Scalar("select price from d_seikyuu_driver_allowance where seikyuu_id = @p0 and allowance_name = 'DRV燃料手当'", billId)))
+            Assert.Empty(DriverData.SearchBills())
+        End Sub
+
+        <Fact>
+        Public Sub ADriverWithOnlyABaseContractIsBilledItUntilABillOfThePeriodIsIssued()
+            DriverData.Prepare()
+            Dim rider = DriverData.AddDriver("DRV03", "下払三郎")
+            DriverData.AddSalary(rider, 30000D)
+
+            Dim bill = DriverData.SearchBills().Single()
+            Assert.Equal({30000D, 0D, 33000D}, {bill.ContractBase, bill.AgreedTotal, bill.Total})
+
+            bill.SubmitDate = DriverData.EndDate
+            Assert.True(New DriverBillRegister(bill).Regist(FormTesting.SignedIn.OperatorId))
+            Assert.Empty(DriverData.SearchBills())
+        End Sub
+
+    End Class
+
+End Namespace
