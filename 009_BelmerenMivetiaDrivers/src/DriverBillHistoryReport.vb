@@ -71,8 +71,8 @@ Public NotInheritable Class DriverBillHistoryReport
     ''' <remarks></remarks>
     Private Sub BillStatementReport_DataInitialize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
         Me.lblPeriodValue.Text = m_period
-        ' Rows come from Details, so it must be set before the report runs.
-        Me.DataSource = Details
+        ' Rows come from the table of bills given to the constructor.
+        Me.DataSource = m_dt
         ' Each caption is the configured name plus 合計, replacing the designer's two-line captions.
         Me.lblExtraCharge1.Text = SystemInfo.DriverBillExtraCharge1 & "合計"
         Me.lblExtraCharge2.Text = SystemInfo.DriverBillExtraCharge2 & "合計"
@@ -105,8 +105,8 @@ Public NotInheritable Class DriverBillHistoryReport
     ''' <remarks></remarks>
     Private Sub SumFooter_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SumFooter.Format
         ' The totals line is shown only after the last detail row, when the Detail.Format count
-        ' reaches Details.Count. With no rows, both are 0, so the totals line still shows.
-        If Details.Count = m_detailCount Then
+        ' reaches the table's row count. With no rows, both are 0, so the totals line still shows.
+        If m_dt.Rows.Count = m_detailCount Then
             Me.SumFooter.BackColor = Color.FloralWhite
             ' 0.236 matches the designer height of SumFooter.
             Me.SumFooter.Height = 0.236F

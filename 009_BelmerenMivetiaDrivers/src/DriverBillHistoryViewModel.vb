@@ -775,6 +775,16 @@ Public NotInheritable Class DriverBillHistoryViewModel
             details = DataPresenterHelper.GetFilteredInItems(Of DriverBillDetail)(Me.DataPresenter).ToArray
         End If
 
+        ' A home delivery bill (配送) is printed again as the home delivery report, the exhibit and then the copy.
+        If Me.IsHomeDelivery Then
+            For Each isExhibit In {True, False}
+                Using rep = New DriverBillHomeDeliveryReport(Me.SelectedBiller, Me.Driver, True, isExhibit, Me.IsReissue) With {.Bill = Me.Bill, .Details = details, .OperatorInfo = Me.OperatorInfo}
+                    ReportWindow.PrintPreview(rep, caption, Me.OperatorInfo, False)
+                End Using
+            Next
+            Return
+        End If
+
         ' The first preview is the bill itself, with or without details depending on the setting.
         ' A second preview always follows, and each report is disposed once its preview returns.
         If SystemInfo.IsDriverBillPriceVisible Then

@@ -1054,6 +1054,16 @@ Public NotInheritable Class DriverBillSubmitViewModel : Inherits BaseViewModel
          items = DataPresenterHelper.GetFilteredInItems(Of DriverBillDetail)(Me.DataPresenter).ToArray()
       End If
 
+      ' A home delivery bill (配送) is printed as the home delivery report, the exhibit and then the copy.
+      If Me.IsHomeDelivery Then
+         For Each isExhibit In {True, False}
+            Using report As New DriverBillHomeDeliveryReport(Me.SelectedBiller, Me.Driver, False, isExhibit, False) With {.Bill = Me.Bill, .Details = items, .OperatorInfo = Me.OperatorInfo}
+               ReportWindow.PrintPreview(report, caption, Me.OperatorInfo, False)
+            End Using
+         Next
+         Return
+      End If
+
       ' Two previews are always shown one after the other. The first is either the detailed or the
       ' no-detail report. The second is either the advance report or a second DriverBillReport.
       ' Each report is disposed after its preview closes.
