@@ -418,6 +418,12 @@ Public NotInheritable Class DriverBillDetails
         .Sales = row.ToDecimal("subtotal_price"),
         .Total = row.ToDecimal("detail_sum")
       }
+      ' The home deliveries of the slip, which the query gives when the system uses home delivery.
+      If table.Columns.Contains("takuhaibin_mei") Then
+        tmp.DeliveryName = row.Item("takuhaibin_mei").ToString
+        tmp.DeliveryCount = row.ToInt32("takuhaibin_count")
+        tmp.DeliveryPrice = row.ToDecimal("takuhaibin_price")
+      End If
 
       ' Sales, Total and Rate play no part in the filter, and amounts can cancel out. For example,
       ' agreed 3000, driver advance -3000 and no extras sum to 0, so the slip is hidden.
@@ -476,6 +482,12 @@ Public NotInheritable Class DriverBillDetails
         .Sales = row.ToDecimal("subtotal_price"),
         .Total = row.ToDecimal("detail_sum")
       }
+      ' The home deliveries of the slip, which the query gives when the system uses home delivery.
+      If table.Columns.Contains("takuhaibin_mei") Then
+        tmp.DeliveryName = row.Item("takuhaibin_mei").ToString
+        tmp.DeliveryCount = row.ToInt32("takuhaibin_count")
+        tmp.DeliveryPrice = row.ToDecimal("takuhaibin_price")
+      End If
 
       ' A line is kept when showNoCharge is True, or when agreed value plus driver advance plus
       ' extra sum is not zero.

@@ -36,6 +36,7 @@ Namespace Drivers
             ReportData.Execute("delete from d_seikyuu_driver_allowance where driver_id in " & Riders)
             ReportData.Execute("delete from d_seikyuu_rider where rider_id in " & Riders)
             ReportData.Execute("delete from d_denpyou_driver_takuhaibin where denpyou_id in (select denpyou_id from d_denpyou_rider where rider_id in " & Riders & ")")
+            ReportData.Execute("delete from m_kokyaku_takuhaibin where takuhaibin_id in (select takuhaibin_id from m_takuhaibin where takuhaibin_mei like 'RPT%')")
             ReportData.Execute("delete from d_denpyou_rider where rider_id in " & Riders)
             ReportData.Execute("delete from m_rider_allowance where rider_id in " & Riders)
             ReportData.Execute("delete from m_rider_salary where rider_id in " & Riders)
@@ -73,6 +74,13 @@ Namespace Drivers
                                "values (@p0, @p1, 1, @p2, @p3, @p4, 0, 0, 0, @p5, 100)", slipId, riderId, sales, agreed, extra1, advance)
             Return slipId
         End Function
+
+        ''' <summary>Home deliveries the driver carried on the slip for its sender: their name, count and what the driver is paid.</summary>
+        Public Sub AddHomeDelivery(slipId As Integer, name As String, count As Integer, pay As Decimal)
+            ReportData.Execute("insert into m_takuhaibin (takuhaibin_mei, tanka) values (@p0, 0)", name)
+            ReportData.Execute("insert into m_kokyaku_takuhaibin (kokyaku_id, takuhaibin_id) select kokyaku_id, (select max(takuhaibin_id) from m_takuhaibin) from d_denpyou_kokyaku where denpyou_id = @p0 and order_no = 0", slipId)
+            ReportData.Execute("insert into d_denpyou_driver_takuhaibin (denpyou_id, sitabarai, count) values (@p0, @p1, @p2)", slipId, pay, count)
+        End Sub
 
         ''' <summary>An allowance of the master and the driver's own percent or amount of it.</summary>
         Public Function AddAllowance(riderId As Integer, name As String, isTax As Boolean, percent As Decimal, price As Decimal) As Integer
