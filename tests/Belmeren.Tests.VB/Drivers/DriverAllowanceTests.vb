@@ -1,0 +1,72 @@
+Imports Belmeren.dss.Business
+Imports Belmeren.Mivetia.Drivers
+Imports Belmeren.Tests.VB.Forms
+Imports Xunit
+
+Namespace Drivers
+
+    ''' <summary>
+    ''' The drivers' allowances (menu 15040) and the allowance master (menu 15050): listed from the master and the
+    ''' drivers' settings, generated for a driver, edited and stored for the next bill.
+    ''' </summary>
+    <Collection("Database")>
+    Public Class DriverAllowanceTests
+        Implements IDisposable
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            DriverData.Restore()
+        End Sub
+
+        <Fact>
+        Public Sub TheAllowanceWindowListsTheMastersAllowancesAndEachDriversOwnFromTheirSettings()
+            DriverData.Prepare()
+            Dim rider = DriverData.AddDriver("DRV41", "手当一郎")
+            DriverData.AddAllowance(rider, "DRV燃料手当", True, 0D, 3000D)
+
+            Using viewModel As New DriverAllowanceViewModel With {.OperatorInfo = FormTesting.SignedIn}
+                Assert.Contains("DRV燃料手当", viewModel.Allowances.Select(Function(a) a.Name))
+                Dim own = viewModel.BillAllowances.Single(Function(a) a.DriverId = rider)
+                Assert.Equal({"DRV燃料手当", "3000"}, {own.AllowanceName, own.Price.ToString("0")})
+                Assert.Equal(0, own.Id)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub AllowancesGeneratedForADriverAreStoredEditedForTheNextBillAndDeletedWhenTakenOffTheList()
+            DriverData.Prepare()
+            Dim rider = DriverData.AddDriver("DRV42", "手当二郎")
+            DriverData.AddSlip("RPT-D421", rider, #5/10/2024#, 6000D, 4000D)
+            DriverData.AddAllowance(rider, "DRV燃料手当", True, 0D, 3000D)
+            DriverData.AddAllowance(rider, "DRV通信手当", True, 0D, 1000D)
+
+            Dim generated = BillAllowances.Generate(rider)
+            Assert.Equal(2, generated.Count)
+            Assert.Empty(BillAllowances.Generate(rider))
+
+            ' The list as the window's update command stores it: one allowance taken off, the other's amount changed.
+            Dim edited = Belmeren.Tools.Utilities.CommonModule.DeepCopy(generated.Where(Function(a) a.AllowanceName = "DRV燃料手当").ToList())
+            edited.Single().Price = 5000D
+            BillAllowances.Update(edited, generated, rider)
+
+            Dim stored = BillAllowances.Create(rider)
+            Assert.Equal({"DRV燃料手当"}, stored.Where(Function(a) a.Id <> 0).Select(Function(a) a.AllowanceName))
+            ' The next bill takes the stored amount: 4,000 + 5,000 + the settings' 1,000 for the one taken off, taxed.
+            Assert.Equal(10000D, DriverData.SearchBills().Single().SubTotal)
+        End Sub
+
+        <Fact>
+        Public Sub TheAllowanceListShowsTheMastersAllowancesInTheirOrder()
+            DriverData.Prepare()
+            ReportData.Execute("insert into m_allowance (allowance_name, calculate_subject_type, default_price, subject_percent, is_tax, is_payment, priority) values ('DRV後手当', 0, 100, 0, 1, 1, -1), ('DRV先手当', 1, 0, 5, 0, 1, -2)")
+
+            Using viewModel As New AllowanceListViewModel()
+                Dim ours = viewModel.Allowances.Where(Function(a) a.Name.StartsWith("DRV")).ToList()
+                Assert.Equal({"DRV先手当", "DRV後手当"}, ours.Select(Function(a) a.Name))
+                Assert.Equal({CInt(CalculateSubjectType.SalesSubtotal), CInt(CalculateSubjectType.None)}, ours.Select(Function(a) CInt(a.CalculateSubjectType)))
+                Assert.Equal(5D, ours(0).SubjectPercent)
+            End Using
+        End Sub
+
+    End Class
+
+End Namespace
