@@ -26,6 +26,7 @@ namespace Belmeren.Mivetia.Windows
         protected OperatorInfo _OperatorInfo;
 
         private string _Title = "";
+        private string _Message = "";
         private bool _IsWorking;
         private object _DataPresenter;
         private ViewModelCommand _EscCommand;
@@ -44,10 +45,13 @@ namespace Belmeren.Mivetia.Windows
         }
 
         /// <summary>
-        /// プロパティの入力エラーのメッセージ。エラーがなければ Nothing。
+        /// プロパティの入力エラーのメッセージ。エラーがなければ null。
         /// </summary>
-        /// <remarks>Named ErrorOf so that Visual Basic's locals called item are not taken for it.</remarks>
-        [System.Runtime.CompilerServices.IndexerName("ErrorOf")]
+        /// <remarks>
+        /// Visual Basic では既定プロパティ PropertyError として見えます (Item という名前だと、派生クラスの
+        /// For Each item のようなループ変数がこのプロパティを指してしまうため)。
+        /// </remarks>
+        [System.Runtime.CompilerServices.IndexerName("PropertyError")]
         public string this[string columnName]
         {
             get
@@ -55,11 +59,6 @@ namespace Belmeren.Mivetia.Windows
                 string message;
                 return _errors.TryGetValue(columnName, out message) ? message : null;
             }
-        }
-
-        string IDataErrorInfo.this[string columnName]
-        {
-            get { return this[columnName]; }
         }
 
         /// <summary>
@@ -100,6 +99,23 @@ namespace Belmeren.Mivetia.Windows
         /// <summary>
         /// 処理中かを取得または設定します。変わるとコマンドの実行可否を更新します。
         /// </summary>
+        /// <summary>
+        /// 処理の進み具合などを画面に表示するメッセージ
+        /// </summary>
+        public string Message
+        {
+            get { return _Message; }
+            set
+            {
+                if (_Message == value)
+                {
+                    return;
+                }
+                _Message = value;
+                RaisePropertyChanged();
+            }
+        }
+
         public bool IsWorking
         {
             get { return _IsWorking; }

@@ -30,10 +30,7 @@ namespace Belmeren.Mivetia.Windows
         protected string _defaultFieldsInfo;
 
         private readonly InteractionMessageTrigger _closeTrigger;
-        /// <summary>
-        /// オペレータ情報 (ビューモデルがまだないときに受け取ったもの)
-        /// </summary>
-        protected OperatorInfo _OperatorInfo;
+        protected OperatorInfo _operatorInfo;
         private bool _isClosed;
         private bool _disposed;
 
@@ -53,11 +50,11 @@ namespace Belmeren.Mivetia.Windows
             get
             {
                 var viewModel = DataContext as BaseViewModel;
-                return viewModel != null ? viewModel.OperatorInfo : _OperatorInfo;
+                return viewModel != null ? viewModel.OperatorInfo : _operatorInfo;
             }
             set
             {
-                _OperatorInfo = value;
+                _operatorInfo = value;
                 var viewModel = DataContext as BaseViewModel;
                 if (viewModel != null)
                 {
@@ -77,6 +74,14 @@ namespace Belmeren.Mivetia.Windows
         public DataPresenterBase MainGrid { get; set; }
 
         /// <summary>
+        /// 破棄済みか (Dispose が呼ばれたか) を取得します。
+        /// </summary>
+        public bool IsDisposed
+        {
+            get { return _disposed; }
+        }
+
+        /// <summary>
         /// 画面をモーダルで表示します。
         /// </summary>
         public virtual void ShowWindow(Window parent)
@@ -92,11 +97,12 @@ namespace Belmeren.Mivetia.Windows
         }
 
         /// <summary>
-        /// MainGrid の縦スクロールバーを常に表示します。MainGrid がまだ描かれていなければ何もしません。
+        /// MainGrid (未設定ならビューモデルの DataPresenter) の縦スクロールバーを常に表示します。
+        /// 一覧がまだ描かれていなければ何もしません。
         /// </summary>
         protected void SetVerticalScrollBarVisibility()
         {
-            var viewer = FindScrollViewer(MainGrid);
+            var viewer = FindScrollViewer(MainGrid ?? (DataContext as BaseViewModel)?.DataPresenter);
             if (viewer != null)
             {
                 viewer.VerticalScrollBarVisibility = ScrollBarVisibility.Visible;
@@ -127,9 +133,9 @@ namespace Belmeren.Mivetia.Windows
             _closeTrigger.Messenger = viewModel?.Messenger;
             // Operator info given before the view model existed is handed on to it.
             var baseViewModel = e.NewValue as BaseViewModel;
-            if (baseViewModel != null && _OperatorInfo != null && baseViewModel.OperatorInfo == null)
+            if (baseViewModel != null && _operatorInfo != null && baseViewModel.OperatorInfo == null)
             {
-                baseViewModel.OperatorInfo = _OperatorInfo;
+                baseViewModel.OperatorInfo = _operatorInfo;
             }
         }
 

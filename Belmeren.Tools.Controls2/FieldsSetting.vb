@@ -1,47 +1,45 @@
-Imports System.Deployment.Application
 Imports System.IO
 Imports System.Xml.Serialization
 Imports Infragistics.Windows.DataPresenter
 
 ''' <summary>
-''' 一覧画面の表示項目を XML ファイルに保存する設定の基本クラスです。項目は派生クラスがプロパティで宣言します。
+''' 一覧画面の表示項目 (項目ごとの表示・非表示) を XML ファイルに保存する設定の基本クラスです。
+''' ファイルは配置されたアプリケーションのデータフォルダーに置きます。
 ''' </summary>
-''' <remarks>ファイルは配置されたアプリケーションのデータフォルダーに置きます。列情報の書式は <see cref="FieldsSection"/> と同じです。</remarks>
 Public MustInherit Class FieldsSetting
 
     ''' <summary>
-    ''' 列情報 (表示状態と並び) を取得・設定します。
+    ''' 表示項目 ("項目名=Visible;項目名=Collapsed;..." の形)
     ''' </summary>
-    Public Property FieldInfos As String = ""
+    Public Property Fields As String = ""
 
     ''' <summary>
-    ''' データフォルダーの設定ファイルに保存された列情報を列に当てます。ファイルがないか読めないときは何もしません。
+    ''' ファイル fileName に保存した表示項目を項目に当てます。ファイルがなければ何もしません。
     ''' </summary>
     Public Shared Sub SetFieldsFromSetting(Of T As {FieldsSetting, New})(fields As FieldCollection, fileName As String)
-        Dim path As String = GetPath(fileName)
+        Dim path = GetPath(fileName)
         If Not File.Exists(path) Then Return
-        Try
-            Using fs As New FileStream(path, FileMode.Open, FileAccess.Read)
-                Dim setting = TryCast(New XmlSerializer(GetType(T)).Deserialize(fs), T)
-                If setting IsNot Nothing Then FieldsSection.SetFieldsFromDefaultString(fields, setting.FieldInfos)
-            End Using
-        Catch ex As InvalidOperationException
-            ' 壊れたファイルは既定の列のまま
-        End Try
+        Using stream = File.OpenRead(path)
+            Dim setting = DirectCast(New XmlSerializer(GetType(T)).Deserialize(stream), T)
+            FieldsSection.SetFieldsFromDefaultString(fields, setting.Fields)
+        End Using
     End Sub
 
     ''' <summary>
-    ''' 列の表示状態と並びをデータフォルダーの設定ファイルに保存します。
+    ''' 項目の表示・非表示をファイル fileName に保存します。
     ''' </summary>
     Public Shared Sub SaveFieldsFromSetting(Of T As {FieldsSetting, New})(fields As FieldCollection, fileName As String)
-        Dim setting As New T With {.FieldInfos = FieldsSection.GetDefaultFieldsInfo(fields)}
-        Using fs As New FileStream(GetPath(fileName), FileMode.Create, FileAccess.Write)
-            Call New XmlSerializer(GetType(T)).Serialize(fs, setting)
+        Dim setting As New T With {.Fields = FieldsSection.GetDefaultFieldsInfo(fields)}
+        Using stream = File.Create(GetPath(fileName))
+            Call New XmlSerializer(GetType(T)).Serialize(stream, setting)
         End Using
     End Sub
 
     Private Shared Function GetPath(fileName As String) As String
-        Return Path.Combine(ApplicationDeployment.CurrentDeployment.DataDirectory, fileName)
+        Dim folder = If(System.Deployment.Application.ApplicationDeployment.IsNetworkDeployed,
+                        System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory,
+                        AppDomain.CurrentDomain.BaseDirectory)
+        Return Path.Combine(folder, fileName)
     End Function
 
 End Class

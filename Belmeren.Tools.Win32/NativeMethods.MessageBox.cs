@@ -16,6 +16,20 @@ namespace Belmeren.Tools.Win32
             MB_YESNO = 0x00000004,
         }
 
+        /// <summary>チェックボックス付きメッセージボックスのボタン (MB_ 値)。</summary>
+        public enum SHMB_BUTTON
+        {
+            /// <summary>[OK] と「今後このメッセージを表示しない」。</summary>
+            CheckAndOK = 0x00000000,
+        }
+
+        /// <summary>チェックボックス付きメッセージボックスのアイコン (MB_ICON 値)。</summary>
+        public enum SHMB_ICON
+        {
+            /// <summary>アイコンなし。</summary>
+            None = 0x00000000,
+        }
+
         /// <summary>メッセージボックスで押されたボタン。</summary>
         public enum MessageBoxReturnValue
         {
@@ -27,6 +41,22 @@ namespace Belmeren.Tools.Win32
 
         /// <summary>警告アイコン (uType の MB_ICONWARNING)。</summary>
         public const int MB_ICONWARNING = 0x00000030;
+
+        /// <summary>メッセージボックスのボタンの種類 (uType の MB_ 値)。</summary>
+        public enum MB_SuType : uint
+        {
+            /// <summary>[OK]。</summary>
+            MB_OK = 0x00000000,
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>メッセージボックスで押されたボタンの ID。</summary>
+        public enum MB_Result
+        {
+            /// <summary>[いいえ]。</summary>
+            IDNO = 7,
+        }
 
         /// <summary>
         /// 「今後このメッセージを表示しない」の答えを保存するキー (HKEY_CURRENT_USER の下)。
@@ -62,6 +92,14 @@ namespace Belmeren.Tools.Win32
                 if (dialog.DoNotShowAgain && !string.IsNullOrEmpty(pszRegVal)) Suppress(pszRegVal, dialog.Result);
                 return dialog.Result;
             }
+        }
+
+        /// <summary>
+        /// <see cref="SHMessageBoxCheck(IntPtr, string, string, int, int, string)"/> with the MB_ value given unsigned.
+        /// </summary>
+        public static int SHMessageBoxCheck(IntPtr hwnd, string pszText, string pszTitle, uint uType, int iDefault, string pszRegVal)
+        {
+            return SHMessageBoxCheck(hwnd, pszText, pszTitle, unchecked((int)uType), iDefault, pszRegVal);
         }
 
         private static bool IsSuppressed(string name)

@@ -119,7 +119,7 @@ Public Class DriverBillHistoryListWindow
                     currentFieldInfos += FieldsSection.GetFieldInfoString(field)
                 Next
                 Dim setting = New DriverBillHistoryListFieldsSetting
-                setting.FieldInfos = currentFieldInfos
+                setting.Fields = currentFieldInfos
                 ' This is Nothing when no group is selected.
                 setting.DriverGroupName = _viewModel.SelectedGroup?.Name
                 Dim fieldsSetting As DriverBillHistoryListFieldsSetting = setting
@@ -140,7 +140,7 @@ Public Class DriverBillHistoryListWindow
                     For Each field As Field In fields
                         currentFieldInfos += FieldsSection.GetFieldInfoString(field)
                     Next
-                    section.FieldInfos = currentFieldInfos
+                    section.Fields = currentFieldInfos
                     section.DriverGroupName = _viewModel.SelectedGroup?.Name
 
                     ' 設定ファイルを更新する
@@ -167,7 +167,7 @@ Public Class DriverBillHistoryListWindow
                         ' the defaults in place.
                         Dim setting As DriverBillHistoryListFieldsSetting = xmlSerializer.Deserialize(fs)
                         If (Not setting Is Nothing) Then
-                            fieldInfos = setting.FieldInfos
+                            fieldInfos = setting.Fields
                             ' The group is restored before the field check. An empty FieldInfos
                             ' therefore still restores it here, unlike the configuration branch.
                             _viewModel.SelectedGroup = _viewModel.Groups.FirstOrDefault(Function(g) g.Name = setting.DriverGroupName)
@@ -198,7 +198,7 @@ Public Class DriverBillHistoryListWindow
                 Dim section As DriverBillHistoryListFieldsSection = FieldsSection.GetSection(Of DriverBillHistoryListFieldsSection)(config)
 
                 If (Not section Is Nothing) Then
-                    Dim fieldInfos = section.FieldInfos
+                    Dim fieldInfos = section.Fields
                     If (String.IsNullOrEmpty(fieldInfos)) Then
                         ' This exit also skips the group restore below.
                         Exit Try

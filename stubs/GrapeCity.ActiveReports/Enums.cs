@@ -111,7 +111,8 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	public enum LineStyle
 	{
 		Solid,
-		Dot
+		Dot,
+		DashDot
 	}
 
 	public enum ShapeType
@@ -134,7 +135,7 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		OnPage
 	}
 
-	/// <summary>What a text box sums: nothing, its group's records or all records.</summary>
+	/// <summary>What a text box with a DataField prints: the record's value, or a total of it (its group's records or all records).</summary>
 	public enum SummaryType
 	{
 		None,

@@ -1,4 +1,4 @@
-// Stand-in for the section report engine: Run walks the data source, raising the report and section events, summing summary boxes and laying sections out on pages; nothing is drawn.
+// Stand-in for the section report engine: Run walks the data source, raising the report and section events and laying sections out on pages; nothing is drawn.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -17,9 +17,8 @@ namespace GrapeCity.ActiveReports
 	/// <summary>
 	/// A report made of sections. <see cref="Run()" /> raises ReportStart and DataInitialize, then
 	/// takes the records of <see cref="DataSource" /> one by one: each control with a DataField takes
-	/// the record's field, group headers and footers are printed where their DataField's value
-	/// changes, summary text boxes (SummaryType) take the running sum of their field, and every
-	/// section raises Format before it is placed. A section that does not fit
+	/// the record's field (a total text box adds it to its total, a subtotal's starting again with its SummaryGroup), group headers and footers are printed where their DataField's value
+	/// changes, and every section raises Format before it is placed. A section that does not fit
 	/// above the page footer starts a new page (page footer, page header, repeated group headers).
 	/// The pages and the texts on them make <see cref="Document" />.
 	/// </summary>
@@ -143,6 +142,7 @@ namespace GrapeCity.ActiveReports
 			private Detail _detail;
 			private readonly List<GroupHeader> _groupHeaders = new List<GroupHeader> ();
 			private readonly List<GroupFooter> _groupFooters = new List<GroupFooter> ();
+			private readonly Dictionary<SectionReportModel.TextBox, decimal> _grandTotals = new Dictionary<SectionReportModel.TextBox, decimal> ();
 			private Page _page;
 			private float _y;
 			private float _bottom;
@@ -183,7 +183,6 @@ namespace GrapeCity.ActiveReports
 				_report.DataInitialize?.Invoke (_report, EventArgs.Empty);
 				var records = _report.Records ();
 
-				ResetSums (null);
 				StartPage ();
 				PrintSection (_reportHeader);
 				object[] keys = null;
@@ -191,7 +190,7 @@ namespace GrapeCity.ActiveReports
 					var newKeys = _groupHeaders.Select (h => FieldValue (record, h.DataField)).ToArray ();
 					if (keys != null) CloseGroups (FirstChange (keys, newKeys));
 					keys = newKeys;
-					for (var i = _openGroups; i < _groupHeaders.Count; i++) ResetSums (_groupHeaders[i].Name);
+					for (var i = _openGroups; i < _groupHeaders.Count; i++) StartSubTotals (_groupHeaders[i].Name);
 					BindAll (record);
 					for (var i = _openGroups; i < _groupHeaders.Count; i++) {
 						PrintSection (_groupHeaders[i]);
@@ -242,8 +241,10 @@ namespace GrapeCity.ActiveReports
 						if (string.IsNullOrEmpty (control.DataField)) continue;
 						var value = FieldValue (record, control.DataField);
 						if (control is SectionReportModel.TextBox box && box.SummaryType != SummaryType.None) {
-							if (value != null && decimal.TryParse (Convert.ToString (value, CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out var number)) box.Sum += number;
-							box.Value = box.Sum;
+							_grandTotals.TryGetValue (box, out var total);
+							if (value != null) total += Convert.ToDecimal (value, CultureInfo.InvariantCulture);
+							_grandTotals[box] = total;
+							box.Value = total;
 						} else {
 							control.Bind (value);
 						}
@@ -251,14 +252,11 @@ namespace GrapeCity.ActiveReports
 				}
 			}
 
-			/// <summary>Starts again the sums of the SubTotal boxes of the group that begins (all sums when group is null).</summary>
-			private void ResetSums (string group)
+			/// <summary>A group begins: the SubTotal boxes taken over it start again from nothing.</summary>
+			private void StartSubTotals (string group)
 			{
-				foreach (var section in _report.Sections) {
-					foreach (var control in section.Controls) {
-						if (!(control is SectionReportModel.TextBox box) || box.SummaryType == SummaryType.None) continue;
-						if (group == null || (box.SummaryType == SummaryType.SubTotal && box.SummaryGroup == group)) box.Sum = 0m;
-					}
+				foreach (var box in _grandTotals.Keys.Where (b => b.SummaryType == SummaryType.SubTotal && b.SummaryGroup == group).ToList ()) {
+					_grandTotals.Remove (box);
 				}
 			}
 

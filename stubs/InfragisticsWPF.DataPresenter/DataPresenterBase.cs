@@ -59,6 +59,14 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// The scrolling of the record area: its ScrollOwner is the grid's scroll viewer.
+        /// </summary>
+        public DataPresenterScrollInfo ScrollInfo
+        {
+            get { return new DataPresenterScrollInfo(this); }
+        }
+
+        /// <summary>
         /// 表示中のレコード (フィルターで外れていないもの) を取得します。
         /// </summary>
         public ReadOnlyCollection<Record> ViewableRecords
@@ -159,9 +167,33 @@ namespace Infragistics.Windows.DataPresenter
         public event EventHandler<RecordFilterChangedEventArgs> RecordFilterChanged;
 
         /// <summary>
-        /// A record was made for a data item (records kept from before are not raised again).
+        /// A record was made for a data item.
         /// </summary>
         public event EventHandler<InitializeRecordEventArgs> InitializeRecord;
+
+        /// <summary>
+        /// A record's IsExpanded was set to false.
+        /// </summary>
+        public event EventHandler<RecordCollapsedEventArgs> RecordCollapsed;
+
+        /// <summary>
+        /// A record's IsExpanded was set to true.
+        /// </summary>
+        public event EventHandler<RecordExpandedEventArgs> RecordExpanded;
+
+        internal void OnRecordExpandedChanged(Record record)
+        {
+            if (record.IsExpanded)
+            {
+                var handler = RecordExpanded;
+                if (handler != null) handler(this, new RecordExpandedEventArgs(record));
+            }
+            else
+            {
+                var handler = RecordCollapsed;
+                if (handler != null) handler(this, new RecordCollapsedEventArgs(record));
+            }
+        }
 
         /// <summary>
         /// Called once per field layout, when it has taken its fields from the first data item.
@@ -311,7 +343,7 @@ namespace Infragistics.Windows.DataPresenter
             var items = source.Cast<object>().ToList();
             var previous = _records.OfType<DataRecord>().ToList();
             var records = new List<Record>();
-            var created = new List<Record>();
+            var made = new List<Record>();
 
             if (items.Count > 0)
             {
@@ -328,10 +360,10 @@ namespace Infragistics.Windows.DataPresenter
                 {
                     var record = previous.FirstOrDefault(r => ReferenceEquals(r.DataItem, item) && r.FieldLayout == layout);
                     if (record != null) previous.Remove(record);
-                    else
+                    if (record == null)
                     {
                         record = new DataRecord(layout, item);
-                        created.Add(record);
+                        made.Add(record);
                     }
                     records.Add(record);
                 }
@@ -349,7 +381,7 @@ namespace Infragistics.Windows.DataPresenter
             var initializeRecord = InitializeRecord;
             if (initializeRecord != null)
             {
-                foreach (var record in created) initializeRecord(this, new InitializeRecordEventArgs(record));
+                foreach (var record in made) initializeRecord(this, new InitializeRecordEventArgs(record));
             }
         }
 

@@ -29,21 +29,7 @@ namespace Livet
 			item.Dispose();
 		}
 
-		public IEnumerator<IDisposable> GetEnumerator()
-		{
-			lock (_lock) {
-				return new List<IDisposable>(_items).GetEnumerator();
-			}
-		}
-
-		IEnumerator IEnumerable.GetEnumerator()
-		{
-			return GetEnumerator();
-		}
-
-		/// <summary>
-		/// Disposes the items held so far and forgets them; later items are held as before.
-		/// </summary>
+		/// <summary>Disposes the objects held so far and forgets them; later objects are held again.</summary>
 		public void Clear()
 		{
 			List<IDisposable> items;
@@ -54,6 +40,18 @@ namespace Livet
 			foreach (var item in items) {
 				item.Dispose();
 			}
+		}
+
+		public IEnumerator<IDisposable> GetEnumerator()
+		{
+			lock (_lock) {
+				return new List<IDisposable>(_items).GetEnumerator();
+			}
+		}
+
+		IEnumerator IEnumerable.GetEnumerator()
+		{
+			return GetEnumerator();
 		}
 
 		public void Dispose()

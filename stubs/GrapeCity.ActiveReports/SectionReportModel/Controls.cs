@@ -165,18 +165,15 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>Culture the value is formatted in (currency sign, separators); the report's when not set.</summary>
 		public CultureInfo CurrencyCulture { get; set; }
 
-		/// <summary>Name of the group header whose start begins a SubTotal again; empty for the whole report.</summary>
-		public string SummaryGroup { get; set; } = "";
-
-		/// <summary>Field whose distinct values a summary counts. Kept; no summaries are computed.</summary>
-		public string DistinctField { get; set; } = "";
-
 		/// <summary>
-		/// A SubTotal or GrandTotal box shows the sum of its DataField over the records read so far:
-		/// since its SummaryGroup's header last started (or the report started), or over the whole
-		/// report for GrandTotal.
+		/// GrandTotal: the box prints the sum of its DataField over the records read so far in the
+		/// run, instead of the current record's value; SubTotal: the same since its SummaryGroup's
+		/// header last began (the whole run when it names none).
 		/// </summary>
 		public SummaryType SummaryType { get; set; }
+
+		/// <summary>Name of the group header whose start begins a subtotal again; empty for the whole run.</summary>
+		public string SummaryGroup { get; set; } = "";
 
 		/// <summary>Where the running sum starts again. Kept; the sum follows SummaryType and SummaryGroup.</summary>
 		public SummaryRunning SummaryRunning { get; set; }
@@ -190,8 +187,8 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>How long text wraps. Kept.</summary>
 		public Document.Section.WrapMode WrapMode { get; set; }
 
-		/// <summary>The running sum of a summary box.</summary>
-		internal decimal Sum { get; set; }
+		/// <summary>Field whose distinct values a summary counts. Kept; no summaries are computed.</summary>
+		public string DistinctField { get; set; } = "";
 
 		internal override string PrintedText {
 			get { return _text; }
