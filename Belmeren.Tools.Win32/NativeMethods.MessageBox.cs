@@ -39,6 +39,9 @@ namespace Belmeren.Tools.Win32
             No = 7,
         }
 
+        /// <summary>警告アイコン (uType の MB_ICONWARNING)。</summary>
+        public const int MB_ICONWARNING = 0x00000030;
+
         /// <summary>メッセージボックスのボタンの種類 (uType の MB_ 値)。</summary>
         public enum MB_SuType : uint
         {

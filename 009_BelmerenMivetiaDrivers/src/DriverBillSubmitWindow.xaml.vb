@@ -119,7 +119,7 @@ Partial Public Class DriverBillSubmitWindow
                        fieldInfos &= FieldsSection.GetFieldInfoString(field)
                    Next
 
-                   Dim setting As New DriverBillSubmitFieldsSetting With {.FieldInfos = fieldInfos, .IsShowNoCharge = _viewModel.IsShowNoCharge}
+                   Dim setting As New DriverBillSubmitFieldsSetting With {.Fields = fieldInfos, .IsShowNoCharge = _viewModel.IsShowNoCharge}
                    Dim serializer As New XmlSerializer(GetType(DriverBillSubmitFieldsSetting))
                    ' Truncate requires the file to exist. SetSettings opens it with OpenOrCreate
                    ' on load, which creates it when absent.
@@ -136,7 +136,7 @@ Partial Public Class DriverBillSubmitWindow
                            fieldInfos &= FieldsSection.GetFieldInfoString(field)
                        Next
 
-                       section.FieldInfos = fieldInfos
+                       section.Fields = fieldInfos
                        section.IsShowNoCharge = _viewModel.IsShowNoCharge
                        ' Modified writes only the changed settings.
                        config.Save(ConfigurationSaveMode.Modified)
@@ -166,7 +166,7 @@ Partial Public Class DriverBillSubmitWindow
                            ' its default layout.
                            Dim setting As DriverBillSubmitFieldsSetting = CType(serializer.Deserialize(stream), DriverBillSubmitFieldsSetting)
                            If setting IsNot Nothing Then
-                               fieldInfos = setting.FieldInfos
+                               fieldInfos = setting.Fields
                                ' The file branch restores IsShowNoCharge before the field data is
                                ' checked, so it applies even when no columns were saved.
                                _viewModel.IsShowNoCharge = setting.IsShowNoCharge
@@ -195,7 +195,7 @@ Partial Public Class DriverBillSubmitWindow
                Else
                    Dim section As DriverBillSubmitFieldsSection = FieldsSection.GetSection(Of DriverBillSubmitFieldsSection)(ConfigurationExpress.GetConfiguration())
                    If section IsNot Nothing Then
-                       Dim fieldInfos As String = section.FieldInfos
+                       Dim fieldInfos As String = section.Fields
                        ' This early return also skips restoring IsShowNoCharge below, unlike the
                        ' file branch.
                        If String.IsNullOrEmpty(fieldInfos) Then

@@ -67,6 +67,29 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// 表示中のレコード (フィルターで外れていないもの) を取得します。
+        /// </summary>
+        public ReadOnlyCollection<Record> ViewableRecords
+        {
+            get { return _records.Where(r => !(r is DataRecord d && d.IsFilteredOut == true)).ToList().AsReadOnly(); }
+        }
+
+        /// <summary>
+        /// 全フィールドの既定の設定を取得・設定します。
+        /// </summary>
+        public FieldSettings FieldSettings { get; set; }
+
+        /// <summary>
+        /// フィールドレイアウトの既定の設定を取得・設定します。
+        /// </summary>
+        public FieldLayoutSettings FieldLayoutSettings { get; set; }
+
+        /// <summary>
+        /// 選択中のレコードをデータの現在項目と揃えるかを取得・設定します。
+        /// </summary>
+        public bool? IsSynchronizedWithCurrentItem { get; set; }
+
+        /// <summary>
         /// Items shown while no DataSource is set.
         /// </summary>
         public ObservableCollection<object> DataItems

@@ -92,6 +92,18 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		public Color RightColor { get; set; } = Color.Black;
 
 		public Color BottomColor { get; set; } = Color.Black;
+
+		/// <summary>Sets the style of all four lines; reads the left one.</summary>
+		public BorderLineStyle Style {
+			get { return LeftStyle; }
+			set { LeftStyle = TopStyle = RightStyle = BottomStyle = value; }
+		}
+
+		/// <summary>Sets the colour of all four lines; reads the left one.</summary>
+		public Color Color {
+			get { return LeftColor; }
+			set { LeftColor = TopColor = RightColor = BottomColor = value; }
+		}
 	}
 
 	/// <summary>Base of the controls that show text in a style.</summary>
@@ -158,15 +170,25 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 
 		/// <summary>
 		/// GrandTotal: the box prints the sum of its DataField over the records read so far in the
-		/// run, instead of the current record's value.
+		/// run, instead of the current record's value; SubTotal: the same since its SummaryGroup's
+		/// header last began (the whole run when it names none).
 		/// </summary>
 		public SummaryType SummaryType { get; set; }
 
-		/// <summary>Group a subtotal is taken over. Kept; only grand totals are computed.</summary>
+		/// <summary>Name of the group header whose start begins a subtotal again; empty for the whole run.</summary>
 		public string SummaryGroup { get; set; } = "";
 
-		/// <summary>Whether the text is shrunk to fit the box. Kept; text is not measured.</summary>
+		/// <summary>Where the running sum starts again. Kept; the sum follows SummaryType and SummaryGroup.</summary>
+		public SummaryRunning SummaryRunning { get; set; }
+
+		/// <summary>Culture the value is written in; null for CurrencyCulture or the report's.</summary>
+		public CultureInfo Culture { get; set; }
+
+		/// <summary>Whether the text shrinks to fit its box. Kept.</summary>
 		public bool ShrinkToFit { get; set; }
+
+		/// <summary>How long text wraps. Kept.</summary>
+		public Document.Section.WrapMode WrapMode { get; set; }
 
 		/// <summary>Field whose distinct values a summary counts. Kept; no summaries are computed.</summary>
 		public string DistinctField { get; set; } = "";
@@ -183,7 +205,7 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		private string Format (object value)
 		{
 			if (value == null || value is DBNull) return "";
-			var culture = CurrencyCulture ?? Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
+			var culture = Culture ?? CurrencyCulture ?? Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
 			if (!string.IsNullOrEmpty (OutputFormat) && value is IFormattable formattable) {
 				return formattable.ToString (OutputFormat, culture);
 			}
@@ -332,6 +354,20 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		public string MicroQRCodeOptions { get; set; }
 
 		public string QRCodeOptions { get; set; }
+
+		public string Code128Options { get; set; }
+
+		public string Code49Options { get; set; }
+
+		public string GS1CompositeOptions { get; set; }
+
+		public string MaxiCodeOptions { get; set; }
+
+		public string MicroPDF417Options { get; set; }
+
+		public string PDF417Options { get; set; }
+
+		public string RssExpandedStackedOptions { get; set; }
 
 		internal override string PrintedText {
 			get { return Text; }
