@@ -751,7 +751,7 @@ insert ignore into m_system (search_key, value, system_comment) values
 -- Lists the business queries join (item.id): 3 slip status, 4 slip type, 14 charge kind, 15 sex, 17 payment way,
 -- 19 sign, 20 surcharge tax kind, 21 surcharge amount kind, 29 stop-at kind, 30 transfer, 40 appointed time.
 insert ignore into item (id, sub_id, value, order_no) values
-	(3, 10, '受付', 1), (3, 15, '予約', 2), (3, 20, '手配済', 3), (3, 25, '求車中', 4), (3, 30, '荷受', 5),
+	(3, 10, '受付', 1), (3, 15, '求車中', 2), (3, 20, '手配済', 3), (3, 25, '予約', 4), (3, 30, '荷受', 5),
 	(3, 40, '配送中', 6), (3, 50, '完了', 7), (3, 60, '確定', 8), (3, 80, '取消', 9),
 	(4, 100, 'スポット', 1), (4, 110, '定期便', 2), (4, 111, '定期便(月極)', 3), (4, 120, '常駐', 4),
 	(4, 121, '常駐(月極)', 5), (4, 130, '宅配便', 6), (4, 150, '締め伝票', 7), (4, 200, '出精値引', 8), (4, 210, '入金', 9),
