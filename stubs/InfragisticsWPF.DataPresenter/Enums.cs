@@ -15,8 +15,12 @@ namespace Infragistics.Windows.DataPresenter
     /// </summary>
     public enum CustomizationType
     {
+        /// <summary>No customization.</summary>
+        None,
         /// <summary>Field positions and visibility.</summary>
         All,
+        /// <summary>Field widths and heights.</summary>
+        FieldExtent,
     }
 
     /// <summary>
@@ -25,5 +29,13 @@ namespace Infragistics.Windows.DataPresenter
     public enum FieldChooserDisplayOrder
     {
         SameAsDataPresenter,
+    }
+
+    /// <summary>
+    /// Whether the user may move fields.
+    /// </summary>
+    public enum AllowFieldMoving
+    {
+        Default,
     }
 }

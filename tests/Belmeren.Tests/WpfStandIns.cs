@@ -75,6 +75,7 @@ namespace Belmeren.Tests
             var mouse = module.DefineType("System.Windows.Input.Mouse", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
             mouse.DefineMethod("set_OverrideCursor", MethodAttributes.Public | MethodAttributes.Static, typeof(void), new[] { cursor }).GetILGenerator().Emit(OpCodes.Ret);
             mouse.CreateType();
+            DefineBrushes(module);
             return assembly;
         }
 
@@ -92,13 +93,15 @@ namespace Belmeren.Tests
             var button = DefineEnum(module, "MessageBoxButton", "OK", 0, "OKCancel", 1, "YesNoCancel", 3, "YesNo", 4);
             var image = DefineEnum(module, "MessageBoxImage", "None", 0, "Question", 32, "Exclamation", 48, "Information", 64);
             var result = DefineEnum(module, "MessageBoxResult", "None", 0, "OK", 1, "Cancel", 2, "Yes", 6, "No", 7);
-            DefineEnum(module, "MessageBoxOptions", "None", 0);
+            var options = DefineEnum(module, "MessageBoxOptions", "None", 0);
             // A question is answered Yes (6), a notice OK (1).
             var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
             foreach (var show in new[] {
                 (new[] { windowType, typeof(string), typeof(string), button, image, result }, 6),
                 (new[] { windowType, typeof(string), typeof(string) }, 1),
                 (new[] { typeof(string), typeof(string), button, image }, 1),
+                // The delivery slips tell of a failed car number save with the six-argument form.
+                (new[] { typeof(string), typeof(string), button, image, result, options }, 1),
                 (new[] { typeof(string), typeof(string) }, 1) })
             {
                 var il = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, result, show.Item1).GetILGenerator();
@@ -116,6 +119,36 @@ namespace Belmeren.Tests
             converter.CreateType();
             DefineApplication(module);
             return assembly;
+        }
+
+        /// <summary>
+        /// What a delivery slip names for its pattern colour (a brush made from a colour name) and
+        /// an order row for its visibility: types only, their members throw if ever run (the
+        /// pattern colour is off in the settings).
+        /// </summary>
+        private static void DefineBrushes(ModuleBuilder module)
+        {
+            var color = module.DefineType("System.Windows.Media.Color", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.SequentialLayout, typeof(ValueType)).CreateType();
+            var brush = module.DefineType("System.Windows.Media.Brush", TypeAttributes.Public | TypeAttributes.Class);
+            Throw(brush.DefineMethod("Freeze", MethodAttributes.Public, typeof(void), Type.EmptyTypes).GetILGenerator());
+            var brushType = brush.CreateType();
+            var solid = module.DefineType("System.Windows.Media.SolidColorBrush", TypeAttributes.Public | TypeAttributes.Class, brushType);
+            Throw(solid.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, new[] { color }).GetILGenerator());
+            solid.CreateType();
+            var converter = module.DefineType("System.Windows.Media.ColorConverter", TypeAttributes.Public | TypeAttributes.Class);
+            Throw(converter.DefineMethod("ConvertFromString", MethodAttributes.Public | MethodAttributes.Static, typeof(object), new[] { typeof(string) }).GetILGenerator());
+            converter.CreateType();
+            var visibility = module.DefineEnum("System.Windows.Visibility", TypeAttributes.Public, typeof(int));
+            visibility.DefineLiteral("Visible", 0);
+            visibility.DefineLiteral("Hidden", 1);
+            visibility.DefineLiteral("Collapsed", 2);
+            visibility.CreateType();
+        }
+
+        private static void Throw(ILGenerator il)
+        {
+            il.Emit(OpCodes.Newobj, typeof(NotSupportedException).GetConstructor(Type.EmptyTypes));
+            il.Emit(OpCodes.Throw);
         }
 
         /// <summary>
