@@ -10,7 +10,7 @@ using Livet.Messaging;
 using Livet.Messaging.Windows;
 using Xunit;
 
-namespace Belmeren.Tests.Vehicles
+namespace Belmeren.Tests.Vehicles2
 {
     /// <summary>
     /// The vehicle window (from the search's New and Edit): registering a new vehicle with its

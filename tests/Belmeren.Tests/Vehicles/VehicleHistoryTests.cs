@@ -4,7 +4,7 @@ using Belmeren.dss.Business;
 using Belmeren.Mivetia.Vehicles2;
 using Xunit;
 
-namespace Belmeren.Tests.Vehicles
+namespace Belmeren.Tests.Vehicles2
 {
     /// <summary>
     /// The vehicle history window (from the vehicle window's add and edit): what it checks and what it

@@ -8,7 +8,7 @@ using Livet.Messaging;
 using Livet.Messaging.Windows;
 using Xunit;
 
-namespace Belmeren.Tests.Vehicles
+namespace Belmeren.Tests.Vehicles2
 {
     /// <summary>
     /// The vehicle option, type and group windows (from the search's buttons): records added, deleted

@@ -6,7 +6,7 @@ using Belmeren.Mivetia.Vehicles2;
 using Belmeren.Tests.Bill;
 using Xunit;
 
-namespace Belmeren.Tests.Vehicles
+namespace Belmeren.Tests.Vehicles2
 {
     /// <summary>
     /// The vehicle search (menu 2013/12013): the conditions it searches by, and deleting the checked

@@ -7,7 +7,7 @@ using System.Windows.Forms;
 using Belmeren.dss.Forms2;
 using Belmeren.Tests.Bill;
 
-namespace Belmeren.Tests.Vehicles
+namespace Belmeren.Tests.Vehicles2
 {
     /// <summary>
     /// What the vehicle part's tests share: the signed-in operator (the bill tests' one, with WPF's
