@@ -167,7 +167,7 @@ namespace Belmeren.Mivetia.Drivers2
                 // line. Drivers is then overwritten with the full list.
                 SelectedGroup = Groups.First();
                 // ドライバーコレクション
-                OriginDrivers = dss.Business.Drivers.Create(_OperatorInfo, DriverAciveType.Normal, true, false);
+                OriginDrivers = dss.Business.Drivers.Create(_OperatorInfo, DriverAciveType.Active, true, false);
                 Drivers = OriginDrivers;
             }
         }

@@ -43,13 +43,13 @@ namespace Belmeren.Mivetia.Drivers2
         {
             // Before the view model exists, the value is held in the base field, and
             // OnContentRendered passes it to the new view model.
-            get => _viewModel != null ? _viewModel.OperatorInfo : _OperatorInfo;
+            get => _viewModel != null ? _viewModel.OperatorInfo : _operatorInfo;
             set
             {
                 if (_viewModel != null)
                     _viewModel.OperatorInfo = value;
                 else
-                    _OperatorInfo = value;
+                    _operatorInfo = value;
             }
         }
 
@@ -164,7 +164,7 @@ namespace Belmeren.Mivetia.Drivers2
                     }
                     DriverAllowanceFieldsSetting setting = new DriverAllowanceFieldsSetting()
                     {
-                        FieldInfos = builder.ToString(),
+                        Fields = builder.ToString(),
                         DriverGroupName = _viewModel.SelectedGroup?.Name,
                     };
 
@@ -187,7 +187,7 @@ namespace Belmeren.Mivetia.Drivers2
                         {
                             builder.Append(FieldsSection.GetFieldInfoString(field));
                         }
-                        section.FieldInfos = builder.ToString();
+                        section.Fields = builder.ToString();
                         section.DriverGroupName = _viewModel.SelectedGroup?.Name;
                         // Only changed settings are written back to the config file.
                         configuration.Save(ConfigurationSaveMode.Modified);
@@ -222,7 +222,7 @@ namespace Belmeren.Mivetia.Drivers2
                             DriverAllowanceFieldsSetting setting = serializer.Deserialize(stream) as DriverAllowanceFieldsSetting;
                             if (setting != null)
                             {
-                                fieldInfos = setting.FieldInfos;
+                                fieldInfos = setting.Fields;
                                 // If the saved name is null or no longer matches a group, the
                                 // selection becomes null.
                                 _viewModel.SelectedGroup = _viewModel.Groups?.FirstOrDefault(g => g.Name == setting.DriverGroupName);
@@ -258,7 +258,7 @@ namespace Belmeren.Mivetia.Drivers2
                     DriverAllowanceFieldsSection section = FieldsSection.GetSection<DriverAllowanceFieldsSection>(configuration);
                     if (section != null)
                     {
-                        string fieldInfos = section.FieldInfos;
+                        string fieldInfos = section.Fields;
                         if (string.IsNullOrEmpty(fieldInfos)) return;
                         foreach (string fieldInfo in fieldInfos.Split(';'))
                         {

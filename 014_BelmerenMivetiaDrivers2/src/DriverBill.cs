@@ -18,7 +18,7 @@ namespace Belmeren.Mivetia.Drivers2
 	/// the total reruns Calculate, so derived figures (subtotals, tax, total) stay in step with
 	/// inputs; setting fields directly does not.
 	/// </summary>
-	public sealed class DriverBill : NotificationObject, IDriverBill
+	public sealed partial class DriverBill : NotificationObject, IDriverBill
 	{
 		private String _AccountGroup;
 		private int _bill_Id;
@@ -774,7 +774,7 @@ namespace Belmeren.Mivetia.Drivers2
             this._TaxRate = Tax.Create(this._endDate).Rate;
             // No separate tax is added when the statement is tax-inclusive or the system tax type
             // is internal, since the subtotal already contains the tax.
-            if (this._IsTaxInclude || (SystemInfo.TaxType == TaxType.Internal))
+            if (this._IsTaxInclude || (SystemInfo.TaxType == Belmeren.dss.Forms2.TaxType.Inside))
             {
                 // Writes the field directly, so no change notification is raised for SalesTax or
                 // TaxRate here.
@@ -1054,19 +1054,19 @@ namespace Belmeren.Mivetia.Drivers2
             {
                 switch (allowance.CalculateSubjectType)
                 {
-                    case CalculateSubjectType.ContractSubTotal:
+                    case CalculateSubjectType.ContractSubtotal:
                         {	// 請負金額への乗率 
                             // Percentage allowances round up. Example: contract subtotal 9,650 at
                             // 2% gives Ceiling(193) = 193.
                             allowance.Price = Math.Ceiling(this.ContractSubtotal * allowance.SubjectPercent / 100);
                         }
                         break;
-                    case CalculateSubjectType.SalesSubTotal:
+                    case CalculateSubjectType.SalesSubtotal:
                         {	// 売上金額への乗率
                             allowance.Price = Math.Ceiling(this.SalesSubtotal * allowance.SubjectPercent / 100);
                         }
                         break;
-                    case CalculateSubjectType.Undefined:
+                    case CalculateSubjectType.None:
                     default: break;
                 }
             }

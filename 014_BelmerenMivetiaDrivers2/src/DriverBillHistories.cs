@@ -73,7 +73,7 @@ namespace Belmeren.Mivetia.Drivers2 {
 		/// <param name="riderId">配達員ID</param>
 		/// <param name="isIssue">true:発行</param>
 		/// <returns>下払請求</returns>
-		public static ObservableCollection<DriverBillHistory> Create(DateTime beginDate, DateTime endDate, int? riderId, bool isIssue = true) {
+		public static ObservableCollection<DriverBillHistory> Create(DateTime beginDate, DateTime endDate, int? riderId = null, bool isIssue = true) {
             var histories = new ObservableCollection<DriverBillHistory>();
 
 			//--下払請求作成処理用のクエリ--
@@ -186,44 +186,44 @@ namespace Belmeren.Mivetia.Drivers2 {
 
 			var source = new Dictionary<string, decimal>();
 
-			// Business and BusinessAdjustment are counted together. Staff and Director have
+			// Corporation and Individual are counted together. Salary and Remuneration have
 			// separate lines below.
 			AddDictiionary(source, "基本請負額", histories.Where(history => 
-				history.DriverType == DriverType.Business || history.DriverType == DriverType.BusinessAdjustment).Sum(history => history.ContractBase));
+				history.DriverType == DriverType.Corporation || history.DriverType == DriverType.Individual).Sum(history => history.ContractBase));
 
 			AddDictiionary(source, "下払額小計", histories.Where(history =>
-				history.DriverType == DriverType.Business || history.DriverType == DriverType.BusinessAdjustment).Sum(history => history.AgreedTotal));
+				history.DriverType == DriverType.Corporation || history.DriverType == DriverType.Individual).Sum(history => history.AgreedTotal));
 
 			AddDictiionary(source, "下払額値引", histories.Where(history =>
-				history.DriverType == DriverType.Business || history.DriverType == DriverType.BusinessAdjustment).Sum(history => history.AgreedDiscount));
+				history.DriverType == DriverType.Corporation || history.DriverType == DriverType.Individual).Sum(history => history.AgreedDiscount));
 			
 			AddDictiionary(source, "請負額合計", histories.Where(history =>
-				history.DriverType == DriverType.Business || history.DriverType == DriverType.BusinessAdjustment).Sum(history => history.ContractSubtotal));
+				history.DriverType == DriverType.Corporation || history.DriverType == DriverType.Individual).Sum(history => history.ContractSubtotal));
 
 			AddDictiionary(source, "基本給", histories.Where(history =>
-				history.DriverType == DriverType.Staff).Sum(history => history.ContractBase));
+				history.DriverType == DriverType.Salary).Sum(history => history.ContractBase));
 
 			// Sales allowance and discount lines for staff and directors are added only when their
 			// sum is non-zero. Base pay, director fees and the business lines are always added,
 			// even when they are zero.
 			if (histories.Where(history =>
-				history.DriverType == DriverType.Staff).Sum(history => history.AgreedTotal) != decimal.Zero) {
-				AddDictiionary(source, "売上手当(給与)", histories.Where(history =>	history.DriverType == DriverType.Staff).Sum(history => history.AgreedTotal));
+				history.DriverType == DriverType.Salary).Sum(history => history.AgreedTotal) != decimal.Zero) {
+				AddDictiionary(source, "売上手当(給与)", histories.Where(history =>	history.DriverType == DriverType.Salary).Sum(history => history.AgreedTotal));
 			}
 
 			if (histories.Where(history =>
-				history.DriverType == DriverType.Staff).Sum(history => history.AgreedDiscount) != decimal.Zero) {
-				AddDictiionary(source, "給与値引", histories.Where(history	=>	history.DriverType == DriverType.Staff).Sum(history => history.AgreedDiscount));
+				history.DriverType == DriverType.Salary).Sum(history => history.AgreedDiscount) != decimal.Zero) {
+				AddDictiionary(source, "給与値引", histories.Where(history	=>	history.DriverType == DriverType.Salary).Sum(history => history.AgreedDiscount));
 			}
-			AddDictiionary(source, "役員報酬", histories.Where(history	=>	history.DriverType == DriverType.Director).Sum(history => history.ContractBase));
+			AddDictiionary(source, "役員報酬", histories.Where(history	=>	history.DriverType == DriverType.Remuneration).Sum(history => history.ContractBase));
 
 			if (histories.Where(history =>
-				history.DriverType == DriverType.Director).Sum(history => history.AgreedTotal) != decimal.Zero) {
-				AddDictiionary(source, "売上手当(報酬)", histories.Where(history => history.DriverType == DriverType.Director).Sum(history => history.AgreedTotal));
+				history.DriverType == DriverType.Remuneration).Sum(history => history.AgreedTotal) != decimal.Zero) {
+				AddDictiionary(source, "売上手当(報酬)", histories.Where(history => history.DriverType == DriverType.Remuneration).Sum(history => history.AgreedTotal));
 			}
 
-			if (histories.Where(history => history.DriverType == DriverType.Director).Sum(history => history.AgreedDiscount) != decimal.Zero) {
-				AddDictiionary(source, "報酬値引", histories.Where(history => history.DriverType == DriverType.Director).Sum(history => history.AgreedDiscount));
+			if (histories.Where(history => history.DriverType == DriverType.Remuneration).Sum(history => history.AgreedDiscount) != decimal.Zero) {
+				AddDictiionary(source, "報酬値引", histories.Where(history => history.DriverType == DriverType.Remuneration).Sum(history => history.AgreedDiscount));
 			}
 
 			AddDictiionary(source, SystemInfo.DriverBillExtraCharge1, histories.Sum(history => history.Extra1));
@@ -248,17 +248,17 @@ namespace Belmeren.Mivetia.Drivers2 {
 
 			// Each SubTotal total is split by driver type. The after-deduction total, however,
 			// adds SubTotal for all bills.
-			AddDictiionary(source, "給与合計", histories.Where(history => history.DriverType ==DriverType.Staff).Sum(history => history.SubTotal));
-			AddDictiionary(source,"課税額合計", histories.Where(history => history.DriverType == DriverType.Business || history.DriverType == DriverType.BusinessAdjustment).Sum(h => h.SubTotal));
-			AddDictiionary(source, "報酬合計", histories.Where(history => history.DriverType == DriverType.Director).Sum(history => history.SubTotal));
-			AddDictiionary(source,"消費税", histories.Where(history => history.DriverType == DriverType.Business || history.DriverType == DriverType.BusinessAdjustment).Sum(h => h.SalesTax));
+			AddDictiionary(source, "給与合計", histories.Where(history => history.DriverType ==DriverType.Salary).Sum(history => history.SubTotal));
+			AddDictiionary(source,"課税額合計", histories.Where(history => history.DriverType == DriverType.Corporation || history.DriverType == DriverType.Individual).Sum(h => h.SubTotal));
+			AddDictiionary(source, "報酬合計", histories.Where(history => history.DriverType == DriverType.Remuneration).Sum(history => history.SubTotal));
+			AddDictiionary(source,"消費税", histories.Where(history => history.DriverType == DriverType.Corporation || history.DriverType == DriverType.Individual).Sum(h => h.SalesTax));
 			
 			// This list is rebuilt on purpose. The after-deduction total below sums only the
 			// tax-type advance allowances gathered here, not the sales allowances collected
 			// earlier.
 			allowances = new List<BillAllowance>();
 			foreach (var history in histories) {
-				allowances.AddRange(history.AdvanceAllowances.Where(a => a.AllowanceType == BillAllowanceType.Tax));
+				allowances.AddRange(history.AdvanceAllowances.Where(a => a.AllowanceType == BillAllowanceType.Deduction));
 			}
 
 			 foreach (var grpAllowances in allowances.GroupBy(allowance => allowance.AllowanceName).ToArray()) {
@@ -279,7 +279,7 @@ namespace Belmeren.Mivetia.Drivers2 {
 			// but take no part in the after-deduction total.
 			allowances = new List<BillAllowance>();
 			foreach (var history in histories) {
-				allowances.AddRange(history.AdvanceAllowances.Where(a => a.AllowanceType != BillAllowanceType.Tax));
+				allowances.AddRange(history.AdvanceAllowances.Where(a => a.AllowanceType != BillAllowanceType.Deduction));
 			}
 
 			foreach (var grpAllowances in allowances.GroupBy(allowance => allowance.AllowanceName).ToArray()) {

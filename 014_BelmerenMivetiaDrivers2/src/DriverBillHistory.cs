@@ -660,7 +660,7 @@ namespace Belmeren.Mivetia.Drivers2 {
 
 			// No tax is added when the bill or the system setting is tax-inclusive. The fields are
 			// written directly, so SalesTax raises no change notification.
-			if(this._IsTaxInclude || SystemInfo.TaxType == TaxType.TaxInclude) {
+			if(this._IsTaxInclude || SystemInfo.TaxType == TaxType.Inside) {
 				this._SalesTax = 0;
 			} else {
 				// External tax is computed on SubTotal only; advances, adjustment and advance
@@ -742,7 +742,7 @@ namespace Belmeren.Mivetia.Drivers2 {
 
 			// The tax-type line is printed only for the two order (subcontract) driver types;
 			// employee statements carry no tax class.
-			if(this.DriverType == DriverType.Order1 || this.DriverType == DriverType.Order2) {
+			if(this.DriverType == DriverType.Corporation || this.DriverType == DriverType.Individual) {
 				ret.Add(new DriverItem() {
 					Title = this._title,
 					DriverCode = this.DriverCode,
@@ -765,10 +765,10 @@ namespace Belmeren.Mivetia.Drivers2 {
 				Total = this.Total,
 			};
 			switch(this.DriverType) {
-				case DriverType.Employee1:
+				case DriverType.Salary:
 					item.ItemName = "基本給";
 					break;
-				case DriverType.Employee2:
+				case DriverType.Remuneration:
 					item.ItemName = "役員報酬";
 					break;
 				default:
@@ -777,7 +777,7 @@ namespace Belmeren.Mivetia.Drivers2 {
 			}
 			ret.Add(item);
 
-			if(this.DriverType == DriverType.Employee1 || this.DriverType == DriverType.Employee2) {
+			if(this.DriverType == DriverType.Salary || this.DriverType == DriverType.Remuneration) {
 				// For employees the agreed amount line is left out when it is zero; for other
 				// types it always prints, even at zero.
 				if(this.AgreedTotal != 0) {
@@ -815,10 +815,10 @@ namespace Belmeren.Mivetia.Drivers2 {
 				Total = this.Total,
 			};
 			switch(this.DriverType) {
-				case DriverType.Employee1:
+				case DriverType.Salary:
 					item.ItemName = "給与値引";
 					break;
-				case DriverType.Employee2:
+				case DriverType.Remuneration:
 					item.ItemName = "報酬値引";
 					break;
 				default:
@@ -851,10 +851,10 @@ namespace Belmeren.Mivetia.Drivers2 {
 				Total = this.Total,
 			};
 			switch(this.DriverType) {
-				case DriverType.Employee1:
+				case DriverType.Salary:
 					item.ItemName = "給与合計";
 					break;
-				case DriverType.Employee2:
+				case DriverType.Remuneration:
 					item.ItemName = "報酬合計";
 					break;
 				default:
@@ -863,7 +863,7 @@ namespace Belmeren.Mivetia.Drivers2 {
 			}
 			ret.Add(item);
 
-			if(this.DriverType == DriverType.Order1 || this.DriverType == DriverType.Order2) {
+			if(this.DriverType == DriverType.Corporation || this.DriverType == DriverType.Individual) {
 				if(!this.IsTaxInclude) {
 					ret.Add(new DriverItem() {
 						Title = this._title,
@@ -894,7 +894,7 @@ namespace Belmeren.Mivetia.Drivers2 {
 			// Their prices are added, so they are expected to be stored negative to act as
 			// deductions.
 			var advTax = this.AdvanceAllowances.Where((BillAllowance a) => {
-				return a.AllowanceType == BillAllowanceType.TaxDeduction;
+				return a.AllowanceType == BillAllowanceType.Deduction;
 			});
 			// advTax is a deferred query and is enumerated again for Sum; it reads the same
 			// source, so the printed subtotal matches the listed lines.
@@ -928,7 +928,7 @@ namespace Belmeren.Mivetia.Drivers2 {
 			SetDriverItem(ret, index++, "立替額合計", this.Advance);
 			SetDriverItem(ret, index++, "調整額", this.Adjustment);
 
-			var advNotTax = this.AdvanceAllowances.Where((a) => { return a.AllowanceType != BillAllowanceType.TaxDeduction; });
+			var advNotTax = this.AdvanceAllowances.Where((a) => { return a.AllowanceType != BillAllowanceType.Deduction; });
 			foreach(var ala in advNotTax) {
 				SetDriverItem(ret, index++, ala.AllowanceName, ala.Price);
 			}

@@ -108,7 +108,7 @@ namespace Belmeren.Mivetia.Drivers2
                     }
 
                     // The no-charge display option is stored together with the column layout.
-                    var setting = new DriverBillSubmitFieldsSetting() { FieldInfos = sFieldInfos, IsShowNoCharge = _viewModel.IsShowNoCharge };
+                    var setting = new DriverBillSubmitFieldsSetting() { Fields = sFieldInfos, IsShowNoCharge = _viewModel.IsShowNoCharge };
                     var conf = new XmlSerializer(typeof(DriverBillSubmitFieldsSetting));
 
                     // FileMode.Truncate throws if the file does not exist. SetSettings opens it
@@ -132,7 +132,7 @@ namespace Belmeren.Mivetia.Drivers2
                             sFieldInfos += FieldsSection.GetFieldInfoString(field);
                         }
 
-                        section.FieldInfos = sFieldInfos;
+                        section.Fields = sFieldInfos;
                         section.IsShowNoCharge = _viewModel.IsShowNoCharge;
                         config.Save(ConfigurationSaveMode.Modified);
                     }
@@ -167,7 +167,7 @@ namespace Belmeren.Mivetia.Drivers2
                             var setting = (DriverBillSubmitFieldsSetting)conf.Deserialize(fs);
                             if (setting != null)
                             {
-                                sFieldInfos = setting.FieldInfos;
+                                sFieldInfos = setting.Fields;
                                 _viewModel.IsShowNoCharge = setting.IsShowNoCharge;
                             }
                         }
@@ -202,7 +202,7 @@ namespace Belmeren.Mivetia.Drivers2
                     var section = FieldsSection.GetSection<DriverBillSubmitFieldsSection>(ConfigurationExpress.GetConfiguration());
                     if (section != null)
                     {
-                        var sFieldInfos = section.FieldInfos;
+                        var sFieldInfos = section.Fields;
 
                         // In this branch the early return also skips restoring IsShowNoCharge,
                         // unlike the XML branch.

@@ -9,6 +9,7 @@ using Belmeren.dss.Business;
 using Belmeren.dss.Forms2;
 using Label = GrapeCity.ActiveReports.SectionReportModel.Label;
 using TextBox = GrapeCity.ActiveReports.SectionReportModel.TextBox;
+using Detail = GrapeCity.ActiveReports.SectionReportModel.Detail;
 
 namespace Belmeren.Mivetia.Drivers2
 {

@@ -1114,7 +1114,7 @@ namespace Belmeren.Mivetia.Drivers2
                             // Read on the same facade before commit, because last_insert_id is
                             // scoped to the connection.
                             var id = facade.ExecuteScalar("select last_insert_id();");
-                            ReportId = id.ToInt32();
+                            ReportId = ConverterModule.ToInt32(id);
                         }
 
                         // Commit and Rollback on the facade show that the insert runs in a

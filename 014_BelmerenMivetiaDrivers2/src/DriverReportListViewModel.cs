@@ -466,7 +466,7 @@ namespace Belmeren.Mivetia.Drivers2
                     case (int)MySqlErrorCode.UnableToConnectToHost:
                         MessageBox.Show("データベースへの接続に失敗しました。サーバーに接続できません。\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。", "運転日報一覧", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
-                    case (int)MySqlErrorCode.BadField:
+                    case (int)MySqlErrorCode.BadFieldError:
                         MessageBox.Show("存在しないフィールドを指定しました。開発元に連絡してください。\n\n" + e.Message, "運転日報一覧", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
                     case (int)MySqlErrorCode.ParseError:

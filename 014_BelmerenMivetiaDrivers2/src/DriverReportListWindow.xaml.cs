@@ -154,7 +154,7 @@ namespace Belmeren.Mivetia.Drivers2
             #endregion
 
             #region ContentRendered イベント OnWindowContentRendered
-            _compositeDisposable.Add(new LivetWeakEventListener<RoutedEventHandler, RoutedEventArgs>(
+            _compositeDisposable.Add(new LivetWeakEventListener<System.EventHandler, System.EventArgs>(
                 h => h.Invoke,
                 h => this.ContentRendered += h,
                 h => this.ContentRendered -= h,
@@ -234,7 +234,7 @@ namespace Belmeren.Mivetia.Drivers2
 
                             if (setting != null)
                             {
-                                fieldInfos = setting.FieldInfos;
+                                fieldInfos = setting.Fields;
                             }
                         }
 
@@ -283,7 +283,7 @@ namespace Belmeren.Mivetia.Drivers2
                     
                     if (section != null)
                     {
-                        var fieldInfos = section.FieldInfos;
+                        var fieldInfos = section.Fields;
 
                         if (string.IsNullOrEmpty(fieldInfos))
                         {

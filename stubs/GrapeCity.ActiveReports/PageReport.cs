@@ -13,6 +13,15 @@ namespace GrapeCity.ActiveReports
 	{
 		private PageDocument _document;
 
+		public PageReport ()
+		{
+		}
+
+		/// <summary>A report whose layout is in the file; the layout is not read here.</summary>
+		public PageReport (System.IO.FileInfo definitionFile)
+		{
+		}
+
 		/// <summary>The document of the report, made when first asked for.</summary>
 		public PageDocument Document {
 			get { return _document ?? (_document = new PageDocument (this)); }

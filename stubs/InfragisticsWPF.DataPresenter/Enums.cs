@@ -38,4 +38,15 @@ namespace Infragistics.Windows.DataPresenter
     {
         Default,
     }
+
+    /// <summary>
+    /// Where a summary's result is shown.
+    /// </summary>
+    public enum SummaryDisplayAreas
+    {
+        /// <summary>Where the grid places it by default.</summary>
+        None,
+        /// <summary>In a row fixed at the bottom of the grid.</summary>
+        BottomFixed,
+    }
 }

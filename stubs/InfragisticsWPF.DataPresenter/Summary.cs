@@ -16,6 +16,9 @@ namespace Infragistics.Windows.DataPresenter
         private IFormatProvider _stringFormatProvider;
         private object _toolTip;
         private SummaryCalculator _calculator;
+        private string _key;
+        private string _positionFieldName;
+        private SummaryDisplayAreas _displayArea;
 
         public event PropertyChangedEventHandler PropertyChanged;
 
@@ -62,6 +65,33 @@ namespace Infragistics.Windows.DataPresenter
         {
             get { return _calculator; }
             set { Set(ref _calculator, value, "Calculator"); }
+        }
+
+        /// <summary>
+        /// The name the definition is found by among a layout's summaries.
+        /// </summary>
+        public string Key
+        {
+            get { return _key; }
+            set { Set(ref _key, value, "Key"); }
+        }
+
+        /// <summary>
+        /// The field under whose column the result is shown; empty for the source field's.
+        /// </summary>
+        public string PositionFieldName
+        {
+            get { return _positionFieldName; }
+            set { Set(ref _positionFieldName, value, "PositionFieldName"); }
+        }
+
+        /// <summary>
+        /// Where the result is shown.
+        /// </summary>
+        public SummaryDisplayAreas DisplayArea
+        {
+            get { return _displayArea; }
+            set { Set(ref _displayArea, value, "DisplayArea"); }
         }
 
         private void Set<T>(ref T storage, T value, string propertyName)

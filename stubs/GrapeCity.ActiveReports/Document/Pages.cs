@@ -72,11 +72,16 @@ namespace GrapeCity.ActiveReports.Document.Section
 		}
 
 		/// <summary>A new collection holding the same pages.</summary>
-		public object Clone ()
+		public PagesCollection Clone ()
 		{
 			var copy = new PagesCollection ();
 			copy.AddRange (this);
 			return copy;
+		}
+
+		object ICloneable.Clone ()
+		{
+			return Clone ();
 		}
 	}
 }

@@ -36,6 +36,8 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 
 		public bool Visible { get; set; } = true;
 
+		public Border Border { get; } = new Border ();
+
 		/// <summary>Field of the current record bound into the control; empty for none.</summary>
 		public virtual string DataField { get; set; } = "";
 
@@ -115,8 +117,6 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		public Color BackColor { get; set; } = Color.Transparent;
 
 		public Color ForeColor { get; set; } = Color.Black;
-
-		public Border Border { get; } = new Border ();
 
 		public PaddingEx Padding { get; set; }
 

@@ -36,7 +36,7 @@ namespace Livet.Behaviors.Messaging
 		protected override void Invoke(object parameter)
 		{
 			var message = parameter as TransitionMessage;
-			var windowType = WindowType;
+			var windowType = message?.WindowType ?? WindowType;
 			if (message == null || windowType == null) {
 				return;
 			}
