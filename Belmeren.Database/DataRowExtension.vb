@@ -17,11 +17,12 @@ Public Module DataRowExtension
         Return ToInt32(row(columnIndex))
     End Function
 
-    ''' <summary>列値を Decimal で返す。DBNull は 0。</summary>
+    ''' <summary>列値を Decimal で返す。DBNull と空の文字列は 0。</summary>
     <Extension>
     Public Function ToDecimal(row As DataRow, columnName As String) As Decimal
         Dim value = row(columnName)
         If Convert.IsDBNull(value) Then Return 0D
+        If TypeOf value Is String AndAlso String.IsNullOrWhiteSpace(CStr(value)) Then Return 0D
         If TypeOf value Is Boolean Then Return If(CBool(value), 1D, 0D)
         Return Convert.ToDecimal(value)
     End Function

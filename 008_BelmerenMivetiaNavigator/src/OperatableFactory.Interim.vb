@@ -83,6 +83,8 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Delivery.ReportListWindow()
             Case "12303"
                 operatable = New Belmeren.Mivetia.Delivery.PlaceListWindow()
+            Case "12200"
+                operatable = New Belmeren.Mivetia.Drivers2.DriverReportListWindow()
             Case "3010", "13010"
                 operatable = New Belmeren.dss.Business.BillSearchForm()
             Case "3020", "13020"
@@ -113,6 +115,10 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Drivers.DriverAllowanceWindow()
             Case "15050"
                 operatable = New Belmeren.Mivetia.Drivers.AllowanceListWindow()
+            Case "15060"
+                operatable = New Belmeren.Mivetia.Drivers2.DriverSalesWindow()
+            Case "15071"
+                operatable = New Belmeren.Mivetia.Drivers2.AllowanceTestWindow()
             Case "3040", "16050"
                 operatable = New Belmeren.Mivetia.Sales.ScheduleSummaryWindow()
             Case "3050", "16060"

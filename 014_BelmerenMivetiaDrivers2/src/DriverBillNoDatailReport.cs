@@ -989,6 +989,9 @@ namespace Belmeren.Mivetia.Drivers2
             this.Sections.Add(this.PageHeader);
             this.Sections.Add(this.Detail);
             this.Sections.Add(this.PageFooter);
+            this.ReportStart += new System.EventHandler(this.OnReportStart);
+            this.DataInitialize += new System.EventHandler(this.RiderBillReport_DataInitialize);
+            this.PageFooter.Format += new System.EventHandler(this.PageFooter_Format);
             this.StyleSheet.Add(new DDCssLib.StyleSheetRule("font-style: normal; text-decoration: none; font-weight: normal; color: Black; font" +
                         "-family: \"ＭＳ Ｐゴシック\"; font-size: 10pt; ddo-char-set: 128", "Normal"));
             this.StyleSheet.Add(new DDCssLib.StyleSheetRule("font-size: 16pt; font-weight: bold; ddo-char-set: 128", "Heading1", "Normal"));

@@ -1356,6 +1356,9 @@ namespace Belmeren.Mivetia.Drivers2
 			this.StyleSheet.Add( new StyleSheetRule( "font-size: 13pt; font-weight: bold; ddo-char-set: 128", "Heading3", "Normal" ) );
 			this.ReportStart    += new EventHandler( this.OnReportStart );
 			this.DataInitialize += new EventHandler( this.OnDataInitialize );
+			this.PageHeader.Format += new EventHandler( this.PageHeader_Format );
+			this.Detail.Format     += new EventHandler( this.Detail_Format );
+			this.PageFooter.Format += new EventHandler( this.PageFooter_Format );
 
 			foreach( var item in initializables )
 			{
