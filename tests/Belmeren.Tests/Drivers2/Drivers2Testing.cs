@@ -1,5 +1,7 @@
 using System;
+using System.Linq;
 using Belmeren.dss.Forms2;
+using Belmeren.Mivetia.Drivers2;
 using Belmeren.Tests.Delivery;
 
 namespace Belmeren.Tests.Drivers2
@@ -50,6 +52,29 @@ namespace Belmeren.Tests.Drivers2
             return DeliveryTesting.Scalar(sql, values);
         }
 
+        /// <summary>
+        /// The driver's bill of May 2024 as the bill submit window's view model shows it (the bill
+        /// search gives it the period's bills), issued on the day given (what its issue command
+        /// stores before it previews the bill); returns the view model.
+        /// </summary>
+        public static DriverBillSubmitViewModel Issue(OperatorInfo info, int driverId, DateTime submitDate)
+        {
+            var bills = DriverBills.Create(new DateTime(2024, 5, 1), new DateTime(2024, 5, 31), driverId);
+            var viewModel = new DriverBillSubmitViewModel { OperatorInfo = info };
+            viewModel.Initialize();
+            viewModel.Bills = bills;
+            viewModel.Bill = bills.Single();
+            viewModel.Driver = dss.Business.Driver.Create(driverId);
+            viewModel.SubmitDate = submitDate;
+            viewModel.Bill.SubmitDate = submitDate;
+            viewModel.Bill.DriverType = viewModel.Driver.DriverType;
+            if (!new DriverBillRegister(viewModel.Bill).Regist(info.OperatorId))
+            {
+                throw new InvalidOperationException("The bill was not stored.");
+            }
+            return viewModel;
+        }
+
         public static int NewGroup(string name)
         {
             Execute("insert into m_driver_group (group_mei, order_no) values (@p0, 1)", name);
@@ -66,15 +91,16 @@ namespace Belmeren.Tests.Drivers2
 
         /// <summary>
         /// A slip of the type and status the driver drove for the sales and agreed pay given, picked up
-        /// (stop 0) at pickedUp and delivered (stop 19) an hour later, finished then; returns its id.
+        /// (stop 0) at pickedUp and delivered (stop 19) an hour later, finished then and accounted that
+        /// day; returns its id (its code is "D2" and the id).
         /// </summary>
         public static int NewSlip(int driverId, DateTime pickedUp, decimal sales, decimal agreed, int status = 60, int slipType = 100)
         {
             var id = DeliveryTesting.NewOrder(status, slipType);
-            Execute("update d_denpyou set denpyou_code = concat('D2', id) where id = @p0", id);
+            Execute("update d_denpyou set denpyou_code = concat('D2', id), account_date = @p1 where id = @p0", id, pickedUp.Date);
             Execute("update d_denpyou_kokyaku set yotei_date = @p1, kanryou_date = @p1 where denpyou_id = @p0 and order_no = 0", id, pickedUp);
             Execute("update d_denpyou_kokyaku set yotei_date = @p1, kanryou_date = @p1 where denpyou_id = @p0 and order_no = 19", id, pickedUp.AddHours(1));
-            Execute("insert into d_denpyou_rider (denpyou_id, rider_id, rider_order_no, sales, agreed_value, advance) values (@p0, @p1, 1, @p2, @p3, 0)",
+            Execute("insert into d_denpyou_rider (denpyou_id, rider_id, rider_order_no, sales, agreed_value, advance, rate) values (@p0, @p1, 1, @p2, @p3, 0, 100)",
                 id, driverId, sales, agreed);
             return id;
         }
