@@ -99,6 +99,9 @@ namespace Belmeren.Tests
             foreach (var show in new[] {
                 (new[] { windowType, typeof(string), typeof(string), button, image, result }, 6),
                 (new[] { windowType, typeof(string), typeof(string) }, 1),
+                // The drivers' allowance windows ask with these two forms.
+                (new[] { windowType, typeof(string), typeof(string), button }, 6),
+                (new[] { typeof(string), typeof(string), button }, 6),
                 (new[] { typeof(string), typeof(string), button, image }, 1),
                 // The delivery slips tell of a failed car number save with the six-argument form.
                 (new[] { typeof(string), typeof(string), button, image, result, options }, 1),

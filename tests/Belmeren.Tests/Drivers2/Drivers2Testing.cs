@@ -9,7 +9,7 @@ namespace Belmeren.Tests.Drivers2
     /// <summary>
     /// Rows the drivers' report, sales and payment tests insert: a driver group and drivers (codes
     /// starting with "D2"), finished slips they drove, stored daily reports, the daily inspection's
-    /// check points ("D2" keys) and drivers' payments; the delivery tests' orders and stops.
+    /// check points ("D2" keys), allowances ("D2" names) and drivers' bills; the delivery tests' orders and stops.
     /// </summary>
     internal static class Drivers2Testing
     {
@@ -30,6 +30,7 @@ namespace Belmeren.Tests.Drivers2
             const string bills = "(select id from d_seikyuu_rider where rider_id in " + riders + ")";
             Execute("delete from d_seikyuu_rider_to_denpyou where rider_seikyuu_id in " + bills);
             Execute("delete from d_seikyuu_driver_allowance where driver_id in " + riders);
+            Execute("delete from m_rider_allowance where rider_id in " + riders);
             Execute("delete from d_seikyuu_rider where rider_id in " + riders);
             Execute("delete from d_report where rider_id in " + riders);
             Execute("delete from d_denpyou_kokyaku where denpyou_id in (select id from d_denpyou where denpyou_code like 'D2%')");
@@ -40,6 +41,8 @@ namespace Belmeren.Tests.Drivers2
             Execute("delete from m_rider where rider_code like 'D2%'");
             Execute("delete from m_driver_group where group_mei like 'D2%'");
             Execute("delete from m_daily_inspection where `key` like 'D2%'");
+            Execute("delete from m_rider_allowance where allowance_id in (select allowance_id from m_allowance where allowance_name like 'D2%')");
+            Execute("delete from m_allowance where allowance_name like 'D2%'");
         }
 
         public static void Execute(string sql, params object[] values)
@@ -53,11 +56,10 @@ namespace Belmeren.Tests.Drivers2
         }
 
         /// <summary>
-        /// The driver's bill of May 2024 as the bill submit window's view model shows it (the bill
-        /// search gives it the period's bills), issued on the day given (what its issue command
-        /// stores before it previews the bill); returns the view model.
+        /// The bill submit window's view model showing the driver's bill of May 2024, as the bill
+        /// search opens it (with the period's bills and the driver).
         /// </summary>
-        public static DriverBillSubmitViewModel Issue(OperatorInfo info, int driverId, DateTime submitDate)
+        public static DriverBillSubmitViewModel Submit(OperatorInfo info, int driverId)
         {
             var bills = DriverBills.Create(new DateTime(2024, 5, 1), new DateTime(2024, 5, 31), driverId);
             var viewModel = new DriverBillSubmitViewModel { OperatorInfo = info };
@@ -65,6 +67,16 @@ namespace Belmeren.Tests.Drivers2
             viewModel.Bills = bills;
             viewModel.Bill = bills.Single();
             viewModel.Driver = dss.Business.Driver.Create(driverId);
+            return viewModel;
+        }
+
+        /// <summary>
+        /// The driver's bill of May 2024 issued on the day given, as the submit window's issue command
+        /// stores it before it previews the bill; returns the view model.
+        /// </summary>
+        public static DriverBillSubmitViewModel Issue(OperatorInfo info, int driverId, DateTime submitDate)
+        {
+            var viewModel = Submit(info, driverId);
             viewModel.SubmitDate = submitDate;
             viewModel.Bill.SubmitDate = submitDate;
             viewModel.Bill.DriverType = viewModel.Driver.DriverType;
