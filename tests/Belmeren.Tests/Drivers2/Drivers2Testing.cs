@@ -9,17 +9,21 @@ namespace Belmeren.Tests.Drivers2
     /// <summary>
     /// Rows the drivers' report, sales and payment tests insert: a driver group and drivers (codes
     /// starting with "D2"), finished slips they drove, stored daily reports, the daily inspection's
-    /// check points ("D2" keys), allowances ("D2" names) and drivers' bills; the delivery tests' orders and stops.
+    /// check points ("D2" keys), allowances and billers ("D2" names) and drivers' bills; the delivery tests' orders and stops.
     /// </summary>
     internal static class Drivers2Testing
     {
         /// <summary>The day the report tests look at.</summary>
         public static readonly DateTime Day = new DateTime(2024, 6, 12);
 
-        /// <summary>Signs in (with WPF's stand-ins) and clears earlier test rows; returns the operator.</summary>
+        /// <summary>
+        /// Signs in (with WPF's stand-ins), takes the Japanese culture the program runs in (the
+        /// reports print amounts in it) and clears earlier test rows; returns the operator.
+        /// </summary>
         public static OperatorInfo Prepare()
         {
             DeliveryTesting.Prepare();
+            System.Threading.Thread.CurrentThread.CurrentCulture = Sales.SalesData.Japanese;
             Clear();
             return DeliveryTesting.SignedIn;
         }
@@ -43,6 +47,7 @@ namespace Belmeren.Tests.Drivers2
             Execute("delete from m_daily_inspection where `key` like 'D2%'");
             Execute("delete from m_rider_allowance where allowance_id in (select allowance_id from m_allowance where allowance_name like 'D2%')");
             Execute("delete from m_allowance where allowance_name like 'D2%'");
+            Execute("delete from m_seikyuu_info where name like 'D2%'");
         }
 
         public static void Execute(string sql, params object[] values)
@@ -85,6 +90,13 @@ namespace Belmeren.Tests.Drivers2
                 throw new InvalidOperationException("The bill was not stored.");
             }
             return viewModel;
+        }
+
+        /// <summary>A biller (the company the bills are made out to) in Tokyo.</summary>
+        public static void NewBiller(string name)
+        {
+            Execute("insert into m_seikyuu_info (name, zip_code, prefecture_id, address2, address3, tel_no, fax_no, bank_account_area1, information_area1, invoice_number) " +
+                    "values (@p0, '1000005', 13, '千代田区丸の内1-1', '', '03-1111-2222', '', '', '', '')", name);
         }
 
         public static int NewGroup(string name)
