@@ -51,3 +51,8 @@ insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_i
 	(19, 19072, 1, 0, 44),
 	(19, 19073, 1, 0, 45),
 	(19, 19074, 1, 0, 46);
+
+-- Whether an order registered as fixed (e.g. by the order import) gives its driver the order at once (read by
+-- SystemInfo.IsRegistOrderSameTimeDeliverer; off as when the row is missing).
+insert ignore into m_system (search_key, value, system_comment) values
+	('IsRegistOrderSameTimeDeliverer', '0', '確定で登録する伝票に配送者を同時に登録する');

@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Reflection.Emit
 Imports System.Windows.Forms
 Imports Belmeren.Database
 Imports Belmeren.dss.Forms2
@@ -15,8 +14,6 @@ Namespace Forms
     ''' </summary>
     Friend Module FormTesting
 
-        Private _presentationFramework As Assembly
-        Private _presentationCore As Assembly
         Private _operator As OperatorInfo
         Private ReadOnly _errors As New List(Of Exception)
 
@@ -25,7 +22,8 @@ Namespace Forms
             If _operator IsNot Nothing Then
                 Return
             End If
-            AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf ResolveWpf
+            ' WPF's assemblies, as the C# tests give them (one set of stand-ins for both test runs).
+            Belmeren.Tests.WpfStandIns.Install()
         AddHandler Application.ThreadException, Sub(sender, e) _errors.Add(e.Exception)
             Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
                 SystemInfo.Reset(db)
@@ -134,42 +132,6 @@ Namespace Forms
                 cmd.Parameters.AddWithValue("@p" & i, values(i))
             Next
             Return cmd
-        End Function
-
-        ''' <summary>
-        ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names), the message box
-        ''' enums (in signatures of error helpers), Color (of PatternInfo), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
-        ''' and methods that name them load.
-        ''' </summary>
-        Private Function ResolveWpf(ByVal sender As Object, ByVal e As ResolveEventArgs) As Assembly
-            Select Case New AssemblyName(e.Name).Name
-                Case "PresentationFramework"
-                    If _presentationFramework Is Nothing Then
-                        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
-                        Dim moduleBuilder = builder.DefineDynamicModule("PresentationFramework")
-                        moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
-                        For Each name In {"MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions"}
-                            moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
-                        Next
-                        _presentationFramework = builder
-                    End If
-                    Return _presentationFramework
-                Case "PresentationCore"
-                    If _presentationCore Is Nothing Then
-                        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run)
-                        Dim moduleBuilder = builder.DefineDynamicModule("PresentationCore")
-                        moduleBuilder.DefineType("System.Windows.Media.Color", TypeAttributes.Public Or TypeAttributes.Sealed Or TypeAttributes.SequentialLayout, GetType(ValueType)).CreateType()
-                        moduleBuilder.DefineType("System.Windows.Media.Imaging.BitmapImage", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
-                        Dim visibility = moduleBuilder.DefineEnum("System.Windows.Visibility", TypeAttributes.Public, GetType(Integer))
-                        visibility.DefineLiteral("Visible", 0)
-                        visibility.DefineLiteral("Hidden", 1)
-                        visibility.DefineLiteral("Collapsed", 2)
-                        visibility.CreateType()
-                        _presentationCore = builder
-                    End If
-                    Return _presentationCore
-            End Select
-            Return Nothing
         End Function
 
     End Module
