@@ -18,7 +18,8 @@ Public Module DateTimeExtension
     ''' </summary>
     <Extension>
     Public Function DateEnd(value As DateTime) As DateTime
-        Return value.Date.AddDays(1).AddSeconds(-1)
+        ' Added to the day's start, so the last day of the calendar (9999-12-31) has its end too.
+        Return value.Date.Add(New TimeSpan(23, 59, 59))
     End Function
 
     ''' <summary>
