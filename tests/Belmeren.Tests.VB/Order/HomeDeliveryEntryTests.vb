@@ -1,0 +1,72 @@
+Imports System.Windows.Forms
+Imports Belmeren.dss.Business
+Imports Belmeren.Mivetia.Order
+Imports Belmeren.Tests.VB.Forms
+Imports Belmeren.Tests.VB.Forms.FormTesting
+Imports Xunit
+Imports WpfStandIns = Belmeren.Tests.WpfStandIns
+
+Namespace Order
+
+    ''' <summary>
+    ''' Home-delivery entry (menu 11012 opens HomeDeliveryWindow(True)) as the window drives its view model: the
+    ''' client (its account follows), the service lines and the drivers' lines, then the interrupt registration.
+    ''' </summary>
+    <Collection("Database")>
+    Public Class HomeDeliveryEntryTests
+        Implements IDisposable
+
+        Public Sub New()
+            FormTesting.Prepare()
+            WpfStandIns.ClearShown()
+            HomeDeliveryMasterTests.UseHomeDelivery("1")
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            HomeDeliveryMasterTests.UseHomeDelivery("0")
+            WpfStandIns.ClearShown()
+        End Sub
+
+        <Fact>
+        Public Sub AnOrderEnteredWithServiceAndDriverLinesIsRegisteredAndTheScreenCleared()
+            Dim service = Unique("宅配")
+            Execute("insert into m_takuhaibin (takuhaibin_mei, is_tax, tani, tanka, is_tax_sitabarai, sitabarai, bikou, priority) values (@p0, 1, '個', 800, 0, 300, '', 9)", service)
+            Dim serviceId = CInt(Scalar("select takuhaibin_id from m_takuhaibin where takuhaibin_mei = @p0", service))
+            Dim code = Unique("HD")
+            Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, juusho3, shiten_mei, busho_mei, shime_bi, shiharai_bi, shiharai_site, shiharai_houhou_id, furikomi_id, shuuryou_houkoku_umu_flg, sakujo_flg) values (@p0, '宅配受付テスト', 'タクハイ', 13, '千代田区1-1', '', '', '', 20, 30, 1, 2, 0, 0, 0)", code)
+            Execute("update m_kokyaku set account_id = id where kokyaku_code = @p0", code)
+            Dim customerId = CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code))
+            Dim driverCode = Unique("H")
+            Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg) values (@p0, '宅配ドライバー', 'タクハイ', 0)", driverCode)
+            Dim driverId = CInt(Scalar("select id from m_rider where rider_code = @p0", driverCode))
+
+            If Scalar("select count(*) from m_ryoukin_kihon").ToString() = "0" Then
+                Execute("insert into m_ryoukin_kihon (pattern_id, ryoukin_kbn_id, pattern_name, unit_size, price, calculate_type) values (1, 1, '宅配便', 1, 0, 4)")
+            End If
+
+            Dim viewModel As New HomeDeliveryViewModel With {.IsNewly = True}
+            viewModel.OperatorInfo = SignedIn
+            viewModel.ClientViewModel.Customer = Customer.Create(code)
+            Assert.Equal(customerId, viewModel.AccountViewModel.Customer.Id)
+            viewModel.TemplateDelivery = viewModel.TemplateDeliveries.First(Function(d) d.HomeDeliveryId = serviceId)
+            viewModel.TemplateDelivery.Count = 2
+            viewModel.AddDeliveryCommand.Execute()
+            viewModel.Driver = viewModel.Drivers.First(Function(d) d.DriverCode = driverCode)
+            viewModel.AddDriverCommand.Execute()
+            viewModel.OrderNote = "午前中"
+            Assert.True(viewModel.InterruptCommand.CanExecute)
+
+            Answering(Sub() viewModel.InterruptCommand.Execute(), DialogResult.OK)
+            Assert.Equal({"伝票登録: この内容で割込登録(確定)を行います。よろしいですか?"}, WpfStandIns.Shown)
+            Dim orderId = CInt(Scalar("select max(id) from d_denpyou where client_id = @p0", customerId))
+            Assert.StartsWith("HD", CStr(Scalar("select denpyou_code from d_denpyou where id = @p0", orderId)))
+            Assert.Equal("午前中", CStr(Scalar("select denpyou_bikou from d_denpyou where id = @p0", orderId)))
+            Assert.Equal("2,800.00", CStr(Scalar("select concat(count, ',', unit_price) from d_denpyou_takuhaibin where denpyou_id = @p0 and takuhaibin_id = @p1", orderId, serviceId)))
+            Assert.Equal("2,300.00", CStr(Scalar("select concat(count, ',', unit_price) from d_denpyou_driver_takuhaibin where denpyou_id = @p0 and driver_id = @p1", orderId, driverId)))
+            Assert.Empty(viewModel.DriverDeliveries)
+            Assert.True(viewModel.ClientViewModel.Customer Is Nothing OrElse viewModel.ClientViewModel.Customer.IsEmpty)
+        End Sub
+
+    End Class
+
+End Namespace
