@@ -10,7 +10,7 @@ Namespace Order
 
     ''' <summary>Dispatch of an order to a driver (the drivers' control's job).</summary>
     <Collection("Database")>
-    Public Class OrderImportTests
+    Public Class DispatchTests
 
         Public Sub New()
             FormTesting.Prepare()
