@@ -48,6 +48,13 @@ Public NotInheritable Class DriverControlViewModel
     'コンストラクタ、デストラクタを定義
     '***************************************************************************************
 
+    ''' <summary>
+    ''' The instance DriverControl.xaml declares as its DataContext until its window hands it the operator's view
+    ''' model: nothing is loaded.
+    ''' </summary>
+    Public Sub New()
+    End Sub
+
     Public Sub New(ByVal operatorInfo As OperatorInfo)
         ' Without a SystemInfo instance nothing is loaded: Drivers stays Nothing, Payment
         ' stays 0 and IsEnabledAgreedOnOrder stays False.
