@@ -341,7 +341,9 @@ Public NotInheritable Class HistoryControl
 
             With searcher
                 .ClientId = clientId
-                .SelectionCustomerType = customerType
+                ' The searcher takes the roles as bits (client 1, receipt 2, deliver 4, stop-at 8); this control
+                ' names one role by its CustomerType (1 to 4).
+                .SelectionCustomerType = 1 << (customerType - 1)
                 .IsArrenge = True
                 .IsCharter = False
                 .IsDeliver = True

@@ -370,17 +370,18 @@ Partial Public NotInheritable Class OrderSearcher
     End Sub
 
     ''' <summary>
-    ''' 顧客種別 (SelectionCustomerType) に当たる伝票顧客の並び順の条件を返します。全て (0 や All) は条件なしです。
+    ''' 顧客種別 (SelectionCustomerType) に当たる伝票顧客の並び順の条件を返します。SelectionCustomerType は役割ごとの
+    ''' ビットの和で (依頼主 1、荷受先 2、荷届先 4、立寄先 8、請求先 16: 伝票一覧と履歴画面がこう組み立てます)、0 は条件なしです。
     ''' </summary>
     Private Function RoleCondition(tableAlias As String) As String
-        Select Case CType(SelectionCustomerType, CustomerType)
-            Case CustomerType.Client : Return " and " & tableAlias & ".order_no = " & CInt(DeliveryOrderNo.Client)
-            Case CustomerType.Receipt : Return " and " & tableAlias & ".order_no = " & CInt(DeliveryOrderNo.Receipt)
-            Case CustomerType.Deliver : Return " and " & tableAlias & ".order_no = " & CInt(DeliveryOrderNo.Deliver)
-            Case CustomerType.StopAt : Return " and " & tableAlias & ".order_no between 1 and 18"
-            Case CustomerType.Account : Return " and " & tableAlias & ".order_no = " & CInt(DeliveryOrderNo.Account)
-            Case Else : Return ""
-        End Select
+        Dim roles As New List(Of String)
+        If (SelectionCustomerType And 1) <> 0 Then roles.Add(tableAlias & ".order_no = " & CInt(DeliveryOrderNo.Client))
+        If (SelectionCustomerType And 2) <> 0 Then roles.Add(tableAlias & ".order_no = " & CInt(DeliveryOrderNo.Receipt))
+        If (SelectionCustomerType And 4) <> 0 Then roles.Add(tableAlias & ".order_no = " & CInt(DeliveryOrderNo.Deliver))
+        If (SelectionCustomerType And 8) <> 0 Then roles.Add(tableAlias & ".order_no between 1 and 18")
+        If (SelectionCustomerType And 16) <> 0 Then roles.Add(tableAlias & ".order_no = " & CInt(DeliveryOrderNo.Account))
+        If roles.Count = 0 Then Return ""
+        Return " and (" & String.Join(" or ", roles) & ")"
     End Function
 
     ''' <summary>顧客IDと顧客種別で伝票を絞り込みます。</summary>

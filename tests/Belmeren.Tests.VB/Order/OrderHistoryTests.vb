@@ -1,0 +1,62 @@
+Imports Belmeren.Mivetia.Order
+Imports Belmeren.Tests.VB.Forms
+Imports Belmeren.Tests.VB.Forms.FormTesting
+Imports Xunit
+
+Namespace Order
+
+    ''' <summary>
+    ''' A customer's order history (OrderHistroyWindow, opened from the history control of the order screens) as its
+    ''' window drives OrderHistoryViewModel: the orders where the customer plays the chosen role, and the chosen
+    ''' order handed back.
+    ''' </summary>
+    <Collection("Database")>
+    Public Class OrderHistoryTests
+
+        Public Sub New()
+            FormTesting.Prepare()
+        End Sub
+
+        Private Shared Function NewCustomer(name As String) As Integer
+            Dim code = Unique("OH")
+            Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, shime_bi, sakujo_flg) values (@p0, @p1, 'リレキ', 13, '千代田区1-1', 20, 0)", code, name)
+            Execute("update m_kokyaku set account_id = id where kokyaku_code = @p0", code)
+            Return CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code))
+        End Function
+
+        ''' <summary>An order registered today with the client, loading and delivery places given; returns its id.</summary>
+        Private Shared Function NewOrder(clientId As Integer, receiptId As Integer, deliverId As Integer) As Integer
+            Dim code = Unique("OH")
+            Execute("insert into d_denpyou (denpyou_code, client_id, account_id, denpyou_status, denpyou_shubetsu_id, pattern_id, shiharai_houhou_id, cancel_flg, sakujo_flg, touroku_date, update_date) values (@p0, @p1, @p1, 10, 100, 1, 2, 0, 0, now(), now())", code, clientId)
+            Dim orderId = CInt(Scalar("select id from d_denpyou where denpyou_code = @p0", code))
+            For Each place In {(-9999, clientId), (-1, clientId), (0, receiptId), (19, deliverId)}
+                Execute("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id) values (@p0, @p1, @p2, (select kokyaku_mei from m_kokyaku where id = @p1), 13)", orderId, place.Item2, place.Item1)
+            Next
+            Execute("insert into d_denpyou_ryoukin (denpyou_id, ryoukin_kubun_id, price) values (@p0, 1, 5000)", orderId)
+            Return orderId
+        End Function
+
+        <Fact>
+        Public Sub TheCustomersOrdersAreListedByRoleAndTheChosenOneIsHandedBack()
+            Dim customer = NewCustomer("履歴テスト商店")
+            Dim other = NewCustomer("履歴テスト工業")
+            Dim asClient = NewOrder(customer, customer, other)
+            Dim asDeliver = NewOrder(other, other, customer)
+
+            Dim viewModel As New OrderHistoryViewModel With {.OperatorInfo = SignedIn, .ClientId = customer}
+            viewModel.Initialize()
+            viewModel.IsClient = True
+            Assert.Equal({asClient}, viewModel.Orders.Select(Function(o) o.伝票ID))
+            viewModel.IsClient = False
+            viewModel.IsDeliver = True
+            Assert.Equal({asDeliver}, viewModel.Orders.Select(Function(o) o.伝票ID))
+
+            viewModel.Order = viewModel.Orders.Single()
+            Assert.True(viewModel.AcceptCommand.CanExecute)
+            viewModel.AcceptCommand.Execute()
+            Assert.Equal(asDeliver, viewModel.SelectedOrderId)
+        End Sub
+
+    End Class
+
+End Namespace
