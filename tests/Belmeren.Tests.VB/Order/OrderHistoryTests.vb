@@ -57,6 +57,28 @@ Namespace Order
             Assert.Equal(asDeliver, viewModel.SelectedOrderId)
         End Sub
 
+        ''' <summary>
+        ''' The order screens' history control (HistoryViewModel): empty until it has a customer, then the orders
+        ''' where the customer plays the role switched on.
+        ''' </summary>
+        <Fact>
+        Public Sub TheHistoryControlListsTheCustomersOrdersOfTheRoleSwitchedOn()
+            Dim customer = NewCustomer("履歴テスト倉庫")
+            Dim other = NewCustomer("履歴テスト問屋")
+            Dim asReceipt = NewOrder(other, customer, other)
+            NewOrder(customer, other, other)
+
+            Dim viewModel As New HistoryViewModel()
+            Assert.Empty(viewModel.Orders)
+            Assert.False(viewModel.HasData)
+            viewModel.CustomerId = customer
+            viewModel.BeginDate = Date.Today.AddMonths(-1)
+            viewModel.IsReceipt = True
+            Assert.Equal({asReceipt}, viewModel.Orders.Select(Function(o) o.伝票ID))
+            Assert.True(viewModel.HasData)
+            Assert.Equal(asReceipt, viewModel.Order.伝票ID)
+        End Sub
+
     End Class
 
 End Namespace
