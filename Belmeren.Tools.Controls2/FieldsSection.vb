@@ -30,6 +30,36 @@ Public MustInherit Class FieldsSection
     End Function
 
     ''' <summary>
+    ''' 1 項目の列情報「項目名|表示状態|幅|位置;」を返します。画面が項目ごとにつないで保存し、<see cref="SetField"/> で戻します。
+    ''' </summary>
+    Public Shared Function GetFieldInfoString(field As Field) As String
+        Dim position = If(field.Owner Is Nothing, -1, field.Owner.Fields.IndexOf(field))
+        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0}|{1}|{2}|{3};", field.Name, field.Visibility, field.Width, position)
+    End Function
+
+    ''' <summary>
+    ''' 列情報 (項目名, 表示状態, 幅, 位置) を項目に当てます。読めない値は当てません。
+    ''' </summary>
+    Public Shared Sub SetField(field As Field, info As String())
+        Dim visibility As Visibility
+        If [Enum].TryParse(info(1), visibility) Then field.Visibility = visibility
+        Dim width As Double
+        If Double.TryParse(info(2), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, width) Then field.Width = width
+        Dim position As Integer
+        If field.Owner IsNot Nothing AndAlso Integer.TryParse(info(3), position) AndAlso position >= 0 AndAlso position < field.Owner.Fields.Count Then
+            field.Owner.Fields.Move(field.Owner.Fields.IndexOf(field), position)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 構成の T のセクションを返します。構成がないか、セクションがなければ Nothing です。
+    ''' </summary>
+    Public Shared Function GetSection(Of T As FieldsSection)(config As System.Configuration.Configuration) As T
+        If config Is Nothing Then Return Nothing
+        Return TryCast(config.GetSection(GetType(T).Name), T)
+    End Function
+
+    ''' <summary>
     ''' GetDefaultFieldsInfo の文字列のとおりに項目の表示・非表示を戻します。文字列にない項目はそのままです。
     ''' </summary>
     Public Shared Sub SetFieldsFromDefaultString(fields As FieldCollection, info As String)

@@ -147,20 +147,11 @@ Public Module CommonModule
     End Function
 
     ''' <summary>
-    ''' 2 つのオブジェクトを直列化した内容が同じかを返す。両方 Nothing なら True、片方だけ Nothing なら False。
-    ''' 型は直列化できる (Serializable) こと。
+    ''' 二つのオブジェクトを丸ごと (参照先のオブジェクト・コレクションも) 比べ、保存される中身が同じなら True を返す。
+    ''' イベントの購読 (デリゲート) は比べない。
     ''' </summary>
     Public Function SerializedEqual(Of T)(x As T, y As T) As Boolean
-        If x Is Nothing OrElse y Is Nothing Then Return x Is Nothing AndAlso y Is Nothing
-        Return Serialize(x).SequenceEqual(Serialize(y))
-    End Function
-
-    Private Function Serialize(value As Object) As Byte()
-        Using stream As New IO.MemoryStream()
-            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-            formatter.Serialize(stream, value)
-            Return stream.ToArray()
-        End Using
+        Return DeepComparer.AreEqual(x, y, New HashSet(Of Tuple(Of Object, Object))(PairComparer.Instance))
     End Function
 
 End Module

@@ -25,6 +25,11 @@ create table if not exists d_denpyou_driver_takuhaibin (
 	sitabarai decimal(15,2) null,
 	primary key (id), key (denpyou_id)
 );
+-- Part 009 may have made it with the paid amount and count alone.
+alter table d_denpyou_driver_takuhaibin add column if not exists driver_id int null;
+alter table d_denpyou_driver_takuhaibin add column if not exists takuhaibin_id int null;
+alter table d_denpyou_driver_takuhaibin add column if not exists is_tax tinyint(1) not null default 0;
+alter table d_denpyou_driver_takuhaibin add column if not exists unit_price decimal(15,2) null;
 
 -- The dispatch screen's standby place and memo of a driver.
 alter table d_rider add column if not exists place varchar(255) null;

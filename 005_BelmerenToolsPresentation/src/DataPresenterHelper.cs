@@ -35,7 +35,7 @@ namespace Belmeren.Tools.Presentation
         /// データソースをエクセルへエクスポートします。
         /// </summary>
         /// <param name="presenter"></param>
-        public static void ExportExcel(DataPresenterBase presenter)
+        public static void ExportExcel(this DataPresenterBase presenter)
         {
             if (presenter == null)
             {

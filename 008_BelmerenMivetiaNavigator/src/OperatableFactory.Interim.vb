@@ -46,16 +46,43 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"
                 operatable = New Belmeren.dss.Business.DeliveryForm()
+            Case "12020"
+                Dim w = New Belmeren.Mivetia.Delivery.DeliveryWindow()
+                operatable = w
             Case "2011", "12011"
                 operatable = New Belmeren.Mivetia.Order.DriverWindow()
             Case "2012", "12012"
                 operatable = New Belmeren.dss.Business.DriverAttendWindow()
+            Case "2013", "12013"
+                operatable = New Belmeren.Mivetia.Vehicles2.VehicleSearchWindow()
             Case "2014", "12014"
                 operatable = New Belmeren.dss.Business.WithBillSettingWindow()
             Case "2015", "12015"
                 operatable = New Belmeren.dss.Business.DriverGroupWindow()
             Case "2016", "12016"
                 operatable = New Belmeren.dss.Business.TrafficInfoWindow()
+            Case "12040"
+                operatable = New Belmeren.Mivetia.Gantt.Views.DeliveryGanttWindow()
+            Case "12041"
+                operatable = New Belmeren.Mivetia.Gantt.Views.DeliveryWeekGanttWindow()
+            Case "12042"
+                operatable = New Belmeren.Mivetia.Gantt.Views.DeliveryWeekGanttWindow()
+            Case "12050"
+                operatable = New Belmeren.Mivetia.Gantt.Views.AreaListWindow()
+            Case "12110"
+                operatable = New Belmeren.Mivetia.Gantt.Views.OperationIdMatcningWindow()
+            Case "12111"
+                operatable = New Belmeren.Mivetia.Gantt.Views.ContactTableWindow
+            Case "12112"
+                operatable = New Belmeren.Mivetia.Gantt.Views.SubcontractWindow()
+            Case "12091"
+                operatable = New Belmeren.Mivetia.Delivery.CompleteOrderWindow()
+            Case "12301"
+                operatable = New Belmeren.Mivetia.Delivery.ReportCreateWindow()
+            Case "12302"
+                operatable = New Belmeren.Mivetia.Delivery.ReportListWindow()
+            Case "12303"
+                operatable = New Belmeren.Mivetia.Delivery.PlaceListWindow()
             Case "3010", "13010"
                 operatable = New Belmeren.dss.Business.BillSearchForm()
             Case "3020", "13020"
@@ -74,6 +101,18 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Bill.PaymentHistorySummaryWindow()
             Case "3090", "13040"
                 operatable = New Belmeren.Mivetia.Bill.BillerSearchWindow()
+            Case "4040", "15010"
+                operatable = New Belmeren.Mivetia.Drivers.DriverBillSearchWindow()
+            Case "4041", "15011"
+                operatable = New Belmeren.Mivetia.Drivers.DriverBillSearchWindow()
+            Case "4050", "15020"
+                operatable = New Belmeren.Mivetia.Drivers.DriverBillHistoryListWindow()
+            Case "4051", "15021"
+                operatable = New Belmeren.Mivetia.Drivers.DriverBillHistoryListWindow()
+            Case "15040"
+                operatable = New Belmeren.Mivetia.Drivers.DriverAllowanceWindow()
+            Case "15050"
+                operatable = New Belmeren.Mivetia.Drivers.AllowanceListWindow()
             Case "3040", "16050"
                 operatable = New Belmeren.Mivetia.Sales.ScheduleSummaryWindow()
             Case "3050", "16060"

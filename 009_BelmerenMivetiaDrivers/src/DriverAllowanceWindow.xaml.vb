@@ -48,7 +48,6 @@ Public Class DriverAllowanceWindow
         MyBase.OnClosing(e)
 
         SaveSettings()
-        AddListeners()
     End Sub
 
     Protected Overrides Sub OnContentRendered(e As EventArgs)
@@ -62,6 +61,7 @@ Public Class DriverAllowanceWindow
                 .OperatorInfo = OperatorInfo}
             _viewModel = CType(Me.DataContext, DriverAllowanceViewModel)
             _viewModel.DataPresenter = XamDataGrid1
+            AddListeners()
         End If
 
         ' The defaults must be captured before SetSettings overwrites the fields with the
@@ -146,7 +146,7 @@ Public Class DriverAllowanceWindow
                 Next
 
                 Dim setting As New DriverAllowanceFieldsSetting With {
-                    .FieldInfos = fieldsInfo,
+                    .Fields = fieldsInfo,
                     .DriverGroupName = _viewModel.SelectedGroup?.Name}
 
                 Dim serializer As New XmlSerializer(GetType(DriverAllowanceFieldsSetting))
@@ -171,7 +171,7 @@ Public Class DriverAllowanceWindow
                     fieldsInfo &= FieldsSection.GetFieldInfoString(gridField)
                 Next
 
-                configSection.FieldInfos = fieldsInfo
+                configSection.Fields = fieldsInfo
                 ' When no group is selected, the name is saved as Nothing.
                 configSection.DriverGroupName = _viewModel.SelectedGroup?.Name
                 config.Save(ConfigurationSaveMode.Modified)
@@ -201,7 +201,7 @@ Public Class DriverAllowanceWindow
                         Dim setting As DriverAllowanceFieldsSetting =
                             DirectCast(serializer.Deserialize(stream), DriverAllowanceFieldsSetting)
                         If setting IsNot Nothing Then
-                            fieldsInfo = setting.FieldInfos
+                            fieldsInfo = setting.Fields
 
                             ' The group is restored before the layout. If no name matches, or
                             ' Groups is Nothing, SelectedGroup becomes Nothing.
@@ -240,7 +240,7 @@ Public Class DriverAllowanceWindow
             Dim configSection As DriverAllowanceFieldsSection = FieldsSection.GetSection(Of DriverAllowanceFieldsSection)(config)
             If configSection IsNot Nothing Then
 
-                Dim sectionFieldsInfo = configSection.FieldInfos
+                Dim sectionFieldsInfo = configSection.Fields
                 ' Unlike the file path, an empty layout here also leaves the saved group
                 ' unrestored.
                 If String.IsNullOrEmpty(sectionFieldsInfo) Then Exit Sub

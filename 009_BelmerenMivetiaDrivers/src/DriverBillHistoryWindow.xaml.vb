@@ -193,7 +193,7 @@ Partial Public Class DriverBillHistoryWindow
                     fieldInfos += FieldsSection.GetFieldInfoString(field)
                 Next
 
-                Dim setting As DriverBillHistoryFieldsSetting = New DriverBillHistoryFieldsSetting() With {.FieldInfos = fieldInfos, .IsShowNoCharge = _viewModel.IsShowNoCharge}
+                Dim setting As DriverBillHistoryFieldsSetting = New DriverBillHistoryFieldsSetting() With {.Fields = fieldInfos, .IsShowNoCharge = _viewModel.IsShowNoCharge}
                 Dim serializer As XmlSerializer = New XmlSerializer(GetType(DriverBillHistoryFieldsSetting))
 
                 ' Truncate requires the file to exist already. SetSettings opens it with
@@ -213,7 +213,7 @@ Partial Public Class DriverBillHistoryWindow
                         fieldInfos += FieldsSection.GetFieldInfoString(field)
                     Next
 
-                    section.FieldInfos = fieldInfos
+                    section.Fields = fieldInfos
                     section.IsShowNoCharge = _viewModel.IsShowNoCharge
                     ' Modified writes only the values that changed.
                     config.Save(ConfigurationSaveMode.Modified)
@@ -245,7 +245,7 @@ Partial Public Class DriverBillHistoryWindow
                     Using reader As New System.IO.FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\driver_bill_history_fields_setting.xml", FileMode.OpenOrCreate, FileAccess.Read)
                         setting = CType(serializer.Deserialize(reader), DriverBillHistoryFieldsSetting)
                         If setting IsNot Nothing Then
-                            fieldInfos = setting.FieldInfos
+                            fieldInfos = setting.Fields
                             ' Unlike the configuration path, the flag is restored before the empty
                             ' check, so it applies even with no saved columns.
                             _viewModel.IsShowNoCharge = setting.IsShowNoCharge
@@ -275,7 +275,7 @@ Partial Public Class DriverBillHistoryWindow
                 Dim section As DriverBillHistoryFieldsSection = FieldsSection.GetSection(Of DriverBillHistoryFieldsSection)(ConfigurationExpress.GetConfiguration())
 
                 If section IsNot Nothing Then
-                    Dim fieldInfos As String = section.FieldInfos
+                    Dim fieldInfos As String = section.Fields
 
                     If String.IsNullOrEmpty(fieldInfos) Then
                         Exit Sub

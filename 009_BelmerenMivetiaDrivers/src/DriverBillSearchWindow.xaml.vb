@@ -122,7 +122,7 @@ Public Class DriverBillSearchWindow
                 Next
                 ' 列情報を設定に保存する
                 Dim settings As New DriverBillSearchFieldsSetting With {
-                    .FieldInfos = fieldInfos,
+                    .Fields = fieldInfos,
                     .DriverGroupName = _viewModel.SelectedGroup?.Name
                     }
                 Dim s As New XmlSerializer(GetType(DriverBillSearchFieldsSetting))
@@ -143,7 +143,7 @@ Public Class DriverBillSearchWindow
                         fieldInfos &= FieldsSection.GetFieldInfoString(f)
                     Next
                     ' 列情報を設定に保存する
-                    section.FieldInfos = fieldInfos
+                    section.Fields = fieldInfos
                     section.DriverGroupName = _viewModel.SelectedGroup?.Name
                     config.Save(ConfigurationSaveMode.Modified)
                 End If
@@ -175,7 +175,7 @@ Public Class DriverBillSearchWindow
                     Using fs As New FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_search_fields_setting.xml", FileMode.OpenOrCreate, FileAccess.Read)
                         Dim settings As DriverBillSearchFieldsSetting = CType(s.Deserialize(fs), DriverBillSearchFieldsSetting)
                         If settings IsNot Nothing Then
-                            fieldInfos = settings.FieldInfos
+                            fieldInfos = settings.Fields
                             ' An unknown or missing group name leaves SelectedGroup as
                             ' Nothing. Duplicate names resolve to the first match.
                             _viewModel.SelectedGroup = _viewModel.Groups.FirstOrDefault(Function(g) g.Name = settings.DriverGroupName)
@@ -210,7 +210,7 @@ Public Class DriverBillSearchWindow
                 Dim section As DriverBillSearchFieldsSection = FieldsSection.GetSection(Of DriverBillSearchFieldsSection)(config)
                 If section IsNot Nothing Then
                     ' 列幅を引き当てる
-                    Dim fieldInfos As String = section.FieldInfos
+                    Dim fieldInfos As String = section.Fields
                     If String.IsNullOrEmpty(fieldInfos) Then
                         Return
                     End If

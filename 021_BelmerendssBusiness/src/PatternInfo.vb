@@ -80,10 +80,22 @@ Public NotInheritable Class PatternInfo
         Set(value As Boolean)
             If _IsChecked <> value Then
                 _IsChecked = value
-                RaisePropertyChanged("IsChecked")
+                If Not IsLocked Then RaisePropertyChanged("IsChecked")
             End If
         End Set
     End Property
+
+    ''' <summary>
+    ''' True の間は IsChecked の変更を知らせません (選択の一覧を開いている間など)。後で <see cref="RaiseIsChecked"/> でまとめて知らせます。
+    ''' </summary>
+    Public Property IsLocked As Boolean
+
+    ''' <summary>
+    ''' IsChecked の変更を知らせます。
+    ''' </summary>
+    Public Sub RaiseIsChecked()
+        RaisePropertyChanged("IsChecked")
+    End Sub
 
     ''' <summary>
     ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。
