@@ -23,7 +23,8 @@ Public NotInheritable Class TaxViewModel
     ''' 対象日の税率で税込金額から税抜金額を求め、結果を OK にします。
     ''' </summary>
     Public Sub Ok()
-        Sales = Tax.GetInclusive(IncludedPrice, Tax.Create(TargetDate).Rate)
+        ' GetInclusive gives the tax held in the price (内税), as the order screens use it.
+        Sales = IncludedPrice - Tax.GetInclusive(IncludedPrice, Tax.Create(TargetDate).Rate)
         WindowResult = MessageBoxResult.OK
     End Sub
 

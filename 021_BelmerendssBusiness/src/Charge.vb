@@ -16,7 +16,7 @@ Imports Belmeren.Tools.Utilities
 ''' 値引 (請求先値引・値引) は正の額で保持し、料金表には負の額で書き込みます。
 ''' </remarks>
 Public NotInheritable Class Charge
-    Implements IDisposable
+    Implements IDisposable, System.ComponentModel.INotifyPropertyChanged
 
     ''' <summary>料金パターンの単価 (料金区分ごと)。</summary>
     Private ReadOnly _rates As New Dictionary(Of PriceTypes, Rate)
@@ -38,6 +38,26 @@ Public NotInheritable Class Charge
     ''' 料金が変わったときに発生します。
     ''' </summary>
     Public Event ValueChanged(sender As Object, e As EventArgs)
+
+    ''' <summary>
+    ''' 値の変わったプロパティごとに発生します (伝票画面の料金欄の表示と、そのビューモデルが基本料金と売上小計の変更を聞きます)。
+    ''' </summary>
+    Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+
+    ''' <summary>PropertyChanged で知らせた各プロパティの値。</summary>
+    Private ReadOnly _notified As New Dictionary(Of String, Object)
+
+    ''' <summary>料金が変わるたびに、前に知らせた値と違うプロパティの PropertyChanged を発生します。</summary>
+    Private Sub NotifyChangedProperties(sender As Object, e As EventArgs) Handles Me.ValueChanged
+        For Each member In GetType(Charge).GetProperties()
+            If member.GetIndexParameters().Length > 0 OrElse Not (member.PropertyType.IsValueType OrElse member.PropertyType Is GetType(String)) Then Continue For
+            Dim value = member.GetValue(Me)
+            Dim known As Object = Nothing
+            If _notified.TryGetValue(member.Name, known) AndAlso Equals(known, value) Then Continue For
+            _notified(member.Name) = value
+            RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs(member.Name))
+        Next
+    End Sub
 
 #Region " Properties "
 

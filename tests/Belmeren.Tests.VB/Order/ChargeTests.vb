@@ -1,0 +1,74 @@
+Imports System.Reflection
+Imports Belmeren.dss.Business
+Imports Belmeren.Mivetia.Order
+Imports Belmeren.Tests.VB.Forms
+Imports Belmeren.Tests.VB.Forms.FormTesting
+Imports Livet.Messaging
+Imports Xunit
+Imports WpfStandIns = Belmeren.Tests.WpfStandIns
+
+Namespace Order
+
+    ''' <summary>
+    ''' The charge panel's commands as ChargeControl starts them (its context menu): the tax dialog gives the sales
+    ''' tollway its amount without tax, the discount dialog edits the order's own charge, and the tollway doubles for
+    ''' a return trip up to its limit. The dialogs are answered the way the windows the messages open would.
+    ''' </summary>
+    <Collection("Database")>
+    Public Class ChargeTests
+        Implements IDisposable
+
+        Public Sub New()
+            FormTesting.Prepare()
+            WpfStandIns.ClearShown()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            WpfStandIns.ClearShown()
+        End Sub
+
+        ''' <summary>Answers the view model's dialog messages as the message triggers' windows would.</summary>
+        Private Shared Sub Listen(viewModel As ChargeViewModel, receiver As Action(Of InteractionMessage))
+            GetType(InteractionMessenger).GetMethod("Subscribe", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(viewModel.Messenger, {receiver})
+        End Sub
+
+        <Fact>
+        Public Sub TheDialogsAndTheReturnTollwayChangeTheOrdersCharge()
+            Dim viewModel As New ChargeViewModel(SignedIn)
+            Dim charge As New Charge()
+            charge.SetTaxRate(New Date(2024, 4, 1))
+            viewModel.Charge = charge
+            Dim receiver As Action(Of InteractionMessage) =
+                Sub(message)
+                    Dim transition = TryCast(message, TransitionMessage)
+                    Dim tax = TryCast(transition?.TransitionViewModel, TaxViewModel)
+                    If tax IsNot Nothing Then
+                        tax.TargetDate = New Date(2024, 4, 1)
+                        tax.IncludedPrice = 1100D
+                        tax.Ok()
+                    End If
+                    Dim discount = TryCast(transition?.TransitionViewModel, CustomerDiscountViewModel)
+                    If discount IsNot Nothing Then
+                        discount.Charge.CustomerDiscount = 500D
+                    End If
+                End Sub
+            Listen(viewModel, receiver)
+
+            Assert.True(viewModel.TaxCommand.CanExecute)
+            viewModel.TaxCommand.Execute()
+            Assert.Equal(1000D, charge.PriceSalesTollway.GetValueOrDefault())
+            viewModel.DiscountCommand.Execute()
+            Assert.Equal(500D, charge.CustomerDiscount.GetValueOrDefault())
+
+            charge.PriceTollWay = 4000000D
+            viewModel.TollwayCommand.Execute()
+            Assert.Equal(8000000D, charge.PriceTollWay.GetValueOrDefault())
+            viewModel.TollwayCommand.Execute()
+            Assert.Equal(8000000D, charge.PriceTollWay.GetValueOrDefault())
+            Assert.Equal({"高速料金: 高速料金の上限値 10,000,000 円を超えるため、往復料金の設定はできません。"}, WpfStandIns.Shown)
+            GC.KeepAlive(receiver)
+        End Sub
+
+    End Class
+
+End Namespace
