@@ -9,6 +9,7 @@ Public Module ConverterModule
     ''' <summary>
     ''' 値を Integer に変換する。Nothing・DBNull・空文字列・数値でない文字列は 0。小数は偶数丸め (Convert と同じ)。
     ''' </summary>
+    <Extension>
     Public Function ToInt32(value As Object) As Integer
         If IsEmpty(value) Then Return 0
         If TypeOf value Is String Then Return ToInt32(DirectCast(value, String))
@@ -81,6 +82,24 @@ Public Module ConverterModule
         Dim result As DateTime
         If DateTime.TryParseExact(text, format, CultureInfo.InvariantCulture, DateTimeStyles.None, result) Then Return result
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' 値を Decimal に変換する。Nothing・DBNull・空文字列・数値でない文字列は 0。文字列は桁区切りも読む。
+    ''' </summary>
+    <Extension>
+    Public Function ToDecimal(value As Object) As Decimal
+        If IsEmpty(value) Then Return 0D
+        If TypeOf value Is String Then
+            Dim number As Decimal
+            If Decimal.TryParse(DirectCast(value, String).Trim(), NumberStyles.Number, CultureInfo.CurrentCulture, number) Then Return number
+            Return 0D
+        End If
+        Try
+            Return Convert.ToDecimal(value, CultureInfo.CurrentCulture)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException
+            Return 0D
+        End Try
     End Function
 
     Private Function IsEmpty(value As Object) As Boolean

@@ -22,3 +22,18 @@ Public NotInheritable Class EnumUtilities
     End Function
 
 End Class
+
+''' <summary>
+''' 列挙値の表示名を、値に続けて呼ぶ形 (status.GetDescription()) で。
+''' </summary>
+Public Module EnumExtension
+
+    ''' <summary>
+    ''' <see cref="EnumUtilities.GetDescription"/> と同じ。
+    ''' </summary>
+    <Extension>
+    Public Function GetDescription(value As [Enum]) As String
+        Return EnumUtilities.GetDescription(value)
+    End Function
+
+End Module

@@ -42,6 +42,9 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order.HomeDeliveryWindow(True)
             Case "11060"
                 operatable = New Belmeren.Mivetia.Order.OrderGenerateWindow()
+            Case "11058"
+                ''Caguuu操作
+                operatable = New Belmeren.Mivetia.Telterio.MelbefenGenerateWindow()
             Case "11070"
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"

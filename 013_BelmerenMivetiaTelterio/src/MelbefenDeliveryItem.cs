@@ -545,19 +545,19 @@ namespace Belmeren.Mivetia.Telterio
             {
                 // Schedule adjustment maps to None, the same as no status.
                 case "日程調整中": return SlipStatus.None;
-                case "未配車": return SlipStatus.FulfillmentRequired;
-                case "求車中": return SlipStatus.VanRequested;
-                case "手配中": return SlipStatus.DriverOrdered;
+                case "未配車": return SlipStatus.Unallocated;
+                case "求車中": return SlipStatus.SeekingCar;
+                case "手配中": return SlipStatus.Arranged;
                 case "待機中": return SlipStatus.Waiting;
-                case "引取中": return SlipStatus.Picking;
-                case "配送中": return SlipStatus.Delivering;
+                case "引取中": return SlipStatus.Receipt;
+                case "配送中": return SlipStatus.Deliver;
 
                 // Both completion spellings map to Arrived.
                 case "完了":
                 case "完了済み":
-                    return SlipStatus.Arrived;
+                    return SlipStatus.Delivered;
 
-                case "確定": return SlipStatus.Confirmed;
+                case "確定": return SlipStatus.Fixed;
 
                 // Any other text is tried as an enum member name, without case, for example
                 // "Delivering". Because Enum.TryParse also accepts numbers, text such as "3" maps
@@ -580,7 +580,7 @@ namespace Belmeren.Mivetia.Telterio
             // The cancel charge is reset only after the status update succeeded, for a cancelled
             // line, and when the new status sorts before Arrived. This depends on the declared
             // numeric order of SlipStatus.
-            if (flg && IsCanceld && (int)status < (int)SlipStatus.Arrived)
+            if (flg && IsCanceld && (int)status < (int)SlipStatus.Delivered)
             {
                 man.ResetCancelCharge();
             }

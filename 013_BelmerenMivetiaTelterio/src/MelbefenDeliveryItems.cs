@@ -345,11 +345,11 @@ namespace Belmeren.Mivetia.Telterio
 
 			// 伝票登録
 			order.AccountDate = target.DeliveryDate;
-			order.AccountType = AccountStatus.Owner;
+			order.AccountType = AccountStatus.Account;
 			order.ChargeTable = ch.GetTable();
-			order.PaymentWay = PaymentWay.Collect;
+			order.PaymentWay = PaymentWay.MonthlyCollect;
 			order.PatternId = SystemInfo.MelbefenPatternInfo;
-			order.Status = SlipStatus.DecidedSchedule;
+			order.Status = SlipStatus.Reserve;
 
 			PrefixParty spot = null;
 
@@ -368,7 +368,7 @@ namespace Belmeren.Mivetia.Telterio
 
 			order.Client = Customer.Create(db, spot.ClientId);
 			order.Client.CustomerType = CustomerType.Client;
-			order.Client.OrderNo = DeliveryOrderNo.Order;
+			order.Client.OrderNo = DeliveryOrderNo.Client;
 			order.Receipt = Customer.Create(db, spot.ReceiptId);
 			order.Receipt.CustomerType = CustomerType.Receipt;
 			order.Receipt.OrderNo = DeliveryOrderNo.Receipt;
@@ -378,10 +378,10 @@ namespace Belmeren.Mivetia.Telterio
 
 			// 送り先名簿は「19」を使う、取込データの顧客情報から都度作る
 			var deliver = new Customer();
-			deliver.CustomerType = CustomerType.Delivery;
+			deliver.CustomerType = CustomerType.Deliver;
 			deliver.IsDeliver = true;
 			deliver.Name = target.CustomerName;
-			deliver.OrderNo = DeliveryOrderNo.Deliveryman;
+			deliver.OrderNo = DeliveryOrderNo.Deliver;
 			deliver.Telephone = target.CustomerPhone;
 			deliver.PrefectureId = target.CustomerPrefectureId;
 			deliver.SubAddress = target.CustomerAddress;

@@ -59,7 +59,7 @@ namespace Belmeren.Mivetia.Telterio
                     var prefId = Prefectures.GetPrefectureIdByPrefix(row.Cells[5].Value.ToString());
                     // When no prefecture matches the address prefix, prefName is empty and
                     // Remove(0, 0) leaves the whole address in place.
-                    var prefName = SystemInfo.PrefectureCollection.FirstOrDefault(p => p.Id == prefId)?.Name ?? "";
+                    var prefName = SystemInfo.PrefectureCollection.FirstOrDefault(p => p.Id == prefId).Name ?? "";
                     // Example: "東京都港区" plus "1-2-3" gives "港区1-2-3" when the prefecture name is
                     // "東京都". Columns 5 to 8 have no null check, so an empty cell there throws.
                     var address = row.Cells[5].Value.ToString().Remove(0, prefName.Length) + row.Cells[6].Value.ToString();
