@@ -9,7 +9,6 @@ Public Module ConverterModule
     ''' <summary>
     ''' 値を Integer に変換する。Nothing・DBNull・空文字列・数値でない文字列は 0。小数は偶数丸め (Convert と同じ)。
     ''' </summary>
-    <Extension>
     Public Function ToInt32(value As Object) As Integer
         If IsEmpty(value) Then Return 0
         If TypeOf value Is String Then Return ToInt32(DirectCast(value, String))
@@ -87,7 +86,6 @@ Public Module ConverterModule
     ''' <summary>
     ''' 値を Decimal に変換する。Nothing・DBNull・空文字列・数値でない文字列は 0。文字列は桁区切りも読む。
     ''' </summary>
-    <Extension>
     Public Function ToDecimal(value As Object) As Decimal
         If IsEmpty(value) Then Return 0D
         If TypeOf value Is String Then

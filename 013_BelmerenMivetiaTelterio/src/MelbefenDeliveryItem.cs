@@ -316,9 +316,7 @@ namespace Belmeren.Mivetia.Telterio
                 // line_no is always stored as NULL.
                 cmd.Parameters.AddWithValue("@line_no", DBNull.Value);
                 cmd.Parameters.AddWithValue("@customer_name", CustomerName ?? "");
-                // The prefecture column is always written as this fixed value, not from
-                // CustomerPrefectureId.
-                cmd.Parameters.AddWithValue("@customer_prefecture_id", 13);
+                cmd.Parameters.AddWithValue("@customer_prefecture_id", CustomerPrefectureId);
                 // 保存前に前後の空白削除
                 var trimedAddress = (CustomerAddress ?? "").Trim();
                 cmd.Parameters.AddWithValue("@customer_address", trimedAddress);

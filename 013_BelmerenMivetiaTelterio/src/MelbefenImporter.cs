@@ -78,9 +78,9 @@ namespace Belmeren.Mivetia.Telterio
                         CustomerPhone = row.Cells[7].Value.ToString(),
                         ProductCode = row.Cells[8].Value.ToString(),
                         ProductName = row.Cells[9].Value == null ? "" : row.Cells[9].Value.ToString(),
-                        ProductCount = row.Cells[10].Value == null ? 0 : row.Cells[10].Value.ToInt32(),
-                        TotalSize = row.Cells[11].Value == null ? 0 : row.Cells[11].Value.ToDecimal(),
-                        Weight = row.Cells[12].Value == null ? 0 : row.Cells[12].Value.ToDecimal(),
+                        ProductCount = row.Cells[10].Value == null ? 0 : ConverterModule.ToInt32(row.Cells[10].Value),
+                        TotalSize = row.Cells[11].Value == null ? 0 : ConverterModule.ToDecimal(row.Cells[11].Value),
+                        Weight = row.Cells[12].Value == null ? 0 : ConverterModule.ToDecimal(row.Cells[12].Value),
                         DeliveryStyle = row.Cells[13].Value == null ? "" : row.Cells[13].Value.ToString(),
                         AssemblyMinutes = row.Cells[14].Value == null ? "" : row.Cells[14].Value.ToString(),
                         Cbm = row.Cells[15].Value == null ? "" : row.Cells[15].Value.ToString(),
@@ -121,7 +121,7 @@ namespace Belmeren.Mivetia.Telterio
 
                     // Opens a new connection for every row, so the number of queries grows with
                     // the row count.
-                    ret = dba.ExecuteScalar(cmd).ToInt32() != 0;
+                    ret = ConverterModule.ToInt32(dba.ExecuteScalar(cmd)) != 0;
                 }
             }
 

@@ -88,7 +88,7 @@ Public NotInheritable Class Charge
         Set(value As Decimal?)
             If Nullable.Equals(_baseCount, value) Then Return
             _baseCount = value
-            Recalculate()
+            Recalculate(PriceTypes.Basic, _baseCount.GetValueOrDefault())
         End Set
     End Property
 
@@ -98,7 +98,7 @@ Public NotInheritable Class Charge
             Return _stopAtCount
         End Get
         Set(value As Decimal)
-            SetCount(_stopAtCount, value)
+            SetCount(_stopAtCount, value, PriceTypes.StopAt)
         End Set
     End Property
 
@@ -108,7 +108,7 @@ Public NotInheritable Class Charge
             Return _outsidePercent
         End Get
         Set(value As Decimal)
-            SetCount(_outsidePercent, value)
+            SetCount(_outsidePercent, value, PriceTypes.Outside)
         End Set
     End Property
 
@@ -118,7 +118,7 @@ Public NotInheritable Class Charge
             Return _extraPercent
         End Get
         Set(value As Decimal)
-            SetCount(_extraPercent, value)
+            SetCount(_extraPercent, value, PriceTypes.Extra)
         End Set
     End Property
 
@@ -128,7 +128,7 @@ Public NotInheritable Class Charge
             Return _waitMinutes
         End Get
         Set(value As Decimal)
-            SetCount(_waitMinutes, value)
+            SetCount(_waitMinutes, value, PriceTypes.WaitLoad)
         End Set
     End Property
 
@@ -138,7 +138,7 @@ Public NotInheritable Class Charge
             Return _agentCount
         End Get
         Set(value As Decimal)
-            SetCount(_agentCount, value)
+            SetCount(_agentCount, value, PriceTypes.AgencyFee)
         End Set
     End Property
 
@@ -148,7 +148,7 @@ Public NotInheritable Class Charge
             Return _handCount
         End Get
         Set(value As Decimal)
-            SetCount(_handCount, value)
+            SetCount(_handCount, value, PriceTypes.HandleLoad)
         End Set
     End Property
 
@@ -158,7 +158,7 @@ Public NotInheritable Class Charge
             Return _storageCount
         End Get
         Set(value As Decimal)
-            SetCount(_storageCount, value)
+            SetCount(_storageCount, value, PriceTypes.KeepStorage)
         End Set
     End Property
 
@@ -168,7 +168,7 @@ Public NotInheritable Class Charge
             Return _assistCount
         End Get
         Set(value As Decimal)
-            SetCount(_assistCount, value)
+            SetCount(_assistCount, value, PriceTypes.Assistant)
         End Set
     End Property
 
@@ -727,22 +727,21 @@ Public NotInheritable Class Charge
     End Function
 
     ''' <summary>
-    ''' 数量を設定し、単価のある料金区分の料金を数量から求めて再計算します。
+    ''' 数量を設定し、その料金区分に単価があれば料金を数量から求めて再計算します。他の料金区分の料金はそのままです。
     ''' </summary>
-    Private Sub SetCount(ByRef field As Decimal, value As Decimal)
+    Private Sub SetCount(ByRef field As Decimal, value As Decimal, type As PriceTypes)
         If field = value Then Return
         field = value
-        Recalculate()
+        Recalculate(type, value)
     End Sub
 
-    Private Sub Recalculate()
-        PriceFromRate(PriceTypes.Basic, _baseCount.GetValueOrDefault())
-        PriceFromRate(PriceTypes.StopAt, _stopAtCount)
-        PriceFromRate(PriceTypes.WaitLoad, _waitMinutes)
-        PriceFromRate(PriceTypes.AgencyFee, _agentCount)
-        PriceFromRate(PriceTypes.HandleLoad, _handCount)
-        PriceFromRate(PriceTypes.KeepStorage, _storageCount)
-        PriceFromRate(PriceTypes.Assistant, _assistCount)
+    ''' <summary>
+    ''' 料金区分の料金を数量と単価から求め (率で決まる割増と場外は基本料金から)、合計を計算し直します。
+    ''' </summary>
+    Private Sub Recalculate(type As PriceTypes, count As Decimal)
+        If type <> PriceTypes.Outside AndAlso type <> PriceTypes.Extra Then
+            PriceFromRate(type, count)
+        End If
         Calculate()
         RaiseEvent ValueChanged(Me, EventArgs.Empty)
     End Sub
