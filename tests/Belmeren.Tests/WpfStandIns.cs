@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Globalization;
+using System.Linq;
 using System.Reflection;
 using System.Reflection.Emit;
 using System.Windows.Threading;
@@ -11,18 +12,44 @@ namespace Belmeren.Tests
     /// Gives WPF's assemblies, which Mono lacks, as stand-ins holding only what the view models and
     /// models name on the paths the tests run: Window (which IOperatable names; Topmost settable),
     /// the base classes of the data grid a view model keeps (Control down to Visual), the message
-    /// box enums and a message box whose Show answers a question Yes and a notice OK without showing
-    /// anything, the value converter interface (of the time converter a CSV import uses), the
+    /// box enums and a message box whose Show, in each of its forms, answers a question Yes (OK) and a
+    /// notice OK without showing anything and keeps what it was to show (Shown), the value converter interface (of the time converter a CSV import uses), the
     /// biller's seal image (BitmapImage and what Biller.SetSeal calls of it), the wait cursor
-    /// (Mouse.OverrideCursor, Cursors.Wait) and Application.Current with the calling thread's
-    /// dispatcher. Call Install from a test class's constructor, before any such type is touched.
+    /// (Mouse.OverrideCursor, Cursors.Wait), Application.Current with the calling thread's
+    /// dispatcher and no window open, and the open file dialog, which chooses FileToOpen. Call Install from a test class's constructor, before any such type is touched.
     /// </summary>
-    internal static class WpfStandIns
+    public static class WpfStandIns
     {
         private static readonly object _lock = new object();
         private static bool _installed;
         private static AssemblyBuilder _core;
         private static AssemblyBuilder _framework;
+        private static readonly List<string> _shown = new List<string>();
+
+        /// <summary>The file the next open file dialog chooses; null: the dialog is cancelled.</summary>
+        public static string FileToOpen { get; set; }
+
+        /// <summary>"caption: text" of each message box shown so far, in order.</summary>
+        public static List<string> Shown
+        {
+            get { lock (_shown) return new List<string>(_shown); }
+        }
+
+        /// <summary>Forgets the message boxes shown so far.</summary>
+        public static void ClearShown()
+        {
+            lock (_shown) _shown.Clear();
+        }
+
+        /// <summary>
+        /// What each MessageBox.Show stand-in calls: keeps the text and answers a question (OKCancel 1,
+        /// YesNoCancel 3, YesNo 4) OK (1) or Yes (6), a notice OK.
+        /// </summary>
+        public static int Show(string text, string caption, int button)
+        {
+            lock (_shown) _shown.Add(caption + ": " + text);
+            return button == 3 || button == 4 ? 6 : 1;
+        }
 
         public static void Install()
         {
@@ -85,30 +112,25 @@ namespace Belmeren.Tests
             var module = assembly.DefineDynamicModule("PresentationFramework");
             var window = module.DefineType("System.Windows.Window", TypeAttributes.Public | TypeAttributes.Class);
             window.DefineMethod("set_Topmost", MethodAttributes.Public, typeof(void), new[] { typeof(bool) }).GetILGenerator().Emit(OpCodes.Ret);
+            // What the top-most message box asks of a window to own it (no window is open here).
+            foreach (var name in new[] { "get_Topmost", "get_IsActive", "Activate" })
+            {
+                ReturnFalse(window.DefineMethod(name, MethodAttributes.Public, typeof(bool), Type.EmptyTypes));
+            }
             var windowType = window.CreateType();
             var uiElement = Type.GetType("System.Windows.UIElement, PresentationCore", true);
-            var element = DefineClass(module, "System.Windows.FrameworkElement", uiElement);
+            var frameworkElement = module.DefineType("System.Windows.FrameworkElement", TypeAttributes.Public | TypeAttributes.Class, uiElement);
+            frameworkElement.DefineDefaultConstructor(MethodAttributes.Public);
+            ReturnFalse(frameworkElement.DefineMethod("get_IsLoaded", MethodAttributes.Public, typeof(bool), Type.EmptyTypes));
+            var element = frameworkElement.CreateType();
             DefineClass(module, "System.Windows.Controls.Control", element);
 
             var button = DefineEnum(module, "MessageBoxButton", "OK", 0, "OKCancel", 1, "YesNoCancel", 3, "YesNo", 4);
             var image = DefineEnum(module, "MessageBoxImage", "None", 0, "Question", 32, "Exclamation", 48, "Information", 64);
             var result = DefineEnum(module, "MessageBoxResult", "None", 0, "OK", 1, "Cancel", 2, "Yes", 6, "No", 7);
             var options = DefineEnum(module, "MessageBoxOptions", "None", 0);
-            // A question is answered Yes (6), a notice OK (1).
-            var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
-            foreach (var show in new[] {
-                (new[] { windowType, typeof(string), typeof(string), button, image, result }, 6),
-                (new[] { windowType, typeof(string), typeof(string) }, 1),
-                (new[] { typeof(string), typeof(string), button, image }, 1),
-                // The delivery slips tell of a failed car number save with the six-argument form.
-                (new[] { typeof(string), typeof(string), button, image, result, options }, 1),
-                (new[] { typeof(string), typeof(string) }, 1) })
-            {
-                var il = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, result, show.Item1).GetILGenerator();
-                il.Emit(OpCodes.Ldc_I4, show.Item2);
-                il.Emit(OpCodes.Ret);
-            }
-            box.CreateType();
+            DefineMessageBox(module, windowType, button, image, result, options);
+            DefineOpenFileDialog(module);
 
             var converter = module.DefineType("System.Windows.Data.IValueConverter", TypeAttributes.Public | TypeAttributes.Interface | TypeAttributes.Abstract);
             foreach (var name in new[] { "Convert", "ConvertBack" })
@@ -117,8 +139,70 @@ namespace Belmeren.Tests
                     typeof(object), new[] { typeof(object), typeof(Type), typeof(object), typeof(CultureInfo) });
             }
             converter.CreateType();
-            DefineApplication(module);
+            DefineApplication(module, windowType);
             return assembly;
+        }
+
+        /// <summary>
+        /// MessageBox.Show in each of WPF's forms ([owner,] text[, caption[, button[, image[, default[, options]]]]]):
+        /// shows nothing, calls Show above with the text, caption and button.
+        /// </summary>
+        private static void DefineMessageBox(ModuleBuilder module, Type window, Type button, Type image, Type result, Type options)
+        {
+            var box = module.DefineType("System.Windows.MessageBox", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+            var record = typeof(WpfStandIns).GetMethod("Show");
+            var longForm = new[] { typeof(string), typeof(string), button, image, result, options };
+            foreach (var owner in new[] { false, true })
+            {
+                for (var count = 1; count <= longForm.Length; count++)
+                {
+                    var parameters = new List<Type>();
+                    if (owner) parameters.Add(window);
+                    parameters.AddRange(longForm.Take(count));
+                    var first = owner ? 1 : 0;
+                    var il = box.DefineMethod("Show", MethodAttributes.Public | MethodAttributes.Static, result, parameters.ToArray()).GetILGenerator();
+                    il.Emit(OpCodes.Ldarg, (short)first);
+                    if (count > 1) il.Emit(OpCodes.Ldarg, (short)(first + 1)); else il.Emit(OpCodes.Ldstr, "");
+                    if (count > 2) il.Emit(OpCodes.Ldarg, (short)(first + 2)); else il.Emit(OpCodes.Ldc_I4_0);
+                    il.Emit(OpCodes.Call, record);
+                    il.Emit(OpCodes.Ret);
+                }
+            }
+            box.CreateType();
+        }
+
+        /// <summary>
+        /// Microsoft.Win32's open file dialog (CommonDialog, FileDialog, OpenFileDialog): ShowDialog
+        /// chooses FileToOpen, and is cancelled while it is null; what the caller sets is not kept.
+        /// </summary>
+        private static void DefineOpenFileDialog(ModuleBuilder module)
+        {
+            var fileToOpen = typeof(WpfStandIns).GetProperty("FileToOpen").GetGetMethod();
+            var common = module.DefineType("Microsoft.Win32.CommonDialog", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract);
+            common.DefineDefaultConstructor(MethodAttributes.Family);
+            var il = common.DefineMethod("ShowDialog", MethodAttributes.Public | MethodAttributes.HideBySig, typeof(bool?), Type.EmptyTypes).GetILGenerator();
+            il.Emit(OpCodes.Call, fileToOpen);
+            il.Emit(OpCodes.Ldnull);
+            il.Emit(OpCodes.Cgt_Un);
+            il.Emit(OpCodes.Newobj, typeof(bool?).GetConstructor(new[] { typeof(bool) }));
+            il.Emit(OpCodes.Ret);
+            var commonType = common.CreateType();
+
+            var file = module.DefineType("Microsoft.Win32.FileDialog", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract, commonType);
+            file.DefineDefaultConstructor(MethodAttributes.Family);
+            il = file.DefineMethod("get_FileName", MethodAttributes.Public | MethodAttributes.SpecialName | MethodAttributes.HideBySig, typeof(string), Type.EmptyTypes).GetILGenerator();
+            il.Emit(OpCodes.Call, fileToOpen);
+            il.Emit(OpCodes.Ret);
+            foreach (var setter in new[] { "set_FileName", "set_Filter", "set_Title", "set_InitialDirectory" })
+            {
+                file.DefineMethod(setter, MethodAttributes.Public | MethodAttributes.SpecialName | MethodAttributes.HideBySig, typeof(void), new[] { typeof(string) }).GetILGenerator().Emit(OpCodes.Ret);
+            }
+            var fileType = file.CreateType();
+
+            var open = module.DefineType("Microsoft.Win32.OpenFileDialog", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Sealed, fileType);
+            open.DefineDefaultConstructor(MethodAttributes.Public);
+            open.DefineMethod("set_Multiselect", MethodAttributes.Public | MethodAttributes.SpecialName | MethodAttributes.HideBySig, typeof(void), new[] { typeof(bool) }).GetILGenerator().Emit(OpCodes.Ret);
+            open.CreateType();
         }
 
         /// <summary>
@@ -153,9 +237,10 @@ namespace Belmeren.Tests
 
         /// <summary>
         /// Application, whose Current is made anew on each call with the calling thread's dispatcher
-        /// (WindowsBase, which Mono has): the sales reports take their culture from its thread.
+        /// (WindowsBase, which Mono has): the sales reports take their culture from its thread. It has no
+        /// windows open (an empty Windows, no MainWindow).
         /// </summary>
-        private static void DefineApplication(ModuleBuilder module)
+        private static void DefineApplication(ModuleBuilder module, Type window)
         {
             var application = module.DefineType("System.Windows.Application", TypeAttributes.Public | TypeAttributes.Class, typeof(DispatcherObject));
             // DispatcherObject.Dispatcher only looks the thread's dispatcher up, so the constructor makes it.
@@ -172,7 +257,21 @@ namespace Belmeren.Tests
             il.Emit(OpCodes.Newobj, constructor);
             il.Emit(OpCodes.Ret);
             application.DefineProperty("Current", PropertyAttributes.None, application, null).SetGetMethod(getCurrent);
+            var windows = DefineClass(module, "System.Windows.WindowCollection", typeof(System.Collections.ArrayList));
+            il = application.DefineMethod("get_Windows", MethodAttributes.Public | MethodAttributes.SpecialName | MethodAttributes.HideBySig, windows, Type.EmptyTypes).GetILGenerator();
+            il.Emit(OpCodes.Newobj, windows.GetConstructor(Type.EmptyTypes));
+            il.Emit(OpCodes.Ret);
+            il = application.DefineMethod("get_MainWindow", MethodAttributes.Public | MethodAttributes.SpecialName | MethodAttributes.HideBySig, window, Type.EmptyTypes).GetILGenerator();
+            il.Emit(OpCodes.Ldnull);
+            il.Emit(OpCodes.Ret);
             application.CreateType();
+        }
+
+        private static void ReturnFalse(MethodBuilder method)
+        {
+            var il = method.GetILGenerator();
+            il.Emit(OpCodes.Ldc_I4_0);
+            il.Emit(OpCodes.Ret);
         }
 
         private static Type DefineClass(ModuleBuilder module, string name, Type parent)
