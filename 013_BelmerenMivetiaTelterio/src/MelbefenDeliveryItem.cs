@@ -550,7 +550,7 @@ namespace Belmeren.Mivetia.Telterio
                 case "引取中": return SlipStatus.Receipt;
                 case "配送中": return SlipStatus.Deliver;
 
-                // Both completion spellings map to Arrived.
+                // Both completion spellings map to Delivered.
                 case "完了":
                 case "完了済み":
                     return SlipStatus.Delivered;
@@ -558,7 +558,7 @@ namespace Belmeren.Mivetia.Telterio
                 case "確定": return SlipStatus.Fixed;
 
                 // Any other text is tried as an enum member name, without case, for example
-                // "Delivering". Because Enum.TryParse also accepts numbers, text such as "3" maps
+                // "Deliver". Because Enum.TryParse also accepts numbers, text such as "3" maps
                 // to that numeric value.
                 default:
                     // 他の表記は Enum 名として解釈
@@ -576,7 +576,7 @@ namespace Belmeren.Mivetia.Telterio
             var man = new DeliverManager(info, OrderId, status, DriverId, OrderUpdateDate ?? DateTime.Now);
             var flg = man.UpdateOrderStatus();
             // The cancel charge is reset only after the status update succeeded, for a cancelled
-            // line, and when the new status sorts before Arrived. This depends on the declared
+            // line, and when the new status sorts before Delivered. This depends on the declared
             // numeric order of SlipStatus.
             if (flg && IsCanceld && (int)status < (int)SlipStatus.Delivered)
             {
