@@ -83,6 +83,23 @@ Public Module ConverterModule
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' 値を Decimal に変換する。Nothing・DBNull・空文字列・数値でない文字列は 0。文字列は桁区切りも読む。
+    ''' </summary>
+    Public Function ToDecimal(value As Object) As Decimal
+        If IsEmpty(value) Then Return 0D
+        If TypeOf value Is String Then
+            Dim number As Decimal
+            If Decimal.TryParse(DirectCast(value, String).Trim(), NumberStyles.Number, CultureInfo.CurrentCulture, number) Then Return number
+            Return 0D
+        End If
+        Try
+            Return Convert.ToDecimal(value, CultureInfo.CurrentCulture)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException
+            Return 0D
+        End Try
+    End Function
+
     Private Function IsEmpty(value As Object) As Boolean
         Return value Is Nothing OrElse Convert.IsDBNull(value) OrElse
             (TypeOf value Is String AndAlso String.IsNullOrWhiteSpace(DirectCast(value, String)))
