@@ -25,6 +25,11 @@ create table if not exists d_denpyou_driver_takuhaibin (
 	sitabarai decimal(15,2) null,
 	primary key (id), key (denpyou_id)
 );
+-- Part 009 may have made it with the paid amount and count alone.
+alter table d_denpyou_driver_takuhaibin add column if not exists driver_id int null;
+alter table d_denpyou_driver_takuhaibin add column if not exists takuhaibin_id int null;
+alter table d_denpyou_driver_takuhaibin add column if not exists is_tax tinyint(1) not null default 0;
+alter table d_denpyou_driver_takuhaibin add column if not exists unit_price decimal(15,2) null;
 
 -- The dispatch screen's standby place and memo of a driver.
 alter table d_rider add column if not exists place varchar(255) null;
@@ -51,3 +56,8 @@ insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_i
 	(19, 19072, 1, 0, 44),
 	(19, 19073, 1, 0, 45),
 	(19, 19074, 1, 0, 46);
+
+-- Whether an order registered as fixed (e.g. by the order import) gives its driver the order at once (read by
+-- SystemInfo.IsRegistOrderSameTimeDeliverer; off as when the row is missing).
+insert ignore into m_system (search_key, value, system_comment) values
+	('IsRegistOrderSameTimeDeliverer', '0', '確定で登録する伝票に配送者を同時に登録する');
