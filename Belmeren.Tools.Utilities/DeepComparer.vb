@@ -77,7 +77,8 @@ Friend NotInheritable Class PairComparer
     End Function
 
     Public Shadows Function GetHashCode(pair As Tuple(Of Object, Object)) As Integer Implements IEqualityComparer(Of Tuple(Of Object, Object)).GetHashCode
-        Return Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item1) * 31 + Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item2)
+        ' Worked out in Long: Visual Basic checks Integer arithmetic, and the product may pass Integer's range.
+        Return CInt((CLng(Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item1)) * 31 + Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item2)) Mod Integer.MaxValue)
     End Function
 
 End Class
