@@ -380,7 +380,7 @@ create table m_allowance (
 	default_price decimal(15,2) null,
 	subject_percent decimal(15,3) null,
 	is_tax tinyint(1) not null default 0,
-	is_payment tinyint(1) not null default 0,
+	is_payment int not null default 0,
 	note text null,
 	priority int null,
 	sakujo_flg tinyint not null default 0,
@@ -492,7 +492,7 @@ create table d_seikyuu_driver_allowance (
 	subject_percent decimal(15,3) null,
 	price decimal(15,2) null,
 	is_tax tinyint(1) not null default 0,
-	is_payment tinyint(1) not null default 0,
+	is_payment int not null default 0,
 	primary key (id)
 );
 

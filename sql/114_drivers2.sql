@@ -35,10 +35,6 @@ create table if not exists m_daily_inspection (
 	primary key (`key`)
 );
 
--- An allowance's type (BillAllowanceType: 0 discount, 1 payment, 2 deduction) is read as a whole number
--- ((BillAllowanceType)row["is_payment"] in BillAllowances), which a tinyint(1) column, read as a flag, does not give.
-alter table m_allowance modify column is_payment int not null default 0;
-alter table d_seikyuu_driver_allowance modify column is_payment int not null default 0;
 
 insert ignore into m_menu_element (element_id, button_caption, authorities) values
 	(12200, '運転日報一覧', 2),
