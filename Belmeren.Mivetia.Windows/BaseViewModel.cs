@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.Linq;
 using Infragistics.Windows.DataPresenter;
 using Livet;
@@ -17,7 +18,7 @@ namespace Belmeren.Mivetia.Windows
     /// Mono (WPF なし) でも動くよう、WPF の型はフィールドに持たず、DataPresenter プロパティを
     /// 呼んだときにだけ読み込まれます。
     /// </remarks>
-    public class BaseViewModel : ViewModel
+    public class BaseViewModel : ViewModel, IDataErrorInfo
     {
         /// <summary>
         /// オペレータ情報
@@ -25,6 +26,7 @@ namespace Belmeren.Mivetia.Windows
         protected OperatorInfo _OperatorInfo;
 
         private string _Title = "";
+        private string _Message = "";
         private bool _IsWorking;
         private object _DataPresenter;
         private ViewModelCommand _EscCommand;
@@ -40,6 +42,23 @@ namespace Belmeren.Mivetia.Windows
         public string Error
         {
             get { return string.Join(Environment.NewLine, _errors.Values.Where(message => !string.IsNullOrEmpty(message))); }
+        }
+
+        /// <summary>
+        /// プロパティの入力エラーのメッセージ。エラーがなければ null。
+        /// </summary>
+        /// <remarks>
+        /// Visual Basic では既定プロパティ PropertyError として見えます (Item という名前だと、派生クラスの
+        /// For Each item のようなループ変数がこのプロパティを指してしまうため)。
+        /// </remarks>
+        [System.Runtime.CompilerServices.IndexerName("PropertyError")]
+        public string this[string columnName]
+        {
+            get
+            {
+                string message;
+                return _errors.TryGetValue(columnName, out message) ? message : null;
+            }
         }
 
         /// <summary>
@@ -80,6 +99,23 @@ namespace Belmeren.Mivetia.Windows
         /// <summary>
         /// 処理中かを取得または設定します。変わるとコマンドの実行可否を更新します。
         /// </summary>
+        /// <summary>
+        /// 処理の進み具合などを画面に表示するメッセージ
+        /// </summary>
+        public string Message
+        {
+            get { return _Message; }
+            set
+            {
+                if (_Message == value)
+                {
+                    return;
+                }
+                _Message = value;
+                RaisePropertyChanged();
+            }
+        }
+
         public bool IsWorking
         {
             get { return _IsWorking; }

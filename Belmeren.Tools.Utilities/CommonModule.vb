@@ -45,6 +45,19 @@ Public Module CommonModule
     End Function
 
     ''' <summary>
+    ''' 型が数値の型 (整数、浮動小数点、Decimal) のとき True を返す。Nothing と列挙型は False。
+    ''' </summary>
+    Public Function IsNumericType(type As Type) As Boolean
+        If type Is Nothing OrElse type.IsEnum Then Return False
+        Select Case System.Type.GetTypeCode(type)
+            Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32, TypeCode.UInt32,
+                 TypeCode.Int64, TypeCode.UInt64, TypeCode.Single, TypeCode.Double, TypeCode.Decimal
+                Return True
+        End Select
+        Return False
+    End Function
+
+    ''' <summary>
     ''' メールアドレスとして正しい形か。
     ''' </summary>
     Public Function IsValidEmail(address As String) As Boolean
@@ -131,6 +144,14 @@ Public Module CommonModule
     <Extension>
     Public Function DeepCopy(Of T)(receiver As Object, source As T) As T
         Return DeepCopy(source)
+    End Function
+
+    ''' <summary>
+    ''' 二つのオブジェクトを丸ごと (参照先のオブジェクト・コレクションも) 比べ、保存される中身が同じなら True を返す。
+    ''' イベントの購読 (デリゲート) は比べない。
+    ''' </summary>
+    Public Function SerializedEqual(Of T)(x As T, y As T) As Boolean
+        Return DeepComparer.AreEqual(x, y, New HashSet(Of Tuple(Of Object, Object))(PairComparer.Instance))
     End Function
 
 End Module

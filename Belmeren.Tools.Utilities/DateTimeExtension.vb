@@ -18,7 +18,8 @@ Public Module DateTimeExtension
     ''' </summary>
     <Extension>
     Public Function DateEnd(value As DateTime) As DateTime
-        Return value.Date.AddDays(1).AddSeconds(-1)
+        ' Added to the day's start, so the last day of the calendar (9999-12-31) has its end too.
+        Return value.Date.Add(New TimeSpan(23, 59, 59))
     End Function
 
     ''' <summary>
@@ -35,6 +36,22 @@ Public Module DateTimeExtension
     <Extension>
     Public Function DateEnd(value As DateTime?) As DateTime
         Return value.Value.DateEnd()
+    End Function
+
+    ''' <summary>
+    ''' 二つの日付が同じ年の同じ月なら True を返す。
+    ''' </summary>
+    <Extension>
+    Public Function EqualsYearMonth(value As DateTime, other As DateTime) As Boolean
+        Return value.Year = other.Year AndAlso value.Month = other.Month
+    End Function
+
+    ''' <summary>
+    ''' この日付に、time の時刻 (時・分・秒) を付けた日時を返す。
+    ''' </summary>
+    <Extension>
+    Public Function TimeJoin(value As DateTime, time As DateTime) As DateTime
+        Return value.Date.Add(time.TimeOfDay)
     End Function
 
 End Module

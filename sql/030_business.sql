@@ -137,7 +137,7 @@ create table d_denpyou_kokyaku (
 	reserve_flg tinyint not null default 0,
 	arrival_date datetime null,
 	kanryou_date datetime null,
-	receipt_person decimal(15,2) null,
+	receipt_person varchar(255) null,
 	sign_id int null,
 	sex_id int null,
 	primary key (denpyou_id, kokyaku_id, order_no)
@@ -380,7 +380,7 @@ create table m_allowance (
 	default_price decimal(15,2) null,
 	subject_percent decimal(15,3) null,
 	is_tax tinyint(1) not null default 0,
-	is_payment tinyint(1) not null default 0,
+	is_payment int not null default 0,
 	note text null,
 	priority int null,
 	sakujo_flg tinyint not null default 0,
@@ -492,7 +492,7 @@ create table d_seikyuu_driver_allowance (
 	subject_percent decimal(15,3) null,
 	price decimal(15,2) null,
 	is_tax tinyint(1) not null default 0,
-	is_payment tinyint(1) not null default 0,
+	is_payment int not null default 0,
 	primary key (id)
 );
 
@@ -752,7 +752,7 @@ insert ignore into m_system (search_key, value, system_comment) values
 -- Lists the business queries join (item.id): 3 slip status, 4 slip type, 14 charge kind, 15 sex, 17 payment way,
 -- 19 sign, 20 surcharge tax kind, 21 surcharge amount kind, 29 stop-at kind, 30 transfer, 40 appointed time.
 insert ignore into item (id, sub_id, value, order_no) values
-	(3, 10, '受付', 1), (3, 15, '予約', 2), (3, 20, '手配済', 3), (3, 25, '求車中', 4), (3, 30, '荷受', 5),
+	(3, 10, '受付', 1), (3, 15, '求車中', 2), (3, 20, '手配済', 3), (3, 25, '予約', 4), (3, 30, '荷受', 5),
 	(3, 40, '配送中', 6), (3, 50, '完了', 7), (3, 60, '確定', 8), (3, 80, '取消', 9),
 	(4, 100, 'スポット', 1), (4, 110, '定期便', 2), (4, 111, '定期便(月極)', 3), (4, 120, '常駐', 4),
 	(4, 121, '常駐(月極)', 5), (4, 130, '宅配便', 6), (4, 150, '締め伝票', 7), (4, 200, '出精値引', 8), (4, 210, '入金', 9),

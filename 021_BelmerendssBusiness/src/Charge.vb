@@ -16,6 +16,7 @@ Imports Belmeren.Tools.Utilities
 ''' 値引 (請求先値引・値引) は正の額で保持し、料金表には負の額で書き込みます。
 ''' </remarks>
 Public NotInheritable Class Charge
+    Implements IDisposable, System.ComponentModel.INotifyPropertyChanged
 
     ''' <summary>料金パターンの単価 (料金区分ごと)。</summary>
     Private ReadOnly _rates As New Dictionary(Of PriceTypes, Rate)
@@ -38,6 +39,26 @@ Public NotInheritable Class Charge
     ''' </summary>
     Public Event ValueChanged(sender As Object, e As EventArgs)
 
+    ''' <summary>
+    ''' 値の変わったプロパティごとに発生します (伝票画面の料金欄の表示と、そのビューモデルが基本料金と売上小計の変更を聞きます)。
+    ''' </summary>
+    Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
+
+    ''' <summary>PropertyChanged で知らせた各プロパティの値。</summary>
+    Private ReadOnly _notified As New Dictionary(Of String, Object)
+
+    ''' <summary>料金が変わるたびに、前に知らせた値と違うプロパティの PropertyChanged を発生します。</summary>
+    Private Sub NotifyChangedProperties(sender As Object, e As EventArgs) Handles Me.ValueChanged
+        For Each member In GetType(Charge).GetProperties()
+            If member.GetIndexParameters().Length > 0 OrElse Not (member.PropertyType.IsValueType OrElse member.PropertyType Is GetType(String)) Then Continue For
+            Dim value = member.GetValue(Me)
+            Dim known As Object = Nothing
+            If _notified.TryGetValue(member.Name, known) AndAlso Equals(known, value) Then Continue For
+            _notified(member.Name) = value
+            RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs(member.Name))
+        Next
+    End Sub
+
 #Region " Properties "
 
     ''' <summary>伝票IDを取得、設定します。</summary>
@@ -55,6 +76,27 @@ Public NotInheritable Class Charge
     ''' <summary>請求先値引を変えたときに <see cref="ValueChanged"/> を発生するかを取得、設定します。</summary>
     Public Property UseRaiseEventCustomerDiscount As Boolean
 
+    Private WithEvents _homeDeliveries As New ObservableCollection(Of HomeDelivery)
+
+    ''' <summary>
+    ''' 宅配便の明細を取得、設定します。明細の金額 (Total) の合計が宅配料金 (その他料金) になります。
+    ''' </summary>
+    Public Property HomeDeliveries As ObservableCollection(Of HomeDelivery)
+        Get
+            Return _homeDeliveries
+        End Get
+        Set(value As ObservableCollection(Of HomeDelivery))
+            For Each item In _homeDeliveries
+                RemoveHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+            Next
+            _homeDeliveries = If(value, New ObservableCollection(Of HomeDelivery))
+            For Each item In _homeDeliveries
+                AddHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+            Next
+            SetHomeDeliveryPrice()
+        End Set
+    End Property
+
     ''' <summary>付帯料金の一覧を取得、設定します。</summary>
     Public Property PriceOptions As ObservableCollection(Of PriceOption)
 
@@ -66,7 +108,7 @@ Public NotInheritable Class Charge
         Set(value As Decimal?)
             If Nullable.Equals(_baseCount, value) Then Return
             _baseCount = value
-            Recalculate()
+            Recalculate(PriceTypes.Basic, _baseCount.GetValueOrDefault())
         End Set
     End Property
 
@@ -76,7 +118,7 @@ Public NotInheritable Class Charge
             Return _stopAtCount
         End Get
         Set(value As Decimal)
-            SetCount(_stopAtCount, value)
+            SetCount(_stopAtCount, value, PriceTypes.StopAt)
         End Set
     End Property
 
@@ -86,7 +128,7 @@ Public NotInheritable Class Charge
             Return _outsidePercent
         End Get
         Set(value As Decimal)
-            SetCount(_outsidePercent, value)
+            SetCount(_outsidePercent, value, PriceTypes.Outside)
         End Set
     End Property
 
@@ -96,7 +138,7 @@ Public NotInheritable Class Charge
             Return _extraPercent
         End Get
         Set(value As Decimal)
-            SetCount(_extraPercent, value)
+            SetCount(_extraPercent, value, PriceTypes.Extra)
         End Set
     End Property
 
@@ -106,7 +148,7 @@ Public NotInheritable Class Charge
             Return _waitMinutes
         End Get
         Set(value As Decimal)
-            SetCount(_waitMinutes, value)
+            SetCount(_waitMinutes, value, PriceTypes.WaitLoad)
         End Set
     End Property
 
@@ -116,7 +158,7 @@ Public NotInheritable Class Charge
             Return _agentCount
         End Get
         Set(value As Decimal)
-            SetCount(_agentCount, value)
+            SetCount(_agentCount, value, PriceTypes.AgencyFee)
         End Set
     End Property
 
@@ -126,7 +168,7 @@ Public NotInheritable Class Charge
             Return _handCount
         End Get
         Set(value As Decimal)
-            SetCount(_handCount, value)
+            SetCount(_handCount, value, PriceTypes.HandleLoad)
         End Set
     End Property
 
@@ -136,7 +178,7 @@ Public NotInheritable Class Charge
             Return _storageCount
         End Get
         Set(value As Decimal)
-            SetCount(_storageCount, value)
+            SetCount(_storageCount, value, PriceTypes.KeepStorage)
         End Set
     End Property
 
@@ -146,7 +188,7 @@ Public NotInheritable Class Charge
             Return _assistCount
         End Get
         Set(value As Decimal)
-            SetCount(_assistCount, value)
+            SetCount(_assistCount, value, PriceTypes.Assistant)
         End Set
     End Property
 
@@ -506,6 +548,64 @@ Public NotInheritable Class Charge
     End Sub
 
     ''' <summary>
+    ''' 基準日 (なければ今日) の消費税率を設定します。
+    ''' </summary>
+    Public Sub SetTaxRate(accountDate As Date?)
+        SetTaxRate(accountDate, New Date?())
+    End Sub
+
+    ''' <summary>
+    ''' 基準日 (なければ今日) の消費税率を設定します。接続は呼び出し元のものです (税率は税率の設定から読みます)。
+    ''' </summary>
+    Public Sub SetTaxRate(accountDate As Date?, db As MySqlFacade)
+        SetTaxRate(accountDate, New Date?())
+    End Sub
+
+    ''' <summary>
+    ''' 今の消費税率で消費税と合計を計算し直します。
+    ''' </summary>
+    Public Sub SetTax()
+        Calculate()
+        RaiseEvent ValueChanged(Me, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' 宅配便の明細の変更を追うのをやめ、明細を外します。
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each item In _homeDeliveries
+            RemoveHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+        Next
+        _homeDeliveries = New ObservableCollection(Of HomeDelivery)
+    End Sub
+
+    Private Sub OnHomeDeliveriesChanged(sender As Object, e As Specialized.NotifyCollectionChangedEventArgs) Handles _homeDeliveries.CollectionChanged
+        If e.OldItems IsNot Nothing Then
+            For Each item As HomeDelivery In e.OldItems
+                RemoveHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+            Next
+        End If
+        If e.NewItems IsNot Nothing Then
+            For Each item As HomeDelivery In e.NewItems
+                AddHandler item.PropertyChanged, AddressOf OnHomeDeliveryChanged
+            Next
+        End If
+        SetHomeDeliveryPrice()
+    End Sub
+
+    Private Sub OnHomeDeliveryChanged(sender As Object, e As ComponentModel.PropertyChangedEventArgs)
+        If e.PropertyName = "Total" Then SetHomeDeliveryPrice()
+    End Sub
+
+    ''' <summary>
+    ''' 宅配便の明細があれば、その金額の合計を宅配料金 (その他料金) にします。
+    ''' </summary>
+    Private Sub SetHomeDeliveryPrice()
+        If _homeDeliveries.Count = 0 Then Return
+        PriceOther = _homeDeliveries.Sum(Function(h) h.Total)
+    End Sub
+
+    ''' <summary>
     ''' 伝票 (<see cref="OrderId"/>) の請求基準日・登録日時から消費税率を設定します。
     ''' </summary>
     Public Sub SetTaxRate()
@@ -570,6 +670,7 @@ Public NotInheritable Class Charge
                 Next
             End Using
         End Using
+        If SystemInfo.HasInstance Then HomeDeliveries = Belmeren.dss.Business.HomeDeliveries.Create(db, OrderId)
         RaiseEvent ValueChanged(Me, EventArgs.Empty)
     End Sub
 
@@ -646,22 +747,21 @@ Public NotInheritable Class Charge
     End Function
 
     ''' <summary>
-    ''' 数量を設定し、単価のある料金区分の料金を数量から求めて再計算します。
+    ''' 数量を設定し、その料金区分に単価があれば料金を数量から求めて再計算します。他の料金区分の料金はそのままです。
     ''' </summary>
-    Private Sub SetCount(ByRef field As Decimal, value As Decimal)
+    Private Sub SetCount(ByRef field As Decimal, value As Decimal, type As PriceTypes)
         If field = value Then Return
         field = value
-        Recalculate()
+        Recalculate(type, value)
     End Sub
 
-    Private Sub Recalculate()
-        PriceFromRate(PriceTypes.Basic, _baseCount.GetValueOrDefault())
-        PriceFromRate(PriceTypes.StopAt, _stopAtCount)
-        PriceFromRate(PriceTypes.WaitLoad, _waitMinutes)
-        PriceFromRate(PriceTypes.AgencyFee, _agentCount)
-        PriceFromRate(PriceTypes.HandleLoad, _handCount)
-        PriceFromRate(PriceTypes.KeepStorage, _storageCount)
-        PriceFromRate(PriceTypes.Assistant, _assistCount)
+    ''' <summary>
+    ''' 料金区分の料金を数量と単価から求め (率で決まる割増と場外は基本料金から)、合計を計算し直します。
+    ''' </summary>
+    Private Sub Recalculate(type As PriceTypes, count As Decimal)
+        If type <> PriceTypes.Outside AndAlso type <> PriceTypes.Extra Then
+            PriceFromRate(type, count)
+        End If
         Calculate()
         RaiseEvent ValueChanged(Me, EventArgs.Empty)
     End Sub

@@ -40,6 +40,17 @@ Public NotInheritable Class PatternInfo
         End Get
     End Property
 
+    ''' <summary>
+    ''' 距離で料金を計算するパターン (計算タイプが直線距離・ルート・ハイブリッド) かを取得します。
+    ''' </summary>
+    Public ReadOnly Property IsDistance As Boolean
+        Get
+            Return CalculateType = Map.CalculateType.StraightDistance OrElse
+                   CalculateType = Map.CalculateType.Route OrElse
+                   CalculateType = Map.CalculateType.Hybrid
+        End Get
+    End Property
+
     Private _HasDistance As Boolean
 
     ''' <summary>
@@ -56,6 +67,35 @@ Public NotInheritable Class PatternInfo
             End If
         End Set
     End Property
+
+    Private _IsChecked As Boolean
+
+    ''' <summary>
+    ''' 一覧で選ばれている (検索・集計の対象にする) かを取得、設定します。
+    ''' </summary>
+    Public Property IsChecked As Boolean
+        Get
+            Return _IsChecked
+        End Get
+        Set(value As Boolean)
+            If _IsChecked <> value Then
+                _IsChecked = value
+                If Not IsLocked Then RaisePropertyChanged("IsChecked")
+            End If
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' True の間は IsChecked の変更を知らせません (選択の一覧を開いている間など)。後で <see cref="RaiseIsChecked"/> でまとめて知らせます。
+    ''' </summary>
+    Public Property IsLocked As Boolean
+
+    ''' <summary>
+    ''' IsChecked の変更を知らせます。
+    ''' </summary>
+    Public Sub RaiseIsChecked()
+        RaisePropertyChanged("IsChecked")
+    End Sub
 
     ''' <summary>
     ''' パターンIDからパターン情報を取得します。該当がないときは Id だけを持つインスタンスを返します。

@@ -6,7 +6,8 @@ namespace GrapeCity.ActiveReports
 	public enum BorderLineStyle
 	{
 		None,
-		Solid
+		Solid,
+		Dot
 	}
 
 	/// <summary>Space inside a control, in points.</summary>
@@ -80,6 +81,12 @@ namespace GrapeCity.ActiveReports.Document.Section
 		Portrait,
 		Landscape
 	}
+
+	public enum WrapMode
+	{
+		NoWrap,
+		WordWrap
+	}
 }
 
 namespace GrapeCity.ActiveReports.Document.Drawing
@@ -104,7 +111,8 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	public enum LineStyle
 	{
 		Solid,
-		Dot
+		Dot,
+		DashDot
 	}
 
 	public enum ShapeType
@@ -125,6 +133,21 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 	{
 		None,
 		OnPage
+	}
+
+	/// <summary>What a text box with a DataField prints: the record's value, or a total of it (its group's records or all records).</summary>
+	public enum SummaryType
+	{
+		None,
+		SubTotal,
+		GrandTotal
+	}
+
+	public enum SummaryRunning
+	{
+		None,
+		Group,
+		All
 	}
 
 	public enum BarCodeStyle

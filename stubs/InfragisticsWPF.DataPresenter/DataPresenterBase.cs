@@ -1,5 +1,5 @@
 // Stand-in for Infragistics' DataPresenterBase: only the members this program calls. Holds the
-// data, records, field layouts, summaries and selection; no grid is drawn.
+// data, records, field layouts, summaries, selection and active item; no grid is drawn.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -29,6 +29,10 @@ namespace Infragistics.Windows.DataPresenter
             DependencyProperty.Register("DataSource", typeof(IEnumerable), typeof(DataPresenterBase),
                 new PropertyMetadata(null, (d, e) => ((DataPresenterBase)d).OnDataSourceChanged((IEnumerable)e.OldValue, (IEnumerable)e.NewValue)));
 
+        public static readonly DependencyProperty ActiveDataItemProperty =
+            DependencyProperty.Register("ActiveDataItem", typeof(object), typeof(DataPresenterBase),
+                new FrameworkPropertyMetadata(null, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault));
+
         private readonly FieldLayoutCollection _fieldLayouts;
         private readonly RecordCollection _records = new RecordCollection();
         private readonly ObservableCollection<object> _dataItems = new ObservableCollection<object>();
@@ -43,6 +47,8 @@ namespace Infragistics.Windows.DataPresenter
             {
                 if (DataSource == null) RefreshRecords();
             };
+            _selectedItems.Records.CollectionChanged += (s, e) => OnSelectedItemsChanged();
+            _selectedItems.Cells.CollectionChanged += (s, e) => OnSelectedItemsChanged();
         }
 
         /// <summary>
@@ -55,11 +61,52 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// The scrolling of the record area: its ScrollOwner is the grid's scroll viewer.
+        /// </summary>
+        public DataPresenterScrollInfo ScrollInfo
+        {
+            get { return new DataPresenterScrollInfo(this); }
+        }
+
+        /// <summary>
+        /// 表示中のレコード (フィルターで外れていないもの) を取得します。
+        /// </summary>
+        public ReadOnlyCollection<Record> ViewableRecords
+        {
+            get { return _records.Where(r => !(r is DataRecord d && d.IsFilteredOut == true)).ToList().AsReadOnly(); }
+        }
+
+        /// <summary>
+        /// 全フィールドの既定の設定を取得・設定します。
+        /// </summary>
+        public FieldSettings FieldSettings { get; set; }
+
+        /// <summary>
+        /// フィールドレイアウトの既定の設定を取得・設定します。
+        /// </summary>
+        public FieldLayoutSettings FieldLayoutSettings { get; set; }
+
+        /// <summary>
+        /// 選択中のレコードをデータの現在項目と揃えるかを取得・設定します。
+        /// </summary>
+        public bool? IsSynchronizedWithCurrentItem { get; set; }
+
+        /// <summary>
         /// Items shown while no DataSource is set.
         /// </summary>
         public ObservableCollection<object> DataItems
         {
             get { return _dataItems; }
+        }
+
+        /// <summary>
+        /// The data item of the active record, or null. Records made anew drop it when it is no
+        /// longer among the items.
+        /// </summary>
+        public object ActiveDataItem
+        {
+            get { return GetValue(ActiveDataItemProperty); }
+            set { SetValue(ActiveDataItemProperty, value); }
         }
 
         /// <summary>
@@ -122,6 +169,46 @@ namespace Infragistics.Windows.DataPresenter
         public event EventHandler<RecordFilterChangedEventArgs> RecordFilterChanged;
 
         /// <summary>
+        /// A record was made for a data item.
+        /// </summary>
+        public event EventHandler<InitializeRecordEventArgs> InitializeRecord;
+
+        /// <summary>
+        /// The selected records or cells changed.
+        /// </summary>
+        public event EventHandler<SelectedItemsChangedEventArgs> SelectedItemsChanged;
+
+        private void OnSelectedItemsChanged()
+        {
+            var handler = SelectedItemsChanged;
+            if (handler != null) handler(this, new SelectedItemsChangedEventArgs());
+        }
+
+        /// <summary>
+        /// A record's IsExpanded was set to false.
+        /// </summary>
+        public event EventHandler<RecordCollapsedEventArgs> RecordCollapsed;
+
+        /// <summary>
+        /// A record's IsExpanded was set to true.
+        /// </summary>
+        public event EventHandler<RecordExpandedEventArgs> RecordExpanded;
+
+        internal void OnRecordExpandedChanged(Record record)
+        {
+            if (record.IsExpanded)
+            {
+                var handler = RecordExpanded;
+                if (handler != null) handler(this, new RecordExpandedEventArgs(record));
+            }
+            else
+            {
+                var handler = RecordCollapsed;
+                if (handler != null) handler(this, new RecordCollapsedEventArgs(record));
+            }
+        }
+
+        /// <summary>
         /// Called once per field layout, when it has taken its fields from the first data item.
         /// </summary>
         protected virtual void OnFieldLayoutInitialized(FieldLayoutInitializedEventArgs args)
@@ -136,6 +223,25 @@ namespace Infragistics.Windows.DataPresenter
         public string SaveCustomizations()
         {
             return CreateCustomizations().ToString(SaveOptions.DisableFormatting);
+        }
+
+        /// <summary>
+        /// The XML of SaveCustomizations(); the flag asks for every kind of customization, which
+        /// is all this stand-in keeps anyway.
+        /// </summary>
+        public string SaveCustomizations(bool allCustomizations)
+        {
+            return SaveCustomizations();
+        }
+
+        /// <summary>
+        /// Applies XML made by SaveCustomizations, leaving out the kinds of customization named by
+        /// ignored (None applies all of them). Malformed text throws XmlException.
+        /// </summary>
+        public void LoadCustomizations(string customizations, CustomizationType ignored)
+        {
+            if (ignored == CustomizationType.All) return;
+            LoadCustomizations(customizations);
         }
 
         /// <summary>
@@ -170,11 +276,13 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
-        /// Puts every initialized layout's fields back in the order and visibility they had
-        /// when the layout was initialized.
+        /// For All, puts every initialized layout's fields back in the order and visibility they
+        /// had when the layout was initialized.
         /// </summary>
         public void ClearCustomizations(CustomizationType customizations)
         {
+            // Field extents are not kept (no grid is drawn), so only All has anything to clear.
+            if (customizations != CustomizationType.All) return;
             foreach (var layout in _fieldLayouts) layout.ClearCustomizations();
         }
 
@@ -223,6 +331,32 @@ namespace Infragistics.Windows.DataPresenter
         #region Records and summaries
 
         /// <summary>
+        /// The records shown in the grid's view. No grid is drawn and nothing scrolls out of
+        /// view, so these are all the records (header records are never made).
+        /// </summary>
+        public Record[] GetRecordsInView(bool recordsInViewOnly)
+        {
+            return _records.ToArray();
+        }
+
+        /// <summary>
+        /// The data record showing dataItem, or null.
+        /// </summary>
+        public DataRecord GetRecordFromDataItem(object dataItem, bool recursive)
+        {
+            return _records.OfType<DataRecord>().FirstOrDefault(r => Equals(r.DataItem, dataItem));
+        }
+
+        /// <summary>
+        /// Scrolls record into view: every record is in view here, so this only tells whether the
+        /// record is one of this grid's.
+        /// </summary>
+        public bool BringRecordIntoView(Record record)
+        {
+            return record != null && _records.Contains(record);
+        }
+
+        /// <summary>
         /// While XAML sets the grid up, records wait, so that field layouts declared in XAML are
         /// in place before the first data item meets them.
         /// </summary>
@@ -269,6 +403,7 @@ namespace Infragistics.Windows.DataPresenter
             var items = source.Cast<object>().ToList();
             var previous = _records.OfType<DataRecord>().ToList();
             var records = new List<Record>();
+            var made = new List<Record>();
 
             if (items.Count > 0)
             {
@@ -285,7 +420,12 @@ namespace Infragistics.Windows.DataPresenter
                 {
                     var record = previous.FirstOrDefault(r => ReferenceEquals(r.DataItem, item) && r.FieldLayout == layout);
                     if (record != null) previous.Remove(record);
-                    records.Add(record ?? new DataRecord(layout, item));
+                    if (record == null)
+                    {
+                        record = new DataRecord(layout, item);
+                        made.Add(record);
+                    }
+                    records.Add(record);
                 }
                 records = Sort(records, layout);
 
@@ -293,9 +433,16 @@ namespace Infragistics.Windows.DataPresenter
             }
 
             _records.Reset(records);
+            if (ActiveDataItem != null && !items.Contains(ActiveDataItem)) SetCurrentValue(ActiveDataItemProperty, null);
             _selectedItems.Records.Clear();
             _selectedItems.Cells.Clear();
             CalculateSummaries();
+
+            var initializeRecord = InitializeRecord;
+            if (initializeRecord != null)
+            {
+                foreach (var record in made) initializeRecord(this, new InitializeRecordEventArgs(record));
+            }
         }
 
         private static List<Record> Sort(List<Record> records, FieldLayout layout)

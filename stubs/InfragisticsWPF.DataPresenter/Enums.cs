@@ -15,8 +15,12 @@ namespace Infragistics.Windows.DataPresenter
     /// </summary>
     public enum CustomizationType
     {
+        /// <summary>No customization.</summary>
+        None,
         /// <summary>Field positions and visibility.</summary>
         All,
+        /// <summary>Field widths and heights.</summary>
+        FieldExtent,
     }
 
     /// <summary>
@@ -25,5 +29,24 @@ namespace Infragistics.Windows.DataPresenter
     public enum FieldChooserDisplayOrder
     {
         SameAsDataPresenter,
+    }
+
+    /// <summary>
+    /// Whether the user may move fields.
+    /// </summary>
+    public enum AllowFieldMoving
+    {
+        Default,
+    }
+
+    /// <summary>
+    /// Where a summary's result is shown.
+    /// </summary>
+    public enum SummaryDisplayAreas
+    {
+        /// <summary>Where the grid places it by default.</summary>
+        None,
+        /// <summary>In a row fixed at the bottom of the grid.</summary>
+        BottomFixed,
     }
 }

@@ -19,6 +19,22 @@ namespace Infragistics.Windows.DataPresenter
         internal FieldLayout FieldLayout { get; private set; }
 
         /// <summary>
+        /// レコードを表示しているデータプレゼンターを取得します。
+        /// </summary>
+        public DataPresenterBase DataPresenter
+        {
+            get { return FieldLayout == null ? null : FieldLayout.Presenter; }
+        }
+
+        /// <summary>
+        /// Position of the record among its presenter's records (display order), or -1.
+        /// </summary>
+        public int Index
+        {
+            get { return DataPresenter == null ? -1 : DataPresenter.Records.IndexOf(this); }
+        }
+
+        /// <summary>
         /// データ項目を表すレコードかどうかを取得します。
         /// </summary>
         public bool IsDataRecord
@@ -31,6 +47,24 @@ namespace Infragistics.Windows.DataPresenter
         /// such rows without its drawn UI, so every record made here is an ordinary one.
         /// </summary>
         public bool IsSpecialRecord { get; internal set; }
+
+        private bool _isExpanded;
+
+        /// <summary>
+        /// Whether the record shows its child records. Setting a new value raises the grid's
+        /// RecordExpanded or RecordCollapsed.
+        /// </summary>
+        public bool IsExpanded
+        {
+            get { return _isExpanded; }
+            set
+            {
+                if (_isExpanded == value) return;
+                _isExpanded = value;
+                var presenter = FieldLayout == null ? null : FieldLayout.Presenter;
+                if (presenter != null) presenter.OnRecordExpandedChanged(this);
+            }
+        }
     }
 
     /// <summary>

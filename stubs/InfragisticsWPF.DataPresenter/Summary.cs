@@ -1,5 +1,6 @@
 // Stand-in for Infragistics' summaries (SummaryDefinition, SummaryResult, SummaryCalculator): only the members this program calls.
 using System;
+using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 
@@ -12,8 +13,12 @@ namespace Infragistics.Windows.DataPresenter
     {
         private string _sourceFieldName;
         private string _stringFormat;
+        private IFormatProvider _stringFormatProvider;
         private object _toolTip;
         private SummaryCalculator _calculator;
+        private string _key;
+        private string _positionFieldName;
+        private SummaryDisplayAreas _displayArea;
 
         public event PropertyChangedEventHandler PropertyChanged;
 
@@ -36,6 +41,15 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// The culture or other provider the result is formatted with.
+        /// </summary>
+        public IFormatProvider StringFormatProvider
+        {
+            get { return _stringFormatProvider; }
+            set { Set(ref _stringFormatProvider, value, "StringFormatProvider"); }
+        }
+
+        /// <summary>
         /// ツールチップを取得・設定します。
         /// </summary>
         public object ToolTip
@@ -51,6 +65,33 @@ namespace Infragistics.Windows.DataPresenter
         {
             get { return _calculator; }
             set { Set(ref _calculator, value, "Calculator"); }
+        }
+
+        /// <summary>
+        /// The name the definition is found by among a layout's summaries.
+        /// </summary>
+        public string Key
+        {
+            get { return _key; }
+            set { Set(ref _key, value, "Key"); }
+        }
+
+        /// <summary>
+        /// The field under whose column the result is shown; empty for the source field's.
+        /// </summary>
+        public string PositionFieldName
+        {
+            get { return _positionFieldName; }
+            set { Set(ref _positionFieldName, value, "PositionFieldName"); }
+        }
+
+        /// <summary>
+        /// Where the result is shown.
+        /// </summary>
+        public SummaryDisplayAreas DisplayArea
+        {
+            get { return _displayArea; }
+            set { Set(ref _displayArea, value, "DisplayArea"); }
         }
 
         private void Set<T>(ref T storage, T value, string propertyName)
@@ -102,6 +143,29 @@ namespace Infragistics.Windows.DataPresenter
     /// </summary>
     public abstract class SummaryCalculator
     {
+        /// <summary>
+        /// The calculators the drawn grid would offer besides its own, in the order registered.
+        /// </summary>
+        private static readonly List<SummaryCalculator> _registered = new List<SummaryCalculator>();
+
+        /// <summary>
+        /// Offers the calculator under its Name; one registered earlier under that name is replaced.
+        /// </summary>
+        public static void Register(SummaryCalculator calculator)
+        {
+            if (calculator == null) throw new ArgumentNullException("calculator");
+            UnRegister(calculator.Name);
+            _registered.Add(calculator);
+        }
+
+        /// <summary>
+        /// Withdraws the calculator registered under the name; an unknown name does nothing.
+        /// </summary>
+        public static void UnRegister(string name)
+        {
+            _registered.RemoveAll(calculator => calculator.Name == name);
+        }
+
         public abstract string Name { get; }
 
         public abstract string Description { get; }

@@ -9,5 +9,13 @@ namespace Infragistics.Windows.Reporting
     /// </summary>
     public class XamReportPreview : Control
     {
+        /// <summary>The report last given to <see cref="GeneratePreview" />.</summary>
+        public Report Report { get; private set; }
+
+        /// <summary>Takes the report to preview (the stand-in draws no pages). The parameter names are those the callers name.</summary>
+        public void GeneratePreview(Report report, bool isUpdateReportSection, bool resetToFirstPage)
+        {
+            Report = report;
+        }
     }
 }

@@ -1,5 +1,6 @@
 // Stand-in for Livet's PropertyChangedWeakEventListener: only the members this program calls.
 using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 
@@ -7,10 +8,11 @@ namespace Livet.EventListeners.WeakEvents
 {
 	/// <summary>
 	/// Listens weakly to an object's PropertyChanged and runs the handlers added for the changed
-	/// property (all of them when the name is empty, which means every property changed).
+	/// property (all of them when the name is empty, which means every property changed), and
+	/// those added for every property.
 	/// Disposing it stops listening.
 	/// </summary>
-	public sealed class PropertyChangedWeakEventListener : IDisposable
+	public sealed class PropertyChangedWeakEventListener : IEnumerable<KeyValuePair<string, List<PropertyChangedEventHandler>>>, IDisposable
 	{
 		private readonly Dictionary<string, List<PropertyChangedEventHandler>> _handlers = new Dictionary<string, List<PropertyChangedEventHandler>>();
 		private readonly object _lock = new object();
@@ -26,6 +28,33 @@ namespace Livet.EventListeners.WeakEvents
 				h => source.PropertyChanged += h,
 				h => source.PropertyChanged -= h,
 				OnPropertyChanged);
+		}
+
+		/// <summary>
+		/// Listens to source and runs handler for every property change.
+		/// </summary>
+		public PropertyChangedWeakEventListener(INotifyPropertyChanged source, PropertyChangedEventHandler handler)
+			: this(source)
+		{
+			Add(string.Empty, handler);
+		}
+
+		/// <summary>Adds a handler for every property change.</summary>
+		public void Add(PropertyChangedEventHandler handler)
+		{
+			Add(string.Empty, handler);
+		}
+
+		public IEnumerator<KeyValuePair<string, List<PropertyChangedEventHandler>>> GetEnumerator()
+		{
+			lock (_lock) {
+				return new List<KeyValuePair<string, List<PropertyChangedEventHandler>>>(_handlers).GetEnumerator();
+			}
+		}
+
+		IEnumerator IEnumerable.GetEnumerator()
+		{
+			return GetEnumerator();
 		}
 
 		/// <summary>
@@ -53,8 +82,13 @@ namespace Livet.EventListeners.WeakEvents
 					foreach (var list in _handlers.Values) {
 						toRun.AddRange(list);
 					}
-				} else if (_handlers.TryGetValue(e.PropertyName, out var list)) {
-					toRun.AddRange(list);
+				} else {
+					if (_handlers.TryGetValue(e.PropertyName, out var list)) {
+						toRun.AddRange(list);
+					}
+					if (_handlers.TryGetValue(string.Empty, out var all)) {
+						toRun.AddRange(all);
+					}
 				}
 			}
 			foreach (var handler in toRun) {
