@@ -23,6 +23,50 @@ Public MustInherit Class FieldsSection
     End Property
 
     ''' <summary>
+    ''' 列情報 (列ごとに「名前|表示状態|行|列;」を連ねた文字列) を取得・設定します。
+    ''' </summary>
+    <ConfigurationProperty("FieldInfos", DefaultValue:="")>
+    Public Property FieldInfos As String
+        Get
+            Return CStr(Me("FieldInfos"))
+        End Get
+        Set(value As String)
+            Me("FieldInfos") = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' 構成の型名のセクションを返します。構成がないか、セクションが宣言されていなければ Nothing です。
+    ''' </summary>
+    Public Shared Function GetSection(Of T As FieldsSection)(config As System.Configuration.Configuration) As T
+        If config Is Nothing Then Return Nothing
+        Return TryCast(config.GetSection(GetType(T).Name), T)
+    End Function
+
+    ''' <summary>
+    ''' 1 列の列情報「名前|表示状態|行|列;」を返します。
+    ''' </summary>
+    Public Shared Function GetFieldInfoString(field As Field) As String
+        Dim column As Integer = If(field.Owner Is Nothing, 0, field.Owner.Fields.IndexOf(field))
+        Return String.Format("{0}|{1}|{2}|{3};", field.Name, field.Visibility, 0, column)
+    End Function
+
+    ''' <summary>
+    ''' 1 列の列情報 (名前, 表示状態, 行, 列) を列に当てます: 表示状態と、列の位置 (範囲外は末尾)。
+    ''' </summary>
+    Public Shared Sub SetField(field As Field, info As String())
+        Dim visibility As Visibility
+        If [Enum].TryParse(info(1), visibility) Then field.Visibility = visibility
+        Dim column As Integer
+        If field.Owner IsNot Nothing AndAlso Integer.TryParse(info(3), column) Then
+            Dim fields As FieldCollection = field.Owner.Fields
+            Dim oldIndex As Integer = fields.IndexOf(field)
+            Dim newIndex As Integer = Math.Max(0, Math.Min(column, fields.Count - 1))
+            If oldIndex <> newIndex Then fields.Move(oldIndex, newIndex)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' 項目の今の表示・非表示を "項目名=Visible;項目名=Collapsed;..." の文字列にします。
     ''' </summary>
     Public Shared Function GetDefaultFieldsInfo(fields As FieldCollection) As String

@@ -128,7 +128,7 @@ Public NotInheritable Class DriverBillDailyViewModel
                 ' The driver list is scoped to the operator and reloaded whenever a non-null
                 ' operator is assigned.
                 If Not (Me._OperatorInfo Is Nothing) Then
-                    Me.Drivers = Global.Belmeren.dss.Business.Drivers.Create(Me._OperatorInfo)
+                    Me.Drivers = Global.Belmeren.dss.Business.Drivers.Create(Me._OperatorInfo, DriverAciveType.Active)
                 End If
                 Me.SetTitle()
             End If

@@ -369,7 +369,7 @@ Public NotInheritable Class DriverBillHistoryViewModel
         Dim selectedDriver = Me.Drivers.Where(Function(d) d.DriverId = Me.Bill.DriverId).Select(Function(d) d).First
 
         Dim vm As New DriverBillDailyViewModel With {.OperatorInfo = Me.OperatorInfo,
-                                                     .Drivers = dss.Business.Drivers.Create(Me.OperatorInfo, dss.Business.DriverAciveType.GetActive, True, False)}
+                                                     .Drivers = dss.Business.Drivers.Create(Me.OperatorInfo, dss.Business.DriverAciveType.Active, True, False)}
 
         '集計月を指定ドライバーにする
         With vm
@@ -562,7 +562,7 @@ Public NotInheritable Class DriverBillHistoryViewModel
 
     Public Sub Initialize()
         ' Only active drivers are loaded. No Driver is preselected.
-        Me.Drivers = dss.Business.Drivers.Create(MyBase._OperatorInfo, dss.Business.DriverAciveType.GetActive, True, False)
+        Me.Drivers = dss.Business.Drivers.Create(MyBase._OperatorInfo, dss.Business.DriverAciveType.Active, True, False)
 
         Me.RaiseCanExecuteChanged()
     End Sub

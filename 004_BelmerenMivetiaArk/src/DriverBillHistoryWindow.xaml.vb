@@ -39,7 +39,7 @@ Public Class DriverBillHistoryWindow
         Me.disposedValue = True
     End Sub
 
-    Public Overloads Sub Dispose()
+    Public Overloads Sub Dispose() Implements IDisposable.Dispose
         Me.Dispose(True)
         GC.SuppressFinalize(Me)
     End Sub
@@ -165,7 +165,7 @@ Public Class DriverBillHistoryWindow
             AddressOf OnLoaded))
     End Sub
 
-    Sub Reset()
+    Sub Reset() Implements IOperatable.Reset
         ' Sorting is cleared before the prompt, so it is cleared even when the user answers No.
         XamDataGrid1.FieldLayouts(0).SortedFields.Clear()
         Dim messageResult As MessageBoxResult
@@ -188,7 +188,7 @@ Public Class DriverBillHistoryWindow
         End If
     End Sub
 
-    Public Sub ShowWindow(ByVal parent As Window)
+    Public Sub ShowWindow(ByVal parent As Window) Implements IOperatable.ShowWindow
         ' Modal: returns only after the window closes.
         ShowDialog()
     End Sub

@@ -21,7 +21,7 @@ namespace Infragistics.Windows.DataPresenter
     /// Base of the data grids. Records are made from DataSource (or DataItems when no source is
     /// set), one per item, and follow the source's collection changes. The first item gives the
     /// first field layout its fields. The events that the grid's drawn UI raises (cell editing,
-    /// filter drop-downs, the field chooser) are declared for handlers but are not raised here.
+    /// filter drop-downs, the field chooser, field moving) are declared for handlers but are not raised here.
     /// </summary>
     public abstract class DataPresenterBase : Control
     {
@@ -132,6 +132,11 @@ namespace Infragistics.Windows.DataPresenter
         /// Raised by the drawn grid before its field chooser opens.
         /// </summary>
         public event EventHandler<FieldChooserOpeningEventArgs> FieldChooserOpening;
+
+        /// <summary>
+        /// Raised by the drawn grid before the user moves a field.
+        /// </summary>
+        public event EventHandler<FieldPositionChangingEventArgs> FieldPositionChanging;
 
         /// <summary>
         /// Raised by the drawn grid before a filter drop-down opens.

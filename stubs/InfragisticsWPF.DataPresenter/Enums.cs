@@ -11,6 +11,15 @@ namespace Infragistics.Windows.DataPresenter
     }
 
     /// <summary>
+    /// Where a field is fixed while the grid scrolls sideways.
+    /// </summary>
+    public enum FixedFieldLocation
+    {
+        Scrollable,
+        FixedToNearEdge,
+    }
+
+    /// <summary>
     /// Which user customizations ClearCustomizations removes.
     /// </summary>
     public enum CustomizationType

@@ -28,6 +28,11 @@ namespace Infragistics.Windows.DataPresenter
             }
         }
 
+        /// <summary>
+        /// Where the item is fixed while the grid scrolls sideways; fixed fields may not be moved.
+        /// </summary>
+        public FixedFieldLocation FixedLocation { get; set; }
+
         protected void OnPropertyChanged(string propertyName)
         {
             var handler = PropertyChanged;
@@ -58,7 +63,7 @@ namespace Infragistics.Windows.DataPresenter
         /// <summary>
         /// 所属するフィールドレイアウトを取得します。
         /// </summary>
-        internal FieldLayout Owner { get; set; }
+        public FieldLayout Owner { get; internal set; }
 
         /// <summary>
         /// Type of the bound property, known once the layout has met a data item; object until then.

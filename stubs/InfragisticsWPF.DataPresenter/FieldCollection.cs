@@ -30,6 +30,15 @@ namespace Infragistics.Windows.DataPresenter
             }
         }
 
+        /// <summary>
+        /// 名前のフィールドの位置を返します。ないときは -1 です。
+        /// </summary>
+        public int IndexOf(string name)
+        {
+            var field = Find(name);
+            return field == null ? -1 : IndexOf(field);
+        }
+
         internal Field Find(string name)
         {
             foreach (var field in this)

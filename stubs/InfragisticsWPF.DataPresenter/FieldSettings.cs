@@ -18,5 +18,10 @@ namespace Infragistics.Windows.DataPresenter
         public bool? AllowLabelVirtualization { get; set; }
 
         public bool? ForceCellVirtualization { get; set; }
+
+        /// <summary>
+        /// セルを編集できるかを取得・設定します。null はグリッドの既定です。
+        /// </summary>
+        public bool? AllowEdit { get; set; }
     }
 }

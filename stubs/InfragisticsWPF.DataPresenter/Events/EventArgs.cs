@@ -70,6 +70,19 @@ namespace Infragistics.Windows.DataPresenter.Events
     }
 
     /// <summary>
+    /// A field is about to be moved by the user; setting Cancel keeps it where it is.
+    /// </summary>
+    public class FieldPositionChangingEventArgs : System.ComponentModel.CancelEventArgs
+    {
+        public FieldPositionChangingEventArgs(Field field)
+        {
+            Field = field;
+        }
+
+        public Field Field { get; private set; }
+    }
+
+    /// <summary>
     /// A record was made for a data item.
     /// </summary>
     public class InitializeRecordEventArgs : EventArgs
