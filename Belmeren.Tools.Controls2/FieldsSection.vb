@@ -23,54 +23,40 @@ Public MustInherit Class FieldsSection
     End Property
 
     ''' <summary>
-    ''' 列情報 (列ごとに「名前|表示状態|行|列;」を連ねた文字列) を取得・設定します。
-    ''' </summary>
-    <ConfigurationProperty("FieldInfos", DefaultValue:="")>
-    Public Property FieldInfos As String
-        Get
-            Return CStr(Me("FieldInfos"))
-        End Get
-        Set(value As String)
-            Me("FieldInfos") = value
-        End Set
-    End Property
-
-    ''' <summary>
-    ''' 構成の型名のセクションを返します。構成がないか、セクションが宣言されていなければ Nothing です。
-    ''' </summary>
-    Public Shared Function GetSection(Of T As FieldsSection)(config As System.Configuration.Configuration) As T
-        If config Is Nothing Then Return Nothing
-        Return TryCast(config.GetSection(GetType(T).Name), T)
-    End Function
-
-    ''' <summary>
-    ''' 1 列の列情報「名前|表示状態|行|列;」を返します。
-    ''' </summary>
-    Public Shared Function GetFieldInfoString(field As Field) As String
-        Dim column As Integer = If(field.Owner Is Nothing, 0, field.Owner.Fields.IndexOf(field))
-        Return String.Format("{0}|{1}|{2}|{3};", field.Name, field.Visibility, 0, column)
-    End Function
-
-    ''' <summary>
-    ''' 1 列の列情報 (名前, 表示状態, 行, 列) を列に当てます: 表示状態と、列の位置 (範囲外は末尾)。
-    ''' </summary>
-    Public Shared Sub SetField(field As Field, info As String())
-        Dim visibility As Visibility
-        If [Enum].TryParse(info(1), visibility) Then field.Visibility = visibility
-        Dim column As Integer
-        If field.Owner IsNot Nothing AndAlso Integer.TryParse(info(3), column) Then
-            Dim fields As FieldCollection = field.Owner.Fields
-            Dim oldIndex As Integer = fields.IndexOf(field)
-            Dim newIndex As Integer = Math.Max(0, Math.Min(column, fields.Count - 1))
-            If oldIndex <> newIndex Then fields.Move(oldIndex, newIndex)
-        End If
-    End Sub
-
-    ''' <summary>
     ''' 項目の今の表示・非表示を "項目名=Visible;項目名=Collapsed;..." の文字列にします。
     ''' </summary>
     Public Shared Function GetDefaultFieldsInfo(fields As FieldCollection) As String
         Return String.Join(";", fields.Select(Function(f) f.Name & "=" & f.Visibility.ToString()))
+    End Function
+
+    ''' <summary>
+    ''' 1 項目の列情報「項目名|表示状態|幅|位置;」を返します。画面が項目ごとにつないで保存し、<see cref="SetField"/> で戻します。
+    ''' </summary>
+    Public Shared Function GetFieldInfoString(field As Field) As String
+        Dim position = If(field.Owner Is Nothing, -1, field.Owner.Fields.IndexOf(field))
+        Return String.Format(Globalization.CultureInfo.InvariantCulture, "{0}|{1}|{2}|{3};", field.Name, field.Visibility, field.Width, position)
+    End Function
+
+    ''' <summary>
+    ''' 列情報 (項目名, 表示状態, 幅, 位置) を項目に当てます。読めない値は当てません。
+    ''' </summary>
+    Public Shared Sub SetField(field As Field, info As String())
+        Dim visibility As Visibility
+        If [Enum].TryParse(info(1), visibility) Then field.Visibility = visibility
+        Dim width As Double
+        If Double.TryParse(info(2), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, width) Then field.Width = width
+        Dim position As Integer
+        If field.Owner IsNot Nothing AndAlso Integer.TryParse(info(3), position) AndAlso position >= 0 AndAlso position < field.Owner.Fields.Count Then
+            field.Owner.Fields.Move(field.Owner.Fields.IndexOf(field), position)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' 構成の T のセクションを返します。構成がないか、セクションがなければ Nothing です。
+    ''' </summary>
+    Public Shared Function GetSection(Of T As FieldsSection)(config As System.Configuration.Configuration) As T
+        If config Is Nothing Then Return Nothing
+        Return TryCast(config.GetSection(GetType(T).Name), T)
     End Function
 
     ''' <summary>

@@ -17,7 +17,7 @@ namespace GrapeCity.ActiveReports
 	/// <summary>
 	/// A report made of sections. <see cref="Run()" /> raises ReportStart and DataInitialize, then
 	/// takes the records of <see cref="DataSource" /> one by one: each control with a DataField takes
-	/// the record's field (a grand-total text box adds it to its total), group headers and footers are printed where their DataField's value
+	/// the record's field (a total text box adds it to its total, a subtotal's starting again with its SummaryGroup), group headers and footers are printed where their DataField's value
 	/// changes, and every section raises Format before it is placed. A section that does not fit
 	/// above the page footer starts a new page (page footer, page header, repeated group headers).
 	/// The pages and the texts on them make <see cref="Document" />.
@@ -190,6 +190,7 @@ namespace GrapeCity.ActiveReports
 					var newKeys = _groupHeaders.Select (h => FieldValue (record, h.DataField)).ToArray ();
 					if (keys != null) CloseGroups (FirstChange (keys, newKeys));
 					keys = newKeys;
+					for (var i = _openGroups; i < _groupHeaders.Count; i++) StartSubTotals (_groupHeaders[i].Name);
 					BindAll (record);
 					for (var i = _openGroups; i < _groupHeaders.Count; i++) {
 						PrintSection (_groupHeaders[i]);
@@ -239,7 +240,7 @@ namespace GrapeCity.ActiveReports
 					foreach (var control in section.Controls) {
 						if (string.IsNullOrEmpty (control.DataField)) continue;
 						var value = FieldValue (record, control.DataField);
-						if (control is SectionReportModel.TextBox box && box.SummaryType == SummaryType.GrandTotal) {
+						if (control is SectionReportModel.TextBox box && box.SummaryType != SummaryType.None) {
 							_grandTotals.TryGetValue (box, out var total);
 							if (value != null) total += Convert.ToDecimal (value, CultureInfo.InvariantCulture);
 							_grandTotals[box] = total;
@@ -248,6 +249,14 @@ namespace GrapeCity.ActiveReports
 							control.Bind (value);
 						}
 					}
+				}
+			}
+
+			/// <summary>A group begins: the SubTotal boxes taken over it start again from nothing.</summary>
+			private void StartSubTotals (string group)
+			{
+				foreach (var box in _grandTotals.Keys.Where (b => b.SummaryType == SummaryType.SubTotal && b.SummaryGroup == group).ToList ()) {
+					_grandTotals.Remove (box);
 				}
 			}
 

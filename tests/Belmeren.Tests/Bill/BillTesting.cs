@@ -9,7 +9,7 @@ using MySql.Data.MySqlClient;
 namespace Belmeren.Tests.Bill
 {
     /// <summary>
-    /// What the bill part's tests share (the sales tests use its operator too): WPF's assemblies as
+    /// What the bill part's tests share (the sales and delivery tests use its operator too): WPF's assemblies as
     /// stand-ins (WpfStandIns), the settings, a signed-in operator,
     /// customers with bills, and answers to the view models' questions.
     /// </summary>
