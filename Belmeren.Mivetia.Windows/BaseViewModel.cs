@@ -30,6 +30,7 @@ namespace Belmeren.Mivetia.Windows
         private bool _IsWorking;
         private object _DataPresenter;
         private ViewModelCommand _EscCommand;
+        private ViewModelCommand _ExportExcelCommand;
 
         /// <summary>
         /// 入力エラー: プロパティ名ごとのメッセージ (空ならエラーなし)。
@@ -170,6 +171,7 @@ namespace Belmeren.Mivetia.Windows
         public virtual void RaiseCanExecuteChanged()
         {
             _EscCommand?.RaiseCanExecuteChanged();
+            _ExportExcelCommand?.RaiseCanExecuteChanged();
         }
 
         /// <summary>
@@ -186,6 +188,29 @@ namespace Belmeren.Mivetia.Windows
         protected virtual void Close()
         {
             Messenger.Raise(new WindowActionMessage(WindowAction.Close, "Close"));
+        }
+
+        /// <summary>
+        /// 一覧を Excel へ出力するコマンドです (CanExportExcel のときに ExportExcel を呼びます)。
+        /// </summary>
+        public ViewModelCommand ExportExcelCommand
+        {
+            get
+            {
+                if (_ExportExcelCommand == null)
+                {
+                    _ExportExcelCommand = new ViewModelCommand(ExportExcel, CanExportExcel);
+                }
+                return _ExportExcelCommand;
+            }
+        }
+
+        /// <summary>
+        /// 一覧 (DataPresenter) を、利用者が選んだ Excel ファイルへ出力します。
+        /// </summary>
+        protected virtual void ExportExcel()
+        {
+            Belmeren.Tools.Presentation.DataPresenterHelper.ExportExcel(DataPresenter);
         }
 
         /// <summary>

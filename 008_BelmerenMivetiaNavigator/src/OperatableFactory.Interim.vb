@@ -91,6 +91,10 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order.SumTotalWindow()
             Case "4060", "15030"
                 operatable = New Belmeren.Mivetia.Order.DriverOrderWindow()
+            Case "15031"
+                operatable = New Belmeren.Mivetia.Ark.DriverBillDailyWindow()
+            Case "15032"
+                operatable = New Belmeren.Mivetia.Ark.DriverBillHistoryWindow()
             Case "3060", "14010"
                 operatable = New Belmeren.Mivetia.Bill.ReceiptMoneyWindow()
             Case "14011"
