@@ -270,6 +270,7 @@ Public NotInheritable Class DriverBillDailyViewModel
             If Me._DailyWages <> value Then
                 Me._DailyWages = value
                 RaisePropertyChanged(NameOf(DailyWages))
+                Me.SetBalance()
             End If
         End Set
     End Property
@@ -617,9 +618,8 @@ Public NotInheritable Class DriverBillDailyViewModel
         Me.Extra4 =
                 Me.Orders.Select(Function(o) o.Extra4).Sum()
 
-        ' Agreed is assigned before the cash, advance and toll sums, so the SetBalance calls they
-        ' trigger already see the new daily wage. These final calls cover a new driver whose cap
-        ' changed while Agreed stayed the same.
+        ' A new daily wage recomputes the balance, so an edit of the agreed amount alone moves it
+        ' too. These final calls cover a new driver whose cap changed while Agreed stayed the same.
         Me.SetDailyWages()
 
         Me.SetMonthlyWages()

@@ -311,9 +311,9 @@ Public NotInheritable Class DriverBillHistoryViewModel
                 Return
             End If
 
-            ' The whole list is passed together with the operator id. The returned count is the
+            ' The checked bills are passed together with the operator id. The returned count is the
             ' number reported to the user.
-            Dim retDiverDailyBills As Integer = DriverDailyBills.Delete(Me.Bills, Me.OperatorInfo.OperatorId)
+            Dim retDiverDailyBills As Integer = DriverDailyBills.Delete(New ObjectModel.ObservableCollection(Of DriverDailyBill)(Me.Bills.Where(Function(item) item.IsChecked)), Me.OperatorInfo.OperatorId)
 
             ' When nothing is deleted, the method returns without searching again, so the list
             ' stays as it is.

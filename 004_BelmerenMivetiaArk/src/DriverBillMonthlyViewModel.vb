@@ -290,7 +290,7 @@ Public NotInheritable Class DriverBillMonthlyViewModel
         ' The first of the next month minus one day handles month length. For example, any day in
         ' February of a leap year gives the 1st to the 29th.
         EndDate = BeginDate.AddMonths(1).AddDays(-1)
-        AccountPeriod = String.Format("{0: yyyy月M月dd日} ～ {1:yyyy月M月dd日}",
+        AccountPeriod = String.Format("{0: yyyy年M月dd日} ～ {1:yyyy年M月dd日}",
                                       BeginDate,
                                       EndDate)
 

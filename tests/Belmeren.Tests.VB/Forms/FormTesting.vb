@@ -147,8 +147,11 @@ Namespace Forms
                     If _presentationFramework Is Nothing Then
                         Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
                         Dim moduleBuilder = builder.DefineDynamicModule("PresentationFramework")
-                        moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
+                        ' A window can be made and kept on top (the view models own their message boxes by one).
+                        Dim window = moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class)
+                        window.DefineMethod("set_Topmost", MethodAttributes.Public, GetType(Void), {GetType(Boolean)}).GetILGenerator().Emit(OpCodes.Ret)
                         Dim enums As New Dictionary(Of String, Type)
+                        enums("Window") = window.CreateType()
                         For Each name In {"MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions"}
                             enums(name) = moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
                         Next
@@ -177,7 +180,8 @@ Namespace Forms
         ''' <summary>
         ''' WPF's MessageBox.Show (text[, caption[, buttons[, image[, default]]]]) as the map's route search and the
         ''' drivers' allowances call it: it throws with the caption and text, so a message the code shows fails the
-        ''' test that reaches it.
+        ''' test that reaches it. Owned by a window (window, text[, caption[, buttons[, image[, default]]]]), as the drivers'
+        ''' daily bill screens call it, the message is kept and answered (see <see cref="WpfMessages"/>).
         ''' </summary>
         Private Sub DefineMessageBox(ByVal moduleBuilder As ModuleBuilder, ByVal enums As Dictionary(Of String, Type))
             Dim box = moduleBuilder.DefineType("System.Windows.MessageBox", TypeAttributes.Public Or TypeAttributes.Class Or TypeAttributes.Sealed)
@@ -195,9 +199,54 @@ Namespace Forms
                 il.Emit(OpCodes.Newobj, GetType(InvalidOperationException).GetConstructor({GetType(String)}))
                 il.Emit(OpCodes.Throw)
             Next
+            Dim ownedForm = {enums("Window"), GetType(String), GetType(String), enums("MessageBoxButton"), enums("MessageBoxImage"), enums("MessageBoxResult")}
+            For count = 2 To ownedForm.Length
+                Dim il = box.DefineMethod("Show", MethodAttributes.Public Or MethodAttributes.Static, enums("MessageBoxResult"), ownedForm.Take(count).ToArray()).GetILGenerator()
+                il.Emit(OpCodes.Ldarg_1)
+                If count = 2 Then
+                    il.Emit(OpCodes.Ldstr, "")
+                Else
+                    il.Emit(OpCodes.Ldarg_2)
+                End If
+                If count = 3 Then
+                    il.Emit(OpCodes.Ldc_I4_M1)
+                Else
+                    il.Emit(OpCodes.Ldarg_3)
+                End If
+                il.Emit(OpCodes.Call, GetType(WpfMessages).GetMethod("Show"))
+                il.Emit(OpCodes.Ret)
+            Next
             box.CreateType()
         End Sub
 
+        ''' <summary>
+        ''' Listens to a view model's messenger the way a window's message trigger does (the trigger itself is WPF,
+        ''' which Mono lacks). The messenger holds the receiver weakly, so the caller keeps it alive.
+        ''' </summary>
+        Public Sub Listen(ByVal messenger As Livet.Messaging.InteractionMessenger, ByVal receiver As Action(Of Livet.Messaging.InteractionMessage))
+            GetType(Livet.Messaging.InteractionMessenger).GetMethod("Subscribe", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(messenger, {receiver})
+        End Sub
+
     End Module
+
+    ''' <summary>
+    ''' The WPF message boxes owned by a window that the code showed ("caption: text", in order), and their answers:
+    ''' a question (Yes/No buttons) is answered Yes, any other message OK.
+    ''' </summary>
+    Public NotInheritable Class WpfMessages
+
+        Public Shared ReadOnly Property Shown As New List(Of String)
+
+        ''' <summary>
+        ''' Called by the stand-in MessageBox.Show with the MessageBoxButton's value (-1 when none is given); returns
+        ''' the MessageBoxResult's value.
+        ''' </summary>
+        Public Shared Function Show(ByVal text As String, ByVal caption As String, ByVal button As Integer) As Integer
+            Shown.Add(caption & ": " & text)
+            ' YesNoCancel (3) and YesNo (4) are answered Yes (6), the others OK (1).
+            Return If(button = 3 OrElse button = 4, 6, 1)
+        End Function
+
+    End Class
 
 End Namespace
