@@ -42,6 +42,9 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order.HomeDeliveryWindow(True)
             Case "11060"
                 operatable = New Belmeren.Mivetia.Order.OrderGenerateWindow()
+            Case "11058"
+                ''Caguuu操作
+                operatable = New Belmeren.Mivetia.Telterio.MelbefenGenerateWindow()
             Case "11070"
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"
@@ -53,6 +56,8 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order.DriverWindow()
             Case "2012", "12012"
                 operatable = New Belmeren.dss.Business.DriverAttendWindow()
+            Case "2013", "12013"
+                operatable = New Belmeren.Mivetia.Vehicles2.VehicleSearchWindow()
             Case "2014", "12014"
                 operatable = New Belmeren.dss.Business.WithBillSettingWindow()
             Case "2015", "12015"
@@ -81,6 +86,8 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Delivery.ReportListWindow()
             Case "12303"
                 operatable = New Belmeren.Mivetia.Delivery.PlaceListWindow()
+            Case "12200"
+                operatable = New Belmeren.Mivetia.Drivers2.DriverReportListWindow()
             Case "3010", "13010"
                 operatable = New Belmeren.dss.Business.BillSearchForm()
             Case "3020", "13020"
@@ -115,6 +122,10 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Drivers.DriverAllowanceWindow()
             Case "15050"
                 operatable = New Belmeren.Mivetia.Drivers.AllowanceListWindow()
+            Case "15060"
+                operatable = New Belmeren.Mivetia.Drivers2.DriverSalesWindow()
+            Case "15071"
+                operatable = New Belmeren.Mivetia.Drivers2.AllowanceTestWindow()
             Case "3040", "16050"
                 operatable = New Belmeren.Mivetia.Sales.ScheduleSummaryWindow()
             Case "3050", "16060"

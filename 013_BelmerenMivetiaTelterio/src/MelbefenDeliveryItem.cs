@@ -316,9 +316,7 @@ namespace Belmeren.Mivetia.Telterio
                 // line_no is always stored as NULL.
                 cmd.Parameters.AddWithValue("@line_no", DBNull.Value);
                 cmd.Parameters.AddWithValue("@customer_name", CustomerName ?? "");
-                // The prefecture column is always written as this fixed value, not from
-                // CustomerPrefectureId.
-                cmd.Parameters.AddWithValue("@customer_prefecture_id", 13);
+                cmd.Parameters.AddWithValue("@customer_prefecture_id", CustomerPrefectureId);
                 // 保存前に前後の空白削除
                 var trimedAddress = (CustomerAddress ?? "").Trim();
                 cmd.Parameters.AddWithValue("@customer_address", trimedAddress);
@@ -545,22 +543,22 @@ namespace Belmeren.Mivetia.Telterio
             {
                 // Schedule adjustment maps to None, the same as no status.
                 case "日程調整中": return SlipStatus.None;
-                case "未配車": return SlipStatus.FulfillmentRequired;
-                case "求車中": return SlipStatus.VanRequested;
-                case "手配中": return SlipStatus.DriverOrdered;
+                case "未配車": return SlipStatus.Unallocated;
+                case "求車中": return SlipStatus.SeekingCar;
+                case "手配中": return SlipStatus.Arranged;
                 case "待機中": return SlipStatus.Waiting;
-                case "引取中": return SlipStatus.Picking;
-                case "配送中": return SlipStatus.Delivering;
+                case "引取中": return SlipStatus.Receipt;
+                case "配送中": return SlipStatus.Deliver;
 
-                // Both completion spellings map to Arrived.
+                // Both completion spellings map to Delivered.
                 case "完了":
                 case "完了済み":
-                    return SlipStatus.Arrived;
+                    return SlipStatus.Delivered;
 
-                case "確定": return SlipStatus.Confirmed;
+                case "確定": return SlipStatus.Fixed;
 
                 // Any other text is tried as an enum member name, without case, for example
-                // "Delivering". Because Enum.TryParse also accepts numbers, text such as "3" maps
+                // "Deliver". Because Enum.TryParse also accepts numbers, text such as "3" maps
                 // to that numeric value.
                 default:
                     // 他の表記は Enum 名として解釈
@@ -578,9 +576,9 @@ namespace Belmeren.Mivetia.Telterio
             var man = new DeliverManager(info, OrderId, status, DriverId, OrderUpdateDate ?? DateTime.Now);
             var flg = man.UpdateOrderStatus();
             // The cancel charge is reset only after the status update succeeded, for a cancelled
-            // line, and when the new status sorts before Arrived. This depends on the declared
+            // line, and when the new status sorts before Delivered. This depends on the declared
             // numeric order of SlipStatus.
-            if (flg && IsCanceld && (int)status < (int)SlipStatus.Arrived)
+            if (flg && IsCanceld && (int)status < (int)SlipStatus.Delivered)
             {
                 man.ResetCancelCharge();
             }

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports Belmeren.Tests.VB.Drivers
 Imports Belmeren.Tests.VB.Forms
 
@@ -12,12 +13,12 @@ Namespace Ark
         ''' <summary>The day the tests bill.</summary>
         Public ReadOnly Day As Date = #7/10/2024#
 
-        ''' <summary>Signs in and clears earlier test rows; the WPF messages shown so far are forgotten.</summary>
+        ''' <summary>Signs in and clears earlier test rows; the WPF message boxes shown so far are forgotten.</summary>
         Public Sub Prepare()
             FormTesting.Prepare()
             ClearRows()
             DriverData.Prepare()
-            WpfMessages.Shown.Clear()
+            Belmeren.Tests.WpfStandIns.ClearShown()
         End Sub
 
         Public Sub Restore()
@@ -68,6 +69,14 @@ Namespace Ark
                 Return viewModel.AccountCode
             End Using
         End Function
+
+        ''' <summary>
+        ''' Listens to a view model's messenger the way a window's message trigger does (the trigger itself is WPF,
+        ''' which Mono lacks). The messenger holds the receiver weakly, so the caller keeps it alive.
+        ''' </summary>
+        Public Sub Listen(messenger As Livet.Messaging.InteractionMessenger, receiver As Action(Of Livet.Messaging.InteractionMessage))
+            GetType(Livet.Messaging.InteractionMessenger).GetMethod("Subscribe", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(messenger, {receiver})
+        End Sub
 
     End Module
 

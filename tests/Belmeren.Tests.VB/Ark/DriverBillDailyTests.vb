@@ -35,13 +35,13 @@ Namespace Ark
 
                 viewModel.RegisterCommand.Execute()
                 Assert.Equal("240710-0001", viewModel.AccountCode)
-                Assert.Equal("ドライバー請求(日次): 請求が確定されました。" & vbCrLf & vbCrLf & "請求番号 : 240710-0001", WpfMessages.Shown.Last())
+                Assert.Equal("ドライバー請求(日次): 請求が確定されました。" & vbCrLf & vbCrLf & "請求番号 : 240710-0001", Belmeren.Tests.WpfStandIns.Shown.Last())
                 Assert.False(viewModel.RegisterCommand.CanExecute)
             End Using
             Assert.Equal(12000D, CDec(FormTesting.Scalar("select daily_wages from d_seikyuu_driver_daily where account_code = '240710-0001' and driver_id = @p0 and total = 3000", rider)))
 
             Using viewModel = ArkData.Search(rider, ArkData.Day)
-                Assert.Equal("ドライバー請求(日次): 請求は確定済みです。", WpfMessages.Shown.Last())
+                Assert.Equal("ドライバー請求(日次): 請求は確定済みです。", Belmeren.Tests.WpfStandIns.Shown.Last())
                 Assert.Empty(viewModel.Orders)
             End Using
         End Sub
@@ -62,7 +62,7 @@ Namespace Ark
 
             Using viewModel = ArkData.Search(rider, ArkData.Day.AddDays(2))
                 Assert.Empty(viewModel.Orders)
-                Assert.Equal("ドライバー請求(日次): 該当する伝票がありません。", WpfMessages.Shown.Last())
+                Assert.Equal("ドライバー請求(日次): 該当する伝票がありません。", Belmeren.Tests.WpfStandIns.Shown.Last())
                 Assert.False(viewModel.RegisterCommand.CanExecute)
             End Using
         End Sub

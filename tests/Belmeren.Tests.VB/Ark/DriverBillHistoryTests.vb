@@ -37,7 +37,7 @@ Namespace Ark
                 Assert.True(viewModel.DeleteCommand.CanExecute)
                 ' Run where no synchronization context waits for the list's search that follows (it cannot run here).
                 Task.Run(AddressOf viewModel.DeleteCommand.Execute).Wait()
-                Assert.Contains("一括削除: 1 件の請求を削除しました。", WpfMessages.Shown)
+                Assert.Contains("一括削除: 1 件の請求を削除しました。", Belmeren.Tests.WpfStandIns.Shown)
             End Using
             Assert.Equal({firstCode}, DriverDailyBills.Create(Nothing, ArkData.Day, ArkData.Day.AddDays(1)).Select(Function(b) b.AccountCode))
             Assert.Equal(1L, Convert.ToInt64(FormTesting.Scalar("select count(*) from d_seikyuu_driver_daily where driver_id = @p0 and sakujo_flg = 1", second)))
@@ -54,7 +54,7 @@ Namespace Ark
             Using viewModel As New DriverBillHistoryViewModel With {.OperatorInfo = FormTesting.SignedIn}
                 Dim messages As New List(Of TransitionMessage)
                 Dim receiver As Action(Of InteractionMessage) = Sub(message) messages.Add(DirectCast(message, TransitionMessage))
-                FormTesting.Listen(viewModel.Messenger, receiver)
+                ArkData.Listen(viewModel.Messenger, receiver)
                 viewModel.Initialize()
                 viewModel.BeginDate = ArkData.Day
                 viewModel.EndDate = ArkData.Day

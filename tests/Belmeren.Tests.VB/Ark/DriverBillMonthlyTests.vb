@@ -45,7 +45,7 @@ Namespace Ark
                         report = DirectCast(DirectCast(message, TransitionMessage).TransitionViewModel, DriverBillMonthlyReportViewModel)
                         printed.Add(message.MessageKey & ": " & report.ReportTitle)
                     End Sub
-                FormTesting.Listen(viewModel.Messenger, receiver)
+                ArkData.Listen(viewModel.Messenger, receiver)
                 viewModel.PrintCommand.Execute()
                 GC.KeepAlive(receiver)
 
