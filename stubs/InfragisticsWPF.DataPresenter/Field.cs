@@ -28,6 +28,11 @@ namespace Infragistics.Windows.DataPresenter
             }
         }
 
+        /// <summary>
+        /// Where the item is fixed while the grid scrolls sideways; fixed fields may not be moved.
+        /// </summary>
+        public FixedFieldLocation FixedLocation { get; set; }
+
         protected void OnPropertyChanged(string propertyName)
         {
             var handler = PropertyChanged;
