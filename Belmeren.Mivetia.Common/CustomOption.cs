@@ -19,6 +19,30 @@ namespace Belmeren.Mivetia.Common
         private JObject _values = new JObject();
 
         /// <summary>
+        /// 高速代を依頼主の負担とするか (キー "IsHighwayClient")
+        /// </summary>
+        public bool IsHighwayClient
+        {
+            get { return GetBool("IsHighwayClient"); }
+            set { _values["IsHighwayClient"] = value; }
+        }
+
+        /// <summary>
+        /// 高速道路を深夜に使うか (キー "IsHighwayNight")
+        /// </summary>
+        public bool IsHighwayNight
+        {
+            get { return GetBool("IsHighwayNight"); }
+            set { _values["IsHighwayNight"] = value; }
+        }
+
+        private bool GetBool(string key)
+        {
+            var value = _values[key];
+            return value != null && value.Type == JTokenType.Boolean && value.Value<bool>();
+        }
+
+        /// <summary>
         /// すべての設定値を消去します。
         /// </summary>
         public void Clear()

@@ -2,7 +2,7 @@ namespace Belmeren.Mivetia.Common
 {
     /// <summary>
     /// 伝票の状態 (d_denpyou.denpyou_status) です。値は SQL の直書きと同じ番号です
-    /// (10 未手配、30 配送中、50 完了、60 確定)。別名は同じ状態を指します。
+    /// (10 未手配、15 予約、20 手配済、30 配送中、40 配送中 (荷届先へ)、50 完了、60 確定)。別名は同じ状態を指します。
     /// </summary>
     public enum SlipStatus
     {
@@ -16,8 +16,17 @@ namespace Belmeren.Mivetia.Common
         /// <summary>受付 (未手配) の別名: ドライバー未割当の予約</summary>
         Reserved = Accepted,
 
+        /// <summary>予約 (連託): 他社に車両を頼んでいる、ドライバー未割当の状態</summary>
+        Rentaku = 15,
+
+        /// <summary>手配済: ドライバーが決まった状態</summary>
+        Assigned = 20,
+
         /// <summary>配送中</summary>
         InLoad = 30,
+
+        /// <summary>配送中 (荷受のあと、荷届先へ)</summary>
+        Delivery = 40,
 
         /// <summary>完了</summary>
         Finished = 50,
@@ -27,6 +36,8 @@ namespace Belmeren.Mivetia.Common
         Resulted = Finished,
         /// <summary>完了</summary>
         完了 = Finished,
+        /// <summary>完了の別名: 配送を終えた状態</summary>
+        Delivered = Finished,
 
         /// <summary>確定 (締め完了)</summary>
         Fixed = 60,

@@ -103,6 +103,12 @@ namespace Belmeren.dss.Forms2
             base.OnKeyDown(e);
             if (e.Handled || e.Modifiers != Keys.None)
                 return;
+            EventFormKeyDown(this, e);
+        }
+
+        /// <summary>F1～F12 キーを KeyF01～KeyF12 に振り分けます。キーを自分で振り分ける画面はこれを上書きします。</summary>
+        protected virtual void EventFormKeyDown(object sender, KeyEventArgs e)
+        {
             Action key = null;
             switch (e.KeyCode)
             {

@@ -178,6 +178,54 @@ namespace Belmeren.dss.Business
         }
 
         /// <summary>
+        /// 集配参加者を配分順位に設定する（配分順位 0 は不可）。集配員 Id 0 の参加者はその順位の行を除く。
+        /// 状態の開始日時が無ければ、行にある日時か現在日時を入れる（日時の無い行は読み込まれないため）。
+        /// </summary>
+        public void SetDriver(OrderDriver driver, int orderNo)
+        {
+            if (orderNo == 0)
+                throw new System.ArgumentException("配送順序に 0 は設定できません。");
+
+            DataRow row = _Table.Rows.Cast<DataRow>().FirstOrDefault(r => r.ToInt32("rider_order_no") == orderNo);
+            if (driver == null || driver.DriverId == 0)
+            {
+                if (row != null)
+                    _Table.Rows.Remove(row);
+                return;
+            }
+            if (row == null)
+            {
+                row = _Table.NewRow();
+                row["denpyou_id"] = _OrderId;
+                row["rider_order_no"] = orderNo;
+                _Table.Rows.Add(row);
+            }
+
+            row["rider_id"] = driver.DriverId;
+            row["rider_status"] = (int)driver.OrderStatus;
+            row["sales"] = driver.Sales.GetValueOrDefault();
+            row["rate"] = driver.Rate.GetValueOrDefault();
+            row["agreed_value"] = driver.Agreed.GetValueOrDefault();
+            row["extra_charge1"] = driver.Extra1.GetValueOrDefault();
+            row["extra_charge2"] = driver.Extra2.GetValueOrDefault();
+            row["extra_charge3"] = driver.Extra3.GetValueOrDefault();
+            row["extra_charge4"] = driver.Extra4.GetValueOrDefault();
+            row["advance"] = driver.Advance.GetValueOrDefault();
+            row["denpyou_status_begin_date"] = BeginDate(driver.OrderStateBeginDate, row["denpyou_status_begin_date"]);
+            row["delivery_status_begin_date"] = BeginDate(driver.DeliveryStateBeginDate, row["delivery_status_begin_date"]);
+            row["delivery_date"] = driver.DeliverDate ?? System.DBNull.Value;
+        }
+
+        private static object BeginDate(object value, object current)
+        {
+            if (value != null && value != System.DBNull.Value)
+                return value;
+            if (current != null && current != System.DBNull.Value)
+                return current;
+            return DateTime.Now;
+        }
+
+        /// <summary>
         /// orderId 毎に登録されているレコードを抽出する
         /// </summary>
         /// <param name="orderId"></param>

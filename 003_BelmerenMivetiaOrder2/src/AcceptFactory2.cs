@@ -107,7 +107,7 @@ namespace Belmeren.Mivetia.Order2
         {
             // F10 exists only for RECEIPTED slips; it updates without changing the status (last
             // argument false), while F11 in that state confirms.
-            if ( m_orderForm.Status == Common.SlipStatus.RECEIPTED )
+            if ( m_orderForm.Status == Common.SlipStatus.Finished )
                 return new UpdateEventer(m_orderForm, "更 新(F10)", false)
                 {
                     ForeColor = Color.Navy,
@@ -124,12 +124,12 @@ namespace Belmeren.Mivetia.Order2
             // RECEIPTED slips are confirmed, COMPLETED ones show as already confirmed, and any
             // other status only updates; all three pass true to UpdateEventer, and only the
             // caption and tooltip differ.
-            if ( m_orderForm.Status == Common.SlipStatus.RECEIPTED )
+            if ( m_orderForm.Status == Common.SlipStatus.Finished )
             {
                 caption = "確　定(F11)";
                 note = "完了伝票を確定します。";
             }
-            else if ( m_orderForm.Status == Common.SlipStatus.COMPLETED )
+            else if ( m_orderForm.Status == Common.SlipStatus.Fixed )
             {
                 caption = "確定済(F11)";
                 note = "確定済み伝票を更新します。";
@@ -200,12 +200,12 @@ namespace Belmeren.Mivetia.Order2
             // whatever its status.
             if (m_orderForm.IsDelete == true)
                 eventer = new NullEventer(m_orderForm, "確 定(F11)") { Disabled = true };
-            else if ( m_orderForm.Status == Common.SlipStatus.RECEIPTED )
+            else if ( m_orderForm.Status == Common.SlipStatus.Finished )
                 eventer = new UpdateEventer(m_orderForm, "確 定(F11)", true)
                 {
                     ToolTip = "完了伝票を確定します。"
                 };
-            else if ( m_orderForm.Status == Common.SlipStatus.COMPLETED )
+            else if ( m_orderForm.Status == Common.SlipStatus.Fixed )
                 eventer = new NullEventer(m_orderForm, "確定済(F11)") { Disabled = true };
             else
                 eventer = new NullEventer(m_orderForm) { Disabled = true };

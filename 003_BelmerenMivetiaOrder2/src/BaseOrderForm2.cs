@@ -64,7 +64,7 @@ namespace Belmeren.Mivetia.Order2
         /// <summary>
         /// 表示している伝票情報を保持します。
         /// </summary>
-        protected Order _order = new Order();
+        protected Belmeren.dss.Business.Order _order = new Belmeren.dss.Business.Order();
 
         #endregion
 
@@ -304,7 +304,7 @@ namespace Belmeren.Mivetia.Order2
             protected set { _IsUpdated = value; }
         }
 
-        public Order Order
+        public Belmeren.dss.Business.Order Order
         {
             get { return _order; }
             set { _order = value; }

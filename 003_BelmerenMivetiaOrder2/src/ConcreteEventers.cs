@@ -116,7 +116,7 @@ namespace Belmeren.Mivetia.Order2
 
             // A slip already Checked keeps an active F11 but is captioned as confirmed, so the
             // button stays usable for re-updating.
-            if (m_orderForm.Status == SlipStatus.Checked)
+            if (m_orderForm.Status == SlipStatus.Fixed)
                 caption = "確定済(F11)";
 
             return new UpdateEventer(m_orderForm, caption, true)
@@ -181,7 +181,7 @@ namespace Belmeren.Mivetia.Order2
         {
             // Only a Completed slip gets a separate F10 update; for other statuses F11 already
             // performs the update, so F10 is blank.
-            if (m_orderForm.Status == SlipStatus.Completed)
+            if (m_orderForm.Status == SlipStatus.Finished)
             {
                 // 更新は完了伝票だけ
                 return new UpdateEventer(m_orderForm, "更 新(F10)", false)
@@ -198,12 +198,12 @@ namespace Belmeren.Mivetia.Order2
             string tooltip;
             // Caption and tooltip follow status: Completed confirms, Checked re-updates an already
             // confirmed slip, any other status only updates without changing status.
-            if (m_orderForm.Status == SlipStatus.Completed)
+            if (m_orderForm.Status == SlipStatus.Finished)
             {
                 caption = "確　定(F11)";
                 tooltip = "完了伝票を確定します。";
             }
-            else if (m_orderForm.Status == SlipStatus.Checked)
+            else if (m_orderForm.Status == SlipStatus.Fixed)
             {
                 caption = "確定済(F11)";
                 tooltip = "確定済み伝票を更新します。";
@@ -282,14 +282,14 @@ namespace Belmeren.Mivetia.Order2
                     Disabled = true
                 };
             }
-            else if (m_orderForm.Status == SlipStatus.Completed)
+            else if (m_orderForm.Status == SlipStatus.Finished)
             {
                 eventer = new UpdateEventer(m_orderForm, "確 定(F11)", true)
                 {
                     ToolTip = "完了伝票を確定します。"
                 };
             }
-            else if (m_orderForm.Status == SlipStatus.Checked)
+            else if (m_orderForm.Status == SlipStatus.Fixed)
             {
                 eventer = new NullEventer(m_orderForm, "確定済(F11)")
                 {

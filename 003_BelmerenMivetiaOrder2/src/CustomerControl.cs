@@ -263,7 +263,7 @@ namespace Belmeren.Mivetia.Order2
                 this.lblCustomerName.ForeColor = Color.Firebrick;
                 return;
             }
-            if (this._EditType == EditType.Fix)
+            if (this._EditType == EditType.Modify)
             {
                 this.lblCustomerName.BackColor = Color.PeachPuff;
                 this.lblCustomerName.ForeColor = Color.Firebrick;
@@ -339,7 +339,7 @@ namespace Belmeren.Mivetia.Order2
                 this.lblPerson.BackColor = this.GetBackColor(customerType);
                 this.lblNote.BackColor = this.GetBackColor(customerType);
                 this.lblCustomerCode.ForeColor = Color.Navy;
-                if (this._EditType == EditType.Fix)
+                if (this._EditType == EditType.Modify)
                 {
                     // When delivery details are not enforced, recipient, delivery and stop-over
                     // panels keep only the neutral colours set above.
@@ -960,7 +960,7 @@ namespace Belmeren.Mivetia.Order2
 
         private void OnChanged()
         {
-            this.SetEditState(EditState.Changing);
+            this.SetEditState(EditState.Fixed);
             this.contextMenuCustomer.Enabled = (this._Customer.Id != 0);
             ChangedEventHandler changedEvent = this.Changed;
             if (changedEvent != null)
@@ -991,7 +991,7 @@ namespace Belmeren.Mivetia.Order2
             // object and not the text boxes.
             this.SetCustomer();
             bool flag = this.ValidateInput();
-            if (this._EditType == EditType.Fix && !flag)
+            if (this._EditType == EditType.Modify && !flag)
             {
                 MessageBox.Show(new Form
                 {
@@ -1064,7 +1064,7 @@ namespace Belmeren.Mivetia.Order2
         private void OnAddressLeave(object sender, EventArgs e)
         {
             // The map check runs only while entering new data, and only when an address was typed.
-            if (this.EditState == EditState.Add && !Operators.CompareString(this.txtAddress.Text, "", false).Equals(0))
+            if (this.EditState == EditState.Edit && !Operators.CompareString(this.txtAddress.Text, "", false).Equals(0))
             {
                 this.JustifyAddress();
             }
@@ -1078,7 +1078,7 @@ namespace Belmeren.Mivetia.Order2
             if (clearResult != 7)
             {
                 this.Clear();
-                this.SetEditState(EditState.Add);
+                this.SetEditState(EditState.Edit);
                 this.OnCleared();
             }
         }
@@ -1141,7 +1141,7 @@ namespace Belmeren.Mivetia.Order2
             }
             // The locking rule is applied again on each customer change, because a search or copy
             // can turn an unregistered customer into a registered one.
-            if (this.EditState == EditState.Add && SystemInfo.IsCustomerLocked)
+            if (this.EditState == EditState.Edit && SystemInfo.IsCustomerLocked)
             {
                 this.IsReadOnly = (this._Customer.Id != 0);
                 this.btnAddress.Enabled = (this._Customer.Id == 0);
@@ -1163,17 +1163,17 @@ namespace Belmeren.Mivetia.Order2
             // Add and Fix both fix the panel. Changing reopens the panel for editing. Every other
             // state ignores the click.
             EditState editState = this._EditState;
-            if (editState == EditState.Add)
+            if (editState == EditState.Edit)
             {
                 this.OnFixed();
                 return;
             }
-            if (editState == EditState.Fix)
+            if (editState == EditState.Selected)
             {
                 this.OnFixed();
                 return;
             }
-            if (editState != EditState.Changing)
+            if (editState != EditState.Fixed)
             {
                 return;
             }
@@ -1401,7 +1401,7 @@ namespace Belmeren.Mivetia.Order2
             {
                 // A next panel in Changing state has already been fixed by the user, so it is left
                 // alone.
-                if (this.NextControl.EditState == EditState.Changing)
+                if (this.NextControl.EditState == EditState.Fixed)
                 {
                     return;
                 }
@@ -1754,7 +1754,7 @@ namespace Belmeren.Mivetia.Order2
             }
             // Any move other than to Changing unticks "same as client", so a fixed copy is not
             // left linked to the client.
-            if (state != EditState.Changing)
+            if (state != EditState.Fixed)
             {
                 this.chkRequest.Checked = false;
             }
@@ -1763,19 +1763,19 @@ namespace Belmeren.Mivetia.Order2
             // sets up the fixed look, and Fix sets up the selected look.
             switch (this._EditState)
             {
-                case EditState.Add:
+                case EditState.Edit:
                     this.SetEditStateToEdit();
                     break;
-                case EditState.Changing:
+                case EditState.Fixed:
                     this.SetEditStateToFixed();
                     break;
                 case EditState.Reference:
                     this.SetEditStateToReference();
                     break;
-                case EditState.Fix:
+                case EditState.Selected:
                     this.SetEditStateToSelected();
                     break;
-                case EditState.Start:
+                case EditState.Started:
                     this.SetEditStateToStarted();
                     break;
             }
@@ -1790,7 +1790,7 @@ namespace Belmeren.Mivetia.Order2
             this.IsReadOnly = false;
             // When customers are locked, a customer loaded from the master is shown read-only in
             // Add state, and only a new customer (Id 0) may use the address search.
-            if (this.EditState == EditState.Add && SystemInfo.IsCustomerLocked)
+            if (this.EditState == EditState.Edit && SystemInfo.IsCustomerLocked)
             {
                 this.IsReadOnly = (this._Customer.Id != 0);
                 this.btnAddress.Enabled = (this._Customer.Id == 0);
@@ -1962,7 +1962,7 @@ namespace Belmeren.Mivetia.Order2
         private void SetToolTip(EditState state)
         {
             this.ToolTip1.RemoveAll();
-            if (state == EditState.Fix)
+            if (state == EditState.Selected)
             {
                 this.ToolTip1.SetToolTip(this.txtAddress, "検索ボタンをクリックして、登録済の顧客を選択してください。");
                 this.ToolTip1.SetToolTip(this.txtSubAddress, "検索ボタンをクリックして、登録済の顧客を選択してください。");
@@ -1973,7 +1973,7 @@ namespace Belmeren.Mivetia.Order2
                 this.ToolTip1.SetToolTip(this.txtBranch, "検索ボタンをクリックして、登録済の顧客を選択してください。");
                 this.ToolTip1.SetToolTip(this.txtNote, "検索ボタンをクリックして、登録済の顧客を選択してください。");
             }
-            else if (state == EditState.Add)
+            else if (state == EditState.Edit)
             {
                 switch (this._customerType)
                 {
@@ -2175,13 +2175,13 @@ namespace Belmeren.Mivetia.Order2
             // Setting Add first, even for billing, runs SetEditStateToEdit. The state then moves
             // on to Fix, so a billing hit ends selected but read-only. SetEditState ignores a
             // repeated state, so the second Add call does nothing when the first already applied.
-            this.SetEditState(EditState.Add);
+            this.SetEditState(EditState.Edit);
             if (this._customerType == CustomerType.Account)
             {
-                this.SetEditState(EditState.Fix);
+                this.SetEditState(EditState.Selected);
                 return;
             }
-            this.SetEditState(EditState.Add);
+            this.SetEditState(EditState.Edit);
         }
 
         public void Swap(CustomerControl customer)

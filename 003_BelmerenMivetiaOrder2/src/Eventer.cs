@@ -128,10 +128,10 @@ namespace Belmeren.Mivetia.Order2
         /// ステータスによる使用可能、不可能の判断
         /// </summary>
         protected void SetDisableByStatus() {
-			// Only these three statuses disable the action; every other status, including 受付中,
+			// Only these three statuses disable the action; every other status, including 受付,
 			// leaves it enabled.
-			if (m_orderForm.Status == SlipStatus.配車待ち || m_orderForm.Status == SlipStatus.手配済 ||		// 使用不可
-				m_orderForm.Status == SlipStatus.配送中 ) {
+			if (m_orderForm.Status == SlipStatus.Assigned || m_orderForm.Status == SlipStatus.InLoad ||		// 使用不可
+				m_orderForm.Status == SlipStatus.Delivery ) {
 				m_disabled = true;
 				return;
 			}

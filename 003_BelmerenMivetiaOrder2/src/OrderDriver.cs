@@ -279,7 +279,7 @@ namespace Belmeren.Mivetia.Order2
 			_extra2 = 0;
 			_extra3 = 0;
 			_extra4 = 0;
-			_orderStatus = SlipStatus.受付中;
+			_orderStatus = SlipStatus.Accepted;
 			_orderStateBeginDate = DBNull.Value;
 			_rate =  0;
 			_sales =  0;

@@ -417,7 +417,7 @@ namespace Belmeren.Mivetia.Order2
 
             try
             {
-                cstClient.SetEditState(EditState.Pending);
+                cstClient.SetEditState(EditState.Edit);
                 cstReceipt.SetEditState(EditState.Fixed);
                 cstDeliver.SetEditState(EditState.Fixed);
             }
@@ -449,22 +449,22 @@ namespace Belmeren.Mivetia.Order2
                     // pattern is applied.
                     if (cstClient.CustomerId == 0)
                     {
-                        cstReceipt.SetEditState(EditState.Pending);
+                        cstReceipt.SetEditState(EditState.Edit);
                     }
                     else if (SystemInfo.DontCopyClientToRecipt)
                     {
-                        cstReceipt.SetEditState(EditState.Pending);
+                        cstReceipt.SetEditState(EditState.Edit);
                         charge.SetPattern(cstClient.Customer.DefaultPatternId);
                     }
                     else
                     {
-                        cstReceipt.SetEditState(EditState.Changed);
+                        cstReceipt.SetEditState(EditState.Selected);
                         charge.SetPattern(cstClient.Customer.DefaultPatternId);
                     }
 
-                    schReceipt.SetEditState(EditState.Pending);
-                    cstDeliver.SetEditState(EditState.Pending);
-                    schDeliver.SetEditState(EditState.Pending);
+                    schReceipt.SetEditState(EditState.Edit);
+                    cstDeliver.SetEditState(EditState.Edit);
+                    schDeliver.SetEditState(EditState.Edit);
                     accountButtons.SetActiveState(CustomerActiveStatus.Client);
                     chkTuuchi.Enabled = true;
                     chkTag1.Enabled = true;
@@ -494,8 +494,8 @@ namespace Belmeren.Mivetia.Order2
 
             try
             {
-                cstReceipt.SetEditState(EditState.Pending);
-                charge.SetEditState(EditState.Pending);
+                cstReceipt.SetEditState(EditState.Edit);
+                charge.SetEditState(EditState.Edit);
                 charge.IsLockEvent = true;
                 charge.StopAtCount = stopInform.StopAtCount;
             }
@@ -522,11 +522,11 @@ namespace Belmeren.Mivetia.Order2
 
                 if (Current == null)
                 {
-                    cstDeliver.SetEditState(EditState.Pending);
-                    schDeliver.SetEditState(EditState.Pending);
-                    stopInform.SetEditState(EditState.Pending);
-                    charge.SetEditState(EditState.Pending);
-                    _mapControl.SetEditState(EditState.Pending);
+                    cstDeliver.SetEditState(EditState.Edit);
+                    schDeliver.SetEditState(EditState.Edit);
+                    stopInform.SetEditState(EditState.Edit);
+                    charge.SetEditState(EditState.Edit);
+                    _mapControl.SetEditState(EditState.Edit);
                     accountButtons.SetActiveState(CustomerActiveStatus.Receipt);
                 }
 
@@ -540,7 +540,7 @@ namespace Belmeren.Mivetia.Order2
                 // 地図検索
                 _mapControl.SetStartPoint(cstReceipt.FullAddress);
 
-                if (_editType == EditType.Search && cstDeliver.EditState == EditState.Fixed)
+                if (_editType == EditType.Modify && cstDeliver.EditState == EditState.Fixed)
                 {
                     // 立寄
                     if (stopInform.StopAtCount != 0)
@@ -569,7 +569,7 @@ namespace Belmeren.Mivetia.Order2
         {
             // 荷届先の到着日時を補正
             if (!schReceipt.Schedule.HasValue) { return; }
-            if (schReceipt.EditState != EditState.Pending) { return; }
+            if (schReceipt.EditState != EditState.Edit) { return; }
 
             schDeliver.Schedule = schReceipt.Schedule.GetValueOrDefault().AddMinutes(SystemInfo.DefDeliverSchduleMinuits);
         }
@@ -580,7 +580,7 @@ namespace Belmeren.Mivetia.Order2
 
             try
             {
-                cstDeliver.SetEditState(EditState.Pending);
+                cstDeliver.SetEditState(EditState.Edit);
             }
             finally
             {
@@ -647,24 +647,24 @@ namespace Belmeren.Mivetia.Order2
             {
                 case AccountStatus.Client:
                     cstClient.CopyToAccount();
-                    cstAccount.SetEditState(EditState.Copied);
+                    cstAccount.SetEditState(EditState.Selected);
                     break;
                 case AccountStatus.Receipt:
                     cstReceipt.CopyToAccount();
-                    cstAccount.SetEditState(EditState.Copied);
+                    cstAccount.SetEditState(EditState.Selected);
                     break;
                 case AccountStatus.Deliver:
                     cstDeliver.CopyToAccount();
-                    cstAccount.SetEditState(EditState.Copied);
+                    cstAccount.SetEditState(EditState.Selected);
                     break;
                 case AccountStatus.CopyClient:
                     cstClient.ClientToAccount();
-                    cstAccount.SetEditState(EditState.Copied);
+                    cstAccount.SetEditState(EditState.Selected);
                     break;
                 case AccountStatus.Other:
                     cstAccount.Clear();
                     Payment.Clear();
-                    cstAccount.SetEditState(EditState.Pending);
+                    cstAccount.SetEditState(EditState.Edit);
                     cstAccount.IsVisible = true;
                     SetAccountControl("地 図");
                     break;
@@ -713,7 +713,7 @@ namespace Belmeren.Mivetia.Order2
         /// </summary>
         private void OnStopAtCountChanged(object sender, EventArgs e)
         {
-            if (_order.SlipType == SlipTypes.DocOnly)
+            if (_order.SlipType == SlipTypes.Regular)
             { return; }
 
             charge.StopAtCount = stopInform.StopAtCount;
@@ -865,7 +865,7 @@ namespace Belmeren.Mivetia.Order2
         private void OnMapEndSearch(object sender, EventArgs e)
         {
             // 車番伝票の場合はルート検索時のフィールドセットを行わない
-            if (_order.SlipType == SlipTypes.DocOnly)
+            if (_order.SlipType == SlipTypes.Regular)
             { return; }
 
             SuspendLayout();
@@ -958,7 +958,7 @@ namespace Belmeren.Mivetia.Order2
                     dateRegist.BackColor = SystemColors.Window;
 
                     SetDriverControl();
-                    _driverControl.SetEditState(EditState.Pending);
+                    _driverControl.SetEditState(EditState.Edit);
                     _driverControl.Order = _order;
                     _driverControl.OrderNo = 1;
                     _driverControl.SetDrivers();
@@ -968,7 +968,7 @@ namespace Belmeren.Mivetia.Order2
                     tmrRegist.Enabled = true;
                 }
 
-                cstClient.SetEditState(EditState.Pending);
+                cstClient.SetEditState(EditState.Edit);
 
                 chkTuuchi.Enabled = false;
                 chkTag1.Enabled = false;
@@ -980,7 +980,7 @@ namespace Belmeren.Mivetia.Order2
                 chkHighwayNight.Enabled = false;
 
                 // 受付状態でセット
-                _editType = EditType.Insert;
+                _editType = EditType.Add;
                 SetTabStop(true);
                 SetEditType();
 
@@ -989,8 +989,8 @@ namespace Belmeren.Mivetia.Order2
                 // The function key set is swapped before the order's status and type are set. The
                 // status and type decide the driver panel type in SetDriverControl.
                 _mediator.SetEventerToFunctionButtons(new AcceptFactory(this));
-                _order.Status = SlipStatus.Received;
-                _order.SlipType = SlipTypes.Standard;
+                _order.Status = SlipStatus.Accepted;
+                _order.SlipType = SlipTypes.Spot;
                 _order.IsCanceled = false;
             }
             finally
@@ -1028,43 +1028,43 @@ namespace Belmeren.Mivetia.Order2
                 // マップ検索設定上書き：修正初期状態でマップ側の検索設定を元に戻す
                 _mapControl.RouteConfig = RouteConfigFactory.Create(_order.OrderId);
 
-                SetCustomerControls(EditState.Pending, false, true);
+                SetCustomerControls(EditState.Edit, false, true);
 
                 // The bill customer is marked changed only when its current input is valid.
                 if (cstAccount.ValidateInput())
                 {
-                    cstAccount.SetEditState(EditState.Changed);
+                    cstAccount.SetEditState(EditState.Selected);
                 }
 
-                schReceipt.SetEditState(EditState.Pending);
-                schDeliver.SetEditState(EditState.Pending);
+                schReceipt.SetEditState(EditState.Edit);
+                schDeliver.SetEditState(EditState.Edit);
 
                 // 立寄
                 stopInform.EventLock = true;
-                stopInform.SetEditState(EditState.Pending);
+                stopInform.SetEditState(EditState.Edit);
                 stopInform.EventLock = false;
 
                 accountButtons.SetActiveState(CustomerActiveStatus.Deliver);
-                Payment.SetEditState(EditState.Pending);
+                Payment.SetEditState(EditState.Edit);
                 charge.IsSelected = false;
-                charge.SetEditState(EditState.Pending);
+                charge.SetEditState(EditState.Edit);
 
                 if (_mapControl != null)
                 {
                     _mapControl.PatternId = charge.PatternId;
                     // 立寄
                     _mapControl.SetStopAtPoint(stopInform.GetAddresses());
-                    _mapControl.SetEditState(EditState.Pending);
+                    _mapControl.SetEditState(EditState.Edit);
                     _mapControl.SetCalculateType(charge.CalcType, PatternInfo.Create(charge.PatternId).Tallway);
                 }
 
                 SetDriverControl();
-                _AgreedControl?.SetEditState(EditState.Pending);
+                _AgreedControl?.SetEditState(EditState.Edit);
 
                 if (_driverControl != null)
                 {
                     _driverControl.VisibleEditButton = true;
-                    _driverControl.SetEditState(EditState.Pending);
+                    _driverControl.SetEditState(EditState.Edit);
                 }
 
                 chkTuuchi.Enabled = true;
@@ -1106,7 +1106,7 @@ namespace Belmeren.Mivetia.Order2
                 _isChangeToSelect = true;
                 _RequestTranporter = null;
 
-                _editType = EditType.Search;
+                _editType = EditType.Modify;
                 SetEditType();
 
                 // 伝票情報
@@ -1200,7 +1200,7 @@ namespace Belmeren.Mivetia.Order2
                 // A slip that carries only a document number uses the one-time regular charge
                 // layout and has no stop count. All other slips use the base layout plus the stop
                 // count.
-                if (_order.SlipType == SlipTypes.DocOnly)
+                if (_order.SlipType == SlipTypes.Regular)
                 {
                     charge.SetRegularOnce();
                 }
@@ -1265,7 +1265,7 @@ namespace Belmeren.Mivetia.Order2
                 _order.Clear();
 
                 //　編集状態をデフォルトに戻す
-                _editType = EditType.Insert;
+                _editType = EditType.Add;
 
                 if (_isInit || ChangeToWaitMessage())
                 {
@@ -1437,7 +1437,7 @@ namespace Belmeren.Mivetia.Order2
                 SetCustomerControls(EditState.None, false);
 
                 // 依頼主は残るので可
-                m_client.SetEditState(EditState.Pending);
+                m_client.SetEditState(EditState.Edit);
 
                 schReceipt.Clear();
                 schReceipt.SetEditState(EditState.None);
@@ -1976,8 +1976,8 @@ namespace Belmeren.Mivetia.Order2
             {
                 // 通常伝票
                 if (!_isInterrupt && (
-                    _order.Status == SlipStatus.Unfixed
-                    || _order.Status == SlipStatus.Received
+                    _order.Status == SlipStatus.NULL
+                    || _order.Status == SlipStatus.Accepted
                     || _order.Status == SlipStatus.Rentaku
                     ))
                 {
@@ -2072,12 +2072,12 @@ namespace Belmeren.Mivetia.Order2
 
                 SetTitle();
 
-                lblUpdateDate.Visible = _editType == EditType.Search;
-                lblDateUpdate.Visible = _editType == EditType.Search;
-                lblStatus.Visible = _editType == EditType.Search;
-                lblStatusName.Visible = _editType == EditType.Search;
-                lblUpdater.Visible = _editType == EditType.Search;
-                lblUpdaterName.Visible = _editType == EditType.Search;
+                lblUpdateDate.Visible = _editType == EditType.Modify;
+                lblDateUpdate.Visible = _editType == EditType.Modify;
+                lblStatus.Visible = _editType == EditType.Modify;
+                lblStatusName.Visible = _editType == EditType.Modify;
+                lblUpdater.Visible = _editType == EditType.Modify;
+                lblUpdaterName.Visible = _editType == EditType.Modify;
             }
             finally
             {
@@ -2106,7 +2106,7 @@ namespace Belmeren.Mivetia.Order2
 
                 if (_historyControl == null)
                 {
-                    _historyControl = new HistoryControl(new[] { SlipTypes.Standard }
+                    _historyControl = new HistoryControl(new[] { SlipTypes.Spot }
                         , cstClient.Customer?.HistorySearchBeginDate
                     );
                 }
@@ -2177,7 +2177,7 @@ namespace Belmeren.Mivetia.Order2
             // Charge events stay locked from here until OnHistoryFixed's finally block.
             charge.IsLockEvent = true;
             // ここでセット
-            charge.SetEditState(EditState.Pending);
+            charge.SetEditState(EditState.Edit);
             charge.SetPattern(_historyControl.PatternId, ValidEvent.No);
 
             // マップ検索設定上書き：履歴複写時にマップ側の検索設定を上書きする
@@ -2320,13 +2320,13 @@ namespace Belmeren.Mivetia.Order2
 
             // The agreed value is read only from received slips, while the agreed panel is the one
             // in use.
-            if (_order.Status == SlipStatus.Received && _AgreedControl != null)
+            if (_order.Status == SlipStatus.Accepted && _AgreedControl != null)
             { _order.AgreedValue = _AgreedControl.GetAgreed(); }
 
             // 伝票状態をSetする
-            if (_editType == EditType.Insert)
+            if (_editType == EditType.Add)
             {
-                _order.Status = SlipStatus.Received;
+                _order.Status = SlipStatus.Accepted;
                 if (SystemInfo.DefaultAccountDateType == DefaultAccountDateType.RegistDate)
                 {
                     _order.AccountDate = _order.RegistDate;
@@ -2362,7 +2362,7 @@ namespace Belmeren.Mivetia.Order2
 
             _order.RegistDate = dateRegist.Value;
             if (dateAccount.Value == null) { _order.AccountDate = _order.RegistDate; } else { _order.AccountDate = dateAccount.Value; }
-            _order.Status = SlipStatus.Complete;
+            _order.Status = SlipStatus.Fixed;
             _driverControl.Accept();
         }
 
@@ -2423,7 +2423,7 @@ namespace Belmeren.Mivetia.Order2
         /// </summary>
         private void SetTitle()
         {
-            if (_editType == EditType.Search)
+            if (_editType == EditType.Modify)
             {
                 this.Text = "伝票修正/確定";
             }
@@ -2513,7 +2513,7 @@ namespace Belmeren.Mivetia.Order2
                         {
                             // This reads the status as the register left it. Only an unbilled slip
                             // has its list entry moved to the fixed state.
-                            if (_order.Status == SlipStatus.Unbilled)
+                            if (_order.Status == SlipStatus.Finished)
                             {
                                 // 未請求から完了ならば、未請求から完了への変更
                                 Current.SetFixedStatus();
@@ -2532,7 +2532,7 @@ namespace Belmeren.Mivetia.Order2
                         Belmeren.dss.Business.Order.WashSpot(db, _order.Status, m_account.Customer, _oldAccountDate, dateAccount.Value, _oldAccountId, OperatorInfo.OperatorId);
 
                         // 既存の請求書が存在する時にwarn
-                        if (_order.Status == SlipStatus.Complete)
+                        if (_order.Status == SlipStatus.Fixed)
                         { ValidateExistsTodayBill(db); }
 
                         db.Commit();
@@ -2548,7 +2548,7 @@ namespace Belmeren.Mivetia.Order2
             // Runs only after a successful commit. On failure the caller decides whether to retry.
             if (result)
             {
-                var message = _order.Status == SlipStatus.Complete
+                var message = _order.Status == SlipStatus.Fixed
                     ? string.Format(BizMessageText.UpdateFinished, _order.Code)
                     : string.Format(BizMessageText.UpdateOrder, _order.Code);
 
@@ -2773,7 +2773,7 @@ namespace Belmeren.Mivetia.Order2
         private bool ValidateAccountChange()
         {
             // 完了でない場合はValidateしない。
-            if (_order.Status != SlipStatus.Complete)
+            if (_order.Status != SlipStatus.Fixed)
             { return true; }
 
             using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
@@ -2907,13 +2907,13 @@ namespace Belmeren.Mivetia.Order2
         private bool ValidateBillWash(bool isDelete)
         {
             // 新規登録時は洗い替え不要
-            if (_editType == EditType.Insert && !_isInterrupt)
+            if (_editType == EditType.Add && !_isInterrupt)
             { return true; }
 
             // 無変更新規登録なら戻す
-            if (_editType == EditType.Search
-                && _order.Status != SlipStatus.Unbilled
-                && _order.Status != SlipStatus.Complete)
+            if (_editType == EditType.Modify
+                && _order.Status != SlipStatus.Finished
+                && _order.Status != SlipStatus.Fixed)
             { return true; }
 
             // 判定用
@@ -3079,7 +3079,7 @@ namespace Belmeren.Mivetia.Order2
             if (_order.Status < SlipStatus.Assigned) { return true; }
 
             // 完了状態からは許可する
-            if (_order.Status >= SlipStatus.Unbilled) { return true; }
+            if (_order.Status >= SlipStatus.Finished) { return true; }
 
             if (_driverControl.Driver == null || _driverControl.Driver.DriverId == 0)
             {
@@ -3098,7 +3098,7 @@ namespace Belmeren.Mivetia.Order2
         private bool ValidateFinishDate()
         {
             // 完了状態または確定状態
-            if (_order.Status != SlipStatus.Unbilled && _order.Status != SlipStatus.Complete)
+            if (_order.Status != SlipStatus.Finished && _order.Status != SlipStatus.Fixed)
             { return true; }
             // 完了日が未設定なら確認
             if (schDeliver.Scheduler != null)
@@ -3154,7 +3154,7 @@ namespace Belmeren.Mivetia.Order2
         private bool ValidateOrderStatus()
         {
             if (_order.Status == SlipStatus.Assigned
-                || _order.Status == SlipStatus.Pickup
+                || _order.Status == SlipStatus.InLoad
                 || _order.Status == SlipStatus.Delivery
                 )
             {

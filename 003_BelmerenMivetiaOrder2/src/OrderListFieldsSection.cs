@@ -14,13 +14,13 @@ namespace Belmeren.Mivetia.Order2
     /// <summary>
     /// 受付日時基準での検索
     /// </summary>
-    [ConfigurationProperty("DateType", DefaultValue=SearchDateType.Signed)]
+    [ConfigurationProperty("DateType", DefaultValue=SearchDateType.Regist)]
     public SearchDateType DateType
     {
       get
       {
-        // An explicit null reads as the enum's zero value, not as the attribute default of Signed;
-        // an unset entry gets Signed from the configuration system.
+        // An explicit null reads as the enum's zero value, not as the attribute default of Regist;
+        // an unset entry gets Regist from the configuration system.
         if (base["DateType"] == null) return default(SearchDateType);
         return (SearchDateType)base["DateType"];
       }

@@ -10,7 +10,7 @@ namespace Belmeren.Mivetia.Order2
   public sealed class OrderListFieldsSetting : FieldsSetting
   {
     /// <summary>
-    /// Starts as the enum's zero value, which need not equal Signed, the section's default.
+    /// Starts as the enum's zero value, which need not equal Regist, the section's default.
     /// </summary>
     private SearchDateType _DateType;
     private bool _IsClosing;

@@ -31,10 +31,10 @@ namespace Belmeren.Mivetia.Order2 {
     public OrderListViewModel() {
       Orders = new ObservableCollection<OrderRow>();
       DateTypes = new ObservableCollection<DateType>() {
-        new DateType() { Type = SearchDateType.RegistDate, Name = "登録日" },
-        new DateType() { Type = SearchDateType.ReceiptDate, Name = "稼働日 (引取予定日)" },
-        new DateType() { Type = SearchDateType.DeliverDate, Name = "配送完了日" },
-        new DateType() { Type = SearchDateType.AccountDate, Name = "請求基準日" }
+        new DateType() { Type = SearchDateType.Regist, Name = "登録日" },
+        new DateType() { Type = SearchDateType.Receipt, Name = "稼働日 (引取予定日)" },
+        new DateType() { Type = SearchDateType.Deliver, Name = "配送完了日" },
+        new DateType() { Type = SearchDateType.Account, Name = "請求基準日" }
       };
       DateType = DateTypes[0];
       IsCharter = false;
@@ -1820,20 +1820,20 @@ namespace Belmeren.Mivetia.Order2 {
             CustomerTelephone = this.CustomerTelephone,
             DriverCode = this.DriverCode,
             DriverName = driverName,
-            IsAccountDate = DateType.Type == SearchDateType.AccountDate,
+            IsAccountDate = DateType.Type == SearchDateType.Account,
             IsArrenge = this.IsArrange,
             IsCharter = this.IsCharter,
             IsClosing = this.IsClosing,
             IsDeliver = this.IsDeliver,
-            IsDeliverDate = DateType.Type == SearchDateType.DeliverDate,
+            IsDeliverDate = DateType.Type == SearchDateType.Deliver,
             IsFinish = this.IsFinish,
             IsFixed = this.IsFixed,
             IsHomeDelivery = this.IsHomeDelivery,
             IsJoint = this.IsJoint,
             IsNotYet = this.IsNotYet,
             IsReceipt = this.IsReceipt,
-            IsReceiptDate = DateType.Type == SearchDateType.ReceiptDate,
-            IsRegistDate = DateType.Type == SearchDateType.RegistDate,
+            IsReceiptDate = DateType.Type == SearchDateType.Receipt,
+            IsRegistDate = DateType.Type == SearchDateType.Regist,
             IsRegular = this.IsRegular,
             IsReserve = this.IsReserve,
             IsSeekingCar = this.IsSeekingCar,

@@ -225,6 +225,23 @@ namespace Belmeren.dss.Forms2
         }
 
         /// <summary>
+        /// 特定の取引先の運送を扱う端末か否か (伝票入力の F キーに配車指示書を割り当てる) を示す値を取得します。
+        /// </summary>
+        public static bool IsDorrivoTrans
+        {
+            get
+            {
+                var value = false;
+                string sValue = s_SystemInfo.GetValue("IsDorrivoTrans");
+                if (!string.IsNullOrEmpty(sValue))
+                {
+                    value = sValue.ToBool();
+                }
+                return value;
+            }
+        }
+
+        /// <summary>
         /// 株式会社の使用の有無を取得します。
         /// </summary>
         public static bool IsWithCorporation

@@ -457,8 +457,8 @@ Public NotInheritable Class DriverControl
         Try
             ' Orders before Delivered list only active drivers. Delivered or later orders list
             ' all, so a driver who has since left can still be shown.
-            Dim status As Forms2.DriverAciveType = DriverAciveType.All
-            If Me._Order.Status < OrderStatus.Delivered Then
+            Dim status As DriverAciveType = DriverAciveType.All
+            If Me._Order.Status < Belmeren.Mivetia.Common.SlipStatus.Delivered Then
                 status = DriverAciveType.Active
             End If
 

@@ -31,6 +31,11 @@ Public NotInheritable Class PatternInfo
     Public Property ColorCode As String = String.Empty
 
     ''' <summary>
+    ''' 高速道路の料金の扱い (m_ryoukin_kihon.highway_toll_type、0 は使わない) を取得、設定します。
+    ''' </summary>
+    Public Property Tallway As Integer
+
+    ''' <summary>
     ''' 表示色を取得します。
     ''' </summary>
     Public ReadOnly Property DisplayColor As System.Windows.Media.Color
@@ -89,6 +94,7 @@ Public NotInheritable Class PatternInfo
         sql.AppendLine("    coalesce(max(mrk.pattern_name), '') as pattern_name, ")
         sql.AppendLine("    coalesce(max(mrk.calculate_type), 0) as calculate_type, ")
         sql.AppendLine("    coalesce(max(mpc.color), '') as color, ")
+        sql.AppendLine("    coalesce(max(mrk.highway_toll_type), 0) as highway_toll_type, ")
         sql.AppendLine("    exists (select * from m_distance_price mdp where mdp.pattern_id = mrk.pattern_id) as has_distance ")
         sql.AppendLine("from m_ryoukin_kihon mrk ")
         sql.AppendLine("    left join m_pattern_color mpc on mpc.pattern_id = mrk.pattern_id ")
@@ -110,6 +116,7 @@ Public NotInheritable Class PatternInfo
             .Name = row.Item("pattern_name").ToString(),
             .CalculateType = CType(row.ToInt32("calculate_type"), CalculateType),
             .ColorCode = row.Item("color").ToString(),
+            .Tallway = row.ToInt32("highway_toll_type"),
             ._HasDistance = row.ToInt32("has_distance") <> 0}
     End Function
 

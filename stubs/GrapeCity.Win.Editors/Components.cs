@@ -221,8 +221,24 @@ namespace GrapeCity.Win.Editors
 		}
 	}
 
+	/// <summary>A button beside an editor's text.</summary>
+	public abstract class SideButtonBase : Component
+	{
+	}
+
+	/// <summary>The side buttons of an editor.</summary>
+	public sealed class SideButtonCollection : Collection<SideButtonBase>
+	{
+		public void AddRange (SideButtonBase[] buttons)
+		{
+			foreach (var button in buttons) {
+				Add (button);
+			}
+		}
+	}
+
 	/// <summary>A drop-down side button. Kept; it is not shown.</summary>
-	public class DropDownButton : Component
+	public class DropDownButton : SideButtonBase
 	{
 		public string Name { get; set; }
 

@@ -38,7 +38,9 @@ namespace GrapeCity.Win.Editors
 	public enum KanaMode
 	{
 		Hiragana,
-		Katakana
+		Katakana,
+		/// <summary>Kana typed is written in hiragana.</summary>
+		KanaToHiragana
 	}
 
 	/// <summary>Input scope an IME starts in.</summary>
@@ -94,6 +96,8 @@ namespace GrapeCity.Win.Editors
 	public enum WrapMode
 	{
 		WordWrap,
-		CharWrap
+		CharWrap,
+		/// <summary>Lines do not wrap.</summary>
+		NoWrap
 	}
 }

@@ -42,8 +42,34 @@ namespace GrapeCity.Win.Editors
 		/// <summary>When scroll bars show. Kept; ScrollBars decides.</summary>
 		public ScrollBarMode ScrollBarMode { get; set; }
 
-		/// <summary>Where multiline text wraps. Both modes wrap.</summary>
-		public WrapMode WrapMode { get; set; }
+		/// <summary>Where multiline text wraps. NoWrap keeps lines unwrapped; the other modes wrap.</summary>
+		public WrapMode WrapMode {
+			get { return _wrapMode; }
+			set {
+				_wrapMode = value;
+				WordWrap = value != WrapMode.NoWrap;
+			}
+		}
+
+		private WrapMode _wrapMode;
+
+		/// <summary>Whether the whole text shows as a tool tip when it does not fit. Kept, not drawn.</summary>
+		public bool ShowOverflowTip { get; set; }
+
+		private readonly SideButtonCollection _sideButtons = new SideButtonCollection ();
+
+		/// <summary>Buttons beside the text. Kept; they are not shown, so no drop-down opens.</summary>
+		[DesignerSerializationVisibility (DesignerSerializationVisibility.Content)]
+		public SideButtonCollection SideButtons {
+			get { return _sideButtons; }
+		}
+
+		/// <summary>The editor shown in the drop-down while it is open; none while it is closed.</summary>
+		[Browsable (false)]
+		public TextBox DropDownEditor { get; private set; }
+
+		/// <summary>Raised when the drop-down has opened (it does not open here).</summary>
+		public event EventHandler DropDownOpened;
 
 		protected override bool SelectsAllOnEnter {
 			get { return HighlightText; }
