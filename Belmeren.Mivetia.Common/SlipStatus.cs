@@ -19,8 +19,8 @@ namespace Belmeren.Mivetia.Common
         /// <summary>予約 (連託): 他社に車両を頼んでいる、ドライバー未割当の状態</summary>
         Rentaku = 15,
 
-        /// <summary>手配済: ドライバーが決まった状態</summary>
-        Assigned = 20,
+        /// <summary>手配済 (ドライバーを割り当てた)</summary>
+        Arranged = 20,
 
         /// <summary>配送中</summary>
         InLoad = 30,
