@@ -41,6 +41,8 @@ Namespace Message
         Public Const ErrorDatabaseSelect As String = "データの取得時にエラーが発生しました。" & vbCrLf & "{0}"
         ''' <summary>{0}: 例外のメッセージ。</summary>
         Public Const ErrorDatabaseUpdate As String = "データの更新時にエラーが発生しました。" & vbCrLf & "{0}"
+        ''' <summary>他の端末でデータが変わっていて、更新・削除できなかった。</summary>
+        Public Const ErrorUpdateOthers As String = "他の端末でデータが更新されたため、処理できませんでした。" & vbCrLf & "データを読み込み直してから、もう一度実行してください。"
         ''' <summary>{0}: 例外のメッセージ。</summary>
         Public Const ErrorOverflow As String = "桁あふれが発生しました。入力された値を確認してください。" & vbCrLf & "{0}"
         ''' <summary>{0}: 読み込む対象の名称。</summary>

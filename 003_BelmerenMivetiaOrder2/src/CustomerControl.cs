@@ -325,11 +325,11 @@ namespace Belmeren.Mivetia.Order2
                 this.SuspendLayout();
                 if (customerType == CustomerType.Account)
                 {
-                    this.tblBase.BackgroundImage = Resources.order_bg002;
+                    this.tblBase.BackgroundImage = Properties.Resources.order_bg002;
                 }
                 else
                 {
-                    this.tblBase.BackgroundImage = Resources.order_bg001;
+                    this.tblBase.BackgroundImage = Properties.Resources.order_bg001;
                 }
                 this.tblBase.BackgroundImageLayout = ImageLayout.Stretch;
                 this.lblAddress.BackColor = this.GetBackColor(customerType);
@@ -732,7 +732,7 @@ namespace Belmeren.Mivetia.Order2
             }
         }
 
-        [Category("TEN'Zカスタム情報"), Description("顧客検索画面の検索スタイルを設定します。"), DefaultValue(typeof(CustomerSearchStyle), "CustomerType")]
+        [Category("TEN'Zカスタム情報"), Description("顧客検索画面の検索スタイルを設定します。"), DefaultValue(typeof(CustomerSearchStyle), "Type")]
         public CustomerSearchStyle CustomerSearchStyle { get; set; }
 
         [Category("TEN'Zカスタム情報"), Description("顧客の種別を取得または設定します。"), DefaultValue(typeof(CustomerType), "Client")]
@@ -1593,19 +1593,19 @@ namespace Belmeren.Mivetia.Order2
                 switch (this._customerType)
                 {
                     case CustomerType.Client:
-                        this.lblType.Image = Resources.order_client_title;
+                        this.lblType.Image = Properties.Resources.order_client_title;
                         break;
                     case CustomerType.Deliver:
-                        this.lblType.Image = Resources.order_deliver_title;
+                        this.lblType.Image = Properties.Resources.order_deliver_title;
                         break;
                     case CustomerType.Receipt:
-                        this.lblType.Image = Resources.order_receipt_title;
+                        this.lblType.Image = Properties.Resources.order_receipt_title;
                         break;
                     case CustomerType.StopAt:
-                        this.lblType.Image = Resources.stopat_title;
+                        this.lblType.Image = Properties.Resources.stopat_title;
                         break;
                     case CustomerType.Account:
-                        this.lblType.Image = Resources.order_account_title;
+                        this.lblType.Image = Properties.Resources.order_account_title;
                         break;
                 }
                 // The order position follows the panel type, so a customer saved from this panel
@@ -1683,20 +1683,20 @@ namespace Belmeren.Mivetia.Order2
             {
                 // Stop-over has no case here and falls back to the first slot, the same as the
                 // client.
-                DeliveryOrderNo orderNo = DeliveryOrderNo.小分け用;
+                DeliveryOrderNo orderNo = DeliveryOrderNo.Client;
                 switch (this.CustomerType)
                 {
                     case CustomerType.Client:
-                        orderNo = DeliveryOrderNo.小分け用;
+                        orderNo = DeliveryOrderNo.Client;
                         break;
                     case CustomerType.Receipt:
-                        orderNo = DeliveryOrderNo.真ん中配送;
+                        orderNo = DeliveryOrderNo.Receipt;
                         break;
                     case CustomerType.Deliver:
-                        orderNo = DeliveryOrderNo.小分け後配送;
+                        orderNo = DeliveryOrderNo.Deliver;
                         break;
                     case CustomerType.Account:
-                        orderNo = DeliveryOrderNo.請求書用;
+                        orderNo = DeliveryOrderNo.Account;
                         break;
                 }
                 // The connection is closed once the customer is loaded. The snapshot and bindings
@@ -2075,7 +2075,7 @@ namespace Belmeren.Mivetia.Order2
                             // This is called with the window handle, so it may involve the user
                             // when the result is large.
                             searcher.SetLimit(base.Handle, dt);
-                            if (this.CustomerSearchStyle == CustomerSearchStyle.CustomerType)
+                            if (this.CustomerSearchStyle == CustomerSearchStyle.Type)
                             {
                                 // Each this.Customer read here copies the boxes into _Customer
                                 // again. The values are unchanged from SetCustomer above, so the

@@ -222,7 +222,7 @@ namespace Belmeren.Mivetia.Order2
     public bool ValidateAccounted()
     {
       bool result = false;
-      if(this.PaymentWay != PaymentWay.Account && this.PaymentWay != PaymentWay.Cash){return false;}
+      if(this.PaymentWay != PaymentWay.MonthlyCharge && this.PaymentWay != PaymentWay.Cash){return false;}
       // The MinValue test covers rows whose account_date was null in the database.
       if(!this.AccountDate.HasValue || this.AccountDate == DateTime.MinValue){return false;}
       StringBuilder query = new StringBuilder();

@@ -130,7 +130,7 @@ namespace Belmeren.Mivetia.Order2
         protected void SetDisableByStatus() {
 			// Only these three statuses disable the action; every other status, including 受付,
 			// leaves it enabled.
-			if (m_orderForm.Status == SlipStatus.Assigned || m_orderForm.Status == SlipStatus.InLoad ||		// 使用不可
+			if (m_orderForm.Status == SlipStatus.Arranged || m_orderForm.Status == SlipStatus.InLoad ||		// 使用不可
 				m_orderForm.Status == SlipStatus.Delivery ) {
 				m_disabled = true;
 				return;

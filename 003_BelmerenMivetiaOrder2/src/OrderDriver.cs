@@ -298,7 +298,7 @@ namespace Belmeren.Mivetia.Order2
 				return;
 			}
 
-            _Agreed = _sales.GetNumericFloor( _rate );
+            _Agreed = CommonModule.GetNumericFloor( _sales, _rate );
         }
 
         /// <summary>

@@ -113,7 +113,7 @@ namespace Belmeren.Mivetia.Order2
         public OrderForm(bool isInterrupt) : this()
         {
             _isInterrupt = isInterrupt;
-            _searchStyle = CustomerSearchStyle.Interrupt;
+            _searchStyle = CustomerSearchStyle.Master;
         }
 
         protected override void Dispose(bool disposing)
@@ -657,7 +657,7 @@ namespace Belmeren.Mivetia.Order2
                     cstDeliver.CopyToAccount();
                     cstAccount.SetEditState(EditState.Selected);
                     break;
-                case AccountStatus.CopyClient:
+                case AccountStatus.Account:
                     cstClient.ClientToAccount();
                     cstAccount.SetEditState(EditState.Selected);
                     break;
@@ -684,14 +684,14 @@ namespace Belmeren.Mivetia.Order2
 
         /// <summary>
         /// The payment account is reloaded even during loading. The driver sales sync is skipped
-        /// for EditState.None and while a slip is loading.
+        /// for EditState.Started and while a slip is loading.
         /// </summary>
         private void OnAccountChanged(object sender, CustomerEventArgs e)
         {
             Payment.SetAccont(e.Id, charge.PatternId);
             charge.Account = Payment.Account;
 
-            if (e.EditState == EditState.None)
+            if (e.EditState == EditState.Started)
             {
                 return;
             }
@@ -1168,28 +1168,28 @@ namespace Belmeren.Mivetia.Order2
 
                 SetCustomerControls(EditState.Fixed, true, false);
 
-                schReceipt.SetEditState(EditState.None);
+                schReceipt.SetEditState(EditState.Started);
                 schReceipt.ReviseMode = true;
                 schReceipt.SetData(_order.OrderId, cstReceipt.CustomerId);
 
-                schDeliver.SetEditState(EditState.None);
+                schDeliver.SetEditState(EditState.Started);
                 schDeliver.ReviseMode = true;
                 schDeliver.SetData(_order.OrderId, cstDeliver.CustomerId);
 
                 // 立寄
                 stopInform.EventLock = true;
-                stopInform.SetEditState(EditState.None);
+                stopInform.SetEditState(EditState.Started);
                 stopInform.Table = DataTableFactory.CreateStopatList(_order.OrderId);
                 stopInform.EventLock = false;
 
                 Payment.SuspendLayout();
                 Payment.SetAccont(_order.AccountId, _order.PatternId, _order.PaymentWay);
-                Payment.SetEditState(EditState.None);
+                Payment.SetEditState(EditState.Started);
                 Payment.ResumeLayout();
 
                 charge.IsSelected = true;
                 charge.ReviseMode = true;
-                charge.SetEditState(EditState.None);
+                charge.SetEditState(EditState.Started);
                 // The pattern is set before the payment account is passed on, and the account
                 // before the charge rows are loaded. So the charges are loaded against the final
                 // pattern and account.
@@ -1303,15 +1303,15 @@ namespace Belmeren.Mivetia.Order2
 
                     SetMapControl("請 求 先");
 
-                    SetCustomerControls(EditState.None, false);
+                    SetCustomerControls(EditState.Started, false);
 
                     schReceipt.Clear(); //アドレスレベルがセットされているので消す
-                    schReceipt.SetEditState(EditState.None);
+                    schReceipt.SetEditState(EditState.Started);
                     schReceipt.ReviseMode = false;
                     schReceipt.SetReserve(SystemInfo.DefaultReceiptReserve);
 
                     schDeliver.Clear();
-                    schDeliver.SetEditState(EditState.None);
+                    schDeliver.SetEditState(EditState.Started);
                     schDeliver.ReviseMode = false;
                     schDeliver.SetReserve(SystemInfo.DefaultDeliverReserve);
 
@@ -1324,10 +1324,10 @@ namespace Belmeren.Mivetia.Order2
                     // 立寄
                     stopInform.EventLock = true;
                     stopInform.Clear();
-                    stopInform.SetEditState(EditState.None);
+                    stopInform.SetEditState(EditState.Started);
                     stopInform.EventLock = false;
                     charge.IsSelected = false;
-                    charge.SetEditState(EditState.None);
+                    charge.SetEditState(EditState.Started);
                     charge.StopAtCount = 0;
 
                     // An interrupt form hides the map unless configured to show it. Otherwise the
@@ -1338,7 +1338,7 @@ namespace Belmeren.Mivetia.Order2
                     }
                     else
                     {
-                        _mapControl.SetEditState(EditState.None);
+                        _mapControl.SetEditState(EditState.Started);
                     }
 
                     accountButtons.SetActiveState(CustomerActiveStatus.None);
@@ -1434,16 +1434,16 @@ namespace Belmeren.Mivetia.Order2
 
                 dateAccount.Value = null;
 
-                SetCustomerControls(EditState.None, false);
+                SetCustomerControls(EditState.Started, false);
 
                 // 依頼主は残るので可
                 m_client.SetEditState(EditState.Edit);
 
                 schReceipt.Clear();
-                schReceipt.SetEditState(EditState.None);
+                schReceipt.SetEditState(EditState.Started);
 
                 schDeliver.Clear();
-                schDeliver.SetEditState(EditState.None);
+                schDeliver.SetEditState(EditState.Started);
 
                 charge.Clear();
 
@@ -2042,13 +2042,13 @@ namespace Belmeren.Mivetia.Order2
             if (_order.Status <= SlipStatus.Rentaku)
             {
                 _AgreedControl.Clear();
-                _AgreedControl.SetEditState(EditState.None);
+                _AgreedControl.SetEditState(EditState.Started);
                 _AgreedControl.Order = _order;
             }
             else
             {
                 _driverControl.Clear();
-                _driverControl.SetEditState(EditState.None);
+                _driverControl.SetEditState(EditState.Started);
                 _driverControl.VisibleEditButton = false;
                 _driverControl.Order = _order;
                 _driverControl.OrderNo = 1;
@@ -2178,7 +2178,7 @@ namespace Belmeren.Mivetia.Order2
             charge.IsLockEvent = true;
             // ここでセット
             charge.SetEditState(EditState.Edit);
-            charge.SetPattern(_historyControl.PatternId, ValidEvent.No);
+            charge.SetPattern(_historyControl.PatternId, ValidEvent.Invalid);
 
             // マップ検索設定上書き：履歴複写時にマップ側の検索設定を上書きする
             if (_mapControl != null)
@@ -2331,7 +2331,7 @@ namespace Belmeren.Mivetia.Order2
                 {
                     _order.AccountDate = _order.RegistDate;
                 }
-                if (SystemInfo.DefaultAccountDateType == DefaultAccountDateType.RecieptDate)
+                if (SystemInfo.DefaultAccountDateType == DefaultAccountDateType.ReceiptDate)
                 {
                     if (schReceipt.Schedule.HasValue)
                     {
@@ -3076,7 +3076,7 @@ namespace Belmeren.Mivetia.Order2
         private bool ValidateDriver()
         {
             // 未完了状態以降の伝票はドライバー未設定はエラー
-            if (_order.Status < SlipStatus.Assigned) { return true; }
+            if (_order.Status < SlipStatus.Arranged) { return true; }
 
             // 完了状態からは許可する
             if (_order.Status >= SlipStatus.Finished) { return true; }
@@ -3153,7 +3153,7 @@ namespace Belmeren.Mivetia.Order2
         /// </summary>
         private bool ValidateOrderStatus()
         {
-            if (_order.Status == SlipStatus.Assigned
+            if (_order.Status == SlipStatus.Arranged
                 || _order.Status == SlipStatus.InLoad
                 || _order.Status == SlipStatus.Delivery
                 )
@@ -3866,7 +3866,7 @@ namespace Belmeren.Mivetia.Order2
             // 
             this.cstClient.AccountControl = this.cstAccount;
             this.cstClient.BackColor = global::System.Drawing.Color.Transparent;
-            this.cstClient.CustomerSearchStyle = global::Belmeren.dss.Business.CustomerSearchStyle.Interrupt;
+            this.cstClient.CustomerSearchStyle = global::Belmeren.dss.Business.CustomerSearchStyle.Master;
             this.cstClient.CustomerType = global::Belmeren.dss.Business.CustomerType.None;
             this.cstClient.Dock = global::System.Windows.Forms.DockStyle.Fill;
             this.cstClient.FixButtonCaption = null;
@@ -3887,7 +3887,7 @@ namespace Belmeren.Mivetia.Order2
             // cstAccount
             // 
             this.cstAccount.BackColor = global::System.Drawing.Color.Transparent;
-            this.cstAccount.CustomerSearchStyle = global::Belmeren.dss.Business.CustomerSearchStyle.Interrupt;
+            this.cstAccount.CustomerSearchStyle = global::Belmeren.dss.Business.CustomerSearchStyle.Master;
             this.cstAccount.CustomerType = global::Belmeren.dss.Business.CustomerType.Account;
             this.cstAccount.Dock = global::System.Windows.Forms.DockStyle.Fill;
             this.cstAccount.FixButtonCaption = null;
@@ -3909,7 +3909,7 @@ namespace Belmeren.Mivetia.Order2
             this.cstReceipt.AccountControl = this.cstAccount;
             this.cstReceipt.BackColor = global::System.Drawing.Color.Transparent;
             this.cstReceipt.ClientControl = this.cstClient;
-            this.cstReceipt.CustomerSearchStyle = global::Belmeren.dss.Business.CustomerSearchStyle.Interrupt;
+            this.cstReceipt.CustomerSearchStyle = global::Belmeren.dss.Business.CustomerSearchStyle.Master;
             this.cstReceipt.CustomerType = global::Belmeren.dss.Business.CustomerType.Receipt;
             this.cstReceipt.Dock = global::System.Windows.Forms.DockStyle.Fill;
             this.cstReceipt.FixButtonCaption = null;
@@ -3931,7 +3931,7 @@ namespace Belmeren.Mivetia.Order2
             this.cstDeliver.AccountControl = this.cstAccount;
             this.cstDeliver.BackColor = global::System.Drawing.Color.Transparent;
             this.cstDeliver.ClientControl = this.cstClient;
-            this.cstDeliver.CustomerSearchStyle = global::Belmeren.dss.Business.CustomerSearchStyle.Interrupt;
+            this.cstDeliver.CustomerSearchStyle = global::Belmeren.dss.Business.CustomerSearchStyle.Master;
             this.cstDeliver.CustomerType = global::Belmeren.dss.Business.CustomerType.Deliver;
             this.cstDeliver.Dock = global::System.Windows.Forms.DockStyle.Fill;
             this.cstDeliver.FixButtonCaption = null;

@@ -54,6 +54,32 @@ Namespace Forms
             Return screen
         End Function
 
+        ''' <summary>
+        ''' Makes the data bindings of the control and its children follow their sources' PropertyChanged, as
+        ''' .NET's bindings do (Mono's listen only for "...Changed" events). Call after the screen has loaded.
+        ''' </summary>
+        Public Sub FollowBindings(ByVal control As Control)
+            For Each binding As Binding In control.DataBindings
+                Dim source = TryCast(binding.DataSource, System.ComponentModel.INotifyPropertyChanged)
+                If source Is Nothing Then
+                    Continue For
+                End If
+                Dim field = binding.BindingMemberInfo.BindingField
+                Dim current = binding
+                ' Changes made before this call are shown now.
+                current.ReadValue()
+                AddHandler source.PropertyChanged,
+                    Sub(sender, e)
+                        If e.PropertyName = field AndAlso current.Control IsNot Nothing AndAlso Not current.Control.IsDisposed Then
+                            current.ReadValue()
+                        End If
+                    End Sub
+            Next
+            For Each child As Control In control.Controls
+                FollowBindings(child)
+            Next
+        End Sub
+
         ''' <summary>A control of the form by name.</summary>
         Public Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
             Dim found = form.Controls.Find(name, True)
@@ -79,6 +105,11 @@ Namespace Forms
                         End If
                         captions.Add(dialog.Text)
                         LastMessages.Add(dialog.Text & ": " & MessageText(dialog))
+                        Dim choose As Action(Of Form) = Nothing
+                        If Choices.TryGetValue(dialog.GetType(), choose) Then
+                            choose(dialog)
+                            Return
+                        End If
                         dialog.DialogResult = If(answers.Length = 0, DialogResult.OK, answers(Math.Min(captions.Count, answers.Length) - 1))
                     End Sub
                 timer.Start()
@@ -88,6 +119,12 @@ Namespace Forms
             ThrowErrors()
             Return captions
         End Function
+
+        ''' <summary>
+        ''' How Answering handles a dialog of a type instead of answering it (e.g. choosing a row and pressing
+        ''' its button). A test that adds a choice removes it when done.
+        ''' </summary>
+        Public ReadOnly Property Choices As New Dictionary(Of Type, Action(Of Form))
 
             ''' <summary>The captions and texts of the dialogs answered so far (for a failing test's message).</summary>
         Public ReadOnly Property LastMessages As New List(Of String)
@@ -138,7 +175,7 @@ Namespace Forms
 
         ''' <summary>
         ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names), the message box
-        ''' enums (in signatures of error helpers), Color (of PatternInfo), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
+        ''' enums (in signatures of error helpers) and MessageBox.Show (in data-layer error paths), Color (of PatternInfo, with its channels), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
         ''' and methods that name them load.
         ''' </summary>
         Private Function ResolveWpf(ByVal sender As Object, ByVal e As ResolveEventArgs) As Assembly
@@ -148,9 +185,17 @@ Namespace Forms
                         Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
                         Dim moduleBuilder = builder.DefineDynamicModule("PresentationFramework")
                         moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
+                        Dim enums As New Dictionary(Of String, Type)
                         For Each name In {"MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions"}
-                            moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
+                            enums(name) = moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
                         Next
+                        ' MessageBox.Show(text, caption, button, image), named by data-layer error paths; it shows nothing and answers None.
+                        Dim messageBox = moduleBuilder.DefineType("System.Windows.MessageBox", TypeAttributes.Public Or TypeAttributes.Abstract Or TypeAttributes.Sealed)
+                        Dim show = messageBox.DefineMethod("Show", MethodAttributes.Public Or MethodAttributes.Static, enums("MessageBoxResult"), {GetType(String), GetType(String), enums("MessageBoxButton"), enums("MessageBoxImage")})
+                        Dim il = show.GetILGenerator()
+                        il.Emit(OpCodes.Ldc_I4_0)
+                        il.Emit(OpCodes.Ret)
+                        messageBox.CreateType()
                         _presentationFramework = builder
                     End If
                     Return _presentationFramework
@@ -158,7 +203,7 @@ Namespace Forms
                     If _presentationCore Is Nothing Then
                         Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run)
                         Dim moduleBuilder = builder.DefineDynamicModule("PresentationCore")
-                        moduleBuilder.DefineType("System.Windows.Media.Color", TypeAttributes.Public Or TypeAttributes.Sealed Or TypeAttributes.SequentialLayout, GetType(ValueType)).CreateType()
+                        DefineColor(moduleBuilder)
                         moduleBuilder.DefineType("System.Windows.Media.Imaging.BitmapImage", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
                         Dim visibility = moduleBuilder.DefineEnum("System.Windows.Visibility", TypeAttributes.Public, GetType(Integer))
                         visibility.DefineLiteral("Visible", 0)
@@ -171,6 +216,37 @@ Namespace Forms
             End Select
             Return Nothing
         End Function
+
+        ''' <summary>
+        ''' WPF's Color as a value with its four channels (A, R, G, B) and FromArgb, which WinForms code reads
+        ''' to paint a pattern's colour.
+        ''' </summary>
+        Private Sub DefineColor(ByVal moduleBuilder As ModuleBuilder)
+            Dim color = moduleBuilder.DefineType("System.Windows.Media.Color", TypeAttributes.Public Or TypeAttributes.Sealed Or TypeAttributes.SequentialLayout, GetType(ValueType))
+            Dim names = {"A", "R", "G", "B"}
+            Dim fields = names.Select(Function(n) color.DefineField("_" & n, GetType(Byte), FieldAttributes.Private)).ToArray()
+            For i = 0 To names.Length - 1
+                Dim getter = color.DefineMethod("get_" & names(i), MethodAttributes.Public Or MethodAttributes.SpecialName Or MethodAttributes.HideBySig, GetType(Byte), Type.EmptyTypes)
+                Dim il = getter.GetILGenerator()
+                il.Emit(OpCodes.Ldarg_0)
+                il.Emit(OpCodes.Ldfld, fields(i))
+                il.Emit(OpCodes.Ret)
+                color.DefineProperty(names(i), PropertyAttributes.None, GetType(Byte), Type.EmptyTypes).SetGetMethod(getter)
+            Next
+            Dim fromArgb = color.DefineMethod("FromArgb", MethodAttributes.Public Or MethodAttributes.Static Or MethodAttributes.HideBySig, color, {GetType(Byte), GetType(Byte), GetType(Byte), GetType(Byte)})
+            Dim code = fromArgb.GetILGenerator()
+            Dim value = code.DeclareLocal(color)
+            code.Emit(OpCodes.Ldloca_S, value)
+            code.Emit(OpCodes.Initobj, color)
+            For i = 0 To fields.Length - 1
+                code.Emit(OpCodes.Ldloca_S, value)
+                code.Emit(OpCodes.Ldarg, CShort(i))
+                code.Emit(OpCodes.Stfld, fields(i))
+            Next
+            code.Emit(OpCodes.Ldloc, value)
+            code.Emit(OpCodes.Ret)
+            color.CreateType()
+        End Sub
 
     End Module
 
