@@ -13,3 +13,18 @@ alter table d_denpyou_kokyaku modify column receipt_person varchar(255) null;
 -- The transport request's pickup time and note are text (RequestTranporter writes them as strings).
 alter table d_denpyou_request_transport modify column receipt_appoint varchar(255) null;
 alter table d_denpyou_request_transport modify column receipt_note text null;
+
+-- Menu: order entry's deleted orders (11013) and the alternative order screens (99900-99903).
+insert ignore into m_menu_element (element_id, button_caption, authorities) values
+	(11013, '削除伝票', 1),
+	(99900, 'テスト画面', 1),
+	(99901, '受注入力（旧）', 1),
+	(99902, '受注入力（新２）', 1),
+	(99903, '割込受注（新２）', 1);
+
+insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_id) values
+	(11, 11013, 1, 0, 40),
+	(11, 99900, 1, 0, 41),
+	(11, 99901, 1, 0, 42),
+	(11, 99902, 1, 0, 43),
+	(11, 99903, 1, 0, 44);

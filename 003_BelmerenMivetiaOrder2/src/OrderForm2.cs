@@ -242,7 +242,7 @@ public class OrderForm2 : BaseOrderForm2
 	{
 		this._isInterrupt = isInterrupt;
 		// Interrupt mode searches all customers.
-		this._searchStyle = CustomerSearchStyle.SelectAll;
+		this._searchStyle = CustomerSearchStyle.Master;
 	}
 
 	protected override void Dispose(bool disposing)
@@ -302,7 +302,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.cstDeliver.OperatorInfo = this.OperatorInfo;
 		this.cstAccount.OperatorInfo = this.OperatorInfo;
 		// The form starts in select mode when a current slip exists, and in wait mode otherwise.
-		this.accountButtons.SetActiveState(CustomerActiveStatus.Reserved);
+		this.accountButtons.SetActiveState(CustomerActiveStatus.None);
 		this.tmrRegist.Enabled = false;
 		this.chkTag1.Visible = SystemInfo.IsUseOrderTag1;
 		this.chkTag1.Text = SystemInfo.OrderTag1Name;
@@ -441,8 +441,8 @@ public class OrderForm2 : BaseOrderForm2
 		try
 		{
 			this.cstClient.SetEditState(EditState.Edit);
-			this.cstReceipt.SetEditState(EditState.Unselectable);
-			this.cstDeliver.SetEditState(EditState.Unselectable);
+			this.cstReceipt.SetEditState(EditState.Fixed);
+			this.cstDeliver.SetEditState(EditState.Fixed);
 		}
 		finally
 		{
@@ -461,10 +461,10 @@ public class OrderForm2 : BaseOrderForm2
 		this.SuspendLayout();
 		try
 		{
-			this.cstClient.SetEditState(EditState.Unselectable);
+			this.cstClient.SetEditState(EditState.Fixed);
 			if (this.Current == null)
 			{
-				if (this.cstReceipt.EditState == EditState.Unselectable)
+				if (this.cstReceipt.EditState == EditState.Fixed)
 				{
 					return;
 				}
@@ -485,7 +485,7 @@ public class OrderForm2 : BaseOrderForm2
 				this.schReceipt.SetEditState(EditState.Edit);
 				this.cstDeliver.SetEditState(EditState.Edit);
 				this.schDeliver.SetEditState(EditState.Edit);
-				this.accountButtons.SetActiveState(CustomerActiveStatus.Customer);
+				this.accountButtons.SetActiveState(CustomerActiveStatus.Client);
 				this.chkTuuchi.Enabled = true;
 				this.chkTag1.Enabled = true;
 				this.txtCarNumber.ReadOnly = false;
@@ -531,14 +531,14 @@ public class OrderForm2 : BaseOrderForm2
 		this.SuspendLayout();
 		try
 		{
-			this.cstReceipt.SetEditState(EditState.Unselectable);
+			this.cstReceipt.SetEditState(EditState.Fixed);
 			if (this.Current == null)
 			{
 				this.cstDeliver.SetEditState(EditState.Edit);
 				this.schDeliver.SetEditState(EditState.Edit);
 				this.stopInform.SetEditState(EditState.Edit);
 				this.charge.SetEditState(EditState.Edit);
-				this.accountButtons.SetActiveState(CustomerActiveStatus.Deliver);
+				this.accountButtons.SetActiveState(CustomerActiveStatus.Receipt);
 			}
 			CheckAccountType();
 		}
@@ -584,10 +584,10 @@ public class OrderForm2 : BaseOrderForm2
 		this.SuspendLayout();
 		try
 		{
-			this.cstDeliver.SetEditState(EditState.Unselectable);
+			this.cstDeliver.SetEditState(EditState.Fixed);
 			if (this.Current == null)
 			{
-				this.accountButtons.SetActiveState(CustomerActiveStatus.Account);
+				this.accountButtons.SetActiveState(CustomerActiveStatus.Deliver);
 			}
 			CheckAccountType();
 		}
@@ -607,19 +607,19 @@ public class OrderForm2 : BaseOrderForm2
 		{
 		case AccountStatus.Client:
 			this.cstClient.CopyToAccount();
-			this.cstAccount.SetEditState(EditState.Modify);
+			this.cstAccount.SetEditState(EditState.Selected);
 			break;
 		case AccountStatus.Receipt:
 			this.cstReceipt.CopyToAccount();
-			this.cstAccount.SetEditState(EditState.Modify);
+			this.cstAccount.SetEditState(EditState.Selected);
 			break;
 		case AccountStatus.Deliver:
 			this.cstDeliver.CopyToAccount();
-			this.cstAccount.SetEditState(EditState.Modify);
+			this.cstAccount.SetEditState(EditState.Selected);
 			break;
-		case AccountStatus.ClientToAccount:
+		case AccountStatus.Account:
 			this.cstClient.ClientToAccount();
-			this.cstAccount.SetEditState(EditState.Modify);
+			this.cstAccount.SetEditState(EditState.Selected);
 			break;
 		case AccountStatus.Other:
 			this.cstAccount.Clear();
@@ -651,7 +651,7 @@ public class OrderForm2 : BaseOrderForm2
 	{
 		this.Payment.SetAccont(e.Id, this.charge.PatternId);
 		this.charge.Account = this.Payment.Account;
-		if (e.EditState == EditState.Clear || this._isChangeToSelect || this._driverControl == null)
+		if (e.EditState == EditState.Started || this._isChangeToSelect || this._driverControl == null)
 		{
 			return;
 		}
@@ -789,15 +789,15 @@ public class OrderForm2 : BaseOrderForm2
 			this.chkHighwayNight.Enabled = false;
 			// _editType must be set before SetEditType, which reads it for the title and the
 			// visibility of the update labels.
-			this._editType = EditType.Insert;
+			this._editType = EditType.Add;
 			this.SetTabStop(isTabStop: true);
 			this.SetEditType();
 			this.charge.IsSelected = false;
 			this._mediator.SetEventerToFunctionButtons(new AcceptFactory2(this));
 			// The status is set to Fixed before SetOrder runs. In SetDriverControl this status
 			// shows the agreed-value panel, and SetOrder reads that panel's value for Fixed slips.
-			this._order.Status = SlipStatus.Fixed;
-			this._order.SlipType = global::Belmeren.dss.Business.SlipTypes.Normal;
+			this._order.Status = SlipStatus.Accepted;
+			this._order.SlipType = global::Belmeren.dss.Business.SlipTypes.Spot;
 			this._order.IsCanceled = false;
 		}
 		finally
@@ -836,7 +836,7 @@ public class OrderForm2 : BaseOrderForm2
 			this.stopInform.EventLock = true;
 			this.stopInform.SetEditState(EditState.Edit);
 			this.stopInform.EventLock = false;
-			this.accountButtons.SetActiveState(CustomerActiveStatus.Account);
+			this.accountButtons.SetActiveState(CustomerActiveStatus.Deliver);
 			this.Payment.SetEditState(EditState.Edit);
 			this.charge.IsSelected = false;
 			this.charge.SetEditState(EditState.Edit);
@@ -931,29 +931,29 @@ public class OrderForm2 : BaseOrderForm2
 			}
 			this.SetControlsVisibled(visible: true);
 			this.SetAccountControl("地 図");
-			this.accountButtons.SetActiveState(CustomerActiveStatus.Reserved);
-			this.SetCustomerControls(EditState.Unselectable, isSetData: true, isFixButtonVisble: false);
-			this.schReceipt.SetEditState(EditState.Clear);
+			this.accountButtons.SetActiveState(CustomerActiveStatus.None);
+			this.SetCustomerControls(EditState.Fixed, isSetData: true, isFixButtonVisble: false);
+			this.schReceipt.SetEditState(EditState.Started);
 			this.schReceipt.ReviseMode = true;
 			// Schedules are loaded after the customer controls, because they read the receipt and
 			// deliver customer IDs that SetCustomerControls just loaded.
 			this.schReceipt.SetData(this._order.OrderId, this.cstReceipt.CustomerId);
-			this.schDeliver.SetEditState(EditState.Clear);
+			this.schDeliver.SetEditState(EditState.Started);
 			this.schDeliver.ReviseMode = true;
 			this.schDeliver.SetData(this._order.OrderId, this.cstDeliver.CustomerId);
 			// EventLock stops the stop-off control from raising CountChanged while its table is
 			// replaced.
 			this.stopInform.EventLock = true;
-			this.stopInform.SetEditState(EditState.Clear);
+			this.stopInform.SetEditState(EditState.Started);
 			this.stopInform.Table = DataTableFactory.CreateStopatList(this._order.OrderId);
 			this.stopInform.EventLock = false;
 			((Control)this.Payment).SuspendLayout();
 			this.Payment.SetAccont(this._order.AccountId, this._order.PatternId, this._order.PaymentWay);
-			this.Payment.SetEditState(EditState.Clear);
+			this.Payment.SetEditState(EditState.Started);
 			((Control)this.Payment).ResumeLayout();
 			this.charge.IsSelected = true;
 			this.charge.ReviseMode = true;
-			this.charge.SetEditState(EditState.Clear);
+			this.charge.SetEditState(EditState.Started);
 			this.charge.SetPattern(this._order.PatternId);
 			this.charge.Account = this.Payment.Account;
 			this.charge.IsCancelMode = this._order.IsCanceled;
@@ -1007,7 +1007,7 @@ public class OrderForm2 : BaseOrderForm2
 		{
 			this.SuspendLayout();
 			this._order.Clear();
-			this._editType = EditType.Insert;
+			this._editType = EditType.Add;
 			if (this._isInit || this.ChangeToWaitMessage())
 			{
 				this.tmrRegist.Enabled = false;
@@ -1032,13 +1032,13 @@ public class OrderForm2 : BaseOrderForm2
 					this._driverControl = null;
 				}
 				this.SetControlsVisibled(visible: true);
-				this.SetCustomerControls(EditState.Clear, isSetData: false);
+				this.SetCustomerControls(EditState.Started, isSetData: false);
 				this.schReceipt.Clear();
-				this.schReceipt.SetEditState(EditState.Clear);
+				this.schReceipt.SetEditState(EditState.Started);
 				this.schReceipt.ReviseMode = false;
 				this.schReceipt.SetReserve(SystemInfo.DefaultReceiptReserve);
 				this.schDeliver.Clear();
-				this.schDeliver.SetEditState(EditState.Clear);
+				this.schDeliver.SetEditState(EditState.Started);
 				this.schDeliver.ReviseMode = false;
 				this.schDeliver.SetReserve(SystemInfo.DefaultDeliverReserve);
 				if (this._isInterrupt)
@@ -1048,12 +1048,12 @@ public class OrderForm2 : BaseOrderForm2
 				}
 				this.stopInform.EventLock = true;
 				this.stopInform.Clear();
-				this.stopInform.SetEditState(EditState.Clear);
+				this.stopInform.SetEditState(EditState.Started);
 				this.stopInform.EventLock = false;
 				this.charge.IsSelected = false;
-				this.charge.SetEditState(EditState.Clear);
+				this.charge.SetEditState(EditState.Started);
 				this.charge.StopAtCount = global::System.Decimal.Zero;
-				this.accountButtons.SetActiveState(CustomerActiveStatus.Reserved);
+				this.accountButtons.SetActiveState(CustomerActiveStatus.None);
 				this.chkHighwayClient.Checked = false;
 				this.chkHighwayNight.Checked = false;
 				this.chkTuuchi.Enabled = false;
@@ -1133,12 +1133,12 @@ public class OrderForm2 : BaseOrderForm2
 			this.SetControlsVisibled(visible: true);
 			this.SetMapControl("請 求 先");
 			((GcDateTime)this.dateAccount).Value = null;
-			this.SetCustomerControls(EditState.Clear, isSetData: false);
+			this.SetCustomerControls(EditState.Started, isSetData: false);
 			this.m_client.SetEditState(EditState.Edit);
 			this.schReceipt.Clear();
-			this.schReceipt.SetEditState(EditState.Clear);
+			this.schReceipt.SetEditState(EditState.Started);
 			this.schDeliver.Clear();
-			this.schDeliver.SetEditState(EditState.Clear);
+			this.schDeliver.SetEditState(EditState.Started);
 			this.charge.Clear();
 			this.stopInform.Clear();
 			this._driverControl?.Clear();
@@ -1147,7 +1147,7 @@ public class OrderForm2 : BaseOrderForm2
 			this._oldAccountId = 0;
 			this._oldAccountDate = null;
 			this._RequestTranporter = null;
-			this.accountButtons.SetActiveState(CustomerActiveStatus.Reserved);
+			this.accountButtons.SetActiveState(CustomerActiveStatus.None);
 		}
 	}
 
@@ -1234,7 +1234,7 @@ public class OrderForm2 : BaseOrderForm2
 			Id = Belmeren.Database.DataRowExtension.ToInt32(row, "id"),
 			AccountId = Belmeren.Database.DataRowExtension.ToInt32(row, "account_id"),
 			Code = row["kokyaku_code"].ToString(),
-			CustomerType = Belmeren.dss.Business.CustomerType.Stopat,
+			CustomerType = Belmeren.dss.Business.CustomerType.StopAt,
 			OrderNo = (Belmeren.dss.Business.DeliveryOrderNo)Belmeren.Database.DataRowExtension.ToInt32(row, "order_no"),
 			Name = row["kokyaku_mei"].ToString(),
 			Kana = row["kokyaku_mei_kana"].ToString(),
@@ -1515,7 +1515,7 @@ public class OrderForm2 : BaseOrderForm2
 				mapSeissWindow.SetGoalPoint(this.m_deliver.FullAddress);
 				mapSeissWindow.ShowDialog();
 				this.charge.BaseCount = (decimal)mapSeissWindow.Distance;
-				if (patternInfo.IsDistance)
+				if (patternInfo.HasDistance)
 				{
 					this.charge.BaseCount = (decimal)mapSeissWindow.Distance;
 				}
@@ -1583,9 +1583,9 @@ public class OrderForm2 : BaseOrderForm2
 		this.SetCustomerControls(state, isSetData: false);
 	}
 
-	private void SetCustomerControls(EditState state, bool setData)
+	private void SetCustomerControls(EditState state, bool isSetData)
 	{
-		this.SetCustomerControls(state, setData, isFixButtonVisble: true);
+		this.SetCustomerControls(state, isSetData, isFixButtonVisble: true);
 	}
 
 	/// <summary>
@@ -1655,7 +1655,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.SuspendLayout();
 		try
 		{
-			if (!this._isInterrupt && (this._order.Status == SlipStatus.ToLocation || this._order.Status == SlipStatus.Fixed || this._order.Status == SlipStatus.Agreed))
+			if (!this._isInterrupt && (this._order.Status == SlipStatus.NULL || this._order.Status == SlipStatus.Accepted || this._order.Status == SlipStatus.Rentaku))
 			{
 				if (this._driverControl != null)
 				{
@@ -1714,15 +1714,15 @@ public class OrderForm2 : BaseOrderForm2
 	private void SetDriverControlToSelect()
 	{
 		this.SetDriverControl();
-		if (this._order.Status <= SlipStatus.Agreed)
+		if (this._order.Status <= SlipStatus.Rentaku)
 		{
 			this._AgreedControl.Clear();
-			this._AgreedControl.SetEditState(EditState.Clear);
+			this._AgreedControl.SetEditState(EditState.Started);
 			this._AgreedControl.Order = this._order;
 			return;
 		}
 		this._driverControl.Clear();
-		this._driverControl.SetEditState(EditState.Clear);
+		this._driverControl.SetEditState(EditState.Started);
 		this._driverControl.VisibleEditButton = false;
 		this._driverControl.Order = this._order;
 		this._driverControl.OrderNo = 1;
@@ -1778,7 +1778,7 @@ public class OrderForm2 : BaseOrderForm2
 			if (this._historyControl == null)
 			{
 				// The history start date comes from the client and may be null.
-				this._historyControl = new Belmeren.dss.Business.HistoryControl(new Belmeren.dss.Business.SlipTypes[1] { Belmeren.dss.Business.SlipTypes.Normal }, this.cstClient.Customer?.HistorySearchBeginDate);
+				this._historyControl = new Belmeren.dss.Business.HistoryControl(new Belmeren.dss.Business.SlipTypes[1] { Belmeren.dss.Business.SlipTypes.Spot }, this.cstClient.Customer?.HistorySearchBeginDate);
 			}
 			((Control)this._historyControl).Dock = System.Windows.Forms.DockStyle.Fill;
 			this.tlpMain.Controls.Add(this._historyControl, 1, 4);
@@ -1835,7 +1835,7 @@ public class OrderForm2 : BaseOrderForm2
 		// pattern and prices does not raise a recalculation in between.
 		this.charge.IsLockEvent = true;
 		this.charge.SetEditState(EditState.Edit);
-		this.charge.SetPattern(this._historyControl.PatternId, ValidEvent.Default);
+		this.charge.SetPattern(this._historyControl.PatternId, ValidEvent.Invalid);
 		Belmeren.dss.Business.Customer client = history.Client;
 		if (client.Id != 0)
 		{
@@ -1867,7 +1867,7 @@ public class OrderForm2 : BaseOrderForm2
 			this.cstAccount.SetCustomerInfo(account);
 			// The billing customer is set directly, and OnAccountChanged is called so the payment
 			// account and driver sales are updated as if the operator had picked it.
-			this.OnAccountChanged(this.cstAccount, new CustomerEventArgs(account.Id, EditState.Unselectable));
+			this.OnAccountChanged(this.cstAccount, new CustomerEventArgs(account.Id, EditState.Fixed));
 		}
 		// The base, stop-off and toll prices are copied after the customers are set, so that
 		// customer events do not overwrite these values.
@@ -1933,21 +1933,21 @@ public class OrderForm2 : BaseOrderForm2
 		{
 			this._order.ReserveDate = this.schReceipt.Schedule;
 		}
-		if (this._order.Status == SlipStatus.Fixed && this._AgreedControl != null)
+		if (this._order.Status == SlipStatus.Accepted && this._AgreedControl != null)
 		{
 			this._order.AgreedValue = this._AgreedControl.GetAgreed();
 		}
 		// A new slip is always saved as Fixed. Its billing date may then be replaced by the
 		// registration date or the pickup schedule date, depending on the system setting. That
 		// replaces the value typed into the billing date box.
-		if (this._editType == EditType.Insert)
+		if (this._editType == EditType.Add)
 		{
-			this._order.Status = SlipStatus.Fixed;
+			this._order.Status = SlipStatus.Accepted;
 			if (SystemInfo.DefaultAccountDateType == DefaultAccountDateType.RegistDate)
 			{
 				this._order.AccountDate = this._order.RegistDate;
 			}
-			if (SystemInfo.DefaultAccountDateType == DefaultAccountDateType.ReceiptScheduleDate && this.schReceipt.Schedule.HasValue)
+			if (SystemInfo.DefaultAccountDateType == DefaultAccountDateType.ReceiptDate && this.schReceipt.Schedule.HasValue)
 			{
 				this._order.AccountDate = this.schReceipt.Schedule;
 			}
@@ -1984,7 +1984,7 @@ public class OrderForm2 : BaseOrderForm2
 			{
 				this._order.AccountDate = ((GcDateTime)this.dateAccount).Value;
 			}
-			this._order.Status = SlipStatus.Tally;
+			this._order.Status = SlipStatus.Fixed;
 			this._driverControl.Accept();
 		}
 	}
@@ -2112,7 +2112,7 @@ public class OrderForm2 : BaseOrderForm2
 					global::Belmeren.dss.Business.Order.WashSpot(mySqlFacade, this._order.Status, this.m_account.Customer, this._oldAccountDate, ((GcDateTime)this.dateAccount).Value, this._oldAccountId, this.OperatorInfo.OperatorId);
 					// The same-day bill check only shows a message and never blocks the commit. It
 					// reads through the open transaction, so it sees the changes made above.
-					if (this._order.Status == SlipStatus.Tally)
+					if (this._order.Status == SlipStatus.Fixed)
 					{
 						this.ValidateExistsTodayBill(mySqlFacade);
 					}
@@ -2127,7 +2127,7 @@ public class OrderForm2 : BaseOrderForm2
 		}
 		if (result)
 		{
-			string text = ((this._order.Status != SlipStatus.Tally) ? string.Format(BizMessageText.UpdateOrder, this._order.Code) : string.Format(BizMessageText.UpdateFinished, this._order.Code));
+			string text = ((this._order.Status != SlipStatus.Fixed) ? string.Format(BizMessageText.UpdateOrder, this._order.Code) : string.Format(BizMessageText.UpdateFinished, this._order.Code));
 			global::System.Windows.Forms.MessageBox.Show(this, text, "伝票更新");
 			this.SetOrders();
 		}
@@ -2328,7 +2328,7 @@ public class OrderForm2 : BaseOrderForm2
 	/// </summary>
 	private bool ValidateAccountChange()
 	{
-		if (this._order.Status == SlipStatus.Tally)
+		if (this._order.Status == SlipStatus.Fixed)
 		{
 			using (MySqlFacade mySqlFacade = MySqlFacade.Create(ConnectionInfo.ConnectionString))
 			{
@@ -2450,11 +2450,11 @@ public class OrderForm2 : BaseOrderForm2
 	/// </summary>
 	private bool ValidateBillWash(bool isDelete)
 	{
-		if (this._editType == EditType.Insert && !this._isInterrupt)
+		if (this._editType == EditType.Add && !this._isInterrupt)
 		{
 			return true;
 		}
-		if (this._editType == EditType.Modify && this._order.Status != SlipStatus.Finished && this._order.Status != SlipStatus.Tally)
+		if (this._editType == EditType.Modify && this._order.Status != SlipStatus.Finished && this._order.Status != SlipStatus.Fixed)
 		{
 			return true;
 		}
@@ -2608,7 +2608,7 @@ public class OrderForm2 : BaseOrderForm2
 	/// </summary>
 	private bool ValidateDriver()
 	{
-		if (this._order.Status < SlipStatus.Assigned || this._order.Status >= SlipStatus.Finished)
+		if (this._order.Status < SlipStatus.Arranged || this._order.Status >= SlipStatus.Finished)
 		{
 			return true;
 		}
@@ -2623,7 +2623,7 @@ public class OrderForm2 : BaseOrderForm2
 
 	private bool ValidateFinishDate()
 	{
-		if (this._order.Status != SlipStatus.Finished || this._order.Status != SlipStatus.Tally)
+		if (this._order.Status != SlipStatus.Finished || this._order.Status != SlipStatus.Fixed)
 		{
 			return true;
 		}
@@ -2663,7 +2663,7 @@ public class OrderForm2 : BaseOrderForm2
 
 	private bool ValidateOrderStatus()
 	{
-		if (this._order.Status == SlipStatus.Assigned || this._order.Status == SlipStatus.Received || this._order.Status == SlipStatus.Keeping)
+		if (this._order.Status == SlipStatus.Arranged || this._order.Status == SlipStatus.InLoad || this._order.Status == SlipStatus.Delivery)
 		{
 			global::System.Windows.Forms.MessageBox.Show(this, BizMessageText.WarnUnableDeleteOrder, "削除エラー", global::System.Windows.Forms.MessageBoxButtons.OK);
 			return false;
@@ -2686,7 +2686,7 @@ public class OrderForm2 : BaseOrderForm2
 				Kana = row["kokyaku_mei_kana"].ToString(),
 				Name = row["kokyaku_mei"].ToString(),
 				Telephone = row["tel"].ToString(),
-				CustomerType = Belmeren.dss.Business.CustomerType.Stopat,
+				CustomerType = Belmeren.dss.Business.CustomerType.StopAt,
 				OrderNo = (Belmeren.dss.Business.DeliveryOrderNo)DataRowExtension.ToInt32(row, "order_no")
 			});
 			validator.EditType = editType;
@@ -3094,7 +3094,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.txtCarNumber2.Ellipsis = GrapeCity.Win.Editors.EllipsisMode.EllipsisEnd;
 		this.txtCarNumber2.EllipsisString = "...";
 		this.txtCarNumber2.FieldName = null;
-		this.txtCarNumber2.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.String;
+		this.txtCarNumber2.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.None;
 		this.txtCarNumber2.Font = new System.Drawing.Font("ＭＳ Ｐゴシック", 9f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 128);
 		this.txtCarNumber2.HighlightText = true;
 		this.txtCarNumber2.ImeMode = System.Windows.Forms.ImeMode.Off;
@@ -3131,12 +3131,12 @@ public class OrderForm2 : BaseOrderForm2
 		this.txtNoteOrder.Ellipsis = GrapeCity.Win.Editors.EllipsisMode.EllipsisEnd;
 		this.txtNoteOrder.EllipsisString = "...";
 		this.txtNoteOrder.FieldName = null;
-		this.txtNoteOrder.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.String;
+		this.txtNoteOrder.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.None;
 		this.txtNoteOrder.Font = new System.Drawing.Font("ＭＳ Ｐゴシック", 9f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 128);
 		this.txtNoteOrder.HighlightText = true;
 		this.txtNoteOrder.ImeMode = System.Windows.Forms.ImeMode.Hiragana;
 		this.GcIme1.SetInputScope(this.txtNoteOrder, GrapeCity.Win.Editors.InputScopeNameValue.Hiragana);
-		this.GcIme1.SetKanaMode(this.txtNoteOrder, GrapeCity.Win.Editors.KanaMode.NoControl);
+		this.GcIme1.SetKanaMode(this.txtNoteOrder, GrapeCity.Win.Editors.KanaMode.KanaToHiragana);
 		this.txtNoteOrder.Location = new System.Drawing.Point(8, 28);
 		this.txtNoteOrder.Margin = new System.Windows.Forms.Padding(0);
 		this.txtNoteOrder.MaxLengthUnit = GrapeCity.Win.Editors.LengthUnit.TextElement;
@@ -3157,12 +3157,12 @@ public class OrderForm2 : BaseOrderForm2
 		this.txtNoteAccount.Ellipsis = GrapeCity.Win.Editors.EllipsisMode.EllipsisEnd;
 		this.txtNoteAccount.EllipsisString = "...";
 		this.txtNoteAccount.FieldName = null;
-		this.txtNoteAccount.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.String;
+		this.txtNoteAccount.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.None;
 		this.txtNoteAccount.Font = new System.Drawing.Font("ＭＳ Ｐゴシック", 9f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 128);
 		this.txtNoteAccount.HighlightText = true;
 		this.txtNoteAccount.ImeMode = System.Windows.Forms.ImeMode.Hiragana;
 		this.GcIme1.SetInputScope(this.txtNoteAccount, GrapeCity.Win.Editors.InputScopeNameValue.Hiragana);
-		this.GcIme1.SetKanaMode(this.txtNoteAccount, GrapeCity.Win.Editors.KanaMode.NoControl);
+		this.GcIme1.SetKanaMode(this.txtNoteAccount, GrapeCity.Win.Editors.KanaMode.KanaToHiragana);
 		this.txtNoteAccount.Location = new System.Drawing.Point(401, 48);
 		this.txtNoteAccount.Margin = new System.Windows.Forms.Padding(0);
 		this.txtNoteAccount.MaxLength = 38;
@@ -3187,7 +3187,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.txtCarNumber.Ellipsis = GrapeCity.Win.Editors.EllipsisMode.EllipsisEnd;
 		this.txtCarNumber.EllipsisString = "...";
 		this.txtCarNumber.FieldName = null;
-		this.txtCarNumber.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.String;
+		this.txtCarNumber.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.None;
 		this.txtCarNumber.Font = new System.Drawing.Font("ＭＳ Ｐゴシック", 9f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 128);
 		this.txtCarNumber.HighlightText = true;
 		this.txtCarNumber.ImeMode = System.Windows.Forms.ImeMode.Off;
@@ -3237,7 +3237,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.tlpMain.TabIndex = 1;
 		this.cstClient.AccountControl = this.cstAccount;
 		this.cstClient.BackColor = System.Drawing.Color.Transparent;
-		this.cstClient.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.SelectAll;
+		this.cstClient.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Master;
 		this.cstClient.CustomerType = Belmeren.dss.Business.CustomerType.None;
 		this.cstClient.Dock = System.Windows.Forms.DockStyle.Fill;
 		this.cstClient.FixButtonCaption = null;
@@ -3258,7 +3258,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.cstClient.Fixed += new CustomerControl.FixedEventHandler(this.OnClientFixed);
 		this.cstClient.AfterEditor += new CustomerControl.AfterEditorEventHandler(this.OnCustomerAferEditor);
 		this.cstAccount.BackColor = System.Drawing.Color.Transparent;
-		this.cstAccount.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.SelectAll;
+		this.cstAccount.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Master;
 		this.cstAccount.CustomerType = Belmeren.dss.Business.CustomerType.Account;
 		this.cstAccount.Dock = System.Windows.Forms.DockStyle.Fill;
 		this.cstAccount.FixButtonCaption = null;
@@ -3280,7 +3280,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.cstReceipt.AccountControl = this.cstAccount;
 		this.cstReceipt.BackColor = System.Drawing.Color.Transparent;
 		this.cstReceipt.ClientControl = this.cstClient;
-		this.cstReceipt.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.SelectAll;
+		this.cstReceipt.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Master;
 		this.cstReceipt.CustomerType = Belmeren.dss.Business.CustomerType.Receipt;
 		this.cstReceipt.Dock = System.Windows.Forms.DockStyle.Fill;
 		this.cstReceipt.FixButtonCaption = null;
@@ -3302,7 +3302,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.cstDeliver.AccountControl = this.cstAccount;
 		this.cstDeliver.BackColor = System.Drawing.Color.Transparent;
 		this.cstDeliver.ClientControl = this.cstClient;
-		this.cstDeliver.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.SelectAll;
+		this.cstDeliver.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Master;
 		this.cstDeliver.CustomerType = Belmeren.dss.Business.CustomerType.Deliver;
 		this.cstDeliver.Dock = System.Windows.Forms.DockStyle.Fill;
 		this.cstDeliver.FixButtonCaption = null;
@@ -3322,7 +3322,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.cstDeliver.Fixed += new CustomerControl.FixedEventHandler(this.OnDeliverFixed);
 		this.cstDeliver.AfterEditor += new CustomerControl.AfterEditorEventHandler(this.OnCustomerAferEditor);
 		this.schDeliver.BackColor = System.Drawing.Color.Transparent;
-		this.schDeliver.DeliveryOrderNo = global::Belmeren.dss.Business.DeliveryOrderNo.Deliver2;
+		this.schDeliver.DeliveryOrderNo = global::Belmeren.dss.Business.DeliveryOrderNo.Deliver;
 		this.schDeliver.Dock = System.Windows.Forms.DockStyle.Fill;
 		this.schDeliver.Location = new System.Drawing.Point(4, 672);
 		this.schDeliver.Margin = new System.Windows.Forms.Padding(0);
@@ -3333,13 +3333,13 @@ public class OrderForm2 : BaseOrderForm2
 		item.Receiver = "";
 		item.Reserve = 0;
 		item.ScheduledDate = null;
-		item.Sex = Belmeren.dss.Business.ItemDef.Sex.Unknown;
+		item.Sex = Belmeren.dss.Business.ItemDef.Sex.None;
 		item.Sign = Belmeren.dss.Business.ItemDef.SignTypes.None;
 		this.schDeliver.Scheduler = item;
 		this.schDeliver.Size = new System.Drawing.Size(628, 58);
 		this.schDeliver.TabIndex = 5;
 		this.schReceipt.BackColor = System.Drawing.Color.Transparent;
-		this.schReceipt.DeliveryOrderNo = global::Belmeren.dss.Business.DeliveryOrderNo.Deliver1;
+		this.schReceipt.DeliveryOrderNo = global::Belmeren.dss.Business.DeliveryOrderNo.Receipt;
 		this.schReceipt.Dock = System.Windows.Forms.DockStyle.Fill;
 		this.schReceipt.Location = new System.Drawing.Point(4, 316);
 		this.schReceipt.Margin = new System.Windows.Forms.Padding(0);
@@ -3350,7 +3350,7 @@ public class OrderForm2 : BaseOrderForm2
 		scheduler.Receiver = "";
 		scheduler.Reserve = 0;
 		scheduler.ScheduledDate = null;
-		scheduler.Sex = Belmeren.dss.Business.ItemDef.Sex.Unknown;
+		scheduler.Sex = Belmeren.dss.Business.ItemDef.Sex.None;
 		scheduler.Sign = Belmeren.dss.Business.ItemDef.SignTypes.None;
 		this.schReceipt.Scheduler = scheduler;
 		this.schReceipt.Size = new System.Drawing.Size(628, 58);
@@ -3472,13 +3472,13 @@ public class OrderForm2 : BaseOrderForm2
 		dateLiteralDisplayField.Text = "/";
 		dateLiteralDisplayField2.Text = "/";
 		dateLiteralDisplayField3.Text = " (";
-		dateWeekdayDisplayField.Pattern = GrapeCity.Win.Editors.WeekdayPattern.Japanese;
+		dateWeekdayDisplayField.Pattern = GrapeCity.Win.Editors.WeekdayPattern.Short;
 		dateLiteralDisplayField4.Text = ")";
 		this._dateAccount.DisplayFields.AddRange(new GrapeCity.Win.Editors.Fields.DateDisplayField[8] { dateYearDisplayField, dateLiteralDisplayField, dateMonthDisplayField, dateLiteralDisplayField2, dateDayDisplayField, dateLiteralDisplayField3, dateWeekdayDisplayField, dateLiteralDisplayField4 });
 		this._dateAccount.DisplayFormat = "";
 		this._dateAccount.Dock = System.Windows.Forms.DockStyle.Fill;
 		this._dateAccount.FieldName = null;
-		this._dateAccount.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.String;
+		this._dateAccount.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.None;
 		this._dateAccount.FocusBackColor = System.Drawing.Color.Empty;
 		this._dateAccount.Font = new System.Drawing.Font("ＭＳ Ｐゴシック", 9f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 128);
 		this._dateAccount.HighlightText = GrapeCity.Win.Editors.HighlightText.All;
@@ -3503,7 +3503,7 @@ public class OrderForm2 : BaseOrderForm2
 		dateLiteralDisplayField6.Text = "/";
 		dateDayDisplayField2.ShowLeadingZero = true;
 		dateLiteralDisplayField7.Text = " (";
-		dateWeekdayDisplayField2.Pattern = GrapeCity.Win.Editors.WeekdayPattern.Japanese;
+		dateWeekdayDisplayField2.Pattern = GrapeCity.Win.Editors.WeekdayPattern.Short;
 		dateLiteralDisplayField8.Text = ") ";
 		dateLiteralDisplayField9.Text = ":";
 		dateMinuteDisplayField.ShowLeadingZero = true;
@@ -3524,7 +3524,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.dateRegist.DisplayFormat = "";
 		this.dateRegist.Dock = System.Windows.Forms.DockStyle.Fill;
 		this.dateRegist.FieldName = null;
-		this.dateRegist.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.String;
+		this.dateRegist.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.None;
 		this.dateRegist.FocusBackColor = System.Drawing.Color.Empty;
 		this.dateRegist.Font = new System.Drawing.Font("ＭＳ Ｐゴシック", 9f, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, 128);
 		this.dateRegist.HighlightText = GrapeCity.Win.Editors.HighlightText.All;
@@ -3590,7 +3590,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.cboBranch.DropDownHeight = 600;
 		this.cboBranch.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 		this.cboBranch.FieldName = null;
-		this.cboBranch.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.String;
+		this.cboBranch.FieldType = Belmeren.Tools.Controls2.Common.FieldTypes.None;
 		this.cboBranch.FormattingEnabled = true;
 		this.cboBranch.IntegralHeight = false;
 		this.cboBranch.ItemID = null;

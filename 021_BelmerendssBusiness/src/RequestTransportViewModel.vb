@@ -65,23 +65,23 @@ Public NotInheritable Class RequestTransportViewModel
     End Property
 
     ''' <summary>納入日 (依頼書の納入日)</summary>
-    Public Property DeliverDate As Date
+    Public Property DeliverDate As Date?
         Get
             Return RequestTranporter.DeliverDate
         End Get
-        Set(value As Date)
-            RequestTranporter.DeliverDate = value
+        Set(value As Date?)
+            RequestTranporter.DeliverDate = value.GetValueOrDefault()
             RaisePropertyChanged("DeliverDate")
         End Set
     End Property
 
     ''' <summary>積込日 (依頼書の積込日)</summary>
-    Public Property ReceiptDate As Date
+    Public Property ReceiptDate As Date?
         Get
             Return RequestTranporter.ReceiptDate
         End Get
-        Set(value As Date)
-            RequestTranporter.ReceiptDate = value
+        Set(value As Date?)
+            RequestTranporter.ReceiptDate = value.GetValueOrDefault()
             RaisePropertyChanged("ReceiptDate")
         End Set
     End Property

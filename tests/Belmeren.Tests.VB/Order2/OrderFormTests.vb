@@ -111,6 +111,18 @@ Namespace Order2
         End Sub
 
         <Fact>
+        Public Sub TheSecondSlipRegistersAnOrderTheSameWay()
+            Dim client = Unique("依頼")
+            Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm2())
+                EnterCustomers(form, client, Unique("荷届"))
+                PriceAndRegister(form)
+            End Using
+
+            Dim orderId = OrderOf(client)
+            Assert.Equal(3300D, CDec(Scalar("select price from d_denpyou_ryoukin where denpyou_id = @p0 and ryoukin_kubun_id = 49", orderId)))
+        End Sub
+
+        <Fact>
         Public Sub AnOrderWithACustomerNotFixedIsNotRegistered()
             Dim client = Unique("依頼")
             Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm())

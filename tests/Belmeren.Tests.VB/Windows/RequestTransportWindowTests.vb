@@ -29,7 +29,7 @@ Public Class RequestTransportWindowTests
         Dim again As New RequestTransportViewModel With {.OperatorInfo = NewOperator()}
         again.OrderId = orderId
         Assert.Equal("精密機器", again.RequestTranporter.CargoText)
-        Assert.Equal(#2026/04/01 09:00#, again.ReceiptDate)
+        Assert.Equal(#2026/04/01 09:00#, again.ReceiptDate.Value)
     End Sub
 
 End Class
