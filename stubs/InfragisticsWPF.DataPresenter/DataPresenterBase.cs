@@ -1,5 +1,5 @@
 // Stand-in for Infragistics' DataPresenterBase: only the members this program calls. Holds the
-// data, records, field layouts, summaries and selection; no grid is drawn.
+// data, records, field layouts, summaries, selection and active item; no grid is drawn.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -28,6 +28,10 @@ namespace Infragistics.Windows.DataPresenter
         public static readonly DependencyProperty DataSourceProperty =
             DependencyProperty.Register("DataSource", typeof(IEnumerable), typeof(DataPresenterBase),
                 new PropertyMetadata(null, (d, e) => ((DataPresenterBase)d).OnDataSourceChanged((IEnumerable)e.OldValue, (IEnumerable)e.NewValue)));
+
+        public static readonly DependencyProperty ActiveDataItemProperty =
+            DependencyProperty.Register("ActiveDataItem", typeof(object), typeof(DataPresenterBase),
+                new FrameworkPropertyMetadata(null, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault));
 
         private readonly FieldLayoutCollection _fieldLayouts;
         private readonly RecordCollection _records = new RecordCollection();
@@ -60,6 +64,16 @@ namespace Infragistics.Windows.DataPresenter
         public ObservableCollection<object> DataItems
         {
             get { return _dataItems; }
+        }
+
+        /// <summary>
+        /// The data item of the active record, or null. Records made anew drop it when it is no
+        /// longer among the items.
+        /// </summary>
+        public object ActiveDataItem
+        {
+            get { return GetValue(ActiveDataItemProperty); }
+            set { SetValue(ActiveDataItemProperty, value); }
         }
 
         /// <summary>
@@ -120,6 +134,35 @@ namespace Infragistics.Windows.DataPresenter
         /// Raised by the drawn grid's filter row when a filter's conditions change.
         /// </summary>
         public event EventHandler<RecordFilterChangedEventArgs> RecordFilterChanged;
+
+        /// <summary>
+        /// A record was made for a data item.
+        /// </summary>
+        public event EventHandler<InitializeRecordEventArgs> InitializeRecord;
+
+        /// <summary>
+        /// A record's IsExpanded was set to false.
+        /// </summary>
+        public event EventHandler<RecordCollapsedEventArgs> RecordCollapsed;
+
+        /// <summary>
+        /// A record's IsExpanded was set to true.
+        /// </summary>
+        public event EventHandler<RecordExpandedEventArgs> RecordExpanded;
+
+        internal void OnRecordExpandedChanged(Record record)
+        {
+            if (record.IsExpanded)
+            {
+                var handler = RecordExpanded;
+                if (handler != null) handler(this, new RecordExpandedEventArgs(record));
+            }
+            else
+            {
+                var handler = RecordCollapsed;
+                if (handler != null) handler(this, new RecordCollapsedEventArgs(record));
+            }
+        }
 
         /// <summary>
         /// Called once per field layout, when it has taken its fields from the first data item.
@@ -269,6 +312,7 @@ namespace Infragistics.Windows.DataPresenter
             var items = source.Cast<object>().ToList();
             var previous = _records.OfType<DataRecord>().ToList();
             var records = new List<Record>();
+            var made = new List<Record>();
 
             if (items.Count > 0)
             {
@@ -285,7 +329,12 @@ namespace Infragistics.Windows.DataPresenter
                 {
                     var record = previous.FirstOrDefault(r => ReferenceEquals(r.DataItem, item) && r.FieldLayout == layout);
                     if (record != null) previous.Remove(record);
-                    records.Add(record ?? new DataRecord(layout, item));
+                    if (record == null)
+                    {
+                        record = new DataRecord(layout, item);
+                        made.Add(record);
+                    }
+                    records.Add(record);
                 }
                 records = Sort(records, layout);
 
@@ -293,9 +342,16 @@ namespace Infragistics.Windows.DataPresenter
             }
 
             _records.Reset(records);
+            if (ActiveDataItem != null && !items.Contains(ActiveDataItem)) SetCurrentValue(ActiveDataItemProperty, null);
             _selectedItems.Records.Clear();
             _selectedItems.Cells.Clear();
             CalculateSummaries();
+
+            var initializeRecord = InitializeRecord;
+            if (initializeRecord != null)
+            {
+                foreach (var record in made) initializeRecord(this, new InitializeRecordEventArgs(record));
+            }
         }
 
         private static List<Record> Sort(List<Record> records, FieldLayout layout)

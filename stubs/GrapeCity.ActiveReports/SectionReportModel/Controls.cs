@@ -150,7 +150,16 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		/// <summary>.NET format for the value, such as "#,##0" or "yyyy/MM/dd".</summary>
 		public string OutputFormat { get; set; } = "";
 
-		/// <summary>Group a summary is taken over. Kept; no summaries are computed.</summary>
+		/// <summary>Culture the value is formatted in (currency sign, separators); the report's when not set.</summary>
+		public CultureInfo CurrencyCulture { get; set; }
+
+		/// <summary>
+		/// GrandTotal: the box prints the sum of its DataField over the records read so far in the
+		/// run, instead of the current record's value.
+		/// </summary>
+		public SummaryType SummaryType { get; set; }
+
+		/// <summary>Group a subtotal is taken over. Kept; only grand totals are computed.</summary>
 		public string SummaryGroup { get; set; } = "";
 
 		/// <summary>Field whose distinct values a summary counts. Kept; no summaries are computed.</summary>
@@ -168,7 +177,7 @@ namespace GrapeCity.ActiveReports.SectionReportModel
 		private string Format (object value)
 		{
 			if (value == null || value is DBNull) return "";
-			var culture = Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
+			var culture = CurrencyCulture ?? Parent?.Report?.Culture ?? CultureInfo.CurrentCulture;
 			if (!string.IsNullOrEmpty (OutputFormat) && value is IFormattable formattable) {
 				return formattable.ToString (OutputFormat, culture);
 			}
