@@ -214,6 +214,7 @@ namespace Belmeren.dss.Business
             row["denpyou_status_begin_date"] = BeginDate(driver.OrderStateBeginDate, row["denpyou_status_begin_date"]);
             row["delivery_status_begin_date"] = BeginDate(driver.DeliveryStateBeginDate, row["delivery_status_begin_date"]);
             row["delivery_date"] = driver.DeliverDate ?? System.DBNull.Value;
+            driver.OrderNo = orderNo;
         }
 
         private static object BeginDate(object value, object current)
