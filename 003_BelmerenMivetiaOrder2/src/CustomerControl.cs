@@ -1064,7 +1064,7 @@ namespace Belmeren.Mivetia.Order2
         private void OnAddressLeave(object sender, EventArgs e)
         {
             // The map check runs only while entering new data, and only when an address was typed.
-            if (this.EditState == EditState.Edit && !Operators.CompareString(this.txtAddress.Text, "", false).Equals(0))
+            if (this.EditState == EditState.Edit && !Microsoft.VisualBasic.CompilerServices.Operators.CompareString(this.txtAddress.Text, "", false).Equals(0))
             {
                 this.JustifyAddress();
             }

@@ -24,6 +24,8 @@ using KeyEventHandler = System.Windows.Input.KeyEventHandler;
 using Label = System.Windows.Controls.Label;
 using MessageBox = System.Windows.MessageBox;
 using Screen = System.Windows.Forms.Screen;
+using HistoryControl = Belmeren.Mivetia.Order.HistoryControl;
+using StopAtControl = Belmeren.Mivetia.Order.StopAtControl;
 
 namespace Belmeren.Mivetia.Order2
 {

@@ -13,6 +13,8 @@ using Belmeren.Mivetia.Windows;
 using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Utilities;
 using Belmeren.Tools.Win32;
+using HistoryControl = Belmeren.Mivetia.Order.HistoryControl;
+using StopAtControl = Belmeren.Mivetia.Order.StopAtControl;
 
 namespace Belmeren.Mivetia.Order2 {
 	/// <summary>

@@ -19,6 +19,8 @@ using Belmeren.Tools.Presentation;
 using Belmeren.Tools.Win32;
 using Belmeren.Database;
 using Belmeren.Tools.Utilities;
+using HistoryControl = Belmeren.Mivetia.Order.HistoryControl;
+using StopAtControl = Belmeren.Mivetia.Order.StopAtControl;
 
 
 

@@ -12,6 +12,8 @@ using Belmeren.Tools.Presentation;
 using Belmeren.Mivetia.Windows;
 using Belmeren.Mivetia.Order;
 using Belmeren.dss.Forms2;
+using HistoryControl = Belmeren.Mivetia.Order.HistoryControl;
+using StopAtControl = Belmeren.Mivetia.Order.StopAtControl;
 
 namespace Belmeren.Mivetia.Order2
 {
