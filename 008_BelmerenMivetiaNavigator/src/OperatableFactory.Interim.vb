@@ -88,6 +88,10 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Sales.SalesSummary2Window()
             Case "4031", "16040"
                 operatable = New Belmeren.Mivetia.Sales.CustomerSummaryWindow()
+            Case "11013"
+                operatable = New Belmeren.Mivetia.Order2.TrashWindow()
+            Case "99900"
+                operatable = New Belmeren.Mivetia.Order2.TestWindow()
         End Select
         Return operatable
     End Function
