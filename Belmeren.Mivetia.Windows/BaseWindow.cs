@@ -66,7 +66,17 @@ namespace Belmeren.Mivetia.Windows
         /// <summary>
         /// 縦スクロールバーを常に表示する一覧を取得または設定します。
         /// </summary>
-        public DataPresenterBase MainGrid { get; set; }
+        public DataPresenterBase MainGrid
+        {
+            get { return _mainGrid; }
+            set
+            {
+                _mainGrid = value;
+                AddResetMenu();
+            }
+        }
+
+        private DataPresenterBase _mainGrid;
 
         /// <summary>
         /// 破棄済みか (Dispose が呼ばれたか) を取得します。
@@ -89,6 +99,28 @@ namespace Belmeren.Mivetia.Windows
         /// </summary>
         protected virtual void AddListeners()
         {
+        }
+
+        /// <summary>
+        /// 一覧 (MainGrid) の列の設定を既定に戻します。列の設定を保存する画面が上書きし、一覧の右クリックの
+        /// 「列の初期化」がこれを呼びます。caption は確かめる問いの題です。
+        /// </summary>
+        public virtual void Reset(string caption)
+        {
+        }
+
+        /// <summary>列の設定を戻せる画面 (Reset を上書きした画面) の一覧に「列の初期化」を置きます。</summary>
+        private void AddResetMenu()
+        {
+            var reset = GetType().GetMethod(nameof(Reset), new[] { typeof(string) });
+            if (_mainGrid == null || _mainGrid.ContextMenu != null || reset.DeclaringType == typeof(BaseWindow))
+            {
+                return;
+            }
+            var item = new MenuItem { Header = "列の初期化" };
+            item.Click += (sender, e) => Reset(Title);
+            _mainGrid.ContextMenu = new ContextMenu();
+            _mainGrid.ContextMenu.Items.Add(item);
         }
 
         /// <summary>

@@ -129,6 +129,18 @@ namespace Infragistics.Windows.DataPresenter
         public event EventHandler<EditModeEndingEventArgs> EditModeEnding;
 
         /// <summary>
+        /// Raised by the drawn grid before a cell enters edit mode, and once it has.
+        /// </summary>
+        public event EventHandler<EditModeStartingEventArgs> EditModeStarting;
+
+        public event EventHandler<EditModeStartedEventArgs> EditModeStarted;
+
+        /// <summary>
+        /// Raised by the drawn grid before a field is dragged to another position.
+        /// </summary>
+        public event EventHandler<FieldPositionChangingEventArgs> FieldPositionChanging;
+
+        /// <summary>
         /// Raised by the drawn grid before its field chooser opens.
         /// </summary>
         public event EventHandler<FieldChooserOpeningEventArgs> FieldChooserOpening;

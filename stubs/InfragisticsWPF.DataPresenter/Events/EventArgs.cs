@@ -44,6 +44,58 @@ namespace Infragistics.Windows.DataPresenter.Events
     }
 
     /// <summary>
+    /// A cell is about to enter edit mode. Handled stops the grid's own start-of-edit work; the editor
+    /// can still be changed (made read-only, for example).
+    /// </summary>
+    public class EditModeStartingEventArgs : EventArgs
+    {
+        public EditModeStartingEventArgs(Cell cell, ValueEditor editor)
+        {
+            Cell = cell;
+            Editor = editor;
+        }
+
+        public Cell Cell { get; private set; }
+
+        public ValueEditor Editor { get; private set; }
+
+        public bool Handled { get; set; }
+    }
+
+    /// <summary>
+    /// A cell has entered edit mode with its editor.
+    /// </summary>
+    public class EditModeStartedEventArgs : EventArgs
+    {
+        public EditModeStartedEventArgs(Cell cell, ValueEditor editor)
+        {
+            Cell = cell;
+            Editor = editor;
+        }
+
+        public Cell Cell { get; private set; }
+
+        public ValueEditor Editor { get; private set; }
+
+        public bool Handled { get; set; }
+    }
+
+    /// <summary>
+    /// A field is about to be moved to another position; Cancel keeps it where it is.
+    /// </summary>
+    public class FieldPositionChangingEventArgs : EventArgs
+    {
+        public FieldPositionChangingEventArgs(Field field)
+        {
+            Field = field;
+        }
+
+        public Field Field { get; private set; }
+
+        public bool Cancel { get; set; }
+    }
+
+    /// <summary>
     /// The field chooser is about to open.
     /// </summary>
     public class FieldChooserOpeningEventArgs : EventArgs
