@@ -39,6 +39,34 @@ namespace Belmeren.Tools.Win32
             No = 7,
         }
 
+        /// <summary>[はい] [いいえ] ボタン (MB_YESNO)。</summary>
+        public const int MSGBOX_YESNO = 0x00000004;
+
+        /// <summary>[はい] が押された (IDYES)。</summary>
+        public const int MSGBOX_RESULT_YES = 6;
+
+        /// <summary>[いいえ] が押された (IDNO)。</summary>
+        public const int MSGBOX_RESULT_NO = 7;
+
+        /// <summary>[キャンセル] が押された (IDCANCEL)。</summary>
+        public const int MSGBOX_RESULT_CANCEL = 2;
+
+        /// <summary>メッセージボックスのボタン (MB_ 値)。</summary>
+        public enum SMB_BUTTON : uint
+        {
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>メッセージボックスで押されたボタン (ID 値)。</summary>
+        public enum DIALOGRESULT
+        {
+            /// <summary>[キャンセル] (または閉じるボタン)。</summary>
+            IDCANCEL = 2,
+            /// <summary>[いいえ]。</summary>
+            IDNO = 7,
+        }
+
         /// <summary>
         /// 「今後このメッセージを表示しない」の答えを保存するキー (HKEY_CURRENT_USER の下)。
         /// </summary>
@@ -73,6 +101,14 @@ namespace Belmeren.Tools.Win32
                 if (dialog.DoNotShowAgain && !string.IsNullOrEmpty(pszRegVal)) Suppress(pszRegVal, dialog.Result);
                 return dialog.Result;
             }
+        }
+
+        /// <summary>
+        /// <see cref="SHMessageBoxCheck(IntPtr, string, string, int, int, string)"/> と同じ。MB_ 値を符号なしで受け取ります。
+        /// </summary>
+        public static int SHMessageBoxCheck(IntPtr hwnd, string pszText, string pszTitle, uint uType, int iDefault, string pszRegVal)
+        {
+            return SHMessageBoxCheck(hwnd, pszText, pszTitle, (int)uType, iDefault, pszRegVal);
         }
 
         private static bool IsSuppressed(string name)

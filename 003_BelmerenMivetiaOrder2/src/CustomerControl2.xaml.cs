@@ -94,7 +94,7 @@ namespace Belmeren.Mivetia.Order2
                 // Before a CustomerViewModel has been set as DataContext, these properties fall
                 // back to defaults and setters do nothing. CustomerId and FullAddress have no such
                 // guard.
-                if (this._ViewModel == null) return CustomerRelayMode.CustomerSearchWord;
+                if (this._ViewModel == null) return CustomerRelayMode.None;
                 return this._ViewModel.CustomerRelayMode;
             }
             set
@@ -162,7 +162,7 @@ namespace Belmeren.Mivetia.Order2
                     this._ViewModel.SearchCommand.ExecuteAction = new Action(this.CustomerSearch);
 
                     // 最終列の幅を調整
-                    if (this._ViewModel.CustomerType == CustomerType.CM && this._ViewModel.EditState == EditState.Add)
+                    if (this._ViewModel.CustomerType == CustomerType.Client && this._ViewModel.EditState == EditState.Started)
                     {
                         // The last column is narrowed to 44 only for CM customers in add mode.
                         this.Layout.ColumnDefinitions.Last().Width = new GridLength(44);
@@ -183,7 +183,7 @@ namespace Belmeren.Mivetia.Order2
             if (DesignerProperties.GetIsInDesignMode(this)) return;
 
             //住所にフォーカス
-            if (this._ViewModel.CustomerType != CustomerType.FA && this._ViewModel.CustomerType != CustomerType.CM)
+            if (this._ViewModel.CustomerType != CustomerType.Account && this._ViewModel.CustomerType != CustomerType.Client)
             {
                 // FA and CM customers do not get the initial focus on the address field.
                 this.textAddress.Focus();

@@ -31,7 +31,7 @@ namespace Belmeren.Mivetia.Order2
 			private bool _IsPropertyChanged;
 
 			// 編集状態
-			private EditState _EditState = EditState.New;
+			private EditState _EditState = EditState.Started;
 
 			// 入力種別
 			private EditType _EditType;
@@ -467,17 +467,17 @@ namespace Belmeren.Mivetia.Order2
 				// NotCopy.
 				get
 				{
-					return _CustomerRelayMode == CustomerRelayMode.Copy;
+					return _CustomerRelayMode == CustomerRelayMode.IsClient;
 				}
 				set
 				{
 					if (value)
 					{
-						_CustomerRelayMode = CustomerRelayMode.Copy;
+						_CustomerRelayMode = CustomerRelayMode.IsClient;
 					}
 					else
 					{
-						_CustomerRelayMode = CustomerRelayMode.NotCopy;
+						_CustomerRelayMode = CustomerRelayMode.None;
 					}
 					RaisePropertyChanged(nameof(IsEqualClient));
 				}
@@ -505,18 +505,18 @@ namespace Belmeren.Mivetia.Order2
 					// keeps its current mode.
 					switch (value)
 					{
-						case CustomerType.Recipt:
+						case CustomerType.Receipt:
 							if (SystemInfo.DontCopyClientToRecipt)
 							{
-								CustomerRelayMode = CustomerRelayMode.NotCopy;
+								CustomerRelayMode = CustomerRelayMode.None;
 							}
 							else
 							{
-								CustomerRelayMode = CustomerRelayMode.Copy;
+								CustomerRelayMode = CustomerRelayMode.IsClient;
 							}
 							break;
 						case CustomerType.Account:
-							CustomerRelayMode = CustomerRelayMode.Relay;
+							CustomerRelayMode = CustomerRelayMode.IsClientAccount;
 							break;
 					}
 
@@ -1188,7 +1188,7 @@ namespace Belmeren.Mivetia.Order2
 
 		private void SetColorClient()
 		{
-			if (_EditState == EditState.View)
+			if (_EditState == EditState.Reference)
 			{
 				// 参照のみ
 				TelBackground = _inactiveCaptionText;
@@ -1229,7 +1229,7 @@ namespace Belmeren.Mivetia.Order2
 			}
 
 			// In Validate mode the name is always marked as required, whatever the setting says.
-			if (RequiredCustomerName || _EditType == EditType.Validate)
+			if (RequiredCustomerName || _EditType == EditType.Modify)
 			{
 				NameBackground = _peachPuff;
 				NameForeground = _firebrick;
@@ -1254,7 +1254,7 @@ namespace Belmeren.Mivetia.Order2
 
 		private void SetColorReceipt()
 		{
-			if (_EditState == EditState.View)
+			if (_EditState == EditState.Reference)
 			{
 				// 参照のみ
 				KanaBackground = _inactiveCaptionText;
@@ -1273,7 +1273,7 @@ namespace Belmeren.Mivetia.Order2
 
 		private void SetColorStopAt()
 		{
-			if (_EditState == EditState.View)
+			if (_EditState == EditState.Reference)
 			{
 				// 参照のみ
 				AddressBackground = _inactiveCaptionText;
@@ -1316,7 +1316,7 @@ namespace Belmeren.Mivetia.Order2
 
 			OtherBackground = GetBackgroundBrush();
 
-			if (_EditType == EditType.Validate)
+			if (_EditType == EditType.Modify)
 			{
 				SetColorCustomerName();
 
@@ -1334,7 +1334,7 @@ namespace Belmeren.Mivetia.Order2
 				case CustomerType.Client:
 					SetColorClient();
 					break;
-				case CustomerType.Recipt:
+				case CustomerType.Receipt:
 					SetColorReceipt();
 					break;
 				case CustomerType.Deliver:
@@ -1455,7 +1455,7 @@ namespace Belmeren.Mivetia.Order2
 					// pick Copy or NotCopy, and Account would otherwise keep Relay.
 					if (CustomerType == CustomerType.Account)
 					{
-						CustomerRelayMode = CustomerRelayMode.NotCopy;
+						CustomerRelayMode = CustomerRelayMode.None;
 					}
 				}
 				finally
@@ -1485,13 +1485,13 @@ namespace Belmeren.Mivetia.Order2
 				{
 					switch (CustomerRelayMode)
 					{
-						case CustomerRelayMode.Copy:
+						case CustomerRelayMode.IsClient:
 							// 依頼者が空なら何もしない
 							if (ClientViewModel.Customer.IsEmpty) break;
 
 							Customer = ClientViewModel.Customer;
 							break;
-						case CustomerRelayMode.Relay:
+						case CustomerRelayMode.IsClientAccount:
 							// 依頼者の請求先を取得する
 							var c = Customer.Create(ClientViewModel.Customer.AccountId);
 

@@ -242,8 +242,8 @@ namespace Belmeren.Mivetia.Order2
                     // schedule is also given fixed Sex and Sign values.
                     _DeliverScheduleViewModel.IsInterrupt = true;
                     _DeliverScheduleViewModel.IsRevice = true;
-                    _DeliverScheduleViewModel.Scheduler.Sex = ItemDef.Sex.相対;
-                    _DeliverScheduleViewModel.Scheduler.Sign = ItemDef.SignTypes.サイン;
+                    _DeliverScheduleViewModel.Scheduler.Sex = Belmeren.dss.Business.ItemDef.Sex.NotAapplicable;
+                    _DeliverScheduleViewModel.Scheduler.Sign = Belmeren.dss.Business.ItemDef.SignTypes.Sign;
                 }
 
                 RaisePropertyChanged();
@@ -677,7 +677,7 @@ namespace Belmeren.Mivetia.Order2
             // The billing party's relay mode is set to Create so that later client changes do not
             // overwrite the copied data. The deep copy keeps later billing edits out of the source
             // party.
-            AccountViewModel.CustomerRelayMode = CustomerRelayMode.Create;
+            AccountViewModel.CustomerRelayMode = CustomerRelayMode.None;
             AccountViewModel.Customer = CommonModule.DeepCopy(DeliverViewModel.Customer);
         }
 
@@ -697,7 +697,7 @@ namespace Belmeren.Mivetia.Order2
         private void CopyReceiptToAccount()
         {
             if (ReceiptViewModel.Customer.IsEmpty) return;
-            AccountViewModel.CustomerRelayMode = CustomerRelayMode.Create;
+            AccountViewModel.CustomerRelayMode = CustomerRelayMode.None;
             AccountViewModel.Customer = CommonModule.DeepCopy(ReceiptViewModel.Customer);
         }
 
@@ -1223,15 +1223,15 @@ namespace Belmeren.Mivetia.Order2
              * 但し、顧客設定の荷受人コピーが 0 だったら 0.
              * 請求先は 2 : 依頼主を探す
              */
-            AccountViewModel.CustomerRelayMode = CustomerRelayMode.Search;
+            AccountViewModel.CustomerRelayMode = CustomerRelayMode.IsClientAccount;
 
             if (SystemInfo.DontCopyClientToRecipt)
             {
-                ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.Create;
+                ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.None;
             }
             else
             {
-                ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.CopyClient;
+                ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.IsClient;
             }
 
             StopAtPlainViewModel.Clear();
@@ -1256,7 +1256,7 @@ namespace Belmeren.Mivetia.Order2
                 Id = row.ToInt32("id"),
                 AccountId = row.ToInt32("account_id"),
                 Code = row["kokyaku_code"].ToString(),
-                CustomerType = CustomerType.その他,
+                CustomerType = CustomerType.Other,
                 OrderNo = (DeliveryOrderNo)row["order_no"],
                 Name = row["kokyaku_mei"].ToString(),
                 Kana = row["kokyaku_mei_kana"].ToString(),
@@ -1309,7 +1309,7 @@ namespace Belmeren.Mivetia.Order2
                 CarNumber2 = CarNumber2,
                 AccountNote = AccountNote,
                 OrderNote = OrderNote,
-                Status = SlipStatus.仕分中
+                Status = SlipStatus.Fixed
             };
 
             if (ReceiptScheduleViewModel.Schedule.HasValue)
@@ -1373,7 +1373,7 @@ namespace Belmeren.Mivetia.Order2
                 // so later client changes no longer overwrite it.
                 if (e.PropertyName == "IsPropertyChanged" && viewModel.IsPropertyChanged)
                 {
-                    viewModel.CustomerRelayMode = CustomerRelayMode.Create;
+                    viewModel.CustomerRelayMode = CustomerRelayMode.None;
                 }
 
                 if (e.PropertyName == "ToOrderNote")
@@ -1604,7 +1604,7 @@ namespace Belmeren.Mivetia.Order2
                     Person = receipt.Person,
                     Telephone = receipt.Telephone,
                     OrderNo = (int)receipt.OrderNo,
-                    StopAtType = StopAtType.荷受人
+                    StopAtType = StopAtType.Receipt
                 });
             }
 
@@ -1637,14 +1637,14 @@ namespace Belmeren.Mivetia.Order2
                     Person = deliver.Person,
                     Telephone = deliver.Telephone,
                     OrderNo = (int)deliver.OrderNo,
-                    StopAtType = StopAtType.荷届先
+                    StopAtType = StopAtType.Deliver
                 });
             }
 
             // Stops whose type equals 荷受人 appear under Receipts together with the pickup party.
             // Every other entry, including the delivery party, goes under Delivers.
-            viewModel.Receipts = customers.Where(c => c.StopAtType == StopAtType.荷受人);
-            viewModel.Delivers = customers.Where(c => c.StopAtType != StopAtType.荷受人);
+            viewModel.Receipts = customers.Where(c => c.StopAtType == StopAtType.Receipt);
+            viewModel.Delivers = customers.Where(c => c.StopAtType != StopAtType.Receipt);
         }
 
         private void SetRowFromCustomer(DataRow row, Customer customer)
@@ -1698,16 +1698,16 @@ namespace Belmeren.Mivetia.Order2
             var txt = "請求基準日を設定します。\nシステムは通常 「{0}」を請求基準日に設定しますが、\n請求基準日を任意に設定した場合、ユーザー設定を優先します。";
             switch (SystemInfo.DefaultAccountDateType)
             {
-                case DefaultAccountDateType.UnloadingDate:
+                case DefaultAccountDateType.DeliverDate:
                     txt = string.Format(txt, "配車日");
                     break;
-                case DefaultAccountDateType.DeliveryDate:
+                case DefaultAccountDateType.FinishDate:
                     txt = string.Format(txt, "配送完了日");
                     break;
                 case DefaultAccountDateType.ReceiptDate:
                     txt = string.Format(txt, "引取完了日");
                     break;
-                case DefaultAccountDateType.EntryDate:
+                case DefaultAccountDateType.RegistDate:
                     txt = string.Format(txt, "登録日");
                     break;
             }
@@ -1719,13 +1719,13 @@ namespace Belmeren.Mivetia.Order2
         {
             ClientViewModel = new CustomerViewModel(OperatorInfo)
             {
-                CustomerType = CustomerType.依頼主,
+                CustomerType = CustomerType.Client,
                 IsUseCopyToOrderNote = true
             };
             AccountViewModel = new CustomerViewModel(OperatorInfo)
             {
                 ClientViewModel = ClientViewModel,
-                CustomerType = CustomerType.請求先,
+                CustomerType = CustomerType.Account,
                 IsUseCopyToOrderNote = true
             };
             // Billing, delivery and receipt parties get a reference to the client view model, so
@@ -1733,22 +1733,22 @@ namespace Belmeren.Mivetia.Order2
             DeliverViewModel = new CustomerViewModel(OperatorInfo)
             {
                 ClientViewModel = ClientViewModel,
-                CustomerType = CustomerType.荷届先,
+                CustomerType = CustomerType.Deliver,
                 IsUseCopyToOrderNote = true
             };
             ReceiptViewModel = new CustomerViewModel(OperatorInfo)
             {
                 ClientViewModel = ClientViewModel,
-                CustomerType = CustomerType.荷受先,
+                CustomerType = CustomerType.Receipt,
                 IsUseCopyToOrderNote = true
             };
             ReceiptScheduleViewModel = new ScheduleViewModel
             {
-                DeliveryOrderNo = DeliveryOrderNo.個別
+                DeliveryOrderNo = DeliveryOrderNo.Receipt
             };
             DeliverScheduleViewModel = new ScheduleViewModel
             {
-                DeliveryOrderNo = DeliveryOrderNo.荷届
+                DeliveryOrderNo = DeliveryOrderNo.Deliver
             };
             PaymentViewModel = new PaymentViewModel();
             ChargeViewModel = new ChargeViewModel(OperatorInfo);
@@ -1813,23 +1813,23 @@ namespace Belmeren.Mivetia.Order2
             {
                 // The receipt and delivery parties follow the client only while their relay mode
                 // is CopyClient.
-                if (ReceiptViewModel.CustomerRelayMode == CustomerRelayMode.CopyClient)
+                if (ReceiptViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     ReceiptViewModel.Customer = CommonModule.DeepCopy(ClientViewModel.Customer);
                 }
 
-                if (DeliverViewModel.CustomerRelayMode == CustomerRelayMode.CopyClient)
+                if (DeliverViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     DeliverViewModel.Customer = CommonModule.DeepCopy(ClientViewModel.Customer);
                 }
 
                 // 割込確定登録の条件にそった.
-                if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.CopyClient)
+                if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     // 依頼主と同じ情報を設定.
                     AccountViewModel.Customer = CommonModule.DeepCopy(ClientViewModel.Customer);
                 }
-                else if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.Search)
+                else if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.IsClientAccount)
                 {
                     // 依頼主のアカウントから検索.
                     var wkAccount = Customer.Create(ClientViewModel.Customer.AccountId);
@@ -1944,7 +1944,7 @@ namespace Belmeren.Mivetia.Order2
             //新規顧客としてアカウントを設定
             viewModelCustomer.Id = 0;
             AccountViewModel.Customer = viewModelCustomer;
-            PaymentViewModel.PaymentWay = PaymentWay.現金;
+            PaymentViewModel.PaymentWay = PaymentWay.Cash;
             SetAccount();
 
             return true;

@@ -121,7 +121,7 @@ namespace Belmeren.Mivetia.Order2
 
         private void OnCustomerMouseDown(object sender, MouseButtonEventArgs e)
         {
-            var customer = sender as CustomerControl;
+            var customer = sender as CustomerControl2;
             // An empty customer cannot be dragged. Only the left button starts a drag.
             if (customer.ViewModel.Customer.IsEmpty)
             {
@@ -157,7 +157,7 @@ namespace Belmeren.Mivetia.Order2
                 {
                     return;
                 }
-                var control = sender as CustomerControl;
+                var control = sender as CustomerControl2;
                 if (!control.ViewModel.Customer.IsEmpty)
                 {
                     var handle = new WindowInteropHelper(this);
@@ -283,8 +283,8 @@ namespace Belmeren.Mivetia.Order2
 
         private void OnLoaded(object sender, RoutedEventArgs e)
         {
-            scheduleReceipt.ViewModel.EditStatus = EditState.Insert;
-            scheduleDeliver.ViewModel.EditStatus = EditState.Insert;
+            scheduleReceipt.ViewModel.EditStatus = EditState.Started;
+            scheduleDeliver.ViewModel.EditStatus = EditState.Started;
             checkHighwayClient.Visibility = SystemInfo.IsHighwayClient
                                             ? Visibility.Visible
                                             : Visibility.Collapsed;
@@ -397,7 +397,7 @@ namespace Belmeren.Mivetia.Order2
 
                 // The account customer is fed from the client, and the receipt customer copies the
                 // client unless DontCopyClientToRecipt is set.
-                customerAccount.CustomerRelayMode = CustomerRelayMode.HeadCutting;
+                customerAccount.CustomerRelayMode = CustomerRelayMode.IsClientAccount;
 
                 if (SystemInfo.DontCopyClientToRecipt)
                 {
@@ -405,7 +405,7 @@ namespace Belmeren.Mivetia.Order2
                 }
                 else
                 {
-                    customerReceipt.CustomerRelayMode = CustomerRelayMode.Copy;
+                    customerReceipt.CustomerRelayMode = CustomerRelayMode.IsClient;
                 }
 
                 // The same command alternates between entering and leaving entry mode. Each
@@ -757,7 +757,7 @@ namespace Belmeren.Mivetia.Order2
                 stopatPlain.Table = stoptatTable;
                 ViewModel.ChargeViewModel.Account = ViewModel.PaymentViewModel.Account;
                 ViewModel.ChargeViewModel.SetPattern(
-                    order.配送種別ID, ValidEvent.Hands);
+                    order.配送種別ID, ValidEvent.Valid);
                 // The charge is copied only from non-cancelled スポット orders. Every other case shows
                 // a notice that can be suppressed.
                 if (order.伝票種別 == "スポット")

@@ -1923,7 +1923,7 @@ namespace Belmeren.Mivetia.Order2 {
       // Warns when any selected row has a delivery state of 50 or 60. The message says those rows
       // are left out of the car number notice. The caller continues either way.
       if (rows.Count() != rows.Count(row => row.配送状態ID != 50 && row.配送状態ID != 60)) {
-        NativeMethods.SHMessageBoxCheck(IntPtr.Zero, "配送状態が「完了」または「確定済」伝票が含まれてますが、\r\n車番連絡表から除外されます。", Message.Caption.InfoUpdate, 0, 0, "Belmeren.Mivetia.Order.OrderListViewMode.ValidateFixOrFinishOrder");
+        NativeMethods.SHMessageBoxCheck(IntPtr.Zero, "配送状態が「完了」または「確定済」伝票が含まれてますが、\r\n車番連絡表から除外されます。", Belmeren.Tools.Utilities.Message.Caption.InfoUpdate, 0, 0, "Belmeren.Mivetia.Order.OrderListViewMode.ValidateFixOrFinishOrder");
       }
     }
 
@@ -1931,7 +1931,7 @@ namespace Belmeren.Mivetia.Order2 {
       // A car number notice is addressed to a single client. Rows from more than one client stop
       // the command.
       if (rows.Select(row => row.依頼主ID).Distinct().Count() > 1) {
-        NativeMethods.SHMessageBoxCheck(IntPtr.Zero, "複数の依頼主の伝票が選択されているため、帳票の出力はできません。", Message.Caption.InfoUpdate, 0, 0, "Belmeren.Mivetia.Order.OrderListViewMode.ValidateMultiClient");
+        NativeMethods.SHMessageBoxCheck(IntPtr.Zero, "複数の依頼主の伝票が選択されているため、帳票の出力はできません。", Belmeren.Tools.Utilities.Message.Caption.InfoUpdate, 0, 0, "Belmeren.Mivetia.Order.OrderListViewMode.ValidateMultiClient");
         return false;
       }
       return true;

@@ -1817,13 +1817,13 @@ namespace Belmeren.Mivetia.Order2
             this.DeliverScheduleViewModel.Clear();
             this.PaymentViewModel.Clear();
             this.ChargeViewModel.Clear();
-            AccountViewModel.CustomerRelayMode = CustomerRelayMode.Account;
+            AccountViewModel.CustomerRelayMode = CustomerRelayMode.IsClientAccount;
             if (SystemInfo.DontCopyClientToRecipt)
             {
                 ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.None;
             }
             else {
-                ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.Client;
+                ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.IsClient;
             }
             this.StopAtPlainViewModel.Clear();
             this.AccountDate = null;
@@ -2324,16 +2324,16 @@ namespace Belmeren.Mivetia.Order2
             string text = "請求基準日を設定します。\nシステムは通常 「{0}」を請求基準日に設定しますが、\n請求基準日を任意に設定した場合、ユーザー設定を優先します。";
             switch (SystemInfo.DefaultAccountDateType)
             {
-                case DefaultAccountDateType.ExecuteDate:
+                case DefaultAccountDateType.DeliverDate:
                     text = string.Format(text, "配車日");
                     break;
-                case DefaultAccountDateType.DeliverArrivalCompleteDate:
+                case DefaultAccountDateType.FinishDate:
                     text = string.Format(text, "配送完了日");
                     break;
-                case DefaultAccountDateType.ReceiptArrivalCompletDate:
+                case DefaultAccountDateType.ReceiptDate:
                     text = string.Format(text, "引取完了日");
                     break;
-                case DefaultAccountDateType.RegisterDate:
+                case DefaultAccountDateType.RegistDate:
                     text = string.Format(text, "登録日");
                     break;
             }
@@ -2416,21 +2416,21 @@ namespace Belmeren.Mivetia.Order2
             {
                 Mouse.OverrideCursor = Cursors.Wait;
                 //  発・着の同期
-                if (ReceiptViewModel.CustomerRelayMode == CustomerRelayMode.Client)
+                if (ReceiptViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     ReceiptViewModel.Customer = CommonModule.DeepCopy(ClientViewModel.Customer);
                 }
                 //  配・着の同期
-                if (DeliverViewModel.CustomerRelayMode == CustomerRelayMode.Client)
+                if (DeliverViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     DeliverViewModel.Customer = CommonModule.DeepCopy(ClientViewModel.Customer);
                 }
                 //  支払先の同期
-                if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.Client)
+                if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     AccountViewModel.Customer = CommonModule.DeepCopy(ClientViewModel.Customer);
                 }
-                else if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.Account)
+                else if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.IsClientAccount)
                 {
                     // An account id of 0 still goes through Customer.Create.
                     var account = Customer.Create(ClientViewModel.Customer.AccountId);
@@ -2507,7 +2507,7 @@ namespace Belmeren.Mivetia.Order2
             // payment way and the charge account are then reset to match the new customer.
             account.Id = 0;
             AccountViewModel.Customer = account;
-            PaymentViewModel.PaymentWay = PaymentWay.Transfer;
+            PaymentViewModel.PaymentWay = PaymentWay.Cash;
 
             this.SetAccount();
             return true;

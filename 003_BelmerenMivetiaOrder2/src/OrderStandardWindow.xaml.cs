@@ -101,7 +101,7 @@ namespace Belmeren.Mivetia.Order2 {
 		/// itself does nothing.
 		/// </summary>
 		private void OnCustomerMouseDown(object sender, MouseButtonEventArgs e) {
-			CustomerControl control = sender as CustomerControl;
+			Belmeren.Mivetia.Order.CustomerControl control = sender as Belmeren.Mivetia.Order.CustomerControl;
 			if (control.ViewModel.Customer.IsEmpty) {
 				return;
 			}
@@ -129,7 +129,7 @@ namespace Belmeren.Mivetia.Order2 {
 				if (value == null) {
 					return;
 				}
-				var control = sender as CustomerControl;
+				var control = sender as Belmeren.Mivetia.Order.CustomerControl;
 				if (!control.ViewModel.Customer.IsEmpty) {
 					var windowHandler = new System.Windows.Interop.WindowInteropHelper(this);
 					int result = NativeMethods.SHMessageBoxCheck(windowHandler.Handle
@@ -140,7 +140,7 @@ namespace Belmeren.Mivetia.Order2 {
 				}
 				// Simple relay mode is set before the customer is assigned, so the dropped value
 				// is not relayed to other controls as a typed-in customer would be.
-				control.CustomerRelayMode = CustomerRelayMode.Simple;
+				control.CustomerRelayMode = CustomerRelayMode.None;
 				control.ViewModel.Customer = value as Customer;
 			} finally {
 				this._origin = null;
@@ -218,8 +218,8 @@ namespace Belmeren.Mivetia.Order2 {
 		#endregion
 		#region ウィンドウイベント
 		private void OnLoaded(object sender, RoutedEventArgs e) {
-			this.scheduleReceipt.ViewModel.EditStatus = EditState.Update;
-			this.scheduleDeliver.ViewModel.EditStatus = EditState.Update;
+			this.scheduleReceipt.ViewModel.EditStatus = EditState.Edit;
+			this.scheduleDeliver.ViewModel.EditStatus = EditState.Edit;
 			// 特殊機能表示設定
 			this.checkHighwayClient.Visibility = SystemInfo.IsHighwayClient ? Visibility.Visible : Visibility.Collapsed;
 			this.checkHighwayNight.Visibility = SystemInfo.IsHighwayNight ? Visibility.Visible : Visibility.Collapsed;
@@ -318,12 +318,12 @@ namespace Belmeren.Mivetia.Order2 {
 						this.customerClient.ComboTelephone.Focus();
 						break;
 				}
-				this.customerAccount.CustomerRelayMode = CustomerRelayMode.WaitchCode;
+				this.customerAccount.CustomerRelayMode = CustomerRelayMode.IsClientAccount;
 				// With DontCopyClientToRecipt set, the pickup party is not filled from the client.
 				if (SystemInfo.DontCopyClientToRecipt) {
-					this.customerReceipt.CustomerRelayMode = CustomerRelayMode.Simple;
+					this.customerReceipt.CustomerRelayMode = CustomerRelayMode.None;
 				} else {
-					this.customerReceipt.CustomerRelayMode = CustomerRelayMode.Copy;
+					this.customerReceipt.CustomerRelayMode = CustomerRelayMode.IsClient;
 				}
 				this.ViewModel.ChangeStateCommand.ExecuteAction = () => ChangeToWaitExecute();
 			} finally {
@@ -602,7 +602,7 @@ namespace Belmeren.Mivetia.Order2 {
 						_historyControler.BeginDate = customerClient.ViewModel.Customer.HistorySearchBeginDate.GetValueOrDefault();
 					}
 				}
-				this._historyControler.SetData(CustomerType.Receite); // setdata受先指定板
+				this._historyControler.SetData(CustomerType.Receipt); // setdata受先指定板
 				this._historyControler.Visibility = Visibility.Visible;
 				this._historyControler.Focus();
 				this.ViewModel.IsAcceptButtonEnabled = false;
@@ -682,7 +682,7 @@ namespace Belmeren.Mivetia.Order2 {
 					this.ViewModel.MapViewModel.RouteConfig = Belmeren.dss.Map.RouteConfigFactory.Create(order.伝票ID);
 				}
 				this.ViewModel.ChargeViewModel.Account = this.ViewModel.PaymentViewModel.Account;
-				this.ViewModel.ChargeViewModel.SetPattern(order.配送種別ID, ValidEvent.SetDefaultData);
+				this.ViewModel.ChargeViewModel.SetPattern(order.配送種別ID, ValidEvent.Valid);
 				// Charges are copied only from a spot order that is not cancelled, priced at the
 				// account date or today when none is set; other cases only show a notice.
 				if (order.伝票種別 == "スポット") {

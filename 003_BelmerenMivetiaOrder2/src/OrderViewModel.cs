@@ -150,6 +150,14 @@ namespace Belmeren.Mivetia.Order2
 
 		#region プロパティ
 		/// <summary>
+		/// 特定の取引先の運送を扱う端末か (配車指示書のキーを置くか) を取得します。
+		/// </summary>
+		public bool IsDorrivoTrans
+		{
+			get { return SystemInfo.IsDorrivoTrans; }
+		}
+
+		/// <summary>
 		/// 請求基準日を取得、設定します。
 		/// </summary>
 		public DateTime? AccountDate
@@ -743,7 +751,7 @@ namespace Belmeren.Mivetia.Order2
 			if (DeliverViewModel.Customer.IsEmpty)
 				return;
 
-			AccountViewModel.CustomerRelayMode = CustomerRelayMode.Fix;
+			AccountViewModel.CustomerRelayMode = CustomerRelayMode.None;
 			// A deep copy is assigned, so later edits to the billing customer do not change the
 			// drop-off. Fix mode stops client changes from overwriting it.
 			AccountViewModel.Customer = DeliverViewModel.Customer.DeepCopy();
@@ -771,7 +779,7 @@ namespace Belmeren.Mivetia.Order2
 			if (ReceiptViewModel.Customer.IsEmpty)
 				return;
 
-			AccountViewModel.CustomerRelayMode = CustomerRelayMode.Fix;
+			AccountViewModel.CustomerRelayMode = CustomerRelayMode.None;
 			AccountViewModel.Customer = ReceiptViewModel.Customer.DeepCopy();
 		}
 		/// <summary>
@@ -954,10 +962,10 @@ namespace Belmeren.Mivetia.Order2
 				else 
 				{
 					DriverViewModel.Execute(
-						hattyu_id: (int)spotOrder.OrderId,
-						receipt: ReceiptViewModel.Customer.Address,
-						deliver: DeliverViewModel.Customer.Address,
-						update_date: spotOrder.UpdateDate.GetValueOrDefault()
+						orderId: (int)spotOrder.OrderId,
+						addressFrom: ReceiptViewModel.Customer.Address,
+						addressTo: DeliverViewModel.Customer.Address,
+						updateDate: spotOrder.UpdateDate.GetValueOrDefault()
 					);
 				}
 
@@ -1252,14 +1260,14 @@ namespace Belmeren.Mivetia.Order2
 			PaymentViewModel.Clear();
 			ChargeViewModel.Clear();
 
-			AccountViewModel.CustomerRelayMode = CustomerRelayMode.Relay;
+			AccountViewModel.CustomerRelayMode = CustomerRelayMode.IsClientAccount;
 			if (Belmeren.dss.Forms2.SystemInfo.DontCopyClientToRecipt)
 			{
-				ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.Fix;
+				ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.None;
 			}
 			else
 			{
-				ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.Copy;
+				ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.IsClient;
 			}
 
 			StopAtPlainViewModel.Clear();
@@ -1422,7 +1430,7 @@ namespace Belmeren.Mivetia.Order2
 				if (e.PropertyName == nameof(account.IsPropertyChanged))
 				{	// 顧客情報が変更されたらRelayModeをFixに変更
 					if (account.IsPropertyChanged)
-						account.CustomerRelayMode = CustomerRelayMode.Fix;
+						account.CustomerRelayMode = CustomerRelayMode.None;
 				}
 				if (e.PropertyName == nameof(account.ToOrderNote) && !string.IsNullOrEmpty(account.ToOrderNote))
 				{
@@ -1432,7 +1440,7 @@ namespace Belmeren.Mivetia.Order2
 					OrderNote += "\n" + account.ToOrderNote;
 					account.ToOrderNote = null;
 				}
-				if (e.PropertyName == nameof(account.AfterEdit) && account.IsAfterEdit)
+				if (e.PropertyName == nameof(account.IsAfterEdit) && account.IsAfterEdit)
 				{
 					UpdateCustomerAfterEdit(account.CustomerId);
 					// The flag is reset after the reload. This lets the next edit raise the notice
@@ -1457,7 +1465,7 @@ namespace Belmeren.Mivetia.Order2
 					OrderNote += "\n" + client.ToOrderNote;
 					client.ToOrderNote = null;
 				}
-				if (e.PropertyName == nameof(client.AfterEdit) && client.IsAfterEdit)
+				if (e.PropertyName == nameof(client.IsAfterEdit) && client.IsAfterEdit)
 				{
 					UpdateCustomerAfterEdit(client.CustomerId);
 					client.IsAfterEdit = false;
@@ -1481,7 +1489,7 @@ namespace Belmeren.Mivetia.Order2
 					OrderNote += "\n" + deliver.ToOrderNote;
 					deliver.ToOrderNote = null;
 				}
-				if (e.PropertyName == nameof(deliver.AfterEdit) && deliver.IsAfterEdit)
+				if (e.PropertyName == nameof(deliver.IsAfterEdit) && deliver.IsAfterEdit)
 				{
 					UpdateCustomerAfterEdit(deliver.CustomerId);
 					deliver.IsAfterEdit = false;
@@ -1502,7 +1510,7 @@ namespace Belmeren.Mivetia.Order2
 					OrderNote += "\n" + receipt.ToOrderNote;
 					receipt.ToOrderNote = null;
 				}
-				if (e.PropertyName == nameof(receipt.AfterEdit) && receipt.IsAfterEdit)
+				if (e.PropertyName == nameof(receipt.IsAfterEdit) && receipt.IsAfterEdit)
 				{
 					UpdateCustomerAfterEdit(receipt.CustomerId);
 					receipt.IsAfterEdit = false;
@@ -1672,7 +1680,7 @@ namespace Belmeren.Mivetia.Order2
 					Person = receipt.Person,
 					Telephone = receipt.Telephone,
 					OrderNo = (int)receipt.OrderNo,
-					StopAtType = StopAtType.Reciept
+					StopAtType = StopAtType.Receipt
 				});
 			}
 			if (StopAtPlainViewModel.StopAtList != null)
@@ -1705,8 +1713,8 @@ namespace Belmeren.Mivetia.Order2
 			}
 			// The pickup goes to Receipts. The stop-overs and the drop-off go to Delivers, in the
 			// order pickup, stop-overs, drop-off.
-			viewModel.Receipts = lightweightCustomers.Where(c => c.StopAtType == StopAtType.Reciept);
-			viewModel.Delivers = lightweightCustomers.Where(c => c.StopAtType != StopAtType.Reciept);
+			viewModel.Receipts = lightweightCustomers.Where(c => c.StopAtType == StopAtType.Receipt);
+			viewModel.Delivers = lightweightCustomers.Where(c => c.StopAtType != StopAtType.Receipt);
 		}
 
 		/// <summary>
@@ -1768,16 +1776,16 @@ namespace Belmeren.Mivetia.Order2
 
 			switch (Belmeren.dss.Forms2.SystemInfo.DefaultAccountDateType)
 			{
-			case DefaultAccountDateType.差異:
+			case DefaultAccountDateType.DeliverDate:
 				format = string.Format(format, "配車日");
 				break;
-			case DefaultAccountDateType.出発:
+			case DefaultAccountDateType.FinishDate:
 				format = string.Format(format, "配送完了日");
 				break;
-			case DefaultAccountDateType.到着:
+			case DefaultAccountDateType.ReceiptDate:
 				format = string.Format(format, "引取完了日");
 				break;
-			case DefaultAccountDateType.登録:
+			case DefaultAccountDateType.RegistDate:
 				format = string.Format(format, "登録日");
 				break;
 			}
@@ -1878,15 +1886,15 @@ namespace Belmeren.Mivetia.Order2
 			{
 				// In Copy mode a control mirrors the client. In Relay mode the billing customer is
 				// loaded from the client's AccountId. Fix mode leaves the control alone.
-				if (ReceiptViewModel.CustomerRelayMode == CustomerRelayMode.Copy)
+				if (ReceiptViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
 					ReceiptViewModel.Customer = ClientViewModel.Customer.DeepCopy();
 
-				if (DeliverViewModel.CustomerRelayMode == CustomerRelayMode.Copy)
+				if (DeliverViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
 					DeliverViewModel.Customer = ClientViewModel.Customer.DeepCopy();
 
-				if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.Copy)
+				if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
 					AccountViewModel.Customer = ClientViewModel.Customer.DeepCopy();
-				else if(AccountViewModel.CustomerRelayMode == CustomerRelayMode.Relay)
+				else if(AccountViewModel.CustomerRelayMode == CustomerRelayMode.IsClientAccount)
 				{
 					Customer account = Customer.Create(ClientViewModel.Customer.AccountId);
 					AccountViewModel.Customer = account;
@@ -1988,7 +1996,7 @@ namespace Belmeren.Mivetia.Order2
 			// 新規登録として検証する
 			customer.Id = 0;
 			AccountViewModel.Customer = customer;
-			PaymentViewModel.PaymentWay = PaymentWay.Gekkin;
+			PaymentViewModel.PaymentWay = PaymentWay.Cash;
 			SetAccount();
 			return true;
 		}

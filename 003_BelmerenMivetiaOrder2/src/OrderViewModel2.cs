@@ -1397,7 +1397,7 @@ namespace Belmeren.Mivetia.Order2
 
             // After clearing, the billing party again follows the client's billing account. The
             // pickup party copies the client unless the system setting turns that off.
-            this.AccountViewModel.CustomerRelayMode = CustomerRelayMode.Sutabili;
+            this.AccountViewModel.CustomerRelayMode = CustomerRelayMode.IsClientAccount;
 
             if (SystemInfo.DontCopyClientToRecipt)
             {
@@ -1405,7 +1405,7 @@ namespace Belmeren.Mivetia.Order2
             }
             else
             {
-                this.ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.Copy;
+                this.ReceiptViewModel.CustomerRelayMode = CustomerRelayMode.IsClient;
             }
 
             this.StopAtPlainViewModel.Clear();
@@ -1436,7 +1436,7 @@ namespace Belmeren.Mivetia.Order2
                 Id = row.ToInt32("id"),
                 AccountId = row.ToInt32("account_id"),
                 Code = row["kokyaku_code"].ToString(),
-                CustomerType = CustomerType.Stopat,
+                CustomerType = CustomerType.StopAt,
                 OrderNo = (DeliveryOrderNo)row["order_no"],
                 Name = row["kokyaku_mei"].ToString(),
                 Kana = row["kokyaku_mei_kana"].ToString(),
@@ -1844,7 +1844,7 @@ namespace Belmeren.Mivetia.Order2
                     Person = receipt.Person,
                     Telephone = receipt.Telephone,
                     OrderNo = (int)receipt.OrderNo,
-                    StopAtType = StopAtType.Receiptt
+                    StopAtType = StopAtType.Receipt
                 });
             }
 
@@ -1881,8 +1881,8 @@ namespace Belmeren.Mivetia.Order2
 
             // Pickups go to one list, and stops and the drop-off to the other, in route order:
             // stops in table order, then the drop-off last.
-            viewModel.Receipts = from c in customers where c.StopAtType == StopAtType.Receiptt select c;
-            viewModel.Delivers = from c in customers where c.StopAtType != StopAtType.Receiptt select c;
+            viewModel.Receipts = from c in customers where c.StopAtType == StopAtType.Receipt select c;
+            viewModel.Delivers = from c in customers where c.StopAtType != StopAtType.Receipt select c;
         }
         #endregion
 
@@ -1951,12 +1951,12 @@ namespace Belmeren.Mivetia.Order2
 
             switch (SystemInfo.DefaultAccountDateType)
             {
-                case DefaultAccountDateType.ArrivalDate:
+                case DefaultAccountDateType.FinishDate:
                     // Date type for the arrival date.
                     result = string.Format(result, "配送完了日");
                     break;
                 // Date type for the dispatch date.
-                case DefaultAccountDateType.DispatchDate:
+                case DefaultAccountDateType.DeliverDate:
                     result = string.Format(result, "配車日");
                     break;
                 case DefaultAccountDateType.ReceiptDate:
@@ -2070,20 +2070,20 @@ namespace Belmeren.Mivetia.Order2
             {
                 // Only panels in Copy mode follow a client change. A panel the user has edited is
                 // in None mode and keeps its own value.
-                if (ReceiptViewModel.CustomerRelayMode == CustomerRelayMode.Copy)
+                if (ReceiptViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     ReceiptViewModel.Customer = ClientViewModel.Customer.DeepCopy();
                 }
 
-                if (DeliverViewModel.CustomerRelayMode == CustomerRelayMode.Copy)
+                if (DeliverViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     DeliverViewModel.Customer = ClientViewModel.Customer.DeepCopy();
                 }
-                if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.Copy)
+                if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.IsClient)
                 {
                     AccountViewModel.Customer = ClientViewModel.Customer.DeepCopy();
                 }
-                else if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.Sutabili)
+                else if (AccountViewModel.CustomerRelayMode == CustomerRelayMode.IsClientAccount)
                 {
                     var customer = Customer.Create(ClientViewModel.Customer.AccountId);
                     // The loaded account replaces the panel's customer without a deep copy.

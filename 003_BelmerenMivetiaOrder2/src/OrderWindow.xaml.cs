@@ -133,7 +133,7 @@ namespace Belmeren.Mivetia.Order2
         /// <param name="e"></param>
         private void OnCustomerMouseDown(object sender, MouseButtonEventArgs e)
         {
-            CustomerControl controler = sender as CustomerControl;
+            Belmeren.Mivetia.Order.CustomerControl controler = sender as Belmeren.Mivetia.Order.CustomerControl;
 
             if (controler.ViewModel.Customer.IsEmpty)
             {
@@ -186,7 +186,7 @@ namespace Belmeren.Mivetia.Order2
                     return;
                 }
 
-                CustomerControl controler = sender as CustomerControl;
+                Belmeren.Mivetia.Order.CustomerControl controler = sender as Belmeren.Mivetia.Order.CustomerControl;
                 
                 if (!controler.ViewModel.Customer.IsEmpty)
                 {
@@ -506,7 +506,7 @@ namespace Belmeren.Mivetia.Order2
                         break;
                 }
 
-                this.customerAccount.CustomerRelayMode = CustomerRelayMode.Control;
+                this.customerAccount.CustomerRelayMode = CustomerRelayMode.IsClientAccount;
 
                 if (SystemInfo.DontCopyClientToRecipt)
                 {
@@ -514,7 +514,7 @@ namespace Belmeren.Mivetia.Order2
                 }
                 else
                 {
-                    this.customerReceipt.CustomerRelayMode = CustomerRelayMode.Left;
+                    this.customerReceipt.CustomerRelayMode = CustomerRelayMode.IsClient;
                 }
 
 
@@ -1152,7 +1152,7 @@ namespace Belmeren.Mivetia.Order2
                 // Account must be copied from PaymentViewModel after SetAccont has run and before
                 // SetPattern, because the pattern and charge are set against that account.
                 this.ViewModel.ChargeViewModel.Account = this.ViewModel.PaymentViewModel.Account;
-                this.ViewModel.ChargeViewModel.SetPattern(order.配送種別ID);
+                this.ViewModel.ChargeViewModel.SetPattern(order.配送種別ID, ValidEvent.Valid);
 
                 // Charges are copied only from non-cancelled "スポット" orders. Any other order type,
                 // or a cancelled spot order, keeps the current charge and shows a suppressible

@@ -105,7 +105,7 @@ namespace Belmeren.Mivetia.Order2
 
         private void OnCustomerMouseDown(object sender, System.Windows.Input.MouseButtonEventArgs e)
         {
-            var control = sender as CustomerControl;
+            var control = sender as CustomerControl2;
             // Empty customers are never dragged, and only a left-button press starts a drag.
             if(control.ViewModel.Customer.IsEmpty)
             {
@@ -146,7 +146,7 @@ namespace Belmeren.Mivetia.Order2
                     return;
                 }
 
-                var control = sender as CustomerControl;
+                var control = sender as CustomerControl2;
                 // Overwriting asks for confirmation only when the target already holds a customer;
                 // an empty target is filled without asking. The registry key passed to
                 // SHMessageBoxCheck lets the user suppress this prompt permanently.
@@ -392,7 +392,7 @@ namespace Belmeren.Mivetia.Order2
                         this.customerClient.ComboTelephone.Focus();
                         break;
                 }
-                this.customerAccount.CustomerRelayMode = CustomerRelayMode.OrderRight;
+                this.customerAccount.CustomerRelayMode = CustomerRelayMode.IsClientAccount;
                 // The pickup control relays from the client only when copying the client to the
                 // pickup is enabled. The account control always relays from the client.
                 if (SystemInfo.DontCopyClientToRecipt)
@@ -401,7 +401,7 @@ namespace Belmeren.Mivetia.Order2
                 }
                 else
                 {
-                    this.customerReceipt.CustomerRelayMode = CustomerRelayMode.OrderLeft;
+                    this.customerReceipt.CustomerRelayMode = CustomerRelayMode.IsClient;
                 }
                 
                 // The single state button toggles by swapping its action: accept sets it to go to
@@ -785,7 +785,7 @@ namespace Belmeren.Mivetia.Order2
                 this.stopatPlain.Table = table;
 
                 this.ViewModel.ChargeViewModel.Account = ViewModel.PaymentViewModel.Account;
-                this.ViewModel.ChargeViewModel.SetPattern(order.配送種別ID, ValidEvent.Order);
+                this.ViewModel.ChargeViewModel.SetPattern(order.配送種別ID, ValidEvent.Valid);
                 // Charges are copied only from a non-cancelled order of type "スポット". Every other
                 // type, and every cancelled order, shows a notice instead and leaves the charges
                 // as they are.

@@ -24,15 +24,19 @@ namespace Infragistics.Windows.Controls
     /// <summary>Compares a value, as text, with an operand.</summary>
     public class ComparisonCondition : ICondition
     {
+        public ComparisonCondition()
+        {
+        }
+
         public ComparisonCondition(ComparisonOperator op, object value)
         {
             Operator = op;
             Value = value;
         }
 
-        public ComparisonOperator Operator { get; private set; }
+        public ComparisonOperator Operator { get; set; }
 
-        public object Value { get; private set; }
+        public object Value { get; set; }
 
         public bool IsMatch(object value)
         {

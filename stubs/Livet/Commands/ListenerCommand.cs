@@ -5,22 +5,37 @@ using System.Windows.Input;
 namespace Livet.Commands
 {
 	/// <summary>
-	/// A command that passes its parameter to a view model's method.
+	/// A command that passes its parameter to a view model's method, enabled as long as the given
+	/// condition (if any) holds.
 	/// </summary>
 	public sealed class ListenerCommand<T> : ICommand
 	{
 		private readonly Action<T> _execute;
+		private readonly Func<bool> _canExecute;
 
-		public ListenerCommand(Action<T> execute)
+		public ListenerCommand(Action<T> execute) : this(execute, null)
+		{
+		}
+
+		public ListenerCommand(Action<T> execute, Func<bool> canExecute)
 		{
 			_execute = execute ?? throw new ArgumentNullException(nameof(execute));
+			_canExecute = canExecute;
 		}
 
 		public event EventHandler CanExecuteChanged;
 
+		/// <summary>
+		/// Tells the bound controls to read CanExecute again.
+		/// </summary>
+		public void RaiseCanExecuteChanged()
+		{
+			CanExecuteChangedRaiser.Raise(this, CanExecuteChanged);
+		}
+
 		bool ICommand.CanExecute(object parameter)
 		{
-			return true;
+			return _canExecute == null || _canExecute();
 		}
 
 		void ICommand.Execute(object parameter)
