@@ -58,6 +58,41 @@ namespace Belmeren.Tools.Win32
             MB_YESNO = 0x00000004,
         }
 
+        /// <summary>警告アイコン (uType の MB_ICONWARNING)。</summary>
+        public const int MB_ICONWARNING = 0x00000030;
+
+        /// <summary>メッセージボックスのボタンの種類 (uType の MB_ 値)。</summary>
+        public enum MB_SuType : uint
+        {
+            /// <summary>[OK]。</summary>
+            MB_OK = 0x00000000,
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>メッセージボックスで押されたボタンの ID。</summary>
+        public enum MB_Result
+        {
+            /// <summary>[いいえ]。</summary>
+            IDNO = 7,
+        }
+
+        /// <summary>SHMessageBoxCheck の uType に渡すボタンの種類 (MB_ 値)。</summary>
+        public static class MSGBOXPARAMS
+        {
+            /// <summary>[OK]。</summary>
+            public const int MB_OK = 0x00000000;
+            /// <summary>[はい] [いいえ]。</summary>
+            public const int MB_YESNO = 0x00000004;
+        }
+
+        /// <summary>チェックボックス付きメッセージボックスのボタンの種類 (MB_ 値)。</summary>
+        public enum SHMB
+        {
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
         /// <summary>メッセージボックスで押されたボタン (ID 値)。</summary>
         public enum DIALOGRESULT
         {
@@ -66,6 +101,22 @@ namespace Belmeren.Tools.Win32
             /// <summary>[いいえ]。</summary>
             IDNO = 7,
         }
+
+        /// <summary>メッセージボックスで押されたボタン (ID 値)。</summary>
+        public enum AnswerValue
+        {
+            /// <summary>[はい]。</summary>
+            ID_YES = 6,
+        }
+
+        /// <summary>[キャンセル] (または閉じるボタン) が押された。</summary>
+        public const int ID_CANCEL = 2;
+
+        /// <summary>[はい] が押された。</summary>
+        public const int ID_YES = 6;
+
+        /// <summary>[いいえ] が押された。</summary>
+        public const int ID_NO = 7;
 
         /// <summary>
         /// 「今後このメッセージを表示しない」の答えを保存するキー (HKEY_CURRENT_USER の下)。
@@ -104,11 +155,11 @@ namespace Belmeren.Tools.Win32
         }
 
         /// <summary>
-        /// <see cref="SHMessageBoxCheck(IntPtr, string, string, int, int, string)"/> と同じ。MB_ 値を符号なしで受け取ります。
+        /// <see cref="SHMessageBoxCheck(IntPtr, string, string, int, int, string)"/> with the MB_ value given unsigned.
         /// </summary>
         public static int SHMessageBoxCheck(IntPtr hwnd, string pszText, string pszTitle, uint uType, int iDefault, string pszRegVal)
         {
-            return SHMessageBoxCheck(hwnd, pszText, pszTitle, (int)uType, iDefault, pszRegVal);
+            return SHMessageBoxCheck(hwnd, pszText, pszTitle, unchecked((int)uType), iDefault, pszRegVal);
         }
 
         private static bool IsSuppressed(string name)

@@ -2663,7 +2663,7 @@ public class OrderForm2 : BaseOrderForm2
 
 	private bool ValidateOrderStatus()
 	{
-		if (this._order.Status == SlipStatus.Arranged || this._order.Status == SlipStatus.InLoad || this._order.Status == SlipStatus.Delivery)
+		if (this._order.Status == SlipStatus.Arranged || this._order.Status == SlipStatus.InLoad || this._order.Status == SlipStatus.Deliver)
 		{
 			global::System.Windows.Forms.MessageBox.Show(this, BizMessageText.WarnUnableDeleteOrder, "削除エラー", global::System.Windows.Forms.MessageBoxButtons.OK);
 			return false;

@@ -6,6 +6,13 @@ using System.Windows.Controls;
 
 namespace GrapeCity.Windows.InputMan
 {
+	/// <summary>What the date box edits: only the value this program sets, plus the default. Kept.</summary>
+	public enum EditMode
+	{
+		DateTime,
+		DateOnly
+	}
+
 	/// <summary>
 	/// Date box. <see cref="Value" /> and the text follow each other: a value is shown as yyyy/MM/dd (with HH:mm
 	/// when it has a time), and text that reads as a date sets the value (empty text clears it). Every change of
@@ -20,6 +27,9 @@ namespace GrapeCity.Windows.InputMan
 		public static readonly RoutedEvent ValueChangedEvent = EventManager.RegisterRoutedEvent (
 			"ValueChanged", RoutingStrategy.Bubble, typeof (RoutedEventHandler), typeof (GcDateTime));
 
+		public static readonly DependencyProperty EditModeProperty = DependencyProperty.Register (
+			"EditMode", typeof (EditMode), typeof (GcDateTime), new FrameworkPropertyMetadata (EditMode.DateTime));
+
 		private bool _syncing;
 
 		static GcDateTime ()
@@ -30,6 +40,11 @@ namespace GrapeCity.Windows.InputMan
 		public DateTime? Value {
 			get { return (DateTime?)GetValue (ValueProperty); }
 			set { SetValue (ValueProperty, value); }
+		}
+
+		public EditMode EditMode {
+			get { return (EditMode)GetValue (EditModeProperty); }
+			set { SetValue (EditModeProperty, value); }
 		}
 
 		/// <summary>Raised after the value changed.</summary>

@@ -47,6 +47,8 @@ namespace Infragistics.Windows.DataPresenter
             {
                 if (DataSource == null) RefreshRecords();
             };
+            _selectedItems.Records.CollectionChanged += (s, e) => OnSelectedItemsChanged();
+            _selectedItems.Cells.CollectionChanged += (s, e) => OnSelectedItemsChanged();
         }
 
         /// <summary>
@@ -65,6 +67,29 @@ namespace Infragistics.Windows.DataPresenter
         {
             get { return new DataPresenterScrollInfo(this); }
         }
+
+        /// <summary>
+        /// 表示中のレコード (フィルターで外れていないもの) を取得します。
+        /// </summary>
+        public ReadOnlyCollection<Record> ViewableRecords
+        {
+            get { return _records.Where(r => !(r is DataRecord d && d.IsFilteredOut == true)).ToList().AsReadOnly(); }
+        }
+
+        /// <summary>
+        /// 全フィールドの既定の設定を取得・設定します。
+        /// </summary>
+        public FieldSettings FieldSettings { get; set; }
+
+        /// <summary>
+        /// フィールドレイアウトの既定の設定を取得・設定します。
+        /// </summary>
+        public FieldLayoutSettings FieldLayoutSettings { get; set; }
+
+        /// <summary>
+        /// 選択中のレコードをデータの現在項目と揃えるかを取得・設定します。
+        /// </summary>
+        public bool? IsSynchronizedWithCurrentItem { get; set; }
 
         /// <summary>
         /// Items shown while no DataSource is set.
@@ -161,6 +186,17 @@ namespace Infragistics.Windows.DataPresenter
         public event EventHandler<InitializeRecordEventArgs> InitializeRecord;
 
         /// <summary>
+        /// The selected records or cells changed.
+        /// </summary>
+        public event EventHandler<SelectedItemsChangedEventArgs> SelectedItemsChanged;
+
+        private void OnSelectedItemsChanged()
+        {
+            var handler = SelectedItemsChanged;
+            if (handler != null) handler(this, new SelectedItemsChangedEventArgs());
+        }
+
+        /// <summary>
         /// A record's IsExpanded was set to false.
         /// </summary>
         public event EventHandler<RecordCollapsedEventArgs> RecordCollapsed;
@@ -202,6 +238,25 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
+        /// The XML of SaveCustomizations(); the flag asks for every kind of customization, which
+        /// is all this stand-in keeps anyway.
+        /// </summary>
+        public string SaveCustomizations(bool allCustomizations)
+        {
+            return SaveCustomizations();
+        }
+
+        /// <summary>
+        /// Applies XML made by SaveCustomizations, leaving out the kinds of customization named by
+        /// ignored (None applies all of them). Malformed text throws XmlException.
+        /// </summary>
+        public void LoadCustomizations(string customizations, CustomizationType ignored)
+        {
+            if (ignored == CustomizationType.All) return;
+            LoadCustomizations(customizations);
+        }
+
+        /// <summary>
         /// Writes the XML of SaveCustomizations to the stream.
         /// </summary>
         public void SaveCustomizations(Stream stream)
@@ -233,11 +288,13 @@ namespace Infragistics.Windows.DataPresenter
         }
 
         /// <summary>
-        /// Puts every initialized layout's fields back in the order and visibility they had
-        /// when the layout was initialized.
+        /// For All, puts every initialized layout's fields back in the order and visibility they
+        /// had when the layout was initialized.
         /// </summary>
         public void ClearCustomizations(CustomizationType customizations)
         {
+            // Field extents are not kept (no grid is drawn), so only All has anything to clear.
+            if (customizations != CustomizationType.All) return;
             foreach (var layout in _fieldLayouts) layout.ClearCustomizations();
         }
 
@@ -284,6 +341,32 @@ namespace Infragistics.Windows.DataPresenter
         #endregion
 
         #region Records and summaries
+
+        /// <summary>
+        /// The records shown in the grid's view. No grid is drawn and nothing scrolls out of
+        /// view, so these are all the records (header records are never made).
+        /// </summary>
+        public Record[] GetRecordsInView(bool recordsInViewOnly)
+        {
+            return _records.ToArray();
+        }
+
+        /// <summary>
+        /// The data record showing dataItem, or null.
+        /// </summary>
+        public DataRecord GetRecordFromDataItem(object dataItem, bool recursive)
+        {
+            return _records.OfType<DataRecord>().FirstOrDefault(r => Equals(r.DataItem, dataItem));
+        }
+
+        /// <summary>
+        /// Scrolls record into view: every record is in view here, so this only tells whether the
+        /// record is one of this grid's.
+        /// </summary>
+        public bool BringRecordIntoView(Record record)
+        {
+            return record != null && _records.Contains(record);
+        }
 
         /// <summary>
         /// While XAML sets the grid up, records wait, so that field layouts declared in XAML are

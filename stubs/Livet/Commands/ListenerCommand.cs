@@ -5,8 +5,7 @@ using System.Windows.Input;
 namespace Livet.Commands
 {
 	/// <summary>
-	/// A command that passes its parameter to a view model's method, enabled as long as the given
-	/// condition (if any) holds.
+	/// A command that passes its parameter to a view model's method.
 	/// </summary>
 	public sealed class ListenerCommand<T> : ICommand
 	{
@@ -25,9 +24,11 @@ namespace Livet.Commands
 
 		public event EventHandler CanExecuteChanged;
 
-		/// <summary>
-		/// Tells the bound controls to read CanExecute again.
-		/// </summary>
+		public bool CanExecute
+		{
+			get { return _canExecute == null || _canExecute(); }
+		}
+
 		public void RaiseCanExecuteChanged()
 		{
 			CanExecuteChangedRaiser.Raise(this, CanExecuteChanged);
@@ -35,7 +36,7 @@ namespace Livet.Commands
 
 		bool ICommand.CanExecute(object parameter)
 		{
-			return _canExecute == null || _canExecute();
+			return CanExecute;
 		}
 
 		void ICommand.Execute(object parameter)
