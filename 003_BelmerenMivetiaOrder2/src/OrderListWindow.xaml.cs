@@ -382,7 +382,7 @@ namespace Belmeren.Mivetia.Order2
 
                     OrderListFieldsSetting setting = new OrderListFieldsSetting
                     {
-                        FieldInfos = infos,
+                        Fields = infos,
                         DateType = this.ViewModel.DateType.Type,
                         IsCharter = this.ViewModel.IsCharter,
                         IsClosing = this.ViewModel.IsClosing,
@@ -423,7 +423,7 @@ namespace Belmeren.Mivetia.Order2
                     {
                         infos += FieldsSection.GetFieldInfoString(field);
                     }
-                    section.FieldInfos = infos;
+                    section.Fields = infos;
                     section.DateType = this.ViewModel.DateType.Type;
                     section.IsCharter = this.ViewModel.IsCharter;
                     section.IsClosing = this.ViewModel.IsClosing;
@@ -718,7 +718,7 @@ namespace Belmeren.Mivetia.Order2
                             OrderListFieldsSetting setting = (OrderListFieldsSetting)serializer.Deserialize(stream);
                             if (setting != null)
                             {
-                                fieldInfos = setting.FieldInfos;
+                                fieldInfos = setting.Fields;
                                 // First requires a saved date type that exists in DateTypes. Its
                                 // exception is not an XmlException, so the handler below rethrows
                                 // it.
@@ -790,7 +790,7 @@ namespace Belmeren.Mivetia.Order2
                 {
                     // In this branch an empty layout returns before the date type and flags are
                     // restored, unlike the file branch.
-                    string fieldInfos = section.FieldInfos;
+                    string fieldInfos = section.Fields;
                     if (string.IsNullOrEmpty(fieldInfos))
                     {   // 処理なし
                         return;
@@ -892,7 +892,7 @@ namespace Belmeren.Mivetia.Order2
             }
 
             // Monthly-contract closing slips are locked on every column, not only on fees.
-            if (row.伝票種別ID == (int)SlipType.常駐便締め情報生成_月極)
+            if (row.伝票種別ID == (int)SlipTypes.Close)
             {
                 e.Editor.IsReadOnly = true;
                 if (e.Editor.ToolTip == null)
@@ -956,10 +956,10 @@ namespace Belmeren.Mivetia.Order2
 
             // These four slip types keep the per-trip amount editable. Every other type is locked
             // on this column.
-            if (row.伝票種別ID == (int)SlipType.常駐便 ||
-                row.伝票種別ID == (int)SlipType.常駐締め済み情報生成_月極 ||
-                row.伝票種別ID == (int)SlipType.定期便 ||
-                row.伝票種別ID == (int)SlipType.定期締め済み情報生成_月極)
+            if (row.伝票種別ID == (int)SlipTypes.Charter ||
+                row.伝票種別ID == (int)SlipTypes.CharterMonthly ||
+                row.伝票種別ID == (int)SlipTypes.Regular ||
+                row.伝票種別ID == (int)SlipTypes.RegularMonthly)
             {
                 return;
             }
@@ -993,7 +993,7 @@ namespace Belmeren.Mivetia.Order2
             }
 
             // Only spot slips can change the base fee. This applies on top of the billed lock.
-            if (row.伝票種別ID == (int)SlipType.スポット便)
+            if (row.伝票種別ID == (int)SlipTypes.Spot)
             {
                 return;
             }

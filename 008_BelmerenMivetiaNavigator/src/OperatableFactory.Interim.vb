@@ -131,6 +131,14 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order2.TrashWindow()
             Case "99900"
                 operatable = New Belmeren.Mivetia.Order2.TestWindow()
+            Case "1011", "11011"
+                operatable = New Belmeren.Mivetia.Order2.OrderWindow(info)
+            Case "11014"
+                operatable = New Belmeren.Mivetia.Order2.OrderStandardWindow(info)
+            Case "99902"
+                operatable = New Belmeren.Mivetia.Order2.OrderWindow2(info)
+            Case "99903"
+                operatable = New Belmeren.Mivetia.Order2.OrderInterruptWindow2(info)
         End Select
         Return operatable
     End Function

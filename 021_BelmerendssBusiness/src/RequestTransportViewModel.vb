@@ -79,33 +79,33 @@ Public NotInheritable Class RequestTransportViewModel
         End Set
     End Property
 
-    Private _ReceiptDate As DateTime
+    Private _ReceiptDate As DateTime?
 
     ''' <summary>
     ''' 積込日。
     ''' </summary>
-    Public Property ReceiptDate As DateTime
+    Public Property ReceiptDate As DateTime?
         Get
             Return _ReceiptDate
         End Get
-        Set(value As DateTime)
-            If _ReceiptDate = value Then Return
+        Set(value As DateTime?)
+            If Nullable.Equals(_ReceiptDate, value) Then Return
             _ReceiptDate = value
             RaisePropertyChanged("ReceiptDate")
         End Set
     End Property
 
-    Private _DeliverDate As DateTime
+    Private _DeliverDate As DateTime?
 
     ''' <summary>
     ''' 納入日。
     ''' </summary>
-    Public Property DeliverDate As DateTime
+    Public Property DeliverDate As DateTime?
         Get
             Return _DeliverDate
         End Get
-        Set(value As DateTime)
-            If _DeliverDate = value Then Return
+        Set(value As DateTime?)
+            If Nullable.Equals(_DeliverDate, value) Then Return
             _DeliverDate = value
             RaisePropertyChanged("DeliverDate")
         End Set
@@ -172,8 +172,8 @@ Public NotInheritable Class RequestTransportViewModel
     ''' </summary>
     Public Function CreateReport() As RequestTransportReport
         Dim request = RequestTranporter
-        request.ReceiptDate = ReceiptDate
-        request.DeliverDate = DeliverDate
+        request.ReceiptDate = ReceiptDate.GetValueOrDefault()
+        request.DeliverDate = DeliverDate.GetValueOrDefault()
         Return New RequestTransportReport With {
             .CargoText = request.CargoText,
             .CarNumber = request.CarNumber,
@@ -218,8 +218,8 @@ Public NotInheritable Class RequestTransportViewModel
     ''' 依頼送り状を伝票に保存します。
     ''' </summary>
     Public Sub Update()
-        RequestTranporter.ReceiptDate = ReceiptDate
-        RequestTranporter.DeliverDate = DeliverDate
+        RequestTranporter.ReceiptDate = ReceiptDate.GetValueOrDefault()
+        RequestTranporter.DeliverDate = DeliverDate.GetValueOrDefault()
         If Not RequestTranporter.Update() Then
             Messenger.Raise(New Livet.Messaging.InformationMessage("依頼送り状を保存できませんでした。", "依頼送り状", System.Windows.MessageBoxImage.Warning, "Information"))
         End If

@@ -11,6 +11,19 @@ namespace Infragistics.Windows.DataPresenter
     }
 
     /// <summary>
+    /// Where a field is fixed in the grid.
+    /// </summary>
+    public enum FixedFieldLocation
+    {
+        /// <summary>Not fixed: scrolls with the other fields.</summary>
+        Scrollable,
+        /// <summary>Fixed to the left edge.</summary>
+        FixedToNearEdge,
+        /// <summary>Fixed to the right edge.</summary>
+        FixedToFarEdge,
+    }
+
+    /// <summary>
     /// Which user customizations ClearCustomizations removes.
     /// </summary>
     public enum CustomizationType

@@ -86,6 +86,12 @@ namespace Infragistics.Windows.DataPresenter
         public AllowFieldHiding? AllowHiding { get; set; }
 
         /// <summary>
+        /// Where the field is fixed (scrolls with the others by default). Kept for the callers that read it;
+        /// no column is pinned here.
+        /// </summary>
+        public FixedFieldLocation FixedLocation { get; set; }
+
+        /// <summary>
         /// 表示状態を取得・設定します。
         /// </summary>
         public Visibility Visibility

@@ -23,6 +23,18 @@ namespace Infragistics.Windows.Editors
             set { SetValue(ValueProperty, value); }
         }
 
+        public static readonly DependencyProperty IsReadOnlyProperty =
+            DependencyProperty.Register("IsReadOnly", typeof(bool), typeof(ValueEditor), new FrameworkPropertyMetadata(false));
+
+        /// <summary>
+        /// Whether the value may be edited.
+        /// </summary>
+        public bool IsReadOnly
+        {
+            get { return (bool)GetValue(IsReadOnlyProperty); }
+            set { SetValue(IsReadOnlyProperty, value); }
+        }
+
         /// <summary>
         /// Called after Value has changed.
         /// </summary>
