@@ -77,7 +77,8 @@ Friend NotInheritable Class PairComparer
     End Function
 
     Public Shadows Function GetHashCode(pair As Tuple(Of Object, Object)) As Integer Implements IEqualityComparer(Of Tuple(Of Object, Object)).GetHashCode
-        Return Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item1) * 31 + Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item2)
+        ' Folded through Long: Visual Basic checks Integer arithmetic, and the product overflows for large hashes.
+        Return (CLng(Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item1)) * 31 + Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item2)).GetHashCode()
     End Function
 
 End Class

@@ -16,7 +16,7 @@ Imports Belmeren.Tools.Utilities
 ''' 値引 (請求先値引・値引) は正の額で保持し、料金表には負の額で書き込みます。
 ''' </remarks>
 Public NotInheritable Class Charge
-    Implements IDisposable
+    Implements IDisposable, System.ComponentModel.INotifyPropertyChanged
 
     ''' <summary>料金パターンの単価 (料金区分ごと)。</summary>
     Private ReadOnly _rates As New Dictionary(Of PriceTypes, Rate)
@@ -38,6 +38,11 @@ Public NotInheritable Class Charge
     ''' 料金が変わったときに発生します。
     ''' </summary>
     Public Event ValueChanged(sender As Object, e As EventArgs)
+
+    ''' <summary>
+    ''' 料金 (変えた料金と売上小計) が変わったときに発生します。料金のビューモデルが基本料金と売上小計を見て請求先値引を求め直します。
+    ''' </summary>
+    Public Event PropertyChanged As System.ComponentModel.PropertyChangedEventHandler Implements System.ComponentModel.INotifyPropertyChanged.PropertyChanged
 
 #Region " Properties "
 
@@ -745,6 +750,7 @@ Public NotInheritable Class Charge
         PriceFromRate(PriceTypes.Assistant, _assistCount)
         Calculate()
         RaiseEvent ValueChanged(Me, EventArgs.Empty)
+        RaisePriceChanged("PriceBase")
     End Sub
 
     Private Sub PriceFromRate(type As PriceTypes, count As Decimal)
@@ -755,11 +761,20 @@ Public NotInheritable Class Charge
         End If
     End Sub
 
-    Private Sub SetPrice(type As PriceTypes, value As Decimal?)
+    Private Sub SetPrice(type As PriceTypes, value As Decimal?, <Runtime.CompilerServices.CallerMemberName> Optional name As String = Nothing)
         If Nullable.Equals(GetPrice(type), value) Then Return
         _prices(type) = value
         Calculate()
         RaiseEvent ValueChanged(Me, EventArgs.Empty)
+        RaisePriceChanged(name)
+    End Sub
+
+    ''' <summary>
+    ''' 料金 name と売上小計の変更を通知します。
+    ''' </summary>
+    Private Sub RaisePriceChanged(name As String)
+        RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs(name))
+        RaiseEvent PropertyChanged(Me, New System.ComponentModel.PropertyChangedEventArgs("PriceSubSales"))
     End Sub
 
     Private Sub CalculateTotal()

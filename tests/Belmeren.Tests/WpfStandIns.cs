@@ -9,10 +9,11 @@ namespace Belmeren.Tests
 {
     /// <summary>
     /// Gives WPF's assemblies, which Mono lacks, as stand-ins holding only what the view models and
-    /// models name on the paths the tests run: Window (which IOperatable names; Topmost settable),
+    /// models name on the paths the tests run: Window (which IOperatable names; Topmost settable; no handle),
     /// the base classes of the data grid a view model keeps (Control down to Visual), the message
     /// box enums and a message box whose Show answers a question Yes and a notice OK without showing
-    /// anything, the value converter interface (of the time converter a CSV import uses), the
+    /// anything, the value converter interface (of the time converter a CSV import uses), colours and
+    /// solid brushes (SystemColors.WindowTextBrush among them), the
     /// biller's seal image (BitmapImage and what Biller.SetSeal calls of it), the wait cursor
     /// (Mouse.OverrideCursor, Cursors.Wait) and Application.Current with the calling thread's
     /// dispatcher. Call Install from a test class's constructor, before any such type is touched.
@@ -86,6 +87,18 @@ namespace Belmeren.Tests
             var window = module.DefineType("System.Windows.Window", TypeAttributes.Public | TypeAttributes.Class);
             window.DefineMethod("set_Topmost", MethodAttributes.Public, typeof(void), new[] { typeof(bool) }).GetILGenerator().Emit(OpCodes.Ret);
             var windowType = window.CreateType();
+            // A window's handle (WindowInteropHelper(window).Handle), which owns the checked message boxes: none here.
+            var helper = module.DefineType("System.Windows.Interop.WindowInteropHelper", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Sealed);
+            var helperConstructor = helper.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, new[] { windowType }).GetILGenerator();
+            helperConstructor.Emit(OpCodes.Ldarg_0);
+            helperConstructor.Emit(OpCodes.Call, typeof(object).GetConstructor(Type.EmptyTypes));
+            helperConstructor.Emit(OpCodes.Ret);
+            var handle = helper.DefineMethod("get_Handle", MethodAttributes.Public | MethodAttributes.SpecialName | MethodAttributes.HideBySig, typeof(IntPtr), Type.EmptyTypes);
+            var handleIl = handle.GetILGenerator();
+            handleIl.Emit(OpCodes.Ldsfld, typeof(IntPtr).GetField("Zero"));
+            handleIl.Emit(OpCodes.Ret);
+            helper.DefineProperty("Handle", PropertyAttributes.None, typeof(IntPtr), Type.EmptyTypes).SetGetMethod(handle);
+            helper.CreateType();
             var uiElement = Type.GetType("System.Windows.UIElement, PresentationCore", true);
             var element = DefineClass(module, "System.Windows.FrameworkElement", uiElement);
             DefineClass(module, "System.Windows.Controls.Control", element);
@@ -99,6 +112,7 @@ namespace Belmeren.Tests
             foreach (var show in new[] {
                 (new[] { windowType, typeof(string), typeof(string), button, image, result }, 6),
                 (new[] { windowType, typeof(string), typeof(string) }, 1),
+                (new[] { windowType, typeof(string), typeof(string), button, image }, 1),
                 (new[] { typeof(string), typeof(string), button, image }, 1),
                 // The delivery slips tell of a failed car number save with the six-argument form.
                 (new[] { typeof(string), typeof(string), button, image, result, options }, 1),
@@ -118,22 +132,88 @@ namespace Belmeren.Tests
             }
             converter.CreateType();
             DefineApplication(module);
+            DefineSystemColors(module);
             return assembly;
         }
 
         /// <summary>
-        /// What a delivery slip names for its pattern colour (a brush made from a colour name) and
-        /// an order row for its visibility: types only, their members throw if ever run (the
-        /// pattern colour is off in the settings).
+        /// Colours and brushes: Color as a value with its channels (FromRgb, FromArgb), the named colours the
+        /// order entry's customer panels paint with (Colors.Firebrick, PeachPuff), and a solid brush that keeps
+        /// its colour (Freeze does nothing). A delivery slip's ColorConverter (a colour by name) and an order
+        /// row's Visibility are types only; ConvertFromString throws if ever run (the pattern colour is off
+        /// in the settings).
         /// </summary>
         private static void DefineBrushes(ModuleBuilder module)
         {
-            var color = module.DefineType("System.Windows.Media.Color", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.SequentialLayout, typeof(ValueType)).CreateType();
+            var color = module.DefineType("System.Windows.Media.Color", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.SequentialLayout, typeof(ValueType));
+            var channels = new[] { "A", "R", "G", "B" };
+            var fields = new FieldBuilder[channels.Length];
+            for (var i = 0; i < channels.Length; i++)
+            {
+                fields[i] = color.DefineField("_" + channels[i], typeof(byte), FieldAttributes.Private);
+                var getter = color.DefineMethod("get_" + channels[i], MethodAttributes.Public | MethodAttributes.SpecialName | MethodAttributes.HideBySig, typeof(byte), Type.EmptyTypes);
+                var g = getter.GetILGenerator();
+                g.Emit(OpCodes.Ldarg_0);
+                g.Emit(OpCodes.Ldfld, fields[i]);
+                g.Emit(OpCodes.Ret);
+                color.DefineProperty(channels[i], PropertyAttributes.None, typeof(byte), Type.EmptyTypes).SetGetMethod(getter);
+            }
+            var fromArgb = color.DefineMethod("FromArgb", MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.HideBySig, color, new[] { typeof(byte), typeof(byte), typeof(byte), typeof(byte) });
+            var il = fromArgb.GetILGenerator();
+            var value = il.DeclareLocal(color);
+            il.Emit(OpCodes.Ldloca_S, value);
+            il.Emit(OpCodes.Initobj, color);
+            for (var i = 0; i < fields.Length; i++)
+            {
+                il.Emit(OpCodes.Ldloca_S, value);
+                il.Emit(OpCodes.Ldarg, (short)i);
+                il.Emit(OpCodes.Stfld, fields[i]);
+            }
+            il.Emit(OpCodes.Ldloc, value);
+            il.Emit(OpCodes.Ret);
+            var fromRgb = color.DefineMethod("FromRgb", MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.HideBySig, color, new[] { typeof(byte), typeof(byte), typeof(byte) });
+            il = fromRgb.GetILGenerator();
+            il.Emit(OpCodes.Ldc_I4, 255);
+            il.Emit(OpCodes.Ldarg_0);
+            il.Emit(OpCodes.Ldarg_1);
+            il.Emit(OpCodes.Ldarg_2);
+            il.Emit(OpCodes.Call, fromArgb);
+            il.Emit(OpCodes.Ret);
+            var colorType = color.CreateType();
+
+            var colors = module.DefineType("System.Windows.Media.Colors", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+            foreach (var named in new[] { ("Black", 0x00, 0x00, 0x00), ("Firebrick", 0xB2, 0x22, 0x22), ("PeachPuff", 0xFF, 0xDA, 0xB9) })
+            {
+                var getter = colors.DefineMethod("get_" + named.Item1, MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.SpecialName | MethodAttributes.HideBySig, colorType, Type.EmptyTypes);
+                il = getter.GetILGenerator();
+                il.Emit(OpCodes.Ldc_I4, named.Item2);
+                il.Emit(OpCodes.Ldc_I4, named.Item3);
+                il.Emit(OpCodes.Ldc_I4, named.Item4);
+                il.Emit(OpCodes.Call, colorType.GetMethod("FromRgb"));
+                il.Emit(OpCodes.Ret);
+                colors.DefineProperty(named.Item1, PropertyAttributes.None, colorType, Type.EmptyTypes).SetGetMethod(getter);
+            }
+            colors.CreateType();
+
             var brush = module.DefineType("System.Windows.Media.Brush", TypeAttributes.Public | TypeAttributes.Class);
-            Throw(brush.DefineMethod("Freeze", MethodAttributes.Public, typeof(void), Type.EmptyTypes).GetILGenerator());
+            brush.DefineDefaultConstructor(MethodAttributes.Public);
+            brush.DefineMethod("Freeze", MethodAttributes.Public, typeof(void), Type.EmptyTypes).GetILGenerator().Emit(OpCodes.Ret);
             var brushType = brush.CreateType();
             var solid = module.DefineType("System.Windows.Media.SolidColorBrush", TypeAttributes.Public | TypeAttributes.Class, brushType);
-            Throw(solid.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, new[] { color }).GetILGenerator());
+            var solidColor = solid.DefineField("_color", colorType, FieldAttributes.Private);
+            il = solid.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, new[] { colorType }).GetILGenerator();
+            il.Emit(OpCodes.Ldarg_0);
+            il.Emit(OpCodes.Call, brushType.GetConstructor(Type.EmptyTypes));
+            il.Emit(OpCodes.Ldarg_0);
+            il.Emit(OpCodes.Ldarg_1);
+            il.Emit(OpCodes.Stfld, solidColor);
+            il.Emit(OpCodes.Ret);
+            var colorGetter = solid.DefineMethod("get_Color", MethodAttributes.Public | MethodAttributes.SpecialName | MethodAttributes.HideBySig, colorType, Type.EmptyTypes);
+            il = colorGetter.GetILGenerator();
+            il.Emit(OpCodes.Ldarg_0);
+            il.Emit(OpCodes.Ldfld, solidColor);
+            il.Emit(OpCodes.Ret);
+            solid.DefineProperty("Color", PropertyAttributes.None, colorType, Type.EmptyTypes).SetGetMethod(colorGetter);
             solid.CreateType();
             var converter = module.DefineType("System.Windows.Media.ColorConverter", TypeAttributes.Public | TypeAttributes.Class);
             Throw(converter.DefineMethod("ConvertFromString", MethodAttributes.Public | MethodAttributes.Static, typeof(object), new[] { typeof(string) }).GetILGenerator());
@@ -143,6 +223,23 @@ namespace Belmeren.Tests
             visibility.DefineLiteral("Hidden", 1);
             visibility.DefineLiteral("Collapsed", 2);
             visibility.CreateType();
+        }
+
+        /// <summary>
+        /// SystemColors.WindowTextBrush (black), the customer panels' normal text.
+        /// </summary>
+        private static void DefineSystemColors(ModuleBuilder module)
+        {
+            var colorType = Type.GetType("System.Windows.Media.Color, PresentationCore", true);
+            var solid = Type.GetType("System.Windows.Media.SolidColorBrush, PresentationCore", true);
+            var systemColors = module.DefineType("System.Windows.SystemColors", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Abstract | TypeAttributes.Sealed);
+            var getter = systemColors.DefineMethod("get_WindowTextBrush", MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.SpecialName | MethodAttributes.HideBySig, solid, Type.EmptyTypes);
+            var il = getter.GetILGenerator();
+            il.Emit(OpCodes.Call, Type.GetType("System.Windows.Media.Colors, PresentationCore", true).GetProperty("Black").GetGetMethod());
+            il.Emit(OpCodes.Newobj, solid.GetConstructor(new[] { colorType }));
+            il.Emit(OpCodes.Ret);
+            systemColors.DefineProperty("WindowTextBrush", PropertyAttributes.None, solid, Type.EmptyTypes).SetGetMethod(getter);
+            systemColors.CreateType();
         }
 
         private static void Throw(ILGenerator il)
