@@ -42,6 +42,9 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order.HomeDeliveryWindow(True)
             Case "11060"
                 operatable = New Belmeren.Mivetia.Order.OrderGenerateWindow()
+            Case "11058"
+                ''Caguuu操作
+                operatable = New Belmeren.Mivetia.Telterio.MelbefenGenerateWindow()
             Case "11070"
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"
@@ -83,6 +86,8 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Delivery.ReportListWindow()
             Case "12303"
                 operatable = New Belmeren.Mivetia.Delivery.PlaceListWindow()
+            Case "12200"
+                operatable = New Belmeren.Mivetia.Drivers2.DriverReportListWindow()
             Case "3010", "13010"
                 operatable = New Belmeren.dss.Business.BillSearchForm()
             Case "3020", "13020"
@@ -113,6 +118,10 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Drivers.DriverAllowanceWindow()
             Case "15050"
                 operatable = New Belmeren.Mivetia.Drivers.AllowanceListWindow()
+            Case "15060"
+                operatable = New Belmeren.Mivetia.Drivers2.DriverSalesWindow()
+            Case "15071"
+                operatable = New Belmeren.Mivetia.Drivers2.AllowanceTestWindow()
             Case "3040", "16050"
                 operatable = New Belmeren.Mivetia.Sales.ScheduleSummaryWindow()
             Case "3050", "16060"

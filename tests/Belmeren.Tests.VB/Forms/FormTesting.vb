@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Reflection.Emit
 Imports System.Windows.Forms
 Imports Belmeren.Database
 Imports Belmeren.dss.Forms2
@@ -15,8 +14,6 @@ Namespace Forms
     ''' </summary>
     Friend Module FormTesting
 
-        Private _presentationFramework As Assembly
-        Private _presentationCore As Assembly
         Private _operator As OperatorInfo
         Private ReadOnly _errors As New List(Of Exception)
 
@@ -25,7 +22,8 @@ Namespace Forms
             If _operator IsNot Nothing Then
                 Return
             End If
-            AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf ResolveWpf
+            ' WPF's assemblies, as the C# tests give them (one set of stand-ins for both test runs).
+            Belmeren.Tests.WpfStandIns.Install()
         AddHandler Application.ThreadException, Sub(sender, e) _errors.Add(e.Exception)
             Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
                 SystemInfo.Reset(db)
@@ -172,99 +170,6 @@ Namespace Forms
             Next
             Return cmd
         End Function
-
-        ''' <summary>
-        ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names), the message box
-        ''' enums (in signatures of error helpers) and MessageBox (see DefineMessageBox), Color (of PatternInfo, with its channels), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
-        ''' and methods that name them load.
-        ''' </summary>
-        Private Function ResolveWpf(ByVal sender As Object, ByVal e As ResolveEventArgs) As Assembly
-            Select Case New AssemblyName(e.Name).Name
-                Case "PresentationFramework"
-                    If _presentationFramework Is Nothing Then
-                        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationFramework"), AssemblyBuilderAccess.Run)
-                        Dim moduleBuilder = builder.DefineDynamicModule("PresentationFramework")
-                        moduleBuilder.DefineType("System.Windows.Window", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
-                        Dim enums As New Dictionary(Of String, Type)
-                        For Each name In {"MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions"}
-                            enums(name) = moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
-                        Next
-                        DefineMessageBox(moduleBuilder, enums)
-                        _presentationFramework = builder
-                    End If
-                    Return _presentationFramework
-                Case "PresentationCore"
-                    If _presentationCore Is Nothing Then
-                        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("PresentationCore"), AssemblyBuilderAccess.Run)
-                        Dim moduleBuilder = builder.DefineDynamicModule("PresentationCore")
-                        DefineColor(moduleBuilder)
-                        moduleBuilder.DefineType("System.Windows.Media.Imaging.BitmapImage", TypeAttributes.Public Or TypeAttributes.Class).CreateType()
-                        Dim visibility = moduleBuilder.DefineEnum("System.Windows.Visibility", TypeAttributes.Public, GetType(Integer))
-                        visibility.DefineLiteral("Visible", 0)
-                        visibility.DefineLiteral("Hidden", 1)
-                        visibility.DefineLiteral("Collapsed", 2)
-                        visibility.CreateType()
-                        _presentationCore = builder
-                    End If
-                    Return _presentationCore
-            End Select
-            Return Nothing
-        End Function
-
-        ''' <summary>
-        ''' WPF's Color as a value with its four channels (A, R, G, B) and FromArgb, which WinForms code reads
-        ''' to paint a pattern's colour.
-        ''' </summary>
-        Private Sub DefineColor(ByVal moduleBuilder As ModuleBuilder)
-            Dim color = moduleBuilder.DefineType("System.Windows.Media.Color", TypeAttributes.Public Or TypeAttributes.Sealed Or TypeAttributes.SequentialLayout, GetType(ValueType))
-            Dim names = {"A", "R", "G", "B"}
-            Dim fields = names.Select(Function(n) color.DefineField("_" & n, GetType(Byte), FieldAttributes.Private)).ToArray()
-            For i = 0 To names.Length - 1
-                Dim getter = color.DefineMethod("get_" & names(i), MethodAttributes.Public Or MethodAttributes.SpecialName Or MethodAttributes.HideBySig, GetType(Byte), Type.EmptyTypes)
-                Dim il = getter.GetILGenerator()
-                il.Emit(OpCodes.Ldarg_0)
-                il.Emit(OpCodes.Ldfld, fields(i))
-                il.Emit(OpCodes.Ret)
-                color.DefineProperty(names(i), PropertyAttributes.None, GetType(Byte), Type.EmptyTypes).SetGetMethod(getter)
-            Next
-            Dim fromArgb = color.DefineMethod("FromArgb", MethodAttributes.Public Or MethodAttributes.Static Or MethodAttributes.HideBySig, color, {GetType(Byte), GetType(Byte), GetType(Byte), GetType(Byte)})
-            Dim code = fromArgb.GetILGenerator()
-            Dim value = code.DeclareLocal(color)
-            code.Emit(OpCodes.Ldloca_S, value)
-            code.Emit(OpCodes.Initobj, color)
-            For i = 0 To fields.Length - 1
-                code.Emit(OpCodes.Ldloca_S, value)
-                code.Emit(OpCodes.Ldarg, CShort(i))
-                code.Emit(OpCodes.Stfld, fields(i))
-            Next
-            code.Emit(OpCodes.Ldloc, value)
-            code.Emit(OpCodes.Ret)
-            color.CreateType()
-        End Sub
-
-        ''' <summary>
-        ''' WPF's MessageBox.Show (text[, caption[, buttons[, image[, default]]]]) as the map's route search and the
-        ''' drivers' allowances call it: it throws with the caption and text, so a message the code shows fails the
-        ''' test that reaches it.
-        ''' </summary>
-        Private Sub DefineMessageBox(ByVal moduleBuilder As ModuleBuilder, ByVal enums As Dictionary(Of String, Type))
-            Dim box = moduleBuilder.DefineType("System.Windows.MessageBox", TypeAttributes.Public Or TypeAttributes.Class Or TypeAttributes.Sealed)
-            Dim longForm = {GetType(String), GetType(String), enums("MessageBoxButton"), enums("MessageBoxImage"), enums("MessageBoxResult")}
-            For count = 1 To longForm.Length
-                Dim il = box.DefineMethod("Show", MethodAttributes.Public Or MethodAttributes.Static, enums("MessageBoxResult"), longForm.Take(count).ToArray()).GetILGenerator()
-                If count = 1 Then
-                    il.Emit(OpCodes.Ldstr, "")
-                Else
-                    il.Emit(OpCodes.Ldarg_1)
-                End If
-                il.Emit(OpCodes.Ldstr, ": ")
-                il.Emit(OpCodes.Ldarg_0)
-                il.Emit(OpCodes.Call, GetType(String).GetMethod("Concat", {GetType(String), GetType(String), GetType(String)}))
-                il.Emit(OpCodes.Newobj, GetType(InvalidOperationException).GetConstructor({GetType(String)}))
-                il.Emit(OpCodes.Throw)
-            Next
-            box.CreateType()
-        End Sub
 
     End Module
 
