@@ -279,7 +279,7 @@ namespace Belmeren.Mivetia.Order2
 			_extra2 = 0;
 			_extra3 = 0;
 			_extra4 = 0;
-			_orderStatus = SlipStatus.受付中;
+			_orderStatus = SlipStatus.Accepted;
 			_orderStateBeginDate = DBNull.Value;
 			_rate =  0;
 			_sales =  0;
@@ -298,7 +298,7 @@ namespace Belmeren.Mivetia.Order2
 				return;
 			}
 
-            _Agreed = _sales.GetNumericFloor( _rate );
+            _Agreed = CommonModule.GetNumericFloor( _sales, _rate );
         }
 
         /// <summary>
