@@ -64,14 +64,6 @@ namespace Belmeren.Mivetia.Windows
         public virtual bool CloseParent { get; set; }
 
         /// <summary>
-        /// Dispose が済んだか。
-        /// </summary>
-        protected bool IsDisposed
-        {
-            get { return _disposed; }
-        }
-
-        /// <summary>
         /// 縦スクロールバーを常に表示する一覧を取得または設定します。
         /// </summary>
         public DataPresenterBase MainGrid { get; set; }

@@ -30,8 +30,8 @@ Namespace Forms
             Execute("insert into d_denpyou_rider (denpyou_id, rider_id, rider_order_no, sales, agreed_value, rate, denpyou_status_begin_date, delivery_status_begin_date) values (@p0, @p1, 1, 10000, 8000, 80, now(), now())", _orderId, _first)
         End Sub
 
-        Private Function ArrangedOrder() As Order
-            Return New Order With {.OrderId = _orderId, .Status = SlipStatus.Arranged, .Drivers = OrderDrivers.Create(_orderId)}
+        Private Function ArrangedOrder() As Belmeren.dss.Business.Order
+            Return New Belmeren.dss.Business.Order With {.OrderId = _orderId, .Status = SlipStatus.Arranged, .Drivers = OrderDrivers.Create(_orderId)}
         End Function
 
         <Fact>
