@@ -19,7 +19,7 @@ namespace Belmeren.Mivetia.Common
         private JObject _values = new JObject();
 
         /// <summary>
-        /// 高速代を依頼主の負担とするか (キー "IsHighwayClient")
+        /// 高速道路の利用を荷主が指定したかどうか (キー "IsHighwayClient") を取得・設定します。
         /// </summary>
         public bool IsHighwayClient
         {
@@ -28,7 +28,7 @@ namespace Belmeren.Mivetia.Common
         }
 
         /// <summary>
-        /// 高速道路を深夜に使うか (キー "IsHighwayNight")
+        /// 夜間に高速道路を使うかどうか (キー "IsHighwayNight") を取得・設定します。
         /// </summary>
         public bool IsHighwayNight
         {
@@ -36,10 +36,13 @@ namespace Belmeren.Mivetia.Common
             set { _values["IsHighwayNight"] = value; }
         }
 
+        /// <summary>
+        /// 真偽値の設定を読みます。ないキーや真偽値でない値は false です。
+        /// </summary>
         private bool GetBool(string key)
         {
-            var value = _values[key];
-            return value != null && value.Type == JTokenType.Boolean && value.Value<bool>();
+            var token = _values[key];
+            return token != null && token.Type == JTokenType.Boolean && token.Value<bool>();
         }
 
         /// <summary>

@@ -39,6 +39,85 @@ namespace Belmeren.Tools.Win32
             No = 7,
         }
 
+        /// <summary>[はい] [いいえ] ボタン (MB_YESNO)。</summary>
+        public const int MSGBOX_YESNO = 0x00000004;
+
+        /// <summary>[はい] が押された (IDYES)。</summary>
+        public const int MSGBOX_RESULT_YES = 6;
+
+        /// <summary>[いいえ] が押された (IDNO)。</summary>
+        public const int MSGBOX_RESULT_NO = 7;
+
+        /// <summary>[キャンセル] が押された (IDCANCEL)。</summary>
+        public const int MSGBOX_RESULT_CANCEL = 2;
+
+        /// <summary>メッセージボックスのボタン (MB_ 値)。</summary>
+        public enum SMB_BUTTON : uint
+        {
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>警告アイコン (uType の MB_ICONWARNING)。</summary>
+        public const int MB_ICONWARNING = 0x00000030;
+
+        /// <summary>メッセージボックスのボタンの種類 (uType の MB_ 値)。</summary>
+        public enum MB_SuType : uint
+        {
+            /// <summary>[OK]。</summary>
+            MB_OK = 0x00000000,
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>メッセージボックスで押されたボタンの ID。</summary>
+        public enum MB_Result
+        {
+            /// <summary>[いいえ]。</summary>
+            IDNO = 7,
+        }
+
+        /// <summary>SHMessageBoxCheck の uType に渡すボタンの種類 (MB_ 値)。</summary>
+        public static class MSGBOXPARAMS
+        {
+            /// <summary>[OK]。</summary>
+            public const int MB_OK = 0x00000000;
+            /// <summary>[はい] [いいえ]。</summary>
+            public const int MB_YESNO = 0x00000004;
+        }
+
+        /// <summary>チェックボックス付きメッセージボックスのボタンの種類 (MB_ 値)。</summary>
+        public enum SHMB
+        {
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>メッセージボックスで押されたボタン (ID 値)。</summary>
+        public enum DIALOGRESULT
+        {
+            /// <summary>[キャンセル] (または閉じるボタン)。</summary>
+            IDCANCEL = 2,
+            /// <summary>[いいえ]。</summary>
+            IDNO = 7,
+        }
+
+        /// <summary>メッセージボックスで押されたボタン (ID 値)。</summary>
+        public enum AnswerValue
+        {
+            /// <summary>[はい]。</summary>
+            ID_YES = 6,
+        }
+
+        /// <summary>[キャンセル] (または閉じるボタン) が押された。</summary>
+        public const int ID_CANCEL = 2;
+
+        /// <summary>[はい] が押された。</summary>
+        public const int ID_YES = 6;
+
+        /// <summary>[いいえ] が押された。</summary>
+        public const int ID_NO = 7;
+
         /// <summary>
         /// 「今後このメッセージを表示しない」の答えを保存するキー (HKEY_CURRENT_USER の下)。
         /// </summary>
@@ -73,6 +152,14 @@ namespace Belmeren.Tools.Win32
                 if (dialog.DoNotShowAgain && !string.IsNullOrEmpty(pszRegVal)) Suppress(pszRegVal, dialog.Result);
                 return dialog.Result;
             }
+        }
+
+        /// <summary>
+        /// <see cref="SHMessageBoxCheck(IntPtr, string, string, int, int, string)"/> with the MB_ value given unsigned.
+        /// </summary>
+        public static int SHMessageBoxCheck(IntPtr hwnd, string pszText, string pszTitle, uint uType, int iDefault, string pszRegVal)
+        {
+            return SHMessageBoxCheck(hwnd, pszText, pszTitle, unchecked((int)uType), iDefault, pszRegVal);
         }
 
         private static bool IsSuppressed(string name)

@@ -131,7 +131,7 @@ namespace Belmeren.Mivetia.Order2
 			// Only these three statuses disable the action; every other status, including 受付,
 			// leaves it enabled.
 			if (m_orderForm.Status == SlipStatus.Arranged || m_orderForm.Status == SlipStatus.InLoad ||		// 使用不可
-				m_orderForm.Status == SlipStatus.Delivery ) {
+				m_orderForm.Status == SlipStatus.Deliver ) {
 				m_disabled = true;
 				return;
 			}

@@ -3155,7 +3155,7 @@ namespace Belmeren.Mivetia.Order2
         {
             if (_order.Status == SlipStatus.Arranged
                 || _order.Status == SlipStatus.InLoad
-                || _order.Status == SlipStatus.Delivery
+                || _order.Status == SlipStatus.Deliver
                 )
             {
                 MessageBox.Show(this, BizMessageText.WarnUnableDeleteOrder, "削除エラー", MessageBoxButtons.OK);

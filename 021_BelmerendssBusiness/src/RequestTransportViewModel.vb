@@ -1,41 +1,22 @@
+Imports System.Collections.ObjectModel
 Imports Livet.Commands
+Imports Belmeren.Mivetia.Reports
 Imports Belmeren.Mivetia.Windows
-Imports Belmeren.Tools.Presentation
-Imports Belmeren.Tools.Win32
 
 ''' <summary>
-''' 配車指示書 (依頼送り状) の画面のデータ: 伝票の依頼書 (RequestTranporter) と、積地・納入場所の一覧。
-''' 登録済みの伝票 (OrderId) では保存した依頼書を読み、無ければ伝票から作ります。登録で依頼書を保存します。
-''' 未登録の伝票では依頼書を直すだけで、伝票の登録のときに呼び出し元がそれを保存します。
+''' 依頼送り状 (配車指示書) の画面 (RequestTransportWindow) のビューモデルです。伝票 (OrderId) を渡されると
+''' 保存済みの依頼送り状を、なければ伝票とドライバーから作った依頼送り状 (RequestTranporter) を編集し、
+''' 印刷 (プレビュー) と保存をします。登録前の伝票では開く画面が RequestTranporter と荷受・荷届を渡します。
 ''' </summary>
 Public NotInheritable Class RequestTransportViewModel
     Inherits BaseViewModel
 
-    Private Const ReportTitleDefault As String = "配車指示書"
-
-    Private _RequestTranporter As New RequestTranporter With {.IssueDate = Date.Today, .ReportTitle = ReportTitleDefault}
-    Private _OrderId As Integer
-    Private _Receipts As IEnumerable(Of LightweightCustomer) = New List(Of LightweightCustomer)
-    Private _Delivers As IEnumerable(Of LightweightCustomer) = New List(Of LightweightCustomer)
-
 #Region "プロパティ"
 
-    ''' <summary>画面で直す依頼書</summary>
-    Public Property RequestTranporter As RequestTranporter
-        Get
-            Return _RequestTranporter
-        End Get
-        Set(value As RequestTranporter)
-            If Not Object.Equals(_RequestTranporter, value) Then
-                _RequestTranporter = value
-                RaisePropertyChanged("RequestTranporter")
-                _UpdateCommand?.RaiseCanExecuteChanged()
-            End If
-        End Set
-    End Property
+    Private _OrderId As Integer
 
     ''' <summary>
-    ''' 登録済みの伝票の Id。設定すると保存した依頼書を読み、無ければその伝票から依頼書を作ります。
+    ''' 伝票 ID。設定すると伝票の依頼送り状と荷受先・荷届先を読み込みます。
     ''' </summary>
     Public Property OrderId As Integer
         Get
@@ -44,69 +25,172 @@ Public NotInheritable Class RequestTransportViewModel
         Set(value As Integer)
             If _OrderId = value Then Return
             _OrderId = value
-            If value <> 0 Then
-                Dim saved = RequestTranporter.Create(value)
-                If saved Is Nothing Then
-                    saved = New RequestTranporter With {.ReportTitle = ReportTitleDefault, .Sender = OperatorInfo?.Sender}
-                    saved.SetOrderData(value)
-                End If
-                RequestTranporter = saved
-            End If
             RaisePropertyChanged("OrderId")
-            _UpdateCommand?.RaiseCanExecuteChanged()
+            If value = 0 Then Return
+
+            Dim transporter = RequestTranporter.Create(value)
+            If transporter Is Nothing Then
+                ' Setting the order id reads the order's data (SetOrderData) into the new request.
+                transporter = New RequestTranporter With {.ReportTitle = "配車指示書", .Sender = If(OperatorInfo Is Nothing, "", OperatorInfo.Sender), .IssueDate = Date.Today}
+                transporter.OrderId = value
+            End If
+            RequestTranporter = transporter
+            ReceiptDate = transporter.ReceiptDate
+            DeliverDate = transporter.DeliverDate
+            Dim customers = LightweightCustomers.Create(value)
+            Receipts = customers.Where(Function(c) c.StopAtType <> StopAtType.Deliver).ToList()
+            Delivers = customers.Where(Function(c) c.StopAtType = StopAtType.Deliver).ToList()
         End Set
     End Property
 
-    ''' <summary>依頼先の集配員の Id。設定するとその集配員の連絡先を依頼書に書きます。</summary>
-    Public WriteOnly Property DriverId As Integer
+    Private _DriverId As Integer
+
+    ''' <summary>
+    ''' ドライバー ID。設定すると依頼送り状のドライバー欄をそのドライバーにします (0 は空欄)。
+    ''' </summary>
+    Public Property DriverId As Integer
+        Get
+            Return _DriverId
+        End Get
         Set(value As Integer)
-            RequestTranporter.SetDriverData(value)
+            _DriverId = value
+            RaisePropertyChanged("DriverId")
+            If RequestTranporter IsNot Nothing Then
+                RequestTranporter.SetDriverData(value)
+                RaisePropertyChanged("RequestTranporter")
+            End If
         End Set
     End Property
 
-    ''' <summary>納入日 (依頼書の納入日)</summary>
-    Public Property DeliverDate As Date
+    Private _RequestTranporter As RequestTranporter = New RequestTranporter With {.IssueDate = Date.Today, .ReportTitle = "配車指示書"}
+
+    ''' <summary>
+    ''' 編集する依頼送り状。
+    ''' </summary>
+    Public Property RequestTranporter As RequestTranporter
         Get
-            Return RequestTranporter.DeliverDate
+            Return _RequestTranporter
         End Get
-        Set(value As Date)
-            RequestTranporter.DeliverDate = value
-            RaisePropertyChanged("DeliverDate")
+        Set(value As RequestTranporter)
+            If Object.Equals(_RequestTranporter, value) Then Return
+            _RequestTranporter = value
+            RaisePropertyChanged("RequestTranporter")
+            PrintCommand.RaiseCanExecuteChanged()
         End Set
     End Property
 
-    ''' <summary>積込日 (依頼書の積込日)</summary>
-    Public Property ReceiptDate As Date
+    Private _ReceiptDate As DateTime
+
+    ''' <summary>
+    ''' 積込日。
+    ''' </summary>
+    Public Property ReceiptDate As DateTime
         Get
-            Return RequestTranporter.ReceiptDate
+            Return _ReceiptDate
         End Get
-        Set(value As Date)
-            RequestTranporter.ReceiptDate = value
+        Set(value As DateTime)
+            If _ReceiptDate = value Then Return
+            _ReceiptDate = value
             RaisePropertyChanged("ReceiptDate")
         End Set
     End Property
 
-    ''' <summary>積地の一覧</summary>
+    Private _DeliverDate As DateTime
+
+    ''' <summary>
+    ''' 納入日。
+    ''' </summary>
+    Public Property DeliverDate As DateTime
+        Get
+            Return _DeliverDate
+        End Get
+        Set(value As DateTime)
+            If _DeliverDate = value Then Return
+            _DeliverDate = value
+            RaisePropertyChanged("DeliverDate")
+        End Set
+    End Property
+
+    Private _Receipts As IEnumerable(Of LightweightCustomer) = New List(Of LightweightCustomer)
+
+    ''' <summary>
+    ''' 積地 (荷受先と荷受の立寄先)。
+    ''' </summary>
     Public Property Receipts As IEnumerable(Of LightweightCustomer)
         Get
             Return _Receipts
         End Get
         Set(value As IEnumerable(Of LightweightCustomer))
-            _Receipts = value
+            _Receipts = If(value, New List(Of LightweightCustomer))
             RaisePropertyChanged("Receipts")
         End Set
     End Property
 
-    ''' <summary>納入場所の一覧</summary>
+    Private _Delivers As IEnumerable(Of LightweightCustomer) = New List(Of LightweightCustomer)
+
+    ''' <summary>
+    ''' 納入場所 (荷届先と荷届の立寄先)。
+    ''' </summary>
     Public Property Delivers As IEnumerable(Of LightweightCustomer)
         Get
             Return _Delivers
         End Get
         Set(value As IEnumerable(Of LightweightCustomer))
-            _Delivers = value
+            _Delivers = If(value, New List(Of LightweightCustomer))
             RaisePropertyChanged("Delivers")
         End Set
     End Property
+
+#End Region
+
+#Region "PrintCommand"
+
+    Private _PrintCommand As ViewModelCommand
+
+    Public ReadOnly Property PrintCommand As ViewModelCommand
+        Get
+            If _PrintCommand Is Nothing Then
+                _PrintCommand = New ViewModelCommand(AddressOf Print, AddressOf CanPrint)
+            End If
+            Return _PrintCommand
+        End Get
+    End Property
+
+    Public Function CanPrint() As Boolean
+        Return Not IsWorking AndAlso RequestTranporter IsNot Nothing
+    End Function
+
+    ''' <summary>
+    ''' 依頼送り状を印刷プレビューします。
+    ''' </summary>
+    Public Sub Print()
+        ReportWindow.PrintPreview(CreateReport(), RequestTranporter.ReportTitle, OperatorInfo)
+    End Sub
+
+    ''' <summary>
+    ''' 依頼送り状の帳票を作ります。積地の欄が明細、納入場所の欄が Delivers です。
+    ''' </summary>
+    Public Function CreateReport() As RequestTransportReport
+        Dim request = RequestTranporter
+        request.ReceiptDate = ReceiptDate
+        request.DeliverDate = DeliverDate
+        Return New RequestTransportReport With {
+            .CargoText = request.CargoText,
+            .CarNumber = request.CarNumber,
+            .DriverInfo = request.DriverInfo,
+            .IssueDate = If(request.IssueDate = Date.MinValue, Date.Today, request.IssueDate).ToString("yyyy年M月d日"),
+            .MaterialText = request.MaterialText,
+            .Number = request.Number,
+            .OrderNote = request.OrderNote,
+            .PackingText = request.PackingText,
+            .ReportTitle = request.ReportTitle,
+            .SenderInfo = request.Sender,
+            .SizeText = request.SizeText,
+            .VehicleCountText = request.VehicleCountText,
+            .VehicleText = request.VehicleText,
+            .Delivers = RequestTransportReport.CreateDetails(Delivers, "納入場所名称", "納入場所住所", "納入日", request.DeliverDate, request.DeliverAppoint, request.DeliverNote),
+            .DataSource = RequestTransportReport.CreateDetails(Receipts, "積地名称", "積地住所", "積込日", request.ReceiptDate, request.ReceiptAppoint, request.ReceiptNote)}
+    End Function
 
 #End Region
 
@@ -114,7 +198,6 @@ Public NotInheritable Class RequestTransportViewModel
 
     Private _UpdateCommand As ViewModelCommand
 
-    ''' <summary>登録: 登録済みの伝票の依頼書を保存して閉じます。未登録の伝票では直した依頼書を持って閉じます。</summary>
     Public ReadOnly Property UpdateCommand As ViewModelCommand
         Get
             If _UpdateCommand Is Nothing Then
@@ -124,32 +207,30 @@ Public NotInheritable Class RequestTransportViewModel
         End Get
     End Property
 
-    Private Function CanUpdate() As Boolean
-        Return RequestTranporter IsNot Nothing
+    ''' <summary>
+    ''' 登録済みの伝票の依頼送り状だけを保存できます。
+    ''' </summary>
+    Public Function CanUpdate() As Boolean
+        Return Not IsWorking AndAlso OrderId <> 0 AndAlso RequestTranporter IsNot Nothing AndAlso RequestTranporter.OrderId = OrderId
     End Function
 
-    ''' <summary>依頼書を保存します (登録済みの伝票のとき)。保存できなければ知らせて画面に残ります。</summary>
-    Public Function Save() As Boolean
-        If OrderId = 0 Then Return True
-        RequestTranporter.OrderId = OrderId
-        Return RequestTranporter.Update()
-    End Function
-
-    Private Sub Update()
-        If Save() Then
-            Close()
-        Else
-            NativeMethods.SHMessageBoxCheck(WindowHelper.GetCurrentWindowHandle(), "依頼書を保存できませんでした。", "配車指示書",
-                                            NativeMethods.MessageBoxType.MB_OK, 0, "Belmeren.dss.Business.RequestTransportViewModel.Update")
+    ''' <summary>
+    ''' 依頼送り状を伝票に保存します。
+    ''' </summary>
+    Public Sub Update()
+        RequestTranporter.ReceiptDate = ReceiptDate
+        RequestTranporter.DeliverDate = DeliverDate
+        If Not RequestTranporter.Update() Then
+            Messenger.Raise(New Livet.Messaging.InformationMessage("依頼送り状を保存できませんでした。", "依頼送り状", System.Windows.MessageBoxImage.Warning, "Information"))
         End If
     End Sub
 
 #End Region
 
-    Protected Overrides Sub SetTitle()
-        If _OperatorInfo IsNot Nothing Then
-            Title = String.Format("配車指示書 - [{0} - {1}]", _OperatorInfo.DivisionName, _OperatorInfo.OperatorName)
-        End If
+    Public Overrides Sub RaiseCanExecuteChanged()
+        MyBase.RaiseCanExecuteChanged()
+        PrintCommand.RaiseCanExecuteChanged()
+        UpdateCommand.RaiseCanExecuteChanged()
     End Sub
 
 End Class

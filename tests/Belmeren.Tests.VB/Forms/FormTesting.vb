@@ -175,7 +175,7 @@ Namespace Forms
 
         ''' <summary>
         ''' Gives WPF's assemblies as empty stand-ins: Window (which IOperatable names), the message box
-        ''' enums (in signatures of error helpers) and MessageBox.Show (in data-layer error paths), Color (of PatternInfo, with its channels), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
+        ''' enums (in signatures of error helpers) and MessageBox (see DefineMessageBox), Color (of PatternInfo, with its channels), BitmapImage (Biller's seal) and Visibility (a field of OrderRow), so the classes
         ''' and methods that name them load.
         ''' </summary>
         Private Function ResolveWpf(ByVal sender As Object, ByVal e As ResolveEventArgs) As Assembly
@@ -189,13 +189,7 @@ Namespace Forms
                         For Each name In {"MessageBoxResult", "MessageBoxButton", "MessageBoxImage", "MessageBoxOptions"}
                             enums(name) = moduleBuilder.DefineEnum("System.Windows." & name, TypeAttributes.Public, GetType(Integer)).CreateType()
                         Next
-                        ' MessageBox.Show(text, caption, button, image), named by data-layer error paths; it shows nothing and answers None.
-                        Dim messageBox = moduleBuilder.DefineType("System.Windows.MessageBox", TypeAttributes.Public Or TypeAttributes.Abstract Or TypeAttributes.Sealed)
-                        Dim show = messageBox.DefineMethod("Show", MethodAttributes.Public Or MethodAttributes.Static, enums("MessageBoxResult"), {GetType(String), GetType(String), enums("MessageBoxButton"), enums("MessageBoxImage")})
-                        Dim il = show.GetILGenerator()
-                        il.Emit(OpCodes.Ldc_I4_0)
-                        il.Emit(OpCodes.Ret)
-                        messageBox.CreateType()
+                        DefineMessageBox(moduleBuilder, enums)
                         _presentationFramework = builder
                     End If
                     Return _presentationFramework
@@ -246,6 +240,30 @@ Namespace Forms
             code.Emit(OpCodes.Ldloc, value)
             code.Emit(OpCodes.Ret)
             color.CreateType()
+        End Sub
+
+        ''' <summary>
+        ''' WPF's MessageBox.Show (text[, caption[, buttons[, image[, default]]]]) as the map's route search and the
+        ''' drivers' allowances call it: it throws with the caption and text, so a message the code shows fails the
+        ''' test that reaches it.
+        ''' </summary>
+        Private Sub DefineMessageBox(ByVal moduleBuilder As ModuleBuilder, ByVal enums As Dictionary(Of String, Type))
+            Dim box = moduleBuilder.DefineType("System.Windows.MessageBox", TypeAttributes.Public Or TypeAttributes.Class Or TypeAttributes.Sealed)
+            Dim longForm = {GetType(String), GetType(String), enums("MessageBoxButton"), enums("MessageBoxImage"), enums("MessageBoxResult")}
+            For count = 1 To longForm.Length
+                Dim il = box.DefineMethod("Show", MethodAttributes.Public Or MethodAttributes.Static, enums("MessageBoxResult"), longForm.Take(count).ToArray()).GetILGenerator()
+                If count = 1 Then
+                    il.Emit(OpCodes.Ldstr, "")
+                Else
+                    il.Emit(OpCodes.Ldarg_1)
+                End If
+                il.Emit(OpCodes.Ldstr, ": ")
+                il.Emit(OpCodes.Ldarg_0)
+                il.Emit(OpCodes.Call, GetType(String).GetMethod("Concat", {GetType(String), GetType(String), GetType(String)}))
+                il.Emit(OpCodes.Newobj, GetType(InvalidOperationException).GetConstructor({GetType(String)}))
+                il.Emit(OpCodes.Throw)
+            Next
+            box.CreateType()
         End Sub
 
     End Module

@@ -111,6 +111,18 @@ Namespace Order2
         End Sub
 
         <Fact>
+        Public Sub TheSecondSlipRegistersAnOrderTheSameWay()
+            Dim client = Unique("依頼")
+            Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm2())
+                EnterCustomers(form, client, Unique("荷届"))
+                PriceAndRegister(form)
+            End Using
+
+            Dim orderId = OrderOf(client)
+            Assert.Equal(3300D, CDec(Scalar("select price from d_denpyou_ryoukin where denpyou_id = @p0 and ryoukin_kubun_id = 49", orderId)))
+        End Sub
+
+        <Fact>
         Public Sub AnOrderWithACustomerNotFixedIsNotRegistered()
             Dim client = Unique("依頼")
             Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm())
@@ -136,7 +148,8 @@ Namespace Order2
             Dim clientId = CInt(Scalar("select client_id from d_denpyou where id = @p0", first))
 
             ' The client typed again is taken as the registered one from the duplicates the slip finds.
-            SetSystem("IsValidateDuplicateCustomer", "1")
+            Dim validate = CStr(Scalar("select coalesce(max(value), '') from m_system where search_key = 'IsValidateDuplicateCustomer'"))
+            SetSystem("IsValidateDuplicateCustomer", "True")
             Choices(GetType(CustomerDuplicateForm)) =
                 Sub(dialog)
                     Dim grid = Find(Of DataGridView)(dialog, "gridCustomer")
@@ -159,7 +172,7 @@ Namespace Order2
                 End Using
             Finally
                 Choices.Remove(GetType(CustomerDuplicateForm))
-                SetSystem("IsValidateDuplicateCustomer", "0")
+                SetSystem("IsValidateDuplicateCustomer", validate)
             End Try
             Dim second = OrderOf(client)
             Assert.NotEqual(first, second)
