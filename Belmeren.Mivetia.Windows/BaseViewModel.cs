@@ -116,7 +116,7 @@ namespace Belmeren.Mivetia.Windows
             }
         }
 
-        public bool IsWorking
+        public virtual bool IsWorking
         {
             get { return _IsWorking; }
             set

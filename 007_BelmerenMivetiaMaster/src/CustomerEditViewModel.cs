@@ -408,7 +408,7 @@ namespace Belmeren.Mivetia.Master
 					{
 						CustomerType = CustomerType.Account,
 						CustomerRelayMode = CustomerRelayMode.None,
-						EditState = EditState.Refer,
+						EditState = EditState.Reference,
 						IsLocked = false,
 						IsSelected = true,
 					};

@@ -1246,7 +1246,7 @@ namespace Belmeren.Mivetia.Master
                         MessageBox.Show("不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message,
                             "顧客検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
-                    case (int)MySqlErrorCode.SpatialDoesNotExist:
+                    case (int)MySqlErrorCode.StoredProcedureDoesNotExist:
                         MessageBox.Show("不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message,
                             "顧客検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
@@ -1373,7 +1373,7 @@ namespace Belmeren.Mivetia.Master
                         MessageBox.Show("不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message,
                             "顧客検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
-                    case (int)MySqlErrorCode.SpatialDoesNotExist:
+                    case (int)MySqlErrorCode.StoredProcedureDoesNotExist:
                         MessageBox.Show("不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message,
                             "顧客検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;

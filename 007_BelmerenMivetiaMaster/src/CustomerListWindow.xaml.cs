@@ -73,6 +73,11 @@ namespace Belmeren.Mivetia.Master
         }
 
         /// <summary>
+        /// 呼び出し元 (顧客コントロール) の顧客検索のスタイルを取得、設定します。
+        /// </summary>
+        public CustomerSearchStyle CustomerSearchStyle { get; set; }
+
+        /// <summary>
         /// IsMonthlyを取得、設定します。
         /// </summary>
         public bool IsMonthly
@@ -164,6 +169,23 @@ namespace Belmeren.Mivetia.Master
 
             // The saved layout is applied after the defaults were captured in OnLoaded.
             SetSettings();
+        }
+
+        /// <summary>
+        /// 「列の初期化」が選ばれた時に呼び出されます。
+        /// </summary>
+        void OnResetExecuted(object sender, ExecutedRoutedEventArgs e)
+        {
+            Reset();
+        }
+
+        /// <summary>
+        /// 「選択」が押された時に呼び出されます。選ばれている顧客 (Customer) を返して閉じます。
+        /// </summary>
+        void OnSelectClick(object sender, System.Windows.RoutedEventArgs e)
+        {
+            if (_viewModel.SelectedCustomer == null) return;
+            DialogResult = true;
         }
 
         #endregion
@@ -260,7 +282,7 @@ namespace Belmeren.Mivetia.Master
                             CustomerListFieldsSetting _Section = (CustomerListFieldsSetting)serializer.Deserialize(__FileStream);
                             if (_Section != null)
                             {
-                                _FieldInfos = _Section.FieldInfos;
+                                _FieldInfos = _Section.Fields;
                             }
                         }
                         if (!String.IsNullOrEmpty(_FieldInfos))
@@ -296,7 +318,7 @@ namespace Belmeren.Mivetia.Master
                     CustomerListFieldsSection section = FieldsSection.GetSection<CustomerListFieldsSection>(ConfigurationExpress.GetConfiguration());
                     if (section != null)
                     {
-                        string _FieldInfos = section.FieldInfos;
+                        string _FieldInfos = section.Fields;
                         if (!String.IsNullOrEmpty(_FieldInfos))
                         {
                             foreach (string fieldInfo in _FieldInfos.Split(';'))

@@ -207,8 +207,8 @@ namespace Belmeren.Mivetia.Master
         /// </summary>
         public void Initialize()
         {
-            // Only drivers with DriverAciveType.On are listed, ordered by name.
-            this.Drivers = Belmeren.dss.Business.Drivers.Create(this.OperatorInfo, DriverAciveType.On, true, false).OrderBy(d => d.Name);
+            // Only drivers with DriverAciveType.Active are listed, ordered by name.
+            this.Drivers = Belmeren.dss.Business.Drivers.Create(this.OperatorInfo, DriverAciveType.Active, true, false).OrderBy(d => d.Name);
         }
 
         public bool Contains(DateTime date)

@@ -110,7 +110,7 @@ namespace Belmeren.Mivetia.Master
         public void Regist()
         {
             // Any slip type other than 定期便 is labelled 常駐便 in the confirmation text.
-            var slipType = this.Regular.SlipType == SlipTypes.定期便 ? "定期便" : "常駐便";
+            var slipType = this.Regular.SlipType == SlipTypes.RegularMonthly ? "定期便" : "常駐便";
             var message = new ConfirmationMessage($"月極{slipType}を途中解約します。よろしいですか?", "月極途中解約", MessageBoxImage.None, MessageBoxButton.YesNo, MessageBoxResult.No, "ConfirmBox");
             this.Messenger.Raise(message);
             // A dismissed dialog leaves Response null, which is treated the same as No.

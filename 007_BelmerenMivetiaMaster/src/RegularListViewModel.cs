@@ -692,7 +692,7 @@ namespace Belmeren.Mivetia.Master
 			Patterns = PatternInfos.Create(OperatorInfo, true);
 
 			// ドライバー検索
-			Drivers = Belmeren.dss.Business.Drivers.Create(OperatorInfo, DriverAciveType.Other, true, false).OrderBy(d => d.Name);
+			Drivers = Belmeren.dss.Business.Drivers.Create(OperatorInfo, DriverAciveType.All, true, false).OrderBy(d => d.Name);
 
 			// デフォルト値
 			HideCompletedDeliveries = true;

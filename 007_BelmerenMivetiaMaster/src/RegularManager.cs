@@ -222,7 +222,7 @@ namespace  Belmeren.Mivetia.Master
         public static Boolean RegistCloseManthly( MySqlFacade db, Regular regular, OperatorInfo info, Decimal price ) {
             // This overwrites the caller's Regular: the slip type and charge table are changed in
             // place and stay that way after the call.
-            regular.SlipType = SlipTypes.MonthlyCloseOrder;
+            regular.SlipType = SlipTypes.Close;
             regular.ChargeTable = DataTableFactory.CreateRegularCharge( regular, price );
 
             // Both delivery and receipt schedules finish at the end of today by the server's
@@ -237,7 +237,7 @@ namespace  Belmeren.Mivetia.Master
                 }
             };
 
-            return register.Regist( db, info.OperatorId, SlipTypes.MonthlyCloseOrder );
+            return register.Regist( db, info.OperatorId, SlipTypes.Close );
         }
 
         /// <summary>

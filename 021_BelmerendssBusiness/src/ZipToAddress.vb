@@ -14,7 +14,7 @@ Public NotInheritable Class ZipToAddress
     ''' 郵便番号 (ハイフンは無視) の住所を返します。見つからなければ False です。
     ''' 7 桁でない郵便番号と、サービスが設定されていないときは ArgumentException、通信の失敗は WebException です。
     ''' </summary>
-    Public Shared Function GetAddress(ByVal zipcode As String, ByRef prefecture As String, ByRef address As String) As Boolean
+    Public Shared Function GetAddress(ByVal zipcode As String, <Runtime.InteropServices.Out> ByRef prefecture As String, <Runtime.InteropServices.Out> ByRef address As String) As Boolean
         Dim digits = New String(zipcode.Where(Function(c) Char.IsDigit(c)).ToArray())
         If digits.Length <> 7 Then
             Throw New ArgumentException("郵便番号は 7 桁の数字で入力してください。")
