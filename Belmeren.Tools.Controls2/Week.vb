@@ -23,3 +23,12 @@ Public NotInheritable Class Week
     End Function
 
 End Class
+
+''' <summary>
+''' 曜日の選択のビット (Week と同じ並び) です。
+''' </summary>
+<Flags>
+Public Enum DaysOfWeek As Integer
+    ''' <summary>日曜から土曜まですべて</summary>
+    ALL = 127
+End Enum

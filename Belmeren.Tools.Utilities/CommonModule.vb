@@ -22,6 +22,7 @@ Public Module CommonModule
     ''' <summary>
     ''' 文字列の左から指定した文字数を返す。文字列が短いときはそのまま、Nothing は空文字列。
     ''' </summary>
+    <Extension>
     Public Function Left(value As String, length As Integer) As String
         If String.IsNullOrEmpty(value) OrElse length <= 0 Then Return ""
         If value.Length <= length Then Return value

@@ -594,8 +594,8 @@ namespace Belmeren.Mivetia.Master {
             // 
             this.cstClient.AccountControl = this.cstAccount;
             this.cstClient.BackColor = System.Drawing.Color.Transparent;
-            this.cstClient.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.BASIC;
-            this.cstClient.CustomerType = Belmeren.dss.Business.CustomerType.CUSTOMER;
+            this.cstClient.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Type;
+            this.cstClient.CustomerType = Belmeren.dss.Business.CustomerType.Client;
             this.cstClient.Dock = System.Windows.Forms.DockStyle.Fill;
             this.cstClient.FixButtonCaption = null;
             this.cstClient.IsButtonAddressEnabled = false;
@@ -616,8 +616,8 @@ namespace Belmeren.Mivetia.Master {
             // cstAccount
             // 
             this.cstAccount.BackColor = System.Drawing.Color.Transparent;
-            this.cstAccount.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.BASIC;
-            this.cstAccount.CustomerType = Belmeren.dss.Business.CustomerType.ACCOUNT;
+            this.cstAccount.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Type;
+            this.cstAccount.CustomerType = Belmeren.dss.Business.CustomerType.Account;
             this.cstAccount.Dock = System.Windows.Forms.DockStyle.Fill;
             this.cstAccount.FixButtonCaption = null;
             this.cstAccount.IsButtonAddressEnabled = false;

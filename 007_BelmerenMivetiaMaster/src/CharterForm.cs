@@ -32,7 +32,7 @@ namespace Belmeren.Mivetia.Master
                 return;
 
             this.Visible = false;
-            cstClient.CustomerType = CustomerType.CLIENT;        //届先
+            cstClient.CustomerType = CustomerType.Client;        //届先
             grpRider.Text = m_driverName;
             grpRiderPrice.Text = m_driverName + "支払額";
         }
@@ -136,7 +136,7 @@ namespace Belmeren.Mivetia.Master
                 this.SuspendLayout();
 
                 //修正中として編集フラグを点灯させる
-                cstClient.SetEditState(EditState.MODIFY);
+                cstClient.SetEditState(EditState.Edit);
             }
             finally
             {
@@ -156,7 +156,7 @@ namespace Belmeren.Mivetia.Master
                 this.SuspendLayout();
 
                 //テレホンナンバーブックにある顧客以外を入力しているので、編集状態にしてキーを入力できるようにしておく
-                cstClient.SetEditState(EditState.FIXED);
+                cstClient.SetEditState(EditState.Fixed);
 
                 //届先は変更不可対応有料確認確認メールがいかないので、ReadOnlyを解除する
                 txtNoteOrder.ReadOnly = false;
@@ -256,9 +256,9 @@ namespace Belmeren.Mivetia.Master
                 if (this._regular.RegularId == 0)
                 {
                     cstClient.Clear();
-                    cstClient.SetEditState(EditState.EDIT);
+                    cstClient.SetEditState(EditState.Edit);
                     cstAccount.Clear();
-                    cstAccount.SetEditState(EditState.EDIT);
+                    cstAccount.SetEditState(EditState.Edit);
 
                     // A new contract defaults to the whole current month by server date. For
                     // example, 2024-02-10 gives 2024-02-01 through 2024-02-29, since DaysInMonth
@@ -358,8 +358,8 @@ namespace Belmeren.Mivetia.Master
             cstClient.Clear();
             cstAccount.Clear();
 
-            cstClient.SetEditState(EditState.EDIT);
-            cstAccount.SetEditState(EditState.EDIT);
+            cstClient.SetEditState(EditState.Edit);
+            cstAccount.SetEditState(EditState.Edit);
 
             //契約期間エリア
             txtTitle.Clear();
@@ -420,16 +420,16 @@ namespace Belmeren.Mivetia.Master
 
             //お届先情報 依頼先ではない、別のお届先(請求先と同じ)
             var rCst = new Customer(cstAccount.Customer) {
-                CustomerType = CustomerType.RECEIPT
-                ,OrderNo = DeliveryOrderNo.RECEIPT
+                CustomerType = CustomerType.Receipt
+                ,OrderNo = DeliveryOrderNo.Receipt
             };
             reg.SetReceipt(rCst);
 
             //納品先情報
             var dCst = new Customer(cstAccount.Customer)
             {
-                CustomerType = CustomerType.DELIVER
-                ,OrderNo = DeliveryOrderNo.BOARDING
+                CustomerType = CustomerType.Deliver
+                ,OrderNo = DeliveryOrderNo.Deliver
             };
             reg.SetDeliver(dCst);
 
@@ -473,7 +473,7 @@ namespace Belmeren.Mivetia.Master
             // Clear inside SetRegular would otherwise reset the status.
             SetRegular();
 
-            _regular.Status = SlipStatus.DELETE;
+            _regular.Status = SlipStatus.Cancel;
 
             if (RegularManager.Delete(this._regular, this.OperatorInfo))
             {
@@ -496,7 +496,7 @@ namespace Belmeren.Mivetia.Master
         protected override bool ValidateCustomerFixed()
         {
             //届先が仮登録か入力操作状態になっていたら、確定されてないのでエラー
-            if (m_client.EditState != EditState.FIXED)
+            if (m_client.EditState != EditState.Fixed)
             {
                 MessageBox.Show(this, BizMessageText.WarnNotClientFixed
                     , "登録エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -748,18 +748,18 @@ namespace Belmeren.Mivetia.Master
             //集荷先 例）できるだけ集荷
             cstClient.SetData(this._regular.ClientId);
             cstClient.Person = this._regular.ClientPerson;
-            cstClient.SetEditState(EditState.EDIT);
-            cstClient.EditType = EditType.VIEW;
+            cstClient.SetEditState(EditState.Edit);
+            cstClient.EditType = EditType.Modify;
 
             //請求先
             cstAccount.SetData(this._regular.AccountId);
             cstAccount.Person = this._regular.AccountPerson;
-            cstAccount.SetEditState(EditState.EDIT);
+            cstAccount.SetEditState(EditState.Edit);
 
             //支払い
             PatternInfo p = cboPattern.SelectedItem as PatternInfo;
             payment.SetAccont(cstAccount.CustomerId, p.Id);
-            payment.SetEditState(EditState.INPUT);
+            payment.SetEditState(EditState.Edit);
 
             txtTitle.Text = _regular.Title;
             this.dateFrom.Value = _regular.BeginDate;
@@ -767,7 +767,7 @@ namespace Belmeren.Mivetia.Master
 
             this.week.SetBitCode(_regular.Week);
 
-            if (_regular.SlipType == SlipTypes.ONESTOP)
+            if (_regular.SlipType == SlipTypes.Charter)
             {
                 this.rdoSingly.Checked = true;
                 this.numSingly.Value = _regular.Price;
@@ -779,7 +779,7 @@ namespace Belmeren.Mivetia.Master
             }
             numDiscount.Value = _regular.Discount;
 
-            if (_regular.RiderType == SlipTypes.ONESTOP)
+            if (_regular.RiderType == SlipTypes.Charter)
             {
                 this.rdoRiderSingly.Checked = true;
                 this.numRiderSingly.Value = _regular.RiderPrice;
@@ -841,16 +841,16 @@ namespace Belmeren.Mivetia.Master
             _regular.AccountPerson = cstAccount.Person;
 
             //支払情報
-            _regular.PaymentWay = (PaymentTypes)payment.PaymentWay;
+            _regular.PaymentWay = (PaymentWay)payment.PaymentWay;
             PatternInfo p = (PatternInfo)cboPattern.SelectedItem;
             _regular.PatternId = p.Id;
             // The billing type follows whichever price box is enabled, not the radio button
             // directly. This stays correct only while rdoMonthly_CheckedChanged keeps Enabled in
             // step with the radios.
             if (numMonthly.Enabled)
-                _regular.SlipType = SlipTypes.MANTHLY;
+                _regular.SlipType = SlipTypes.CharterMonthly;
             else
-                _regular.SlipType = SlipTypes.ONESTOP;
+                _regular.SlipType = SlipTypes.Charter;
 
             //削除フラグ
             _regular.IsDeleted = false;
@@ -885,12 +885,12 @@ namespace Belmeren.Mivetia.Master
             //ドライバー
             if (numRiderMonthly.Enabled)
             {
-                _regular.RiderType = SlipTypes.MANTHLY;
+                _regular.RiderType = SlipTypes.CharterMonthly;
                 _regular.RiderPrice = this.numRiderMonthly.Value.GetValueOrDefault();
             }
             else
             {
-                _regular.RiderType = SlipTypes.ONESTOP;
+                _regular.RiderType = SlipTypes.Charter;
                 _regular.RiderPrice = this.numRiderSingly.Value.GetValueOrDefault();
             }
 
@@ -912,13 +912,13 @@ namespace Belmeren.Mivetia.Master
         public void SetDrivers()
         {
             //常駐便設定済みドライバービュー 
-            var type = DriverAciveType.ID;
+            var type = DriverAciveType.All;
 
             // A new contract lists drivers with the EMPTY filter; an existing one uses the ID
             // filter. Drivers with IsExclusive come first, then the list is sorted by Kana.
             if (_regular.RegularId == 0)
             {
-                type = DriverAciveType.EMPTY;
+                type = DriverAciveType.Active;
             }
 
             var itemSource1 = Drivers.Create(OperatorInfo, type, true, true).

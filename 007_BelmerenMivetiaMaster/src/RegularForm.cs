@@ -10,6 +10,8 @@ using Belmeren.Tools.Controls2;
 using Belmeren.Tools.Controls2.Common;
 using Belmeren.Tools.Utilities;
 using Belmeren.Tools.Utilities.Message;
+using CustomerControl = Belmeren.dss.Business.CustomerControl;
+using PaymentControl = Belmeren.dss.Business.PaymentControl;
 
 namespace Belmeren.Mivetia.Master
 {
@@ -60,7 +62,7 @@ namespace Belmeren.Mivetia.Master
             : this()
         {
             this._regular = regular;
-            this._searchStyle = CustomerSearchStyle.None;
+            this._searchStyle = CustomerSearchStyle.Info;
         }
 
         private void btnClear_Click(object sender, EventArgs e)
@@ -200,7 +202,7 @@ namespace Belmeren.Mivetia.Master
             {
                 this.SuspendLayout();
 
-                this.cstClient.SetEditState(EditState.Modify);
+                this.cstClient.SetEditState(EditState.Edit);
                 this.cstReceipt.SetEditState(EditState.Fixed);
                 this.cstDeliver.SetEditState(EditState.Fixed);
             }
@@ -222,17 +224,17 @@ namespace Belmeren.Mivetia.Master
                 // free entry. A known client leaves pickup in its initial state.
                 if (this.cstClient.CustomerId == 0)
                 {
-                    this.cstReceipt.SetEditState(EditState.Modify);
+                    this.cstReceipt.SetEditState(EditState.Edit);
                 }
                 else
                 {
-                    this.cstReceipt.SetEditState(EditState.Initial);
+                    this.cstReceipt.SetEditState(EditState.Selected);
                 }
 
-                this.schReceipt.SetEditState(EditState.Modify);
-                this.cstDeliver.SetEditState(EditState.Modify);
-                this.schDeliver.SetEditState(EditState.Modify);
-                this.cstAccount.SetEditState(EditState.Modify);
+                this.schReceipt.SetEditState(EditState.Edit);
+                this.cstDeliver.SetEditState(EditState.Edit);
+                this.schDeliver.SetEditState(EditState.Edit);
+                this.cstAccount.SetEditState(EditState.Edit);
 
                 // The notes stay read-only until a client is settled.
                 this.txtNoteOrder.ReadOnly = false;
@@ -250,7 +252,7 @@ namespace Belmeren.Mivetia.Master
             {
                 this.SuspendLayout();
 
-                this.cstDeliver.SetEditState(EditState.Modify);
+                this.cstDeliver.SetEditState(EditState.Edit);
             }
             finally
             {
@@ -285,7 +287,7 @@ namespace Belmeren.Mivetia.Master
             {
                 this.SuspendLayout();
 
-                this.cstReceipt.SetEditState(EditState.Modify);
+                this.cstReceipt.SetEditState(EditState.Edit);
             }
             finally
             {
@@ -302,10 +304,10 @@ namespace Belmeren.Mivetia.Master
                 // Settling pickup opens the next steps: drop-off, its times, the stop list and the
                 // map. The pickup address becomes the route start.
                 this.cstReceipt.SetEditState(EditState.Fixed);
-                this.cstDeliver.SetEditState(EditState.Modify);
-                this.schDeliver.SetEditState(EditState.Modify);
-                this.stpInform.SetEditState(EditState.Modify);
-                this._mapControl.SetEditState(EditState.Modify);
+                this.cstDeliver.SetEditState(EditState.Edit);
+                this.schDeliver.SetEditState(EditState.Edit);
+                this.stpInform.SetEditState(EditState.Edit);
+                this._mapControl.SetEditState(EditState.Edit);
                 this._mapControl.SetStartPoint(this.cstReceipt.FullAddress);
             }
             finally
@@ -371,7 +373,7 @@ namespace Belmeren.Mivetia.Master
                 this.SetMapControl("請求先(F2)");
                 this._mapControl.EndSearch += m_mapControl_EndSearch;
                 this._mapControl.TabIndex = 5;
-                this._mapControl.SetEditState(EditState.Active);
+                this._mapControl.SetEditState(EditState.Started);
 
                 // Filling the combo can raise cboPattern_SelectedIndexChanged. That handler casts
                 // SelectedItem to PatternInfo.
@@ -434,10 +436,10 @@ namespace Belmeren.Mivetia.Master
             this.cstDeliver.Clear();
             this.cstAccount.Clear();
 
-            this.cstClient.SetEditState(EditState.Initial);
-            this.cstReceipt.SetEditState(EditState.Active);
-            this.cstDeliver.SetEditState(EditState.Active);
-            this.cstAccount.SetEditState(EditState.Active);
+            this.cstClient.SetEditState(EditState.Selected);
+            this.cstReceipt.SetEditState(EditState.Started);
+            this.cstDeliver.SetEditState(EditState.Started);
+            this.cstAccount.SetEditState(EditState.Started);
 
             this.schReceipt.Clear();
             this.schDeliver.Clear();
@@ -490,7 +492,7 @@ namespace Belmeren.Mivetia.Master
             // SetRegular clears _regular before refilling it. The Deleted status must therefore be
             // set after it, or it would be wiped.
             this.SetRegular();
-            this._regular.Status = SlipStatus.Deleted;
+            this._regular.Status = SlipStatus.Cancel;
 
             // The form is cleared and closed only when the delete succeeds. On failure the inputs
             // stay as they were.
@@ -719,35 +721,35 @@ namespace Belmeren.Mivetia.Master
                 this.cstClient.SetData(this._regular.ClientId, con);
                 this.cstClient.Person = this._regular.ClientPerson;
                 // A stored contract's client cannot be changed here.
-                this.cstClient.SetEditState(EditState.Initial); // 入力はできなくしなければならない
-                this.cstClient.EditType = EditType.Update;
+                this.cstClient.SetEditState(EditState.Selected); // 入力はできなくしなければならない
+                this.cstClient.EditType = EditType.Modify;
                 
                 this.cstReceipt.SetDataOfRegular(this._regular.ReceiptId, this._regular.RegularId, 0, con);
-                this.cstReceipt.SetEditState(EditState.Initial);
-                this.cstReceipt.EditType = EditType.Update;
+                this.cstReceipt.SetEditState(EditState.Selected);
+                this.cstReceipt.EditType = EditType.Modify;
                 
                 this.schReceipt.SetReserve(this._regular.ReceiptReserve);
                 this.schReceipt.SetTimeString(this.cstReceipt.ScheduleTime);
                 
                 this.cstDeliver.SetDataOfRegular(this._regular.DeliverId, this._regular.RegularId, 19, con);
-                this.cstDeliver.SetEditState(EditState.Initial);
-                this.cstDeliver.EditType = EditType.Update;
+                this.cstDeliver.SetEditState(EditState.Selected);
+                this.cstDeliver.EditType = EditType.Modify;
                 
                 this.schDeliver.SetReserve(this._regular.DeliverReserve);
                 this.schDeliver.SetTimeString(this.cstDeliver.ScheduleTime);
                 
                 this.cstAccount.SetData(this._regular.AccountId, con);
                 this.cstAccount.Person = this._regular.AccountPerson;
-                this.cstAccount.SetEditState(EditState.Initial);
+                this.cstAccount.SetEditState(EditState.Selected);
                 
                 var patternInfo = (PatternInfo)this.cboPattern.SelectedItem;
                 this.payment.SetAccont(this.cstAccount.CustomerId, patternInfo.Id, con);
-                this.payment.SetEditState(EditState.Active);
+                this.payment.SetEditState(EditState.Started);
                 
                 // EventLock is set around the table load so that filling the stop list does not
                 // fire its change handling.
                 this.stpInform.EventLock = true;
-                this.stpInform.SetEditState(EditState.Modify);
+                this.stpInform.SetEditState(EditState.Edit);
                 this.stpInform.Table = DataTableFactory.CreateRegulerStopatList(con, this._regular.RegularId);
                 this.stpInform.EventLock = false;
             }
@@ -763,7 +765,7 @@ namespace Belmeren.Mivetia.Master
 
             // One stored Price is shown in the per-trip or monthly box, depending on the slip
             // type.
-            if (this._regular.SlipType == SlipTypes.TeikiSing)
+            if (this._regular.SlipType == SlipTypes.Regular)
             {
                 this.rdoSingly.Checked = true;
                 this.numSingly.Value = this._regular.Price;
@@ -817,11 +819,11 @@ namespace Belmeren.Mivetia.Master
             // with the radio buttons by rdoMonthly_CheckedChanged.
             if (this.numMonthly.Enabled)
             {
-                this._regular.SlipType = SlipTypes.TeikiMonth;
+                this._regular.SlipType = SlipTypes.RegularMonthly;
             }
             else
             {
-                this._regular.SlipType = SlipTypes.TeikiSing;
+                this._regular.SlipType = SlipTypes.Regular;
             }
 
             this._regular.IsDeleted = false;
@@ -855,10 +857,10 @@ namespace Belmeren.Mivetia.Master
 
         private void SetToAccept()
         {
-            this.cstClient.SetEditState(EditState.Modify);
-            this.cstReceipt.SetEditState(EditState.Active);
-            this.cstDeliver.SetEditState(EditState.Active);
-            this.cstAccount.SetEditState(EditState.Active);
+            this.cstClient.SetEditState(EditState.Edit);
+            this.cstReceipt.SetEditState(EditState.Started);
+            this.cstDeliver.SetEditState(EditState.Started);
+            this.cstAccount.SetEditState(EditState.Started);
 
             this.dateRegist.Value = null;
             this.dateUpdate.Value = null;
@@ -1185,7 +1187,7 @@ namespace Belmeren.Mivetia.Master
             // 
             this.cstClient.AccountControl = this.cstAccount;
             this.cstClient.BackColor = System.Drawing.Color.Transparent;
-            this.cstClient.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.None;
+            this.cstClient.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Info;
             this.cstClient.CustomerType = Belmeren.dss.Business.CustomerType.None;
             this.cstClient.Dock = System.Windows.Forms.DockStyle.Fill;
             this.cstClient.FixButtonCaption = null;
@@ -1208,7 +1210,7 @@ namespace Belmeren.Mivetia.Master
             // cstAccount
             // 
             this.cstAccount.BackColor = System.Drawing.Color.Transparent;
-            this.cstAccount.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.None;
+            this.cstAccount.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Info;
             this.cstAccount.CustomerType = Belmeren.dss.Business.CustomerType.Account;
             this.cstAccount.Dock = System.Windows.Forms.DockStyle.Fill;
             this.cstAccount.FixButtonCaption = null;
@@ -1232,7 +1234,7 @@ namespace Belmeren.Mivetia.Master
             this.cstReceipt.AccountControl = this.cstAccount;
             this.cstReceipt.BackColor = System.Drawing.Color.Transparent;
             this.cstReceipt.ClientControl = this.cstClient;
-            this.cstReceipt.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.None;
+            this.cstReceipt.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Info;
             this.cstReceipt.CustomerType = Belmeren.dss.Business.CustomerType.Receipt;
             this.cstReceipt.Dock = System.Windows.Forms.DockStyle.Fill;
             this.cstReceipt.FixButtonCaption = null;
@@ -1256,7 +1258,7 @@ namespace Belmeren.Mivetia.Master
             this.cstDeliver.AccountControl = this.cstAccount;
             this.cstDeliver.BackColor = System.Drawing.Color.Transparent;
             this.cstDeliver.ClientControl = this.cstClient;
-            this.cstDeliver.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.None;
+            this.cstDeliver.CustomerSearchStyle = Belmeren.dss.Business.CustomerSearchStyle.Info;
             this.cstDeliver.CustomerType = Belmeren.dss.Business.CustomerType.Deliver;
             this.cstDeliver.Dock = System.Windows.Forms.DockStyle.Fill;
             this.cstDeliver.FixButtonCaption = null;

@@ -18,4 +18,16 @@ Friend Module BizMessageText
     ''' <summary>契約期間の開始日が終了日より後</summary>
     Public ReadOnly Property WarnInvalidContractSchedule As String = "契約期間の開始日が終了日より後になっています。"
 
+    ''' <summary>依頼主・荷受先・荷届先のどれかが確定されていない</summary>
+    Public ReadOnly Property WarnNotFixed As String = "確定されていない顧客があります。依頼主・荷受先・荷届先を確定してください。"
+
+    ''' <summary>契約期間の日付がない</summary>
+    Public ReadOnly Property WarnNotSetContractDate As String = "契約期間を入力してください。"
+
+    ''' <summary>請求先が月極の顧客でない</summary>
+    Public ReadOnly Property WarnNotMonthlyAccount As String = "請求先が月極 (月締請求・月締集金) の顧客ではありません。"
+
+    ''' <summary>契約期間中の契約の期間を短くしようとした</summary>
+    Public ReadOnly Property WarnShortenContract As String = "契約期間中のため、契約期間を短くすることはできません。"
+
 End Module

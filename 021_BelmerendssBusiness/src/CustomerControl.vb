@@ -1,6 +1,7 @@
 Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
+Imports Belmeren.Database
 Imports Belmeren.dss.Forms2
 Imports Belmeren.Tools.Controls2
 
@@ -13,6 +14,7 @@ Public Class CustomerControl
 
     Private ReadOnly _txtCode As New ExGcTextBox() With {.Name = "txtCustomerCode", .FieldName = "顧客コード", .Dock = DockStyle.Fill}
     Private ReadOnly _btnClear As New Button() With {.Name = "btnClear", .Text = "クリア", .Dock = DockStyle.Fill}
+    Private ReadOnly _btnFix As New Button() With {.Name = "btnFix", .Text = "確 定", .Dock = DockStyle.Fill}
     Private ReadOnly _txtName As New ExGcTextBox() With {.Name = "txtCustomerName", .FieldName = "名称", .Dock = DockStyle.Fill, .ReadOnly = True}
     Private ReadOnly _txtAddress As New ExGcTextBox() With {.Name = "txtAddress", .FieldName = "住所", .Dock = DockStyle.Fill, .ReadOnly = True}
     Private ReadOnly _txtTel As New ExGcTextBox() With {.Name = "txtTel", .FieldName = "電話番号", .Dock = DockStyle.Fill, .ReadOnly = True}
@@ -27,6 +29,15 @@ Public Class CustomerControl
     ''' <summary>顧客コードから顧客を選んだときに発生します。</summary>
     Public Event CustomerSelected As EventHandler
 
+    ''' <summary>確定した顧客を変更ボタンで変更し始めたときに発生します。</summary>
+    Public Event Changed(ByVal sender As Object, ByVal e As CustomerEventArgs)
+
+    ''' <summary>確定ボタンで顧客を確定したときに発生します (顧客が選ばれていなければ知らせて発生しません)。</summary>
+    Public Event Fixed(ByVal sender As Object, ByVal e As CustomerEventArgs)
+
+    ''' <summary>表示している顧客が別の顧客に変わったときに発生します。</summary>
+    Public Event CustomerChanged(ByVal sender As Object, ByVal e As CustomerEventArgs)
+
     Public Sub New()
         Dim table As New TableLayoutPanel() With {.Dock = DockStyle.Fill, .ColumnCount = 3, .RowCount = 5}
         table.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 72.0F))
@@ -34,6 +45,7 @@ Public Class CustomerControl
         table.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 56.0F))
         AddRow(table, 0, "顧客コード", _txtCode)
         table.Controls.Add(_btnClear, 2, 0)
+        table.Controls.Add(_btnFix, 2, 1)
         AddRow(table, 1, "名称", _txtName)
         AddRow(table, 2, "住所", _txtAddress)
         AddRow(table, 3, "電話番号", _txtTel)
@@ -43,6 +55,7 @@ Public Class CustomerControl
         SetEditState(EditState.None)
         AddHandler _txtCode.KeyDown, AddressOf TxtCode_KeyDown
         AddHandler _btnClear.Click, Sub() Clear()
+        AddHandler _btnFix.Click, AddressOf BtnFix_Click
     End Sub
 
 #Region " 設計時に設定する項目 "
@@ -64,8 +77,17 @@ Public Class CustomerControl
     ''' <summary>新規か修正か</summary>
     Public Property EditType As EditType
 
-    ''' <summary>確定ボタンの表示文字列</summary>
+    ''' <summary>確定ボタンの表示文字列 (確定した状態では「変 更」)</summary>
     Public Property FixButtonCaption As String
+        Get
+            Return _fixButtonCaption
+        End Get
+        Set(ByVal value As String)
+            _fixButtonCaption = value
+            ShowFixButton()
+        End Set
+    End Property
+    Private _fixButtonCaption As String = "確 定"
 
     ''' <summary>住所検索ボタンを使えるかどうか</summary>
     Public Property IsButtonAddressEnabled As Boolean
@@ -92,6 +114,10 @@ Public Class CustomerControl
     Public Property IsVisible As Boolean
 
 #End Region
+
+    ''' <summary>確定したときに次に入力する顧客のコントロール</summary>
+    <DefaultValue(CType(Nothing, String))>
+    Public Property NextControl As CustomerControl
 
     ''' <summary>操作者情報</summary>
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
@@ -210,10 +236,30 @@ Public Class CustomerControl
     End Property
 
     ''' <summary>表示している顧客の担当者名</summary>
-    <Browsable(False)>
-    Public ReadOnly Property Person As String
+    <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
+    Public Property Person As String
         Get
             Return _customer.Person
+        End Get
+        Set(ByVal value As String)
+            _customer.Person = value
+            _txtPerson.Text = value
+        End Set
+    End Property
+
+    ''' <summary>表示している顧客の予定時刻 (定期便の顧客。なければ "00:00")</summary>
+    <Browsable(False)>
+    Public ReadOnly Property ScheduleTime As String
+        Get
+            Return If(String.IsNullOrEmpty(_customer.ScheduleTime), "00:00", _customer.ScheduleTime)
+        End Get
+    End Property
+
+    ''' <summary>編集状態</summary>
+    <Browsable(False)>
+    Public ReadOnly Property EditState As EditState
+        Get
+            Return _editState
         End Get
     End Property
 
@@ -233,19 +279,52 @@ Public Class CustomerControl
         End Get
     End Property
 
-    ''' <summary>顧客を表示します。</summary>
+    ''' <summary>顧客を表示します。別の顧客になれば CustomerChanged を発生します。</summary>
     Public Sub SetCustomerInfo(ByVal customer As Customer)
+        Dim oldId = _customer.Id
         _customer = If(customer, New Customer())
         IsSelected = _customer.Id <> 0
         ShowCustomer()
+        If oldId <> _customer.Id Then
+            RaiseEvent CustomerChanged(Me, New CustomerEventArgs(_customer.Id, _editState))
+        End If
+    End Sub
+
+    ''' <summary>顧客マスターの顧客を表示します (ID 0 なら消去します)。</summary>
+    Public Sub SetData(ByVal customerId As Integer)
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            SetData(customerId, db)
+        End Using
+    End Sub
+
+    ''' <summary>顧客マスターの顧客を、開いている接続で読んで表示します (ID 0 なら消去します)。</summary>
+    Public Sub SetData(ByVal customerId As Integer, ByVal db As MySqlFacade)
+        If customerId = 0 Then
+            Clear()
+            Return
+        End If
+        SetCustomerInfo(Customer.Create(db, customerId))
+    End Sub
+
+    ''' <summary>定期便の顧客 (orderNo の枠の、予定時刻と担当者も) を表示します (ID 0 なら消去します)。</summary>
+    Public Sub SetDataOfRegular(ByVal customerId As Integer, ByVal regularId As Integer, ByVal orderNo As Integer, ByVal db As MySqlFacade)
+        If customerId = 0 Then
+            Clear()
+            Return
+        End If
+        SetCustomerInfo(Customer.CreateOfRegular(customerId, regularId, orderNo, db))
     End Sub
 
     ''' <summary>顧客を消去して、Cleared を発生します。</summary>
     Public Sub Clear()
+        Dim oldId = _customer.Id
         _customer = New Customer()
         IsSelected = False
         ShowCustomer()
         RaiseEvent Cleared(Me, EventArgs.Empty)
+        If oldId <> 0 Then
+            RaiseEvent CustomerChanged(Me, New CustomerEventArgs(0, _editState))
+        End If
     End Sub
 
     ''' <summary>別のコントロールと顧客を入れ替えます。</summary>
@@ -266,6 +345,7 @@ Public Class CustomerControl
         For Each box In {_txtName, _txtAddress, _txtTel, _txtPerson}
             box.ReadOnly = Not (IsEditable AndAlso state = EditState.Edit)
         Next
+        ShowFixButton()
     End Sub
 
     ''' <summary>顧客が選ばれているか (名前だけの入力も可)。選ばれていなければコードの欄に移って False を返します (知らせるのは呼び出し側です)。</summary>
@@ -278,7 +358,7 @@ Public Class CustomerControl
     End Function
 
     ''' <summary>顧客が選ばれていないときの知らせの文 (例: 立寄先が選択されていません。)</summary>
-    Public ReadOnly Property NotSelectedMessage As String
+    Public ReadOnly Property ErrorMessage As String
         Get
             Return String.Format("{0}が選択されていません。", CustomerTypeName())
         End Get
@@ -296,6 +376,26 @@ Public Class CustomerControl
         End If
         SetCustomerInfo(found)
         RaiseEvent CustomerSelected(Me, EventArgs.Empty)
+    End Sub
+
+    ''' <summary>
+    ''' 確定ボタン: 確定した状態なら変更を始め (Changed)、選んでいる状態なら顧客を確かめて確定します (Fixed)。
+    ''' </summary>
+    Private Sub BtnFix_Click(ByVal sender As Object, ByVal e As EventArgs)
+        If _editState = EditState.Fixed Then
+            RaiseEvent Changed(Me, New CustomerEventArgs(_customer.Id, _editState))
+            Return
+        End If
+        If Not ValidateInput() Then
+            MessageBox.Show(FindForm(), ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return
+        End If
+        RaiseEvent Fixed(Me, New CustomerEventArgs(_customer.Id, _editState))
+    End Sub
+
+    Private Sub ShowFixButton()
+        _btnFix.Text = If(_editState = EditState.Fixed, "変 更", _fixButtonCaption)
+        _btnFix.Enabled = _editState <> EditState.None AndAlso _editState <> EditState.Reference
     End Sub
 
     Private Sub ShowCustomer()

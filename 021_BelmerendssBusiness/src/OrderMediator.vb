@@ -130,6 +130,24 @@ Public NotInheritable Class OrderMediator
     Public Sub AddStopAt(ByVal stopAt As StopAtInformControl)
         m_stopAtInfirm = stopAt
     End Sub
+
+    ''' <summary>地図を受け取り、その検索ボタンで経路を検索します (Dispose で外します)。</summary>
+    Public Sub AddMap(ByVal map As Map.MapControl)
+        If m_map IsNot Nothing Then
+            RemoveHandler m_map.SearchClick, AddressOf m_map_SearchClick
+        End If
+        m_map = map
+        If m_map IsNot Nothing Then
+            AddHandler m_map.SearchClick, AddressOf m_map_SearchClick
+        End If
+    End Sub
+
+    ''' <summary>地図と請求先を切り替えるボタン (AddMapButton で受け取ったもの)</summary>
+    Friend ReadOnly Property MapButton As Button
+        Get
+            Return m_btnMap
+        End Get
+    End Property
     ''' <summary>
     ''' F1–F12 go to m_btn01–m_btn12 and other keys are ignored; AddFunctionButtons must have run
     ''' first.

@@ -107,7 +107,7 @@ Public NotInheritable Class StopAtForm
     ''' <summary>F11: 立寄先が入っていれば確定して閉じます。</summary>
     Protected Overrides Sub KeyF11()
         If Not _customerControl.ValidateInput() Then
-            MessageBox.Show(Me, _customerControl.NotSelectedMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(Me, _customerControl.ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
         DialogResult = DialogResult.OK

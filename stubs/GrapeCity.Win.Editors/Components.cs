@@ -224,6 +224,8 @@ namespace GrapeCity.Win.Editors
 	/// <summary>A button beside an editor's text.</summary>
 	public abstract class SideButtonBase : Component
 	{
+		/// <summary>Whether the button can be pressed. Kept; the button is not shown.</summary>
+		public bool Enabled { get; set; } = true;
 	}
 
 	/// <summary>The side buttons of an editor.</summary>

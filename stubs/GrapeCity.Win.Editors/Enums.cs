@@ -22,7 +22,9 @@ namespace GrapeCity.Win.Editors
 	public enum HighlightText
 	{
 		None,
-		All
+		All,
+		/// <summary>Only the field the caret is in (no whole-text selection here).</summary>
+		Field
 	}
 
 	/// <summary>When the literal fields of a date editor are shown.</summary>
@@ -61,7 +63,9 @@ namespace GrapeCity.Win.Editors
 		/// <summary>One kanji: 月.</summary>
 		OneKanji,
 		/// <summary>Abbreviated name of the current culture.</summary>
-		Short
+		Short,
+		/// <summary>Abbreviated name of the current culture, as Short.</summary>
+		Abbreviated
 	}
 
 	/// <summary>Look of a field editor's frame.</summary>
@@ -82,7 +86,9 @@ namespace GrapeCity.Win.Editors
 	public enum LengthUnit
 	{
 		Char,
-		TextElement
+		TextElement,
+		/// <summary>Bytes (kept; MaxLength counts characters).</summary>
+		Byte
 	}
 
 	/// <summary>When scroll bars show.</summary>

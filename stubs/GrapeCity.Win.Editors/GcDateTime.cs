@@ -45,6 +45,14 @@ namespace GrapeCity.Win.Editors
 			get { return _displayFields; }
 		}
 
+		private readonly SideButtonCollection _sideButtons = new SideButtonCollection { new DropDownButton () };
+
+		/// <summary>Buttons beside the date: the drop-down (calendar) button the editor starts with. Kept, not shown.</summary>
+		[DesignerSerializationVisibility (DesignerSerializationVisibility.Content)]
+		public SideButtonCollection SideButtons {
+			get { return _sideButtons; }
+		}
+
 		/// <summary>Texts for an empty value. They are kept, not drawn.</summary>
 		[DesignerSerializationVisibility (DesignerSerializationVisibility.Content)]
 		public DateAlternateText AlternateText {

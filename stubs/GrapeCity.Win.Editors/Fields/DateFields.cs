@@ -197,6 +197,7 @@ namespace GrapeCity.Win.Editors.Fields
 			case WeekdayPattern.Ddd:
 				return value.ToString ("ddd", CultureInfo.InvariantCulture);
 			case WeekdayPattern.Short:
+			case WeekdayPattern.Abbreviated:
 				return value.ToString ("ddd", CultureInfo.CurrentCulture);
 			default:
 				return DatePatterns.Japanese.DateTimeFormat.GetShortestDayName (value.DayOfWeek);
