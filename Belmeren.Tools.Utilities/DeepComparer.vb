@@ -77,7 +77,7 @@ Friend NotInheritable Class PairComparer
     End Function
 
     Public Shadows Function GetHashCode(pair As Tuple(Of Object, Object)) As Integer Implements IEqualityComparer(Of Tuple(Of Object, Object)).GetHashCode
-        Return Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item1) * 31 + Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item2)
+        Return Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item1) Xor Runtime.CompilerServices.RuntimeHelpers.GetHashCode(pair.Item2)
     End Function
 
 End Class

@@ -14,10 +14,18 @@ Public NotInheritable Class OperatableFactory
     Public Shared Function Create(ByVal info As OperatorInfo, ByVal elementNo As String) As IOperatable
         Dim operatable As IOperatable = Nothing
         Select Case elementNo
+            Case "5010", "19010"
+                operatable = New Belmeren.Mivetia.Master.CustomerGroupListWindow()
+            Case "5030", "19020"
+                operatable = New Belmeren.Mivetia.Master.CustomerListWindow()
+            Case "19025"
+                operatable = New Belmeren.Mivetia.Master.BranchListWindow()
             Case "5040", "19030"
                 operatable = New Belmeren.Mivetia.Sys.OperatorEditWindow()
             Case "5050", "19040"
                 operatable = New Belmeren.dss.Business.DriverListWindow()
+            Case "5051", "19050"
+                operatable = New Belmeren.Mivetia.Master.StandbyPlaceWindow()
             Case "5061", "19060"
                 operatable = New Belmeren.dss.Business.DeliverPatternWindow()
             Case "5062", "19070"
@@ -30,6 +38,9 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order.HomeDeliveryCustomerWindow()
             Case "19075"
                 operatable = New Belmeren.dss.Business.MaterialWindow()
+            Case "5070", "19080"
+                '定期配送
+                operatable = New Belmeren.Mivetia.Master.RegularListWindow()
             Case "5080", "19090"
                 operatable = New Belmeren.Mivetia.Sys.SystemWindow()
             Case "5081", "19091"
@@ -40,6 +51,9 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Sys.EasySystemWindow()
             Case "11012"
                 operatable = New Belmeren.Mivetia.Order.HomeDeliveryWindow(True)
+            Case "11040"
+                ' This opens the same customer list as 5030/19020 under another code.
+                operatable = New Belmeren.Mivetia.Master.CustomerListWindow()
             Case "11060"
                 operatable = New Belmeren.Mivetia.Order.OrderGenerateWindow()
             Case "11070"

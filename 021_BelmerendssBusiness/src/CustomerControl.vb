@@ -14,7 +14,7 @@ Public Class CustomerControl
 
     Private ReadOnly _txtCode As New ExGcTextBox() With {.Name = "txtCustomerCode", .FieldName = "顧客コード", .Dock = DockStyle.Fill}
     Private ReadOnly _btnClear As New Button() With {.Name = "btnClear", .Text = "クリア", .Dock = DockStyle.Fill}
-    Private ReadOnly _btnFix As New Button() With {.Name = "btnFix", .Text = "確 定", .Dock = DockStyle.Fill}
+    Private ReadOnly _btnFix As New Button() With {.Name = "btnCustomerFix", .Text = "確 定", .Dock = DockStyle.Fill}
     Private ReadOnly _txtName As New ExGcTextBox() With {.Name = "txtCustomerName", .FieldName = "名称", .Dock = DockStyle.Fill, .ReadOnly = True}
     Private ReadOnly _txtAddress As New ExGcTextBox() With {.Name = "txtAddress", .FieldName = "住所", .Dock = DockStyle.Fill, .ReadOnly = True}
     Private ReadOnly _txtTel As New ExGcTextBox() With {.Name = "txtTel", .FieldName = "電話番号", .Dock = DockStyle.Fill, .ReadOnly = True}

@@ -14,8 +14,8 @@ namespace Belmeren.Tests
     /// box enums and a message box whose Show answers a question Yes and a notice OK without showing
     /// anything, the value converter interface (of the time converter a CSV import uses), the
     /// biller's seal image (BitmapImage and what Biller.SetSeal calls of it), the wait cursor
-    /// (Mouse.OverrideCursor, Cursors.Wait) and Application.Current with the calling thread's
-    /// dispatcher. Call Install from a test class's constructor, before any such type is touched.
+    /// (Mouse.OverrideCursor, Cursors.Wait), colours and brushes (see DefineBrushes, SystemColors)
+    /// and Application.Current with the calling thread's dispatcher. Call Install from a test class's constructor, before any such type is touched.
     /// </summary>
     internal static class WpfStandIns
     {
@@ -89,6 +89,7 @@ namespace Belmeren.Tests
             var uiElement = Type.GetType("System.Windows.UIElement, PresentationCore", true);
             var element = DefineClass(module, "System.Windows.FrameworkElement", uiElement);
             DefineClass(module, "System.Windows.Controls.Control", element);
+            DefineSystemColors(module);
 
             var button = DefineEnum(module, "MessageBoxButton", "OK", 0, "OKCancel", 1, "YesNoCancel", 3, "YesNo", 4);
             var image = DefineEnum(module, "MessageBoxImage", "None", 0, "Question", 32, "Exclamation", 48, "Information", 64);
@@ -124,16 +125,30 @@ namespace Belmeren.Tests
         /// <summary>
         /// What a delivery slip names for its pattern colour (a brush made from a colour name) and
         /// an order row for its visibility: types only, their members throw if ever run (the
-        /// pattern colour is off in the settings).
+        /// pattern colour is off in the settings); and the colours and solid brushes the customer
+        /// selector's view model starts with (Colors, Color.FromRgb, a SolidColorBrush of a colour).
         /// </summary>
         private static void DefineBrushes(ModuleBuilder module)
         {
-            var color = module.DefineType("System.Windows.Media.Color", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.SequentialLayout, typeof(ValueType)).CreateType();
+            var colorBuilder = module.DefineType("System.Windows.Media.Color", TypeAttributes.Public | TypeAttributes.Sealed | TypeAttributes.SequentialLayout, typeof(ValueType));
+            ReturnDefault(colorBuilder.DefineMethod("FromRgb", MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.HideBySig, colorBuilder, new[] { typeof(byte), typeof(byte), typeof(byte) }).GetILGenerator(), colorBuilder);
+            var color = colorBuilder.CreateType();
+            var colors = module.DefineType("System.Windows.Media.Colors", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Sealed | TypeAttributes.Abstract);
+            foreach (var name in new[] { "Firebrick", "PeachPuff" })
+            {
+                var getter = colors.DefineMethod("get_" + name, MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.SpecialName | MethodAttributes.HideBySig, color, Type.EmptyTypes);
+                ReturnDefault(getter.GetILGenerator(), color);
+                colors.DefineProperty(name, PropertyAttributes.None, color, Type.EmptyTypes).SetGetMethod(getter);
+            }
+            colors.CreateType();
             var brush = module.DefineType("System.Windows.Media.Brush", TypeAttributes.Public | TypeAttributes.Class);
             Throw(brush.DefineMethod("Freeze", MethodAttributes.Public, typeof(void), Type.EmptyTypes).GetILGenerator());
             var brushType = brush.CreateType();
             var solid = module.DefineType("System.Windows.Media.SolidColorBrush", TypeAttributes.Public | TypeAttributes.Class, brushType);
-            Throw(solid.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, new[] { color }).GetILGenerator());
+            var solidConstructor = solid.DefineConstructor(MethodAttributes.Public, CallingConventions.Standard, new[] { color }).GetILGenerator();
+            solidConstructor.Emit(OpCodes.Ldarg_0);
+            solidConstructor.Emit(OpCodes.Call, brushType.GetConstructor(Type.EmptyTypes));
+            solidConstructor.Emit(OpCodes.Ret);
             solid.CreateType();
             var converter = module.DefineType("System.Windows.Media.ColorConverter", TypeAttributes.Public | TypeAttributes.Class);
             Throw(converter.DefineMethod("ConvertFromString", MethodAttributes.Public | MethodAttributes.Static, typeof(object), new[] { typeof(string) }).GetILGenerator());
@@ -143,6 +158,37 @@ namespace Belmeren.Tests
             visibility.DefineLiteral("Hidden", 1);
             visibility.DefineLiteral("Collapsed", 2);
             visibility.CreateType();
+        }
+
+        /// <summary>
+        /// SystemColors' WindowTextBrush, a new brush each time (the customer selector's view model
+        /// starts its text colours with it).
+        /// </summary>
+        private static void DefineSystemColors(ModuleBuilder module)
+        {
+            var color = Type.GetType("System.Windows.Media.Color, PresentationCore", true);
+            var solid = Type.GetType("System.Windows.Media.SolidColorBrush, PresentationCore", true);
+            var systemColors = module.DefineType("System.Windows.SystemColors", TypeAttributes.Public | TypeAttributes.Class | TypeAttributes.Sealed | TypeAttributes.Abstract);
+            var getter = systemColors.DefineMethod("get_WindowTextBrush", MethodAttributes.Public | MethodAttributes.Static | MethodAttributes.SpecialName | MethodAttributes.HideBySig, solid, Type.EmptyTypes);
+            var il = getter.GetILGenerator();
+            var value = il.DeclareLocal(color);
+            il.Emit(OpCodes.Ldloca_S, value);
+            il.Emit(OpCodes.Initobj, color);
+            il.Emit(OpCodes.Ldloc, value);
+            il.Emit(OpCodes.Newobj, solid.GetConstructor(new[] { color }));
+            il.Emit(OpCodes.Ret);
+            systemColors.DefineProperty("WindowTextBrush", PropertyAttributes.None, solid, Type.EmptyTypes).SetGetMethod(getter);
+            systemColors.CreateType();
+        }
+
+        /// <summary>Returns the default value of a value type.</summary>
+        private static void ReturnDefault(ILGenerator il, Type type)
+        {
+            var value = il.DeclareLocal(type);
+            il.Emit(OpCodes.Ldloca_S, value);
+            il.Emit(OpCodes.Initobj, type);
+            il.Emit(OpCodes.Ldloc, value);
+            il.Emit(OpCodes.Ret);
         }
 
         private static void Throw(ILGenerator il)
