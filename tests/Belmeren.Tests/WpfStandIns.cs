@@ -101,6 +101,8 @@ namespace Belmeren.Tests
                 (new[] { windowType, typeof(string), typeof(string), button, image, result }, 6),
                 (new[] { windowType, typeof(string), typeof(string) }, 1),
                 (new[] { typeof(string), typeof(string), button, image }, 1),
+                // The regular calendar asks whether to overwrite the slips of the days with the five-argument form.
+                (new[] { typeof(string), typeof(string), button, image, result }, 6),
                 // The delivery slips tell of a failed car number save with the six-argument form.
                 (new[] { typeof(string), typeof(string), button, image, result, options }, 1),
                 (new[] { typeof(string), typeof(string) }, 1) })
