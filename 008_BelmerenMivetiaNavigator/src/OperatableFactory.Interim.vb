@@ -162,6 +162,14 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order2.OrderWindow2(info)
             Case "99903"
                 operatable = New Belmeren.Mivetia.Order2.OrderInterruptWindow2(info)
+            Case "1010", "11010"
+                operatable = New Belmeren.Mivetia.Order2.OrderForm()
+            Case "3080", "11030"
+                operatable = New Belmeren.Mivetia.Order2.OrderForm(True)
+            Case "99901"
+                operatable = New Belmeren.Mivetia.Order2.OrderForm2()
+            Case "1020", "11020"
+                operatable = New Belmeren.Mivetia.Order2.OrderListWindow()
         End Select
         Return operatable
     End Function

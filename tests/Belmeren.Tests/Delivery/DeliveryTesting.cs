@@ -53,8 +53,9 @@ namespace Belmeren.Tests.Delivery
         /// </summary>
         public static int NewDriver(string code, string name, string vehicleNo = "")
         {
-            Execute("insert into m_rider (rider_code, rider_mei, tel, fax, cellular_tel, vehicle_no, use_mail, sakujo_flg, taishoku_flg) " +
-                    "values (@p0, @p1, '03-1234-5678', '03-1234-5679', '090-1111-2222', @p2, 0, 0, 0)", code, name, vehicleNo);
+            // In group 0 (no group of its own): the delivery chart reads every driver's group.
+            Execute("insert into m_rider (rider_code, rider_mei, tel, fax, cellular_tel, vehicle_no, group_id, use_mail, sakujo_flg, taishoku_flg) " +
+                    "values (@p0, @p1, '03-1234-5678', '03-1234-5679', '090-1111-2222', @p2, 0, 0, 0, 0)", code, name, vehicleNo);
             var id = Convert.ToInt32(Scalar("select max(id) from m_rider where rider_code = @p0", code));
             Execute("insert into d_rider (rider_id, rider_kintai_id, rider_state_id, rider_state_begin_date, rider_state_begin_time) " +
                     "values (@p0, 1, 1, curdate(), curtime())", id);
