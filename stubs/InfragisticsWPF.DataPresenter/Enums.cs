@@ -11,16 +11,12 @@ namespace Infragistics.Windows.DataPresenter
     }
 
     /// <summary>
-    /// Where a field is fixed in the grid.
+    /// Where a field is fixed while the grid scrolls sideways.
     /// </summary>
     public enum FixedFieldLocation
     {
-        /// <summary>Not fixed: scrolls with the other fields.</summary>
         Scrollable,
-        /// <summary>Fixed to the left edge.</summary>
         FixedToNearEdge,
-        /// <summary>Fixed to the right edge.</summary>
-        FixedToFarEdge,
     }
 
     /// <summary>

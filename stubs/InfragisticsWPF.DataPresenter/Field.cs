@@ -28,6 +28,11 @@ namespace Infragistics.Windows.DataPresenter
             }
         }
 
+        /// <summary>
+        /// Where the item is fixed while the grid scrolls sideways; fixed fields may not be moved.
+        /// </summary>
+        public FixedFieldLocation FixedLocation { get; set; }
+
         protected void OnPropertyChanged(string propertyName)
         {
             var handler = PropertyChanged;
@@ -84,12 +89,6 @@ namespace Infragistics.Windows.DataPresenter
         /// chooser; no column header is drawn here.
         /// </summary>
         public AllowFieldHiding? AllowHiding { get; set; }
-
-        /// <summary>
-        /// Where the field is fixed (scrolls with the others by default). Kept for the callers that read it;
-        /// no column is pinned here.
-        /// </summary>
-        public FixedFieldLocation FixedLocation { get; set; }
 
         /// <summary>
         /// 表示状態を取得・設定します。

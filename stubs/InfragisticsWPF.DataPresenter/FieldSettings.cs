@@ -20,6 +20,11 @@ namespace Infragistics.Windows.DataPresenter
         public bool? ForceCellVirtualization { get; set; }
 
         /// <summary>
+        /// セルを編集できるかを取得・設定します。null はグリッドの既定です。
+        /// </summary>
+        public bool? AllowEdit { get; set; }
+
+        /// <summary>
         /// フィルター行を出すかを取得・設定します。
         /// </summary>
         public bool? AllowRecordFiltering { get; set; }
