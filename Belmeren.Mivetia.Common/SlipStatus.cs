@@ -47,6 +47,9 @@ namespace Belmeren.Mivetia.Common
         /// <summary>求車中の別名: 求車を受けた</summary>
         [Description("求車中")]
         Received = SeekingCar,
+        /// <summary>求車中の別名: 連託 (他社に車両を頼んでいる、ドライバー未割当の状態)</summary>
+        [Description("求車中")]
+        Rentaku = SeekingCar,
         /// <summary>手配済 (ドライバーを割り当てた)</summary>
         [Description("手配済")]
         Arranged = 20,

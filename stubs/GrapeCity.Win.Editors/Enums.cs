@@ -22,7 +22,9 @@ namespace GrapeCity.Win.Editors
 	public enum HighlightText
 	{
 		None,
-		All
+		All,
+		/// <summary>Only the field the caret is in (no whole-text selection here).</summary>
+		Field
 	}
 
 	/// <summary>When the literal fields of a date editor are shown.</summary>
@@ -38,7 +40,9 @@ namespace GrapeCity.Win.Editors
 	public enum KanaMode
 	{
 		Hiragana,
-		Katakana
+		Katakana,
+		/// <summary>Kana typed is written in hiragana.</summary>
+		KanaToHiragana
 	}
 
 	/// <summary>Input scope an IME starts in.</summary>
@@ -59,7 +63,9 @@ namespace GrapeCity.Win.Editors
 		/// <summary>One kanji: 月.</summary>
 		OneKanji,
 		/// <summary>Abbreviated name of the current culture.</summary>
-		Short
+		Short,
+		/// <summary>Abbreviated name of the current culture, as Short.</summary>
+		Abbreviated
 	}
 
 	/// <summary>Look of a field editor's frame.</summary>
@@ -80,7 +86,9 @@ namespace GrapeCity.Win.Editors
 	public enum LengthUnit
 	{
 		Char,
-		TextElement
+		TextElement,
+		/// <summary>Bytes (kept; MaxLength counts characters).</summary>
+		Byte
 	}
 
 	/// <summary>When scroll bars show.</summary>
@@ -94,6 +102,8 @@ namespace GrapeCity.Win.Editors
 	public enum WrapMode
 	{
 		WordWrap,
-		CharWrap
+		CharWrap,
+		/// <summary>Lines do not wrap.</summary>
+		NoWrap
 	}
 }
