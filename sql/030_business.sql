@@ -296,7 +296,7 @@ create table m_rider (
 	line_id int null,
 	use_line_id tinyint(1) not null default 0,
 	use_mail tinyint(1) not null default 0,
-	group_id int null,
+	group_id int not null default 0,
 	charge_group int null,
 	rider_standby_id int null,
 	vehicle_mei varchar(255) null,
