@@ -19,7 +19,7 @@ Public Class RegularTests
         Return customer
     End Function
 
-    Private Shared Function RegisterRegular(beginDate As Date, endDate As Date) As Regular
+    Friend Shared Function RegisterRegular(beginDate As Date, endDate As Date) As Regular
         Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
             SystemInfo.Reset(db)
         End Using

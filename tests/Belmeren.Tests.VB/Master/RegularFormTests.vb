@@ -1,0 +1,73 @@
+Imports System.Windows.Forms
+Imports Belmeren.dss.Business
+Imports Belmeren.Mivetia.Master
+Imports Belmeren.Tests.VB.Forms
+Imports Belmeren.Tools.Controls2
+Imports Xunit
+Namespace Master
+
+    ''' <summary>
+    ''' The regular order form (opened from the regular list, menu 5070/19080): a stored regular is shown
+    ''' and its changes are saved by 更新 (F11); its checks refuse a billing customer that is not monthly.
+    ''' </summary>
+    <Collection("Database")>
+    Public Class RegularFormTests
+        Implements IDisposable
+
+        ''' <summary>The fare pattern of the regulars here (the form chooses it in its pattern list).</summary>
+        Private Const PatternId As Integer = 8007
+
+        Private ReadOnly _regular As Regular
+
+        ''' <summary>
+        ''' A regular in its period, billed monthly, as the regular list gives it to the form. (FormTesting's
+        ''' Prepare is named in full: the reports' Prepare of the root namespace would hide it here.)
+        ''' </summary>
+        Public Sub New()
+            FormTesting.Prepare()
+            Execute("insert ignore into m_ryoukin_kihon (pattern_id, ryoukin_kbn_id, pattern_name, unit_size, price) values (@p0, 1, '定期テスト便', 1, 1000)", PatternId)
+            Dim registered = RegularTests.RegisterRegular(Date.Today.AddDays(-1), Date.Today.AddDays(30))
+            Execute("update b_teikibin set pattern_id = @p0 where id = @p1", PatternId, registered.RegularId)
+            Execute("update m_kokyaku set shiharai_houhou_id = @p0, shime_bi = 20, shiharai_bi = 30, shiharai_site = 1, furikomi_id = 0, shuuryou_houkoku_umu_flg = 0 where id = @p1", CInt(PaymentWay.MonthlyCharge), registered.AccountId)
+            _regular = Regulars.Create(False).Single(Function(r) r.RegularId = registered.RegularId)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Execute("delete from m_ryoukin_kihon where pattern_id = @p0", PatternId)
+        End Sub
+
+        <Fact>
+        Public Sub AStoredRegularIsShownAndItsChangesAreSaved()
+            Using form = Open(New RegularForm(_regular))
+                Dim title = Find(Of ExGcTextBox)(form, "txtTitle")
+                Assert.Equal(_regular.Title, title.Text)
+                Assert.Equal("更 新(F11)", Find(Of Button)(form, "btnRegist").Text)
+                Assert.Equal(5000D, Find(Of ExGcNumber)(form, "numSingly").Value.Value)
+
+                title.Text = "変更後の定期便"
+                Find(Of ExGcNumber)(form, "numSingly").Value = 6000D
+                Dim captions = Answering(Sub() Find(Of Button)(form, "btnRegist").PerformClick(), DialogResult.Yes, DialogResult.OK)
+
+                Assert.Equal({"登録確認", "定期便更新"}, captions)
+            End Using
+            Assert.Equal("変更後の定期便", Scalar("select title from b_teikibin where id = @p0", _regular.RegularId))
+            Assert.Equal(6000D, CDec(Scalar("select price from b_teikibin where id = @p0", _regular.RegularId)))
+        End Sub
+
+        <Fact>
+        Public Sub ABillingCustomerThatIsNotMonthlyIsRefused()
+            Execute("update m_kokyaku set shiharai_houhou_id = @p0 where id = @p1", CInt(PaymentWay.Cash), _regular.AccountId)
+            Dim storedTitle = _regular.Title
+            Using form = Open(New RegularForm(_regular))
+                Find(Of ExGcTextBox)(form, "txtTitle").Text = "変更しない"
+
+                Dim captions = Answering(Sub() Find(Of Button)(form, "btnRegist").PerformClick(), DialogResult.OK)
+
+                Assert.Equal({"登録エラー"}, captions)
+            End Using
+            Assert.Equal(storedTitle, Scalar("select title from b_teikibin where id = @p0", _regular.RegularId))
+        End Sub
+
+    End Class
+
+End Namespace
