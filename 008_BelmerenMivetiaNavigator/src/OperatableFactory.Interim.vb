@@ -56,6 +56,9 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Master.CustomerListWindow()
             Case "11060"
                 operatable = New Belmeren.Mivetia.Order.OrderGenerateWindow()
+            Case "11058"
+                ''Caguuu操作
+                operatable = New Belmeren.Mivetia.Telterio.MelbefenGenerateWindow()
             Case "11070"
                 operatable = New Belmeren.Mivetia.Business.OrderDriversWindow()
             Case "2010", "12010"
@@ -97,6 +100,8 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Delivery.ReportListWindow()
             Case "12303"
                 operatable = New Belmeren.Mivetia.Delivery.PlaceListWindow()
+            Case "12200"
+                operatable = New Belmeren.Mivetia.Drivers2.DriverReportListWindow()
             Case "3010", "13010"
                 operatable = New Belmeren.dss.Business.BillSearchForm()
             Case "3020", "13020"
@@ -127,6 +132,10 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Drivers.DriverAllowanceWindow()
             Case "15050"
                 operatable = New Belmeren.Mivetia.Drivers.AllowanceListWindow()
+            Case "15060"
+                operatable = New Belmeren.Mivetia.Drivers2.DriverSalesWindow()
+            Case "15071"
+                operatable = New Belmeren.Mivetia.Drivers2.AllowanceTestWindow()
             Case "3040", "16050"
                 operatable = New Belmeren.Mivetia.Sales.ScheduleSummaryWindow()
             Case "3050", "16060"
@@ -145,6 +154,22 @@ Public NotInheritable Class OperatableFactory
                 operatable = New Belmeren.Mivetia.Order2.TrashWindow()
             Case "99900"
                 operatable = New Belmeren.Mivetia.Order2.TestWindow()
+            Case "1011", "11011"
+                operatable = New Belmeren.Mivetia.Order2.OrderWindow(info)
+            Case "11014"
+                operatable = New Belmeren.Mivetia.Order2.OrderStandardWindow(info)
+            Case "99902"
+                operatable = New Belmeren.Mivetia.Order2.OrderWindow2(info)
+            Case "99903"
+                operatable = New Belmeren.Mivetia.Order2.OrderInterruptWindow2(info)
+            Case "1010", "11010"
+                operatable = New Belmeren.Mivetia.Order2.OrderForm()
+            Case "3080", "11030"
+                operatable = New Belmeren.Mivetia.Order2.OrderForm(True)
+            Case "99901"
+                operatable = New Belmeren.Mivetia.Order2.OrderForm2()
+            Case "1020", "11020"
+                operatable = New Belmeren.Mivetia.Order2.OrderListWindow()
         End Select
         Return operatable
     End Function
