@@ -176,7 +176,7 @@ Public NotInheritable Class DriverBillDailyWindow
                     For Each fld As Field In flds
                         s += FieldsSection.GetFieldInfoString(fld)
                     Next
-                    setting.FieldInfos = s
+                    setting.Fields = s
                     ' If no date is chosen, the current date is saved.
                     setting.AccountDate = ViewModel.AccountDate.GetValueOrDefault(Date.Now)
                     setting.DriverName = comboDriver.Text
@@ -197,7 +197,7 @@ Public NotInheritable Class DriverBillDailyWindow
             Else
                 Dim sct As DriverBillDailyFieldSection = FieldsSection.GetSection(Of DriverBillDailyFieldSection)(ConfigurationExpress.GetConfiguration)
                 If sct IsNot Nothing Then
-                    Dim fieldInfos As String = sct.FieldInfos
+                    Dim fieldInfos As String = sct.Fields
                     If String.IsNullOrEmpty(fieldInfos) Then
                         Exit Sub
                     End If
