@@ -171,11 +171,6 @@ namespace Infragistics.Windows.DataPresenter
         public event EventHandler<FieldChooserOpeningEventArgs> FieldChooserOpening;
 
         /// <summary>
-        /// Raised by the drawn grid before the user moves a field.
-        /// </summary>
-        public event EventHandler<FieldPositionChangingEventArgs> FieldPositionChanging;
-
-        /// <summary>
         /// Raised by the drawn grid before a filter drop-down opens.
         /// </summary>
         public event EventHandler<RecordFilterDropDownOpeningEventArgs> RecordFilterDropDownOpening;

@@ -81,21 +81,6 @@ namespace Infragistics.Windows.DataPresenter.Events
     }
 
     /// <summary>
-    /// A field is about to be moved to another position; Cancel keeps it where it is.
-    /// </summary>
-    public class FieldPositionChangingEventArgs : EventArgs
-    {
-        public FieldPositionChangingEventArgs(Field field)
-        {
-            Field = field;
-        }
-
-        public Field Field { get; private set; }
-
-        public bool Cancel { get; set; }
-    }
-
-    /// <summary>
     /// The field chooser is about to open.
     /// </summary>
     public class FieldChooserOpeningEventArgs : EventArgs
