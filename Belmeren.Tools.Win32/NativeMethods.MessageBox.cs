@@ -39,6 +39,25 @@ namespace Belmeren.Tools.Win32
             No = 7,
         }
 
+        /// <summary>[はい] [いいえ] ボタン (MB_YESNO)。</summary>
+        public const int MSGBOX_YESNO = 0x00000004;
+
+        /// <summary>[はい] が押された (IDYES)。</summary>
+        public const int MSGBOX_RESULT_YES = 6;
+
+        /// <summary>[いいえ] が押された (IDNO)。</summary>
+        public const int MSGBOX_RESULT_NO = 7;
+
+        /// <summary>[キャンセル] が押された (IDCANCEL)。</summary>
+        public const int MSGBOX_RESULT_CANCEL = 2;
+
+        /// <summary>メッセージボックスのボタン (MB_ 値)。</summary>
+        public enum SMB_BUTTON : uint
+        {
+            /// <summary>[はい] [いいえ]。</summary>
+            MB_YESNO = 0x00000004,
+        }
+
         /// <summary>警告アイコン (uType の MB_ICONWARNING)。</summary>
         public const int MB_ICONWARNING = 0x00000030;
 
@@ -72,6 +91,15 @@ namespace Belmeren.Tools.Win32
         {
             /// <summary>[はい] [いいえ]。</summary>
             MB_YESNO = 0x00000004,
+        }
+
+        /// <summary>メッセージボックスで押されたボタン (ID 値)。</summary>
+        public enum DIALOGRESULT
+        {
+            /// <summary>[キャンセル] (または閉じるボタン)。</summary>
+            IDCANCEL = 2,
+            /// <summary>[いいえ]。</summary>
+            IDNO = 7,
         }
 
         /// <summary>メッセージボックスで押されたボタン (ID 値)。</summary>

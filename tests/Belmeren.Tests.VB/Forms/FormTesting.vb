@@ -139,6 +139,32 @@ Namespace Forms
                 Invoke(Nothing, {window.Handle, [Enum].ToObject(msg, &H12), IntPtr.Zero, IntPtr.Zero})
         End Sub
 
+        ''' <summary>
+        ''' Makes the data bindings of the control and its children follow their sources' PropertyChanged, as
+        ''' .NET's bindings do (Mono's listen only for "...Changed" events). Call after the screen has loaded.
+        ''' </summary>
+        Public Sub FollowBindings(ByVal control As Control)
+            For Each binding As Binding In control.DataBindings
+                Dim source = TryCast(binding.DataSource, System.ComponentModel.INotifyPropertyChanged)
+                If source Is Nothing Then
+                    Continue For
+                End If
+                Dim field = binding.BindingMemberInfo.BindingField
+                Dim current = binding
+                ' Changes made before this call are shown now.
+                current.ReadValue()
+                AddHandler source.PropertyChanged,
+                    Sub(sender, e)
+                        If e.PropertyName = field AndAlso current.Control IsNot Nothing AndAlso Not current.Control.IsDisposed Then
+                            current.ReadValue()
+                        End If
+                    End Sub
+            Next
+            For Each child As Control In control.Controls
+                FollowBindings(child)
+            Next
+        End Sub
+
         ''' <summary>A control of the form by name.</summary>
         Public Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
             Dim found = form.Controls.Find(name, True)
@@ -164,6 +190,11 @@ Namespace Forms
                         End If
                         captions.Add(dialog.Text)
                         LastMessages.Add(dialog.Text & ": " & MessageText(dialog))
+                        Dim choose As Action(Of Form) = Nothing
+                        If Choices.TryGetValue(dialog.GetType(), choose) Then
+                            choose(dialog)
+                            Return
+                        End If
                         dialog.DialogResult = If(answers.Length = 0, DialogResult.OK, answers(Math.Min(captions.Count, answers.Length) - 1))
                     End Sub
                 timer.Start()
@@ -173,6 +204,12 @@ Namespace Forms
             ThrowErrors()
             Return captions
         End Function
+
+        ''' <summary>
+        ''' How Answering handles a dialog of a type instead of answering it (e.g. choosing a row and pressing
+        ''' its button). A test that adds a choice removes it when done.
+        ''' </summary>
+        Public ReadOnly Property Choices As New Dictionary(Of Type, Action(Of Form))
 
             ''' <summary>The captions and texts of the dialogs answered so far (for a failing test's message).</summary>
         Public ReadOnly Property LastMessages As New List(Of String)
