@@ -37,14 +37,14 @@ Namespace Forms
         <Fact>
         Public Sub ADriverChosenInTheEmptyPlaceIsAddedAfterTheOrdersDriverAndSaved()
             Dim order = ArrangedOrder()
-            Using form = Open(New OrderDriverForm With {.Order = order})
+            Open(New OrderDriverForm With {.Order = order}, Sub(form)
                 Assert.Equal(2, form.DriverControls.Count)
                 Find(Of BizComboBox)(form.DriverControls(1), "cboDriver").SelectedValue = _second
 
                 Find(Of Button)(form, "btnFix").PerformClick()
 
                 Assert.Equal(DialogResult.OK, form.DialogResult)
-            End Using
+            End Sub)
             Assert.Equal(_first, order.Drivers.GetDriver(1).DriverId)
             Assert.Equal(8000D, order.Drivers.GetDriver(1).Agreed.Value)
             Assert.Equal(_second, order.Drivers.GetDriver(2).DriverId)
@@ -59,11 +59,11 @@ Namespace Forms
         <Fact>
         Public Sub APlaceWhoseDriverIsClearedIsDropped()
             Dim order = ArrangedOrder()
-            Using form = Open(New OrderDriverForm With {.Order = order})
+            Open(New OrderDriverForm With {.Order = order}, Sub(form)
                 Find(Of BizComboBox)(form.DriverControls(0), "cboDriver").SelectedIndex = 0
 
                 Find(Of Button)(form, "btnFix").PerformClick()
-            End Using
+            End Sub)
 
             Assert.Equal(0, order.Drivers.Count)
         End Sub

@@ -12,7 +12,7 @@ Namespace Map
         ''' </summary>
         <Fact>
         Public Sub ARouteTakesTheTimeOfItsDistance()
-            ' A failed search shows WPF's message box, which FormTesting gives under Mono.
+            ' RouteCalculator names WPF's message box, which FormTesting's stand-ins give under Mono.
             Forms.FormTesting.Prepare()
             Dim calculator As New RouteCalculator With {
                 .Route = ComputeRoute("愛知県名古屋市中区栄", "京都府京都市下京区東塩小路町", True),

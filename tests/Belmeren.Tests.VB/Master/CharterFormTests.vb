@@ -39,7 +39,7 @@ Namespace Master
 
         <Fact>
         Public Sub AStoredCharterIsShownAndItsChangesAreSaved()
-            Using form = Open(New CharterForm(_charter))
+            Open(New CharterForm(_charter), Sub(form)
                 Assert.Equal(_charter.Title, Find(Of ExGcTextBox)(form, "txtTitle").Text)
                 Assert.Equal(_driverId, CInt(Find(Of ComboBox)(form, "cboRider").SelectedValue))
                 Assert.Equal(8D, Find(Of ExGcNumber)(form, "numBeginHour").Value.Value)
@@ -59,7 +59,7 @@ Namespace Master
                 End Try
 
                 Assert.Equal({"常駐便登録", "登録確認", "常駐便更新"}, captions)
-            End Using
+            End Sub)
             Assert.Equal("変更後の常駐便", Scalar("select title from b_teikibin where id = @p0", _charter.RegularId))
             Assert.Equal("18:15", Scalar("select end_time from b_teikibin where id = @p0", _charter.RegularId).ToString())
         End Sub

@@ -38,7 +38,7 @@ Namespace Master
 
         <Fact>
         Public Sub AStoredRegularIsShownAndItsChangesAreSaved()
-            Using form = Open(New RegularForm(_regular))
+            Open(New RegularForm(_regular), Sub(form)
                 Dim title = Find(Of ExGcTextBox)(form, "txtTitle")
                 Assert.Equal(_regular.Title, title.Text)
                 Assert.Equal("更 新(F11)", Find(Of Button)(form, "btnRegist").Text)
@@ -49,7 +49,7 @@ Namespace Master
                 Dim captions = Answering(Sub() Find(Of Button)(form, "btnRegist").PerformClick(), DialogResult.Yes, DialogResult.OK)
 
                 Assert.Equal({"登録確認", "定期便更新"}, captions)
-            End Using
+            End Sub)
             Assert.Equal("変更後の定期便", Scalar("select title from b_teikibin where id = @p0", _regular.RegularId))
             Assert.Equal(6000D, CDec(Scalar("select price from b_teikibin where id = @p0", _regular.RegularId)))
         End Sub
@@ -58,13 +58,13 @@ Namespace Master
         Public Sub ABillingCustomerThatIsNotMonthlyIsRefused()
             Execute("update m_kokyaku set shiharai_houhou_id = @p0 where id = @p1", CInt(PaymentWay.Cash), _regular.AccountId)
             Dim storedTitle = _regular.Title
-            Using form = Open(New RegularForm(_regular))
+            Open(New RegularForm(_regular), Sub(form)
                 Find(Of ExGcTextBox)(form, "txtTitle").Text = "変更しない"
 
                 Dim captions = Answering(Sub() Find(Of Button)(form, "btnRegist").PerformClick(), DialogResult.OK)
 
                 Assert.Equal({"登録エラー"}, captions)
-            End Using
+            End Sub)
             Assert.Equal(storedTitle, Scalar("select title from b_teikibin where id = @p0", _regular.RegularId))
         End Sub
 

@@ -27,11 +27,12 @@ Namespace Order2
             Execute("insert into m_ryoukin_kihon (pattern_id, ryoukin_kbn_id, pattern_name, unit_size, price, calculate_type) values (@p0, 1, @p1, 10, 1000, 2)", _pattern, Unique("距離"))
         End Sub
 
-        Private Shared Function OpenSlip(Of T As {Form, Belmeren.dss.Forms2.IOperatable})(ByVal form As T) As T
-            Open(form)
-            FollowBindings(form)
-            Return form
-        End Function
+        Private Shared Sub OpenSlip(Of T As {Form, Belmeren.dss.Forms2.IOperatable})(ByVal form As T, ByVal steps As Action(Of T))
+            Open(form, Sub(slip)
+                FollowBindings(slip)
+                steps(slip)
+            End Sub)
+        End Sub
 
         Private Shared Function Press(ByVal form As Control, ByVal key As Integer, ByVal ParamArray answers() As DialogResult) As List(Of String)
             Return Answering(Sub() Find(Of FunctionButton)(form, "btn" & key.ToString("00")).PerformClick(), answers)
@@ -90,7 +91,7 @@ Namespace Order2
         Public Sub AnOrderEnteredForItsCustomersIsPricedByThePatternAndRegistered()
             Dim client = Unique("依頼")
             Dim deliver = Unique("荷届")
-            Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm())
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(), Sub(form)
                 EnterCustomers(form, client, deliver)
                 Dim charge = Find(Of ChargeControl)(form, "charge")
                 Find(Of ColorBoxComboBox)(charge, "cboPattern").SelectedValue = _pattern
@@ -107,16 +108,16 @@ Namespace Order2
                 Assert.Equal(deliver, CStr(Scalar("select kokyaku_mei from d_denpyou_kokyaku where denpyou_id = @p0 and order_no = 19", orderId)))
                 Assert.Equal(client, CStr(Scalar("select kokyaku_mei from d_denpyou_kokyaku where denpyou_id = @p0 and order_no = 0", orderId)))
                 Assert.Equal("受付可(F1)", Find(Of FunctionButton)(form, "btn01").Text)
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub TheSecondSlipRegistersAnOrderTheSameWay()
             Dim client = Unique("依頼")
-            Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm2())
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm2(), Sub(form)
                 EnterCustomers(form, client, Unique("荷届"))
                 PriceAndRegister(form)
-            End Using
+            End Sub)
 
             Dim orderId = OrderOf(client)
             Assert.Equal(3300D, CDec(Scalar("select price from d_denpyou_ryoukin where denpyou_id = @p0 and ryoukin_kubun_id = 49", orderId)))
@@ -125,7 +126,7 @@ Namespace Order2
         <Fact>
         Public Sub AnOrderWithACustomerNotFixedIsNotRegistered()
             Dim client = Unique("依頼")
-            Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm())
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(), Sub(form)
                 Press(form, 1)
                 Fill(form, "cstClient", client, "0312345678", "架空町1-1")
 
@@ -133,17 +134,17 @@ Namespace Order2
 
                 Assert.Equal({"伝票登録"}, captions)
                 Assert.Equal(0, CInt(Scalar("select count(*) from m_kokyaku where kokyaku_mei = @p0", client)))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub AClientsPastOrderIsCopiedFromTheHistory()
             Dim client = Unique("依頼")
             Dim deliver = Unique("荷届")
-            Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm())
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(), Sub(form)
                 EnterCustomers(form, client, deliver)
                 PriceAndRegister(form)
-            End Using
+            End Sub)
             Dim first = OrderOf(client)
             Dim clientId = CInt(Scalar("select client_id from d_denpyou where id = @p0", first))
 
@@ -157,7 +158,7 @@ Namespace Order2
                     Find(Of Button)(dialog, "btnFixed").PerformClick()
                 End Sub
             Try
-                Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm())
+                OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(), Sub(form)
                     Press(form, 1)
                     Fill(form, "cstClient", client, Telephone(client), "架空町1-1")
                     Click(form, "cstClient", "btnFix")
@@ -169,7 +170,7 @@ Namespace Order2
                     Assert.Equal(deliver, Find(Of ExGcTextBox)(Find(Of CustomerControl)(form, "cstDeliver"), "txtCustomerName").Text)
                     Assert.Equal(_pattern, Find(Of ChargeControl)(form, "charge").PatternId)
                     Press(form, 11, DialogResult.Yes)
-                End Using
+                End Sub)
             Finally
                 Choices.Remove(GetType(CustomerDuplicateForm))
                 SetSystem("IsValidateDuplicateCustomer", validate)
@@ -191,33 +192,33 @@ Namespace Order2
         <Fact>
         Public Sub ARegisteredOrderIsDeletedButNotOnceItIsArranged()
             Dim client = Unique("依頼")
-            Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm())
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(), Sub(form)
                 EnterCustomers(form, client, Unique("荷届"))
                 PriceAndRegister(form)
-            End Using
+            End Sub)
             Dim orderId = OrderOf(client)
 
             Execute("update d_denpyou set denpyou_status = 20 where id = @p0", orderId)
-            Using form = OpenSlip(DirectCast(Slip(orderId), Belmeren.Mivetia.Order2.OrderForm))
+            OpenSlip(DirectCast(Slip(orderId), Belmeren.Mivetia.Order2.OrderForm), Sub(form)
                 Assert.False(Find(Of FunctionButton)(form, "btn09").Enabled)
-            End Using
+            End Sub)
 
             Execute("update d_denpyou set denpyou_status = 10 where id = @p0", orderId)
-            Using form = OpenSlip(DirectCast(Slip(orderId), Belmeren.Mivetia.Order2.OrderForm))
+            OpenSlip(DirectCast(Slip(orderId), Belmeren.Mivetia.Order2.OrderForm), Sub(form)
                 Dim captions = Press(form, 9, DialogResult.Yes)
 
                 Assert.Contains("削除確認", captions)
                 Assert.Equal(1, CInt(Scalar("select sakujo_flg from d_denpyou where id = @p0", orderId)))
-            End Using
+            End Sub)
         End Sub
 
         <Fact>
         Public Sub AnInterruptOrderIsFinishedOnItsRegistrationDate()
             Dim client = Unique("依頼")
-            Using form = OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(True))
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(True), Sub(form)
                 EnterCustomers(form, client, Unique("荷届"))
                 PriceAndRegister(form)
-            End Using
+            End Sub)
             Dim orderId = OrderOf(client)
 
             Assert.Equal(CDate(Scalar("select date(touroku_date) from d_denpyou where id = @p0", orderId)), CDate(Scalar("select date(account_date) from d_denpyou where id = @p0", orderId)))
