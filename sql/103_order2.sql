@@ -1,14 +1,7 @@
--- Part 003 (order entry): the menu rows and the columns its screens need.
+-- Part 003 (order entry): the menu rows its screens need.
 
 -- The settings the order entry screens read (RequiredCustomerKana/Name, IsCopyAccountNote/OrderNote, ...) are seeded
 -- in 115_sys.sql.
-
--- The person who received the goods at a stop is a name (the order register writes text into it).
-alter table d_denpyou_kokyaku modify column receipt_person varchar(255) null;
-
--- The transport request's pickup time and note are text (RequestTranporter writes them as strings).
-alter table d_denpyou_request_transport modify column receipt_appoint varchar(255) null;
-alter table d_denpyou_request_transport modify column receipt_note text null;
 
 -- Menu: order entry's deleted orders (11013) and the alternative order screens (99900-99903).
 insert ignore into m_menu_element (element_id, button_caption, authorities) values

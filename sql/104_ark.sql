@@ -1,5 +1,5 @@
 -- Part 004 (Ark: drivers' daily and monthly bills): the daily bill a driver's day is settled in, and the menu entries of
--- its screens, under the bill menu 13000.
+-- its screens, under the drivers' pay menu 15000.
 
 -- A driver's daily bill as confirmed on the daily bill screen (DriverOrders.Regist), listed by the history screen and the
 -- monthly bill (DriverDailyBills). account_code is yymmdd-NNNN of the account date; deleted bills keep their number.
@@ -33,9 +33,9 @@ create table if not exists d_seikyuu_driver_daily (
 );
 
 insert ignore into m_menu_element (element_id, button_caption, authorities) values
-	(15031, 'ドライバー請求(日次)', 4),
-	(15032, 'ドライバー請求履歴(日次)', 4);
+	(15031, 'ドライバー請求(日次)', 8),
+	(15032, 'ドライバー請求履歴(日次)', 8);
 
 insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_id) values
-	(13, 15031, 1, 0, 66),
-	(13, 15032, 1, 0, 67);
+	(15, 15031, 1, 0, 66),
+	(15, 15032, 1, 0, 67);

@@ -90,8 +90,3 @@ insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_i
 	(12, 12301, 1, 0, 20),
 	(12, 12302, 1, 0, 21),
 	(12, 12303, 1, 0, 22);
-
--- The transport request's pickup appointment and note are texts (the request form writes "09:00 午前" and a note).
-alter table d_denpyou_request_transport
-	modify column receipt_appoint varchar(255) null,
-	modify column receipt_note text null;

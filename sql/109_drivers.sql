@@ -1,5 +1,5 @@
 -- Part 009 (drivers' bills and allowances): the columns its queries read and write, and the menu entries of its screens,
--- under the bill menu 13000.
+-- under the drivers' pay menu 15000.
 
 -- A driver's bill as submitted (DriverBillRegister), its payment (DriverBillHistory/DriverBillHistories).
 alter table d_seikyuu_rider add column if not exists rider_id int null;
@@ -38,17 +38,17 @@ create table if not exists d_denpyou_driver_takuhaibin (
 );
 
 insert ignore into m_menu_element (element_id, button_caption, authorities) values
-	(15010, '下払請求検索', 4),
-	(15011, '下払請求検索(2)', 4),
-	(15020, '下払請求取消変更', 4),
-	(15021, '下払請求取消変更(2)', 4),
-	(15040, '乗務員手当', 4),
-	(15050, '手当一覧', 4);
+	(15010, '下払請求検索', 8),
+	(15011, '下払請求検索(2)', 8),
+	(15020, '下払請求取消変更', 8),
+	(15021, '下払請求取消変更(2)', 8),
+	(15040, '乗務員手当', 8),
+	(15050, '手当一覧', 8);
 
 insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_id) values
-	(13, 15010, 1, 0, 60),
-	(13, 15011, 1, 0, 61),
-	(13, 15020, 1, 0, 62),
-	(13, 15021, 1, 0, 63),
-	(13, 15040, 1, 0, 64),
-	(13, 15050, 1, 0, 65);
+	(15, 15010, 1, 0, 60),
+	(15, 15011, 1, 0, 61),
+	(15, 15020, 1, 0, 62),
+	(15, 15021, 1, 0, 63),
+	(15, 15040, 1, 0, 64),
+	(15, 15050, 1, 0, 65);

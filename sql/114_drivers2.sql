@@ -38,10 +38,10 @@ create table if not exists m_daily_inspection (
 
 insert ignore into m_menu_element (element_id, button_caption, authorities) values
 	(12200, '運転日報一覧', 2),
-	(15060, 'ドライバー売上一覧', 4),
-	(15071, 'ドライバー支払一覧', 4);
+	(15060, 'ドライバー売上一覧', 8),
+	(15071, 'ドライバー支払一覧', 8);
 
 insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_id) values
 	(12, 12200, 1, 0, 70),
-	(13, 15060, 1, 0, 71),
-	(13, 15071, 1, 0, 72);
+	(15, 15060, 1, 0, 71),
+	(15, 15071, 1, 0, 72);

@@ -43,7 +43,7 @@ insert ignore into m_menu_element (element_id, button_caption, authorities) valu
 	(11012, '宅配便受付', 1),
 	(11060, '伝票一括登録', 1),
 	(13031, '締め処理', 4),
-	(15030, 'ドライバー売上', 2),
+	(15030, 'ドライバー売上', 8),
 	(19072, '宅配便マスタ', 32),
 	(19073, '宅配便ドライバー', 32),
 	(19074, '宅配便顧客', 32);
@@ -51,7 +51,7 @@ insert ignore into m_menu_element (element_id, button_caption, authorities) valu
 insert ignore into m_menu_list (menu_id, element_id, exec, next_menu_id, order_id) values
 	(11, 11012, 1, 0, 40),
 	(11, 11060, 1, 0, 41),
-	(12, 15030, 1, 0, 42),
+	(15, 15030, 1, 0, 42),
 	(13, 13031, 1, 0, 43),
 	(19, 19072, 1, 0, 44),
 	(19, 19073, 1, 0, 45),

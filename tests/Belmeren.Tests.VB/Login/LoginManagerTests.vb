@@ -36,9 +36,9 @@ Public Class LoginManagerTests
         Dim all = MenuElements.Create(1, AuthorityType.Admin)
         Dim orderOnly = MenuElements.Create(1, AuthorityType.Order)
 
-        Assert.Equal(4, all.Count)
-        Dim order = Assert.Single(orderOnly)
-        Assert.Equal(11000, order.Id)
+        Assert.Equal(8, all.Count)
+        Assert.Equal({11000, 10000}, orderOnly.Select(Function(element) element.Id))
+        Dim order = orderOnly.First()
         Assert.False(order.IsExec)
         Assert.Equal(11, order.NextMenuId)
     End Sub

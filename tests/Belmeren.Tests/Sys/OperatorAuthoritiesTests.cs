@@ -47,7 +47,7 @@ namespace Belmeren.Tests.Sys
                 }
                 var signedIn = SysTesting.SignIn("auth15", "auth15pass");
                 Assert.Equal(AuthorityType.Bill, signedIn.Authorities);
-                Assert.Equal(13000, Assert.Single(MenuElements.Create(signedIn.MenuId, signedIn.Authorities)).Id);
+                Assert.Equal(new[] { 13000, 14000, 10000 }, MenuElements.Create(signedIn.MenuId, signedIn.Authorities).Select(e => e.Id));
             }
             finally
             {
