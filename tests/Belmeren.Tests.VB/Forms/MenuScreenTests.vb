@@ -1,4 +1,6 @@
 Imports Belmeren.dss.Business
+Imports Belmeren.Mivetia.Navigator
+Imports Belmeren.Mivetia.Order2
 Imports Xunit
 Namespace Forms
 
@@ -9,10 +11,26 @@ Namespace Forms
             Prepare()
         End Sub
 
+        ''' <summary>Each Windows Forms screen's menu code, in both numberings, gives that screen from OperatableFactory.Create.</summary>
+        <Theory>
+        <InlineData("5062", GetType(OptionPriceSearchForm)), InlineData("19070", GetType(OptionPriceSearchForm))>
+        <InlineData("1010", GetType(OrderForm)), InlineData("11010", GetType(OrderForm))>
+        <InlineData("3080", GetType(OrderForm)), InlineData("11030", GetType(OrderForm))>
+        <InlineData("99901", GetType(OrderForm2))>
+        <InlineData("2010", GetType(DeliveryForm)), InlineData("12010", GetType(DeliveryForm))>
+        <InlineData("3010", GetType(BillSearchForm)), InlineData("13010", GetType(BillSearchForm))>
+        <InlineData("3020", GetType(BillHistorySearchForm)), InlineData("13020", GetType(BillHistorySearchForm))>
+        <InlineData("3030", GetType(BillTotalSearchForm)), InlineData("13030", GetType(BillTotalSearchForm))>
+        Public Sub TheMenuCodeGivesItsScreen(ByVal code As String, ByVal screenType As Type)
+            Using screen = OperatableFactory.Create(SignedIn, code)
+                Assert.IsType(screenType, screen)
+            End Using
+        End Sub
+
         ''' <summary>
         ''' A Windows Forms screen opened from the menu stays open until it is closed: the navigator's
         ''' ShowWindow returns only then, and its Using disposes a closed screen. (The screen is the one
-        ''' OperatableFactory.Create gives for 3010; Create itself names WPF windows, which Mono can't load.)
+        ''' OperatableFactory.Create gives for 3010.)
         ''' </summary>
         <Fact>
         Public Sub AScreenFromTheMenuStaysOpenUntilItIsClosed()
