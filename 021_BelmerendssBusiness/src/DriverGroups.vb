@@ -1,8 +1,6 @@
 ' Reads and writes the driver groups (m_driver_group) that the driver group window edits.
 Imports System.Collections.ObjectModel
-Imports System.Text
 Imports MySql.Data.MySqlClient
-Imports Belmeren.Database
 Imports Belmeren.dss.Forms2
 
 ''' <summary>
@@ -18,29 +16,13 @@ Public NotInheritable Class DriverGroups
     ''' </summary>
     ''' <param name="info">オペレータ情報。</param>
     Public Shared Function Create(info As OperatorInfo) As ObservableCollection(Of DriverGroup)
-        Dim sql As New StringBuilder
-        DbModule.SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod)
-        sql.AppendLine("select id, coalesce(group_mei, '') as group_mei, coalesce(order_no, 0) as order_no, is_send_mail, is_seeking_car ")
-        sql.AppendLine("from m_driver_group ")
-        sql.AppendLine("where sakujo_flg = 0 ")
-        sql.AppendLine("order by order_no, id; ")
-
-        Dim groups As New ObservableCollection(Of DriverGroup)
-        Using cmd As New MySqlCommand(sql.ToString)
-            Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
-                Using table = db.GetDataTable(cmd)
-                    For Each row As DataRow In table.Rows
-                        groups.Add(New DriverGroup With {
-                            .GroupId = row.ToInt32("id"),
-                            .Name = row("group_mei").ToString(),
-                            .OrderNo = row.ToInt32("order_no"),
-                            .IsSendMail = row.ToInt32("is_send_mail") <> 0,
-                            .IsSeekingCar = row.ToInt32("is_seeking_car") <> 0})
-                    Next
-                End Using
-            End Using
-        End Using
-        Return groups
+        Return MasterList.Read(System.Reflection.MethodBase.GetCurrentMethod, "coalesce(group_mei, '') as group_mei, coalesce(order_no, 0) as order_no, is_send_mail, is_seeking_car", "m_driver_group",
+            Function(row) New DriverGroup With {
+                .GroupId = row.ToInt32("id"),
+                .Name = row("group_mei").ToString(),
+                .OrderNo = row.ToInt32("order_no"),
+                .IsSendMail = row.ToInt32("is_send_mail") <> 0,
+                .IsSeekingCar = row.ToInt32("is_seeking_car") <> 0})
     End Function
 
     ''' <summary>
@@ -51,37 +33,10 @@ Public NotInheritable Class DriverGroups
     ''' <param name="origins">読み込んだときの一覧。</param>
     ''' <param name="info">オペレータ情報。</param>
     Public Shared Sub Update(groups As IEnumerable(Of DriverGroup), origins As IEnumerable(Of DriverGroup), info As OperatorInfo)
-        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
-            db.BeginTransaction()
-            Try
-                Dim keepIds = groups.Where(Function(g) g.GroupId <> 0).Select(Function(g) g.GroupId).ToList()
-                For Each origin In origins.Where(Function(o) o.GroupId <> 0 AndAlso Not keepIds.Contains(o.GroupId))
-                    Using cmd As New MySqlCommand(GetQuery("update m_driver_group set sakujo_flg = 1 where id = @id; "))
-                        cmd.Parameters.AddWithValue("@id", origin.GroupId)
-                        db.ExecuteNonQuery(cmd)
-                    End Using
-                Next
-                For Each group In groups
-                    If group.GroupId = 0 Then
-                        Using cmd As New MySqlCommand(GetQuery("insert into m_driver_group (group_mei, order_no, is_send_mail, is_seeking_car) values (@name, @order_no, @is_send_mail, @is_seeking_car); "))
-                            AddValues(cmd, group)
-                            db.ExecuteNonQuery(cmd)
-                        End Using
-                        group.GroupId = Convert.ToInt32(db.ExecuteScalar(New MySqlCommand("select last_insert_id();")))
-                    Else
-                        Using cmd As New MySqlCommand(GetQuery("update m_driver_group set group_mei = @name, order_no = @order_no, is_send_mail = @is_send_mail, is_seeking_car = @is_seeking_car where id = @id; "))
-                            AddValues(cmd, group)
-                            cmd.Parameters.AddWithValue("@id", group.GroupId)
-                            db.ExecuteNonQuery(cmd)
-                        End Using
-                    End If
-                Next
-                db.Commit()
-            Catch
-                db.Rollback()
-                Throw
-            End Try
-        End Using
+        MasterList.Write("m_driver_group", groups, origins, Function(g) g.GroupId, Sub(g, id) g.GroupId = id,
+            "insert into m_driver_group (group_mei, order_no, is_send_mail, is_seeking_car) values (@name, @order_no, @is_send_mail, @is_seeking_car); ",
+            "update m_driver_group set group_mei = @name, order_no = @order_no, is_send_mail = @is_send_mail, is_seeking_car = @is_seeking_car where id = @id; ",
+            AddressOf AddValues)
     End Sub
 
     ''' <summary>
@@ -102,13 +57,6 @@ Public NotInheritable Class DriverGroups
             group.IsChecked = ids.Contains(group.GroupId.ToString())
         Next
     End Sub
-
-    Private Shared Function GetQuery(statement As String) As String
-        Dim sql As New StringBuilder
-        DbModule.SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod)
-        sql.AppendLine(statement)
-        Return sql.ToString()
-    End Function
 
     Private Shared Sub AddValues(cmd As MySqlCommand, group As DriverGroup)
         cmd.Parameters.AddWithValue("@name", group.Name)
