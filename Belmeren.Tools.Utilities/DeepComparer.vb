@@ -17,7 +17,7 @@ Friend NotInheritable Class DeepComparer
         If type IsNot y.GetType() Then Return False
         ' イベントの購読は比べない。
         If GetType([Delegate]).IsAssignableFrom(type) Then Return True
-        If IsValue(type) Then Return x.Equals(y)
+        If DeepCopier.IsShared(type) Then Return x.Equals(y)
         If Not type.IsValueType Then
             If ReferenceEquals(x, y) Then Return True
             ' 比べている途中の組 (循環参照) は等しいとみなし、残りのフィールドで決める。
@@ -47,16 +47,6 @@ Friend NotInheritable Class DeepComparer
             current = current.BaseType
         End While
         Return True
-    End Function
-
-    ''' <summary>中身をそのまま Equals で比べる型 (変更できない値・型情報など)。</summary>
-    Private Shared Function IsValue(type As Type) As Boolean
-        Return type.IsPrimitive OrElse type.IsEnum OrElse type.IsPointer OrElse
-            type Is GetType(String) OrElse type Is GetType(Decimal) OrElse
-            type Is GetType(DateTime) OrElse type Is GetType(DateTimeOffset) OrElse type Is GetType(TimeSpan) OrElse
-            type Is GetType(Guid) OrElse type Is GetType(IntPtr) OrElse type Is GetType(UIntPtr) OrElse
-            GetType(MemberInfo).IsAssignableFrom(type) OrElse GetType(Threading.Thread).IsAssignableFrom(type) OrElse
-            type.FullName = "System.Windows.Threading.Dispatcher"
     End Function
 
 End Class

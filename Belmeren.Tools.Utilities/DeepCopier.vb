@@ -54,8 +54,8 @@ Friend NotInheritable Class DeepCopier
         Return clone
     End Function
 
-    ''' <summary>複製せず同じ参照のまま使う型 (変更できない値・型情報など)。</summary>
-    Private Shared Function IsShared(type As Type) As Boolean
+    ''' <summary>複製せず同じ参照のまま使う型 (変更できない値・型情報など)。DeepComparer はこれを Equals で比べる。</summary>
+    Friend Shared Function IsShared(type As Type) As Boolean
         Return type.IsPrimitive OrElse type.IsEnum OrElse type.IsPointer OrElse
             type Is GetType(String) OrElse type Is GetType(Decimal) OrElse
             type Is GetType(DateTime) OrElse type Is GetType(DateTimeOffset) OrElse type Is GetType(TimeSpan) OrElse
