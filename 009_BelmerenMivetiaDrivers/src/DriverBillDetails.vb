@@ -418,12 +418,7 @@ Public NotInheritable Class DriverBillDetails
         .Sales = row.ToDecimal("subtotal_price"),
         .Total = row.ToDecimal("detail_sum")
       }
-      ' The home deliveries of the slip, which the query gives when the system uses home delivery.
-      If table.Columns.Contains("takuhaibin_mei") Then
-        tmp.DeliveryName = row.Item("takuhaibin_mei").ToString
-        tmp.DeliveryCount = row.ToInt32("takuhaibin_count")
-        tmp.DeliveryPrice = row.ToDecimal("takuhaibin_price")
-      End If
+      SetHomeDelivery(tmp, table, row)
 
       ' Sales, Total and Rate play no part in the filter, and amounts can cancel out. For example,
       ' agreed 3000, driver advance -3000 and no extras sum to 0, so the slip is hidden.
@@ -482,12 +477,7 @@ Public NotInheritable Class DriverBillDetails
         .Sales = row.ToDecimal("subtotal_price"),
         .Total = row.ToDecimal("detail_sum")
       }
-      ' The home deliveries of the slip, which the query gives when the system uses home delivery.
-      If table.Columns.Contains("takuhaibin_mei") Then
-        tmp.DeliveryName = row.Item("takuhaibin_mei").ToString
-        tmp.DeliveryCount = row.ToInt32("takuhaibin_count")
-        tmp.DeliveryPrice = row.ToDecimal("takuhaibin_price")
-      End If
+      SetHomeDelivery(tmp, table, row)
 
       ' A line is kept when showNoCharge is True, or when agreed value plus driver advance plus
       ' extra sum is not zero.
@@ -501,4 +491,13 @@ Public NotInheritable Class DriverBillDetails
 
     Return ret
   End Function
+
+  ''' <summary>The home deliveries of the slip, which the query gives when the system uses home delivery.</summary>
+  Private Shared Sub SetHomeDelivery(detail As DriverBillDetail, table As DataTable, row As DataRow)
+    If table.Columns.Contains("takuhaibin_mei") Then
+      detail.DeliveryName = row.Item("takuhaibin_mei").ToString
+      detail.DeliveryCount = row.ToInt32("takuhaibin_count")
+      detail.DeliveryPrice = row.ToDecimal("takuhaibin_price")
+    End If
+  End Sub
 End Class
