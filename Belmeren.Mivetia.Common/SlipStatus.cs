@@ -78,7 +78,7 @@ namespace Belmeren.Mivetia.Common
         [Description("配送中")]
         Deliver = 40,
 
-        /// <summary>配送中</summary>
+        /// <summary>荷受 (30) の別名: 積込中</summary>
         [Description("荷受")]
         InLoad = 30,
         /// <summary>荷受 (30) の別名: 積込を終えた</summary>
