@@ -65,15 +65,7 @@ namespace AxAMSRCHV20Lib
         /// </summary>
         public bool GetPlaceNameByBearing(string x, string y, ref string placeName)
         {
-            if (!SearchServerUsed)
-            {
-                return false;
-            }
-            var answer = MapServerClient.Post(SearchServerURL, "search/name",
-                "user", SearchServerUserID,
-                "password", SearchServerPassword,
-                "x", x,
-                "y", y);
+            var answer = Post("search/name", "x", x, "y", y);
             if (!MapServerClient.IsOk(answer))
             {
                 return false;
@@ -153,15 +145,17 @@ namespace AxAMSRCHV20Lib
 
         private System.Xml.Linq.XElement Search(string command, string placeName)
         {
+            return Post(command, "name", placeName, "max", MaxSearchCount.ToString(CultureInfo.InvariantCulture));
+        }
+
+        /// <summary>Asks the search server, with the user and password, when it is used; null otherwise.</summary>
+        private System.Xml.Linq.XElement Post(string command, params string[] fields)
+        {
             if (!SearchServerUsed)
             {
                 return null;
             }
-            return MapServerClient.Post(SearchServerURL, command,
-                "user", SearchServerUserID,
-                "password", SearchServerPassword,
-                "name", placeName,
-                "max", MaxSearchCount.ToString(CultureInfo.InvariantCulture));
+            return MapServerClient.Post(SearchServerURL, command, new[] { "user", SearchServerUserID, "password", SearchServerPassword }.Concat(fields).ToArray());
         }
     }
 }

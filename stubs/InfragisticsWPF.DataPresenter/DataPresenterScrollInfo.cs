@@ -1,7 +1,5 @@
 // Stand-in for the scroll info of Infragistics' data presenter: only the member this program reads (ScrollOwner).
-using System.Windows;
 using System.Windows.Controls;
-using System.Windows.Media;
 
 namespace Infragistics.Windows.DataPresenter
 {
@@ -12,7 +10,6 @@ namespace Infragistics.Windows.DataPresenter
     public sealed class DataPresenterScrollInfo
     {
         private readonly DataPresenterBase _owner;
-        private ScrollViewer _detached;
 
         internal DataPresenterScrollInfo(DataPresenterBase owner)
         {
@@ -21,18 +18,7 @@ namespace Infragistics.Windows.DataPresenter
 
         public ScrollViewer ScrollOwner
         {
-            get { return Find(_owner) ?? (_detached ?? (_detached = new ScrollViewer())); }
-        }
-
-        private static ScrollViewer Find(DependencyObject parent)
-        {
-            for (var i = 0; i < VisualTreeHelper.GetChildrenCount(parent); i++)
-            {
-                var child = VisualTreeHelper.GetChild(parent, i);
-                var viewer = child as ScrollViewer ?? Find(child);
-                if (viewer != null) return viewer;
-            }
-            return null;
+            get { return Utilities.GetDescendantFromType(_owner, typeof(ScrollViewer), true) as ScrollViewer ?? new ScrollViewer(); }
         }
     }
 }

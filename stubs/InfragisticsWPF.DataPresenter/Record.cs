@@ -61,8 +61,7 @@ namespace Infragistics.Windows.DataPresenter
             {
                 if (_isExpanded == value) return;
                 _isExpanded = value;
-                var presenter = FieldLayout == null ? null : FieldLayout.Presenter;
-                if (presenter != null) presenter.OnRecordExpandedChanged(this);
+                DataPresenter?.OnRecordExpandedChanged(this);
             }
         }
     }

@@ -144,26 +144,18 @@ namespace Infragistics.Windows.DataPresenter
     public abstract class SummaryCalculator
     {
         /// <summary>
-        /// The calculators the drawn grid would offer besides its own, in the order registered.
-        /// </summary>
-        private static readonly List<SummaryCalculator> _registered = new List<SummaryCalculator>();
-
-        /// <summary>
-        /// Offers the calculator under its Name; one registered earlier under that name is replaced.
+        /// Offers the calculator under its Name to the drawn grid, which this stand-in does not draw.
         /// </summary>
         public static void Register(SummaryCalculator calculator)
         {
             if (calculator == null) throw new ArgumentNullException("calculator");
-            UnRegister(calculator.Name);
-            _registered.Add(calculator);
         }
 
         /// <summary>
-        /// Withdraws the calculator registered under the name; an unknown name does nothing.
+        /// Withdraws the calculator registered under the name; nothing is drawn, so nothing is withdrawn.
         /// </summary>
         public static void UnRegister(string name)
         {
-            _registered.RemoveAll(calculator => calculator.Name == name);
         }
 
         public abstract string Name { get; }

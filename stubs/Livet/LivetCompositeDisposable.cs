@@ -56,18 +56,13 @@ namespace Livet
 
 		public void Dispose()
 		{
-			List<IDisposable> items;
 			lock (_lock) {
 				if (_disposed) {
 					return;
 				}
 				_disposed = true;
-				items = new List<IDisposable>(_items);
-				_items.Clear();
 			}
-			foreach (var item in items) {
-				item.Dispose();
-			}
+			Clear();
 		}
 	}
 }

@@ -37,36 +37,18 @@ namespace Belmeren.MapServer
         /// </summary>
         public XDocument Price(string param)
         {
-            string text;
-            try
-            {
-                text = Decrypt(param);
-            }
-            catch (FormatException)
-            {
-                return null;
-            }
-            catch (CryptographicException)
-            {
-                return null;
-            }
-
-            var fields = text.Split(',');
+            var fields = Open(param);
             int division;
             int pattern;
-            if (fields.Length < 5 || fields[0] != Key
+            if (fields == null || fields.Length < 5
                 || !int.TryParse(fields[1], NumberStyles.Integer, CultureInfo.InvariantCulture, out division)
                 || !int.TryParse(fields[2], NumberStyles.Integer, CultureInfo.InvariantCulture, out pattern))
             {
                 return null;
             }
 
-            XElement area;
-            try
-            {
-                area = XElement.Parse(string.Join(",", fields, 3, fields.Length - 4));
-            }
-            catch (System.Xml.XmlException)
+            var area = ParseXml(fields, 3);
+            if (area == null)
             {
                 return null;
             }
@@ -125,6 +107,43 @@ namespace Belmeren.MapServer
         /// Reverses the program's encryption: AES-256 CBC with a key made from the shared pass
         /// phrase by PBKDF2, the IV before the cipher text, in URL-safe Base64 without padding.
         /// </summary>
+        /// <summary>
+        /// The fields of a request (the key first), or null when it cannot be read or holds another key.
+        /// </summary>
+        internal static string[] Open(string param)
+        {
+            string text;
+            try
+            {
+                text = Decrypt(param);
+            }
+            catch (FormatException)
+            {
+                return null;
+            }
+            catch (CryptographicException)
+            {
+                return null;
+            }
+            var fields = text.Split(',');
+            return fields[0] == Key ? fields : null;
+        }
+
+        /// <summary>
+        /// The XML from the field at start up to the last field, or null when it is not XML.
+        /// </summary>
+        internal static XElement ParseXml(string[] fields, int start)
+        {
+            try
+            {
+                return XElement.Parse(string.Join(",", fields, start, fields.Length - start - 1));
+            }
+            catch (System.Xml.XmlException)
+            {
+                return null;
+            }
+        }
+
         internal static string Decrypt(string value)
         {
             var base64 = value.Replace('-', '+').Replace('_', '/');

@@ -2,9 +2,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using System.Security.Cryptography;
 using System.Text;
-using System.Xml;
 using System.Xml.Linq;
 using Belmeren.Database;
 using MySql.Data.MySqlClient;
@@ -26,8 +24,6 @@ namespace Belmeren.MapServer
     /// </summary>
     internal sealed class OperatorService
     {
-        private const string Key = "mojimoji";
-
         /// <summary>The operators asked for, or null when the request cannot be read.</summary>
         public string Select(string param)
         {
@@ -117,36 +113,8 @@ namespace Belmeren.MapServer
         /// <summary>The request's XML, or null when it cannot be read.</summary>
         private static XElement Read(string param)
         {
-            if (param == null)
-            {
-                return null;
-            }
-            string text;
-            try
-            {
-                text = AreaService.Decrypt(param);
-            }
-            catch (FormatException)
-            {
-                return null;
-            }
-            catch (CryptographicException)
-            {
-                return null;
-            }
-            var fields = text.Split(',');
-            if (fields.Length < 3 || fields[0] != Key)
-            {
-                return null;
-            }
-            try
-            {
-                return XElement.Parse(string.Join(",", fields, 1, fields.Length - 2));
-            }
-            catch (XmlException)
-            {
-                return null;
-            }
+            var fields = AreaService.Open(param);
+            return fields == null || fields.Length < 3 ? null : AreaService.ParseXml(fields, 1);
         }
 
         private static string Answer(bool result, string message)

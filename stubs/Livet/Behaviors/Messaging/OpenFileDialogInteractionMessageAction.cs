@@ -18,16 +18,7 @@ namespace Livet.Behaviors.Messaging
 			if (message == null) {
 				return;
 			}
-			var dialog = new OpenFileDialog { Multiselect = message.MultiSelect };
-			if (!string.IsNullOrEmpty(message.Title)) {
-				dialog.Title = message.Title;
-			}
-			if (!string.IsNullOrEmpty(message.Filter)) {
-				dialog.Filter = message.Filter;
-			}
-			var owner = AssociatedObject as Window ?? Window.GetWindow(AssociatedObject);
-			var accepted = owner != null ? dialog.ShowDialog(owner) : dialog.ShowDialog();
-			message.Response = accepted == true ? dialog.FileNames : null;
+			FileDialogAnswer.Show(new OpenFileDialog { Multiselect = message.MultiSelect }, message, AssociatedObject);
 		}
 	}
 }

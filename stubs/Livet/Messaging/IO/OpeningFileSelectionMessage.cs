@@ -2,21 +2,14 @@
 namespace Livet.Messaging.IO
 {
 	/// <summary>
-	/// Asks the view for files to open. Response holds the chosen file names, or null when the
-	/// user cancelled or no view answered.
+	/// Asks the view for files to open.
 	/// </summary>
-	public class OpeningFileSelectionMessage : InteractionMessage
+	public class OpeningFileSelectionMessage : FileSelectionMessage
 	{
 		public OpeningFileSelectionMessage(string messageKey) : base(messageKey)
 		{
 		}
 
-		public string Title { get; set; }
-
-		public string Filter { get; set; }
-
 		public bool MultiSelect { get; set; }
-
-		public string[] Response { get; set; }
 	}
 }

@@ -2,19 +2,12 @@
 namespace Livet.Messaging.IO
 {
 	/// <summary>
-	/// Asks the view for a file name to save to. Response holds the chosen file names, or null
-	/// when the user cancelled or no view answered.
+	/// Asks the view for a file name to save to.
 	/// </summary>
-	public class SavingFileSelectionMessage : InteractionMessage
+	public class SavingFileSelectionMessage : FileSelectionMessage
 	{
 		public SavingFileSelectionMessage(string messageKey) : base(messageKey)
 		{
 		}
-
-		public string Title { get; set; }
-
-		public string Filter { get; set; }
-
-		public string[] Response { get; set; }
 	}
 }
