@@ -33,9 +33,7 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
                             .Bill = bill,
                             .Details = DriverBillDetails.Create(bill.DriverId, bill.BeginDate, bill.EndDate, dss.Forms2.SystemInfo.ShowNoChargeOfDriverBillDetail)}
                             report.Run(False)
-                            For Each page In report.Document.Pages
-                                cover.Document.Pages.Add(page)
-                            Next
+                            cover.Document.Pages.AddRange(report.Document.Pages.Clone())
                         End Using
                     Next
                     ReportWindow.PrintPreview(cover, "下払請求書一括印刷", OperatorInfo, True)
