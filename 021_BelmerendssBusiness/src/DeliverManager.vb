@@ -173,7 +173,7 @@ Public NotInheritable Class DeliverManager
     ''' いたときは何もせず False です。
     ''' </summary>
     Public Function DeliverSpot(db As MySqlFacade, newStatus As SlipStatus, isSendMail As Boolean, isUpdateNumber As Boolean) As Boolean
-        If Not IsUnchanged(db) Then Return False
+        If Not UpdateOrder(db, "denpyou_status = @status", newStatus) Then Return False
 
         Dim sql As New StringBuilder()
         SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
@@ -190,26 +190,10 @@ Public NotInheritable Class DeliverManager
             command.Parameters.AddWithValue("@number2", If(Vehicle2, ""))
             db.ExecuteNonQuery(command)
         End Using
-        SetOrderStatus(db, newStatus)
 
         If isSendMail Then Return SendDeliveryMail(db)
         Return True
     End Function
-
-    ''' <summary>
-    ''' 伝票の状態を status にし、更新日時を今にします。
-    ''' </summary>
-    Private Sub SetOrderStatus(db As MySqlFacade, status As SlipStatus)
-        Dim sql As New StringBuilder()
-        SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
-        sql.AppendLine("update d_denpyou set denpyou_status = @status, update_date = now(), update_operator_id = @operator_id where id = @denpyou_id; ")
-        Using command As New MySqlCommand(sql.ToString())
-            command.Parameters.AddWithValue("@status", CInt(status))
-            command.Parameters.AddWithValue("@operator_id", OperatorId)
-            command.Parameters.AddWithValue("@denpyou_id", _orderId)
-            db.ExecuteNonQuery(command)
-        End Using
-    End Sub
 
     ''' <summary>
     ''' ドライバーの携帯メールに伝票の配車指示を送ります。
@@ -233,9 +217,8 @@ Public NotInheritable Class DeliverManager
     ''' ドライバーでなければ、次の配分順位に加えます (支払額は明細の金額の合計)。
     ''' </summary>
     Public Sub InterruptHomeDelivery()
-        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
-            db.BeginTransaction()
-            Try
+        InTransaction(
+            Function(db)
                 DriverDeliveries.Delete(db, _orderId, _driverId)
                 Dim total As Decimal = 0D
                 If Deliveries IsNot Nothing Then
@@ -262,12 +245,8 @@ Public NotInheritable Class DeliverManager
                     command.Parameters.AddWithValue("@payment", total)
                     db.ExecuteNonQuery(command)
                 End Using
-                db.Commit()
-            Catch
-                db.Rollback()
-                Throw
-            End Try
-        End Using
+                Return True
+            End Function)
     End Sub
 
     ''' <summary>
@@ -449,19 +428,6 @@ Public NotInheritable Class DeliverManager
     End Property
 
     ''' <summary>
-    ''' 伝票が読み込んだとき (UpdateDate) のままなら True です。伝票の行をこのトランザクションの終わりまで押さえます。
-    ''' </summary>
-    Private Function IsUnchanged(db As MySqlFacade) As Boolean
-        Using command As New MySqlCommand("select update_date from d_denpyou where id = @id for update; ")
-            command.Parameters.AddWithValue("@id", _orderId)
-            Dim value = db.ExecuteScalar(command)
-            If value Is Nothing OrElse IsDBNull(value) Then Return False
-            Dim current = CDate(value)
-            Return current.AddTicks(-(current.Ticks Mod TimeSpan.TicksPerSecond)) = UpdateDate.AddTicks(-(UpdateDate.Ticks Mod TimeSpan.TicksPerSecond))
-        End Using
-    End Function
-
-    ''' <summary>
     ''' 伝票を読み込んだときの更新日時 (秒まで) のままであれば、set の内容と更新日時・更新者を書きます。
     ''' </summary>
     Private Function UpdateOrder(db As MySqlFacade, [set] As String, status As SlipStatus, Optional notice As Boolean = False) As Boolean
@@ -473,7 +439,7 @@ Public NotInheritable Class DeliverManager
         Using command = CreateCommand(sql.ToString())
             command.Parameters.AddWithValue("@status", CInt(status))
             command.Parameters.AddWithValue("@notice", notice)
-            command.Parameters.AddWithValue("@operator_id", If(_info Is Nothing, 0, _info.OperatorId))
+            command.Parameters.AddWithValue("@operator_id", OperatorId)
             command.Parameters.AddWithValue("@update_date", UpdateDate.AddTicks(-(UpdateDate.Ticks Mod TimeSpan.TicksPerSecond)))
             Return db.ExecuteNonQuery(command) = 1
         End Using
