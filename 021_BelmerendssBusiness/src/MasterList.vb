@@ -88,7 +88,8 @@ Friend NotInheritable Class MasterList
         End Using
     End Sub
 
-    Private Shared Function GetQuery(statement As String) As String
+    ''' <summary>The statement after the comment naming the method and database (DbModule.SetMethodAndDatabaseName).</summary>
+    Friend Shared Function GetQuery(statement As String) As String
         Dim sql As New StringBuilder
         DbModule.SetMethodAndDatabaseName(sql, MethodBase.GetCurrentMethod)
         sql.AppendLine(statement)

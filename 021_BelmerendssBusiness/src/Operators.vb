@@ -73,14 +73,14 @@ Public NotInheritable Class Operators
             Try
                 For Each item In operators
                     If item.Id = 0 Then
-                        Using cmd As New MySqlCommand(GetQuery("insert into m_operator (division_id, operator_mei, login_id, password, group_id, authority_id, authorities) values (@division_id, @name, @login_id, @password, @group_id, @authority_id, @authorities); "))
+                        Using cmd As New MySqlCommand(MasterList.GetQuery("insert into m_operator (division_id, operator_mei, login_id, password, group_id, authority_id, authorities) values (@division_id, @name, @login_id, @password, @group_id, @authority_id, @authorities); "))
                             AddValues(cmd, item)
                             cmd.Parameters.AddWithValue("@division_id", info.DivisionId)
                             db.ExecuteNonQuery(cmd)
                         End Using
                         item.Id = Convert.ToInt32(db.ExecuteScalar(New MySqlCommand("select last_insert_id();")))
                     ElseIf Not stored.Contains(item, comparer) Then
-                        Using cmd As New MySqlCommand(GetQuery("update m_operator set operator_mei = @name, login_id = @login_id, password = @password, group_id = @group_id, authority_id = @authority_id, authorities = @authorities where id = @id; "))
+                        Using cmd As New MySqlCommand(MasterList.GetQuery("update m_operator set operator_mei = @name, login_id = @login_id, password = @password, group_id = @group_id, authority_id = @authority_id, authorities = @authorities where id = @id; "))
                             AddValues(cmd, item)
                             cmd.Parameters.AddWithValue("@id", item.Id)
                             db.ExecuteNonQuery(cmd)
@@ -94,13 +94,6 @@ Public NotInheritable Class Operators
             End Try
         End Using
     End Sub
-
-    Private Shared Function GetQuery(statement As String) As String
-        Dim sql As New StringBuilder
-        DbModule.SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod)
-        sql.AppendLine(statement)
-        Return sql.ToString()
-    End Function
 
     Private Shared Sub AddValues(cmd As MySqlCommand, item As [Operator])
         cmd.Parameters.AddWithValue("@name", If(item.Name, ""))
