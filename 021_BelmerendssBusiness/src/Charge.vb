@@ -47,10 +47,13 @@ Public NotInheritable Class Charge
     ''' <summary>PropertyChanged で知らせた各プロパティの値。</summary>
     Private ReadOnly _notified As New Dictionary(Of String, Object)
 
+    ''' <summary>PropertyChanged で知らせるプロパティ (添字がなく、値型か文字列のもの)。</summary>
+    Private Shared ReadOnly _notifiedProperties As Reflection.PropertyInfo() = GetType(Charge).GetProperties().
+        Where(Function(member) member.GetIndexParameters().Length = 0 AndAlso (member.PropertyType.IsValueType OrElse member.PropertyType Is GetType(String))).ToArray()
+
     ''' <summary>料金が変わるたびに、前に知らせた値と違うプロパティの PropertyChanged を発生します。</summary>
     Private Sub NotifyChangedProperties(sender As Object, e As EventArgs) Handles Me.ValueChanged
-        For Each member In GetType(Charge).GetProperties()
-            If member.GetIndexParameters().Length > 0 OrElse Not (member.PropertyType.IsValueType OrElse member.PropertyType Is GetType(String)) Then Continue For
+        For Each member In _notifiedProperties
             Dim value = member.GetValue(Me)
             Dim known As Object = Nothing
             If _notified.TryGetValue(member.Name, known) AndAlso Equals(known, value) Then Continue For
