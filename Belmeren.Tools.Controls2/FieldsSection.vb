@@ -79,8 +79,7 @@ Public MustInherit Class FieldsSection
     ''' 利用者の構成ファイルに保存した T のセクションの表示項目を項目に当てます。保存がなければ何もしません。
     ''' </summary>
     Public Shared Sub SetFieldsFromConfigSection(Of T As {FieldsSection, New})(fields As FieldCollection)
-        Dim config = OpenConfiguration()
-        Dim section = TryCast(config.GetSection(GetType(T).Name), T)
+        Dim section = GetSection(Of T)(OpenConfiguration())
         If section IsNot Nothing Then
             SetFieldsFromDefaultString(fields, section.Fields)
         End If
@@ -91,12 +90,11 @@ Public MustInherit Class FieldsSection
     ''' </summary>
     Public Shared Sub SaveFieldsFromConfigSection(Of T As {FieldsSection, New})(fields As FieldCollection)
         Dim config = OpenConfiguration()
-        Dim name = GetType(T).Name
-        Dim section = TryCast(config.GetSection(name), T)
+        Dim section = GetSection(Of T)(config)
         If section Is Nothing Then
             section = New T()
             section.SectionInformation.AllowExeDefinition = ConfigurationAllowExeDefinition.MachineToLocalUser
-            config.Sections.Add(name, section)
+            config.Sections.Add(GetType(T).Name, section)
         End If
         section.Fields = GetDefaultFieldsInfo(fields)
         config.Save(ConfigurationSaveMode.Modified)
