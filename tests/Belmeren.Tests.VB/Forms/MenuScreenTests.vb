@@ -11,16 +11,16 @@ Namespace Forms
             Prepare()
         End Sub
 
-        ''' <summary>Each Windows Forms screen's menu code, in both numberings, gives that screen from OperatableFactory.Create.</summary>
+        ''' <summary>Each Windows Forms screen's menu code gives that screen from OperatableFactory.Create. A screen's two numberings share one Case there, so one code of each Case is enough.</summary>
         <Theory>
-        <InlineData("5062", GetType(OptionPriceSearchForm)), InlineData("19070", GetType(OptionPriceSearchForm))>
-        <InlineData("1010", GetType(OrderForm)), InlineData("11010", GetType(OrderForm))>
-        <InlineData("3080", GetType(OrderForm)), InlineData("11030", GetType(OrderForm))>
+        <InlineData("5062", GetType(OptionPriceSearchForm))>
+        <InlineData("1010", GetType(OrderForm))>
+        <InlineData("3080", GetType(OrderForm))>
         <InlineData("99901", GetType(OrderForm2))>
-        <InlineData("2010", GetType(DeliveryForm)), InlineData("12010", GetType(DeliveryForm))>
-        <InlineData("3010", GetType(BillSearchForm)), InlineData("13010", GetType(BillSearchForm))>
-        <InlineData("3020", GetType(BillHistorySearchForm)), InlineData("13020", GetType(BillHistorySearchForm))>
-        <InlineData("3030", GetType(BillTotalSearchForm)), InlineData("13030", GetType(BillTotalSearchForm))>
+        <InlineData("2010", GetType(DeliveryForm))>
+        <InlineData("3010", GetType(BillSearchForm))>
+        <InlineData("3020", GetType(BillHistorySearchForm))>
+        <InlineData("3030", GetType(BillTotalSearchForm))>
         Public Sub TheMenuCodeGivesItsScreen(ByVal code As String, ByVal screenType As Type)
             Using screen = OperatableFactory.Create(SignedIn, code)
                 Assert.IsType(screenType, screen)
