@@ -94,6 +94,29 @@ namespace Belmeren.Tests.Bill
             return id;
         }
 
+        /// <summary>The id of the customer (m_kokyaku) with the code.</summary>
+        public static int CustomerId(string code)
+        {
+            return Convert.ToInt32(Read("select id from m_kokyaku where kokyaku_code = @p0", code));
+        }
+
+        /// <summary>
+        /// A spot order (status 10) with the code, paid monthly and registered now, whose client and account are the
+        /// customer; its client, pickup, delivery and account rows (d_denpyou_kokyaku) carry the customer's code and
+        /// the name. Deleted (sakujo_flg 1) when asked. Returns its id.
+        /// </summary>
+        public static int NewOrder(string code, string accountCode, string accountName, DateTime accountDate, bool deleted = false)
+        {
+            var customerId = CustomerId(accountCode);
+            Execute("insert into d_denpyou (denpyou_code, client_id, account_id, denpyou_status, denpyou_shubetsu_id, shiharai_houhou_id, sakujo_flg, touroku_date, update_date, account_date) " +
+                    "values (@p0, @p1, @p1, 10, 100, 2, @p2, now(), now(), @p3)", code, customerId, deleted ? 1 : 0, accountDate);
+            var id = Convert.ToInt32(Read("select id from d_denpyou where denpyou_code = @p0", code));
+            Execute("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_code, kokyaku_mei, reserve_flg) " +
+                    "values (@p0, @p1, -1, @p2, @p3, 0), (@p0, @p1, 0, @p2, @p3, 0), (@p0, @p1, 19, @p2, @p3, 0), (@p0, @p1, -9999, @p2, @p3, 0)",
+                    id, customerId, accountCode, accountName);
+            return id;
+        }
+
         /// <summary>What is still to be paid on the bill.</summary>
         public static decimal BillBalance(int billId)
         {

@@ -21,18 +21,9 @@ namespace Belmeren.Tests.Order2
         {
             BillTesting.Prepare();
             _account = BillTesting.NewAccount("伝票検索の依頼主");
-            var customerId = Convert.ToInt32(BillTesting.Read("select id from m_kokyaku where kokyaku_code = @p0", _account));
-            _orderIds = Enumerable.Range(0, 2).Select(_ =>
-            {
-                var code = "OL" + Guid.NewGuid().ToString("N").Substring(0, 8);
-                BillTesting.Execute("insert into d_denpyou (denpyou_code, client_id, account_id, denpyou_status, denpyou_shubetsu_id, shiharai_houhou_id, sakujo_flg, touroku_date, update_date, account_date) " +
-                                    "values (@p0, @p1, @p1, 10, 100, 2, 0, now(), now(), curdate())", code, customerId);
-                var id = Convert.ToInt32(BillTesting.Read("select id from d_denpyou where denpyou_code = @p0", code));
-                BillTesting.Execute("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_code, kokyaku_mei, reserve_flg) " +
-                                    "values (@p0, @p1, -1, @p2, '伝票検索の依頼主', 0), (@p0, @p1, 0, @p2, '伝票検索の依頼主', 0), (@p0, @p1, 19, @p2, '伝票検索の依頼主', 0), (@p0, @p1, -9999, @p2, '伝票検索の依頼主', 0)",
-                                    id, customerId, _account);
-                return id;
-            }).ToArray();
+            _orderIds = Enumerable.Range(0, 2)
+                .Select(_ => BillTesting.NewOrder("OL" + Guid.NewGuid().ToString("N").Substring(0, 8), _account, "伝票検索の依頼主", DateTime.Today))
+                .ToArray();
         }
 
         /// <summary>

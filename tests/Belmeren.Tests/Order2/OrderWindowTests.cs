@@ -88,7 +88,7 @@ namespace Belmeren.Tests.Order2
                           ScheduleViewModel receiptSchedule, ScheduleViewModel deliverSchedule, ChargeViewModel charge, DriverControlViewModel driver)
         {
             var code = BillTesting.NewAccount(_name);
-            var customer = Customer.Create(Convert.ToInt32(BillTesting.Read("select id from m_kokyaku where kokyaku_code = @p0", code)));
+            var customer = Customer.Create(BillTesting.CustomerId(code));
             customer.Telephone = "03-1111-2222";
             client.Customer = customer;
             receipt.Customer = customer;

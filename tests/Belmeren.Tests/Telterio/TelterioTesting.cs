@@ -68,17 +68,12 @@ namespace Belmeren.Tests.Telterio
             Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, juusho3, shiten_mei, busho_mei, account_id, " +
                     "shiharai_houhou_id, shime_bi, shiharai_bi, shiharai_site, furikomi_id, shuuryou_houkoku_umu_flg, sakujo_flg) " +
                     "values (@p0, @p1, '', 13, '江東区新砂1-1', '', '', '', @p2, 2, 20, 30, 1, 0, 0, 0)", code, name, accountId ?? 0);
-            var id = CustomerId(code);
+            var id = Bill.BillTesting.CustomerId(code);
             if (accountId == null)
             {
                 Execute("update m_kokyaku set account_id = id where id = @p0", id);
             }
             return id;
-        }
-
-        public static int CustomerId(string code)
-        {
-            return Convert.ToInt32(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code));
         }
 
         /// <summary>
