@@ -44,7 +44,7 @@ Namespace Drivers
                 Assert.Contains("下払七郎", page)
                 Assert.Equal(2, page.Where(Function(text) text = "荷受商店").Count())
                 ' 8,000 + 500 + 10,000 taxed (1,850), and the advance.
-                Assert.Equal({"課税額小計", DriverData.Money(18500D), "消費税(10％)", DriverData.Money(1850D), "立替合計", DriverData.Money(700D), "請求金額", DriverData.Money(21050D)},
+                Assert.Equal({"課税額小計", ReportData.Money(18500D), "消費税(10％)", ReportData.Money(1850D), "立替合計", ReportData.Money(700D), "請求金額", ReportData.Money(21050D)},
                              page.SkipWhile(Function(text) text <> "課税額小計").Take(8))
             End Using
         End Sub
@@ -60,7 +60,7 @@ Namespace Drivers
                 Dim page = ReportData.Texts(report, 1)
                 Assert.Contains("支払明細書", page)
                 Assert.Contains("基本給", page)
-                Assert.Contains(DriverData.Money(bill.Total), page)
+                Assert.Contains(ReportData.Money(bill.Total), page)
                 Assert.DoesNotContain("荷受商店", page)
             End Using
         End Sub
@@ -74,8 +74,8 @@ Namespace Drivers
             Using report As New DriverBillAdvanceReport(ReportData.AddBiller("RPT本社"), Driver.Create(rider), False, False, False) With {.Bill = bill, .Details = Details(bill)}
                 report.Run()
                 Dim page = ReportData.Texts(report, 1)
-                Assert.Contains(DriverData.Money(700D), page)
-                Assert.Contains(DriverData.Money(21050D), page)
+                Assert.Contains(ReportData.Money(700D), page)
+                Assert.Contains(ReportData.Money(21050D), page)
             End Using
         End Sub
 

@@ -96,10 +96,6 @@ Namespace Drivers
             Return Belmeren.Mivetia.Drivers.DriverBills.Create(BeginDate, EndDate, Nothing).Where(Function(b) b.DriverCode.StartsWith("DRV")).ToList()
         End Function
 
-        Public Function Money(value As Decimal) As String
-            Return value.ToString("c", ReportData.Japanese)
-        End Function
-
     End Module
 
 End Namespace

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Belmeren.dss.Business
 Imports Belmeren.Mivetia.Order
 Imports Belmeren.Tests.VB.Forms
@@ -27,11 +26,6 @@ Namespace Order
             WpfStandIns.ClearShown()
         End Sub
 
-        ''' <summary>Answers the view model's dialog messages as the message triggers' windows would.</summary>
-        Private Shared Sub Listen(viewModel As ChargeViewModel, receiver As Action(Of InteractionMessage))
-            GetType(InteractionMessenger).GetMethod("Subscribe", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(viewModel.Messenger, {receiver})
-        End Sub
-
         <Fact>
         Public Sub TheDialogsAndTheReturnTollwayChangeTheOrdersCharge()
             Dim viewModel As New ChargeViewModel(SignedIn)
@@ -52,7 +46,7 @@ Namespace Order
                         discount.Charge.CustomerDiscount = 500D
                     End If
                 End Sub
-            Listen(viewModel, receiver)
+            Ark.ArkData.Listen(viewModel.Messenger, receiver)
 
             Assert.True(viewModel.TaxCommand.CanExecute)
             viewModel.TaxCommand.Execute()

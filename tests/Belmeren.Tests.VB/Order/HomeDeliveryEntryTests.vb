@@ -29,9 +29,7 @@ Namespace Order
 
         <Fact>
         Public Sub AnOrderEnteredWithServiceAndDriverLinesIsRegisteredAndTheScreenCleared()
-            Dim service = Unique("宅配")
-            Execute("insert into m_takuhaibin (takuhaibin_mei, is_tax, tani, tanka, is_tax_sitabarai, sitabarai, bikou, priority) values (@p0, 1, '個', 800, 0, 300, '', 9)", service)
-            Dim serviceId = CInt(Scalar("select takuhaibin_id from m_takuhaibin where takuhaibin_mei = @p0", service))
+            Dim serviceId = HomeDeliveryMasterTests.Service(Unique("宅配"))
             Dim code = Unique("HD")
             Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, juusho3, shiten_mei, busho_mei, shime_bi, shiharai_bi, shiharai_site, shiharai_houhou_id, furikomi_id, shuuryou_houkoku_umu_flg, sakujo_flg) values (@p0, '宅配受付テスト', 'タクハイ', 13, '千代田区1-1', '', '', '', 20, 30, 1, 2, 0, 0, 0)", code)
             Execute("update m_kokyaku set account_id = id where kokyaku_code = @p0", code)

@@ -37,7 +37,7 @@ Namespace Order
         End Sub
 
         ''' <summary>A home-delivery service of the master (paid 300 to drivers, sold at 800); returns its id.</summary>
-        Private Shared Function Service(name As String) As Integer
+        Friend Shared Function Service(name As String) As Integer
             Execute("insert into m_takuhaibin (takuhaibin_mei, is_tax, tani, tanka, is_tax_sitabarai, sitabarai, bikou, priority) values (@p0, 1, '個', 800, 0, 300, '', 9)", name)
             Return CInt(Scalar("select takuhaibin_id from m_takuhaibin where takuhaibin_mei = @p0", name))
         End Function
