@@ -26,8 +26,7 @@ Namespace Forms
             _charterId = NewOrder("J" & _code, 120, 10, customerId)
             Execute("insert into m_driver_group (group_mei, order_no, sakujo_flg) values (@p0, 1, 0)", "G" & _code)
             _groupId = CInt(Scalar("select id from m_driver_group where group_mei = @p0", "G" & _code))
-            Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, group_id, is_exclusive, taishoku_flg, sakujo_flg) values (@p0, '配車 太郎', 'ハイシャ タロウ', @p1, 0, 0, 0)", "R" & _code, _groupId)
-            _riderId = CInt(Scalar("select id from m_rider where rider_code = @p0", "R" & _code))
+            _riderId = NewDriver("配車 太郎", code:="R" & _code, kana:="ハイシャ タロウ", groupId:=_groupId)
         End Sub
 
         Private Function NewCustomer() As Integer

@@ -250,6 +250,19 @@ Namespace Forms
             Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
         End Function
 
+        ''' <summary>
+        ''' A customer of the master in Tokyo (prefecture 13) at the address, closing on the 20th, with the code, name and
+        ''' kana; billed to itself (account_id) when asked. Returns its id.
+        ''' </summary>
+        Public Function NewCustomer(ByVal code As String, ByVal name As String, ByVal kana As String,
+                                    Optional ByVal address As String = "千代田区1-1", Optional ByVal billedToItself As Boolean = False) As Integer
+            Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, shime_bi, sakujo_flg) values (@p0, @p1, @p2, 13, @p3, 20, 0)", code, name, kana, address)
+            If billedToItself Then
+                Execute("update m_kokyaku set account_id = id where kokyaku_code = @p0", code)
+            End If
+            Return CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code))
+        End Function
+
         Private Function Command(ByVal sql As String, ByVal values() As Object) As MySql.Data.MySqlClient.MySqlCommand
             Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sql)
             For i = 0 To values.Length - 1

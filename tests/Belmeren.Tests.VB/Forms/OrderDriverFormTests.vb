@@ -20,11 +20,8 @@ Namespace Forms
         Public Sub New()
             Prepare()
             Dim code = Unique("D")
-            For Each suffix In {"1", "2"}
-                Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg, sakujo_flg) values (@p0, @p1, 'テスト', 0, 0)", code & suffix, "集配" & code & suffix)
-            Next
-            _first = CInt(Scalar("select id from m_rider where rider_code = @p0", code & "1"))
-            _second = CInt(Scalar("select id from m_rider where rider_code = @p0", code & "2"))
+            _first = NewDriver("集配" & code & "1", code:=code & "1")
+            _second = NewDriver("集配" & code & "2", code:=code & "2")
             Execute("insert into d_denpyou (denpyou_code, denpyou_status, denpyou_shubetsu_id, sakujo_flg, touroku_date, account_date) values (@p0, 20, 100, 0, now(), now())", code)
             _orderId = CInt(Scalar("select id from d_denpyou where denpyou_code = @p0", code))
             Execute("insert into d_denpyou_rider (denpyou_id, rider_id, rider_order_no, sales, agreed_value, rate, denpyou_status_begin_date, delivery_status_begin_date) values (@p0, @p1, 1, 10000, 8000, 80, now(), now())", _orderId, _first)

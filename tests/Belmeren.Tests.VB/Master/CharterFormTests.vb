@@ -15,7 +15,7 @@ Namespace Master
         Implements IDisposable
 
         ''' <summary>The fare pattern of the charters here.</summary>
-        Private Const PatternId As Integer = 8008
+        Private ReadOnly _patternId As Integer
 
         Private ReadOnly _charter As Regular
         Private ReadOnly _driverId As Integer
@@ -23,18 +23,16 @@ Namespace Master
         ''' <summary>A monthly-billed charter in its period with a driver, as the charter list gives it to the form.</summary>
         Public Sub New()
             FormTesting.Prepare()
-            Execute("insert ignore into m_ryoukin_kihon (pattern_id, ryoukin_kbn_id, pattern_name, unit_size, price) values (@p0, 1, '常駐テスト便', 1, 1000)", PatternId)
-            Dim code = Unique("R")
-            Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg, sakujo_flg) values (@p0, '常駐 次郎', 'ジョウチュウ ジロウ', 0, 0)", code)
-            _driverId = CInt(Scalar("select id from m_rider where rider_code = @p0", code))
+            _patternId = NewPattern("常駐テスト便")
+            _driverId = NewDriver("常駐 次郎", code:=Unique("R"), kana:="ジョウチュウ ジロウ")
             Dim registered = RegularTests.RegisterRegular(Date.Today.AddDays(-1), Date.Today.AddDays(30))
             Execute("update m_kokyaku set shiharai_houhou_id = @p0, shime_bi = 20, shiharai_bi = 30, shiharai_site = 1, furikomi_id = 0, shuuryou_houkoku_umu_flg = 0 where id = @p1", CInt(PaymentWay.MonthlyCharge), registered.AccountId)
-            Execute("update b_teikibin set teikibin_shubetu_id = 120, pattern_id = @p0, rider_id = @p1, rider_type = 120, rider_price = 3000, start_time = '08:30', end_time = '17:15' where id = @p2", PatternId, _driverId, registered.RegularId)
+            Execute("update b_teikibin set teikibin_shubetu_id = 120, pattern_id = @p0, rider_id = @p1, rider_type = 120, rider_price = 3000, start_time = '08:30', end_time = '17:15' where id = @p2", _patternId, _driverId, registered.RegularId)
             _charter = Charters.Create(False).Single(Function(r) r.RegularId = registered.RegularId)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            Execute("delete from m_ryoukin_kihon where pattern_id = @p0", PatternId)
+            Execute("delete from m_ryoukin_kihon where pattern_id = @p0", _patternId)
         End Sub
 
         <Fact>

@@ -15,7 +15,7 @@ Namespace Master
         Implements IDisposable
 
         ''' <summary>The fare pattern of the regulars here (the form chooses it in its pattern list).</summary>
-        Private Const PatternId As Integer = 8007
+        Private ReadOnly _patternId As Integer
 
         Private ReadOnly _regular As Regular
 
@@ -25,15 +25,15 @@ Namespace Master
         ''' </summary>
         Public Sub New()
             FormTesting.Prepare()
-            Execute("insert ignore into m_ryoukin_kihon (pattern_id, ryoukin_kbn_id, pattern_name, unit_size, price) values (@p0, 1, '定期テスト便', 1, 1000)", PatternId)
+            _patternId = NewPattern("定期テスト便")
             Dim registered = RegularTests.RegisterRegular(Date.Today.AddDays(-1), Date.Today.AddDays(30))
-            Execute("update b_teikibin set pattern_id = @p0 where id = @p1", PatternId, registered.RegularId)
+            Execute("update b_teikibin set pattern_id = @p0 where id = @p1", _patternId, registered.RegularId)
             Execute("update m_kokyaku set shiharai_houhou_id = @p0, shime_bi = 20, shiharai_bi = 30, shiharai_site = 1, furikomi_id = 0, shuuryou_houkoku_umu_flg = 0 where id = @p1", CInt(PaymentWay.MonthlyCharge), registered.AccountId)
             _regular = Regulars.Create(False).Single(Function(r) r.RegularId = registered.RegularId)
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            Execute("delete from m_ryoukin_kihon where pattern_id = @p0", PatternId)
+            Execute("delete from m_ryoukin_kihon where pattern_id = @p0", _patternId)
         End Sub
 
         <Fact>

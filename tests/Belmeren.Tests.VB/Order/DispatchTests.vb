@@ -23,8 +23,7 @@ Namespace Order
         <Fact>
         Public Sub DispatchGivesTheOrderItsDriverUnlessTheOrderChangedMeanwhile()
             Dim driverCode = Unique("D")
-            Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg) values (@p0, '配車ドライバー', 'ハイシャ', 0)", driverCode)
-            Dim driverId = CInt(Scalar("select id from m_rider where rider_code = @p0", driverCode))
+            Dim driverId = NewDriver("配車ドライバー", code:=driverCode, kana:="ハイシャ")
             Dim code = Unique("S")
             Execute("insert into d_denpyou (denpyou_code, denpyou_status, denpyou_shubetsu_id, sakujo_flg, touroku_date, update_date) values (@p0, 10, 100, 0, now(), '2024-04-01 10:00:00')", code)
             Dim orderId = CInt(Scalar("select id from d_denpyou where denpyou_code = @p0", code))

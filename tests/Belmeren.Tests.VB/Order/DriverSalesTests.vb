@@ -33,11 +33,9 @@ Namespace Order
         <Fact>
         Public Sub SearchListsTheDriversFixedOrdersDeliveredInThePeriod()
             Dim driverCode = Unique("S")
-            Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg) values (@p0, '売上ドライバー', 'ウリアゲ', 0)", driverCode)
-            Dim driverId = CInt(Scalar("select id from m_rider where rider_code = @p0", driverCode))
+            Dim driverId = NewDriver("売上ドライバー", code:=driverCode, kana:="ウリアゲ")
             Dim customerCode = Unique("SC")
-            Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, shime_bi, sakujo_flg) values (@p0, '売上テスト商店', 'ウリアゲ', 13, '千代田区1-1', 20, 0)", customerCode)
-            Dim customerId = CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", customerCode))
+            Dim customerId = NewCustomer(customerCode, "売上テスト商店", "ウリアゲ")
             Dim inPeriod = DeliveredOrder(driverId, customerId, New Date(2024, 4, 10, 15, 0, 0), 60)
             DeliveredOrder(driverId, customerId, New Date(2024, 5, 1), 60)
             DeliveredOrder(driverId, customerId, New Date(2024, 4, 11), 50)

@@ -18,9 +18,7 @@ Namespace Order
         End Sub
 
         Private Shared Function NewDriver(groupId As Integer, name As String) As Integer
-            Dim code = Unique("W")
-            Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, group_id, taishoku_flg, sakujo_flg) values (@p0, @p1, 'ハイシャ', @p2, 0, 0)", code, name, groupId)
-            Dim id = CInt(Scalar("select id from m_rider where rider_code = @p0", code))
+            Dim id = WindowTestData.NewDriver(name, code:=Unique("W"), kana:="ハイシャ", groupId:=groupId)
             Execute("insert into d_rider (rider_id) values (@p0)", id)
             Return id
         End Function

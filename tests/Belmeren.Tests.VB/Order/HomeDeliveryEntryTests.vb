@@ -35,8 +35,7 @@ Namespace Order
             Execute("update m_kokyaku set account_id = id where kokyaku_code = @p0", code)
             Dim customerId = CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code))
             Dim driverCode = Unique("H")
-            Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg) values (@p0, '宅配ドライバー', 'タクハイ', 0)", driverCode)
-            Dim driverId = CInt(Scalar("select id from m_rider where rider_code = @p0", driverCode))
+            Dim driverId = NewDriver("宅配ドライバー", code:=driverCode, kana:="タクハイ")
 
             If Scalar("select count(*) from m_ryoukin_kihon").ToString() = "0" Then
                 Execute("insert into m_ryoukin_kihon (pattern_id, ryoukin_kbn_id, pattern_name, unit_size, price, calculate_type) values (1, 1, '宅配便', 1, 0, 4)")

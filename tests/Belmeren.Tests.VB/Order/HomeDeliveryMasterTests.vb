@@ -69,8 +69,7 @@ Namespace Order
         Public Sub ANewDriverPriceEndsTheEarlierOneTheDayBefore()
             Dim serviceId = Service(Unique("宅配"))
             Dim driverCode = Unique("H")
-            Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg) values (@p0, '宅配ドライバー', 'タクハイ', 0)", driverCode)
-            Dim driverId = CInt(Scalar("select id from m_rider where rider_code = @p0", driverCode))
+            Dim driverId = NewDriver("宅配ドライバー", code:=driverCode, kana:="タクハイ")
 
             Dim viewModel As New HomeDeliveryDriverViewModel With {.OperatorInfo = SignedIn}
             viewModel.SelectedDriver = viewModel.Drivers.First(Function(d) d.DriverCode = driverCode)
@@ -99,8 +98,7 @@ Namespace Order
         Public Sub ACustomersServiceIsSavedOnceForThePair()
             Dim serviceId = Service(Unique("宅配"))
             Dim code = Unique("HC")
-            Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, shime_bi, sakujo_flg) values (@p0, '宅配テスト顧客', 'タクハイ', 13, '千代田区1-1', 20, 0)", code)
-            Dim customerId = CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code))
+            Dim customerId = NewCustomer(code, "宅配テスト顧客", "タクハイ")
 
             Dim viewModel As New HomeDeliveryCustomerViewModel With {.OperatorInfo = SignedIn}
             viewModel.SelectedCustomer = viewModel.Customers.First(Function(c) c.Code = code)

@@ -61,7 +61,7 @@ Namespace Order
         ''' <summary>The driver with the code (made once); returns its id.</summary>
         Private Shared Function Driver(code As String, name As String) As Integer
             If Scalar("select count(*) from m_rider where rider_code = @p0", code).ToString() = "0" Then
-                Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg) values (@p0, @p1, 'トリコミ', 0)", code, name)
+                NewDriver(name, code:=code, kana:="トリコミ")
             End If
             Return CInt(Scalar("select id from m_rider where rider_code = @p0", code))
         End Function

@@ -17,11 +17,9 @@ Namespace Order
             FormTesting.Prepare()
         End Sub
 
+        ''' <summary>A customer of the master billed to itself.</summary>
         Private Shared Function NewCustomer(name As String) As Integer
-            Dim code = Unique("OH")
-            Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, shime_bi, sakujo_flg) values (@p0, @p1, 'リレキ', 13, '千代田区1-1', 20, 0)", code, name)
-            Execute("update m_kokyaku set account_id = id where kokyaku_code = @p0", code)
-            Return CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code))
+            Return FormTesting.NewCustomer(Unique("OH"), name, "リレキ", billedToItself:=True)
         End Function
 
         ''' <summary>An order registered today with the client, loading and delivery places given; returns its id.</summary>

@@ -50,13 +50,19 @@ Friend Module WindowTestData
         Return id
     End Function
 
-    ''' <summary>A driver in the master, in service unless retired.</summary>
-    Friend Function NewDriver(name As String, Optional retired As Boolean = False) As Integer
-        Dim code = "T" & NewId().ToString()
+    ''' <summary>
+    ''' A driver in the master, in service unless retired, in the group (0: none); its code is "T" and an unused
+    ''' number unless one is given. Returns its id.
+    ''' </summary>
+    Friend Function NewDriver(name As String, Optional retired As Boolean = False, Optional code As String = Nothing,
+                              Optional kana As String = "テスト", Optional groupId As Integer = 0) As Integer
+        If code Is Nothing Then code = "T" & NewId().ToString()
         Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
-            Using command As New MySqlCommand("insert into m_rider (rider_code, rider_mei, rider_mei_kana, taishoku_flg) values (@code, @name, 'テスト', @retired)")
+            Using command As New MySqlCommand("insert into m_rider (rider_code, rider_mei, rider_mei_kana, group_id, taishoku_flg) values (@code, @name, @kana, @group, @retired)")
                 command.Parameters.AddWithValue("@code", code)
                 command.Parameters.AddWithValue("@name", name)
+                command.Parameters.AddWithValue("@kana", kana)
+                command.Parameters.AddWithValue("@group", groupId)
                 command.Parameters.AddWithValue("@retired", If(retired, 1, 0))
                 db.ExecuteNonQuery(command)
             End Using
