@@ -155,7 +155,7 @@ namespace Belmeren.Tests.Bill
             var command = new MySqlCommand(sql);
             for (var i = 0; i < values.Length; i++)
             {
-                command.Parameters.AddWithValue("@p" + i, values[i]);
+                command.Parameters.AddWithValue("@p" + i, values[i] ?? DBNull.Value);
             }
             return command;
         }

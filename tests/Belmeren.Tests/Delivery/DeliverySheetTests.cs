@@ -51,9 +51,7 @@ namespace Belmeren.Tests.Delivery
             var code = "4" + Unique(3);
             NewDriver(code, "完了 七郎");
             var orderId = NewOrder(10);
-            var delivery = SpotDeliveries.Create().Single(d => d.OrderId == orderId);
-            delivery.DriverInput = code;
-            Assert.True(delivery.Alocate(SignedIn));
+            var delivery = Allocate(orderId, code);
             Execute("update d_denpyou_kokyaku set kanryou_date = date_add(curdate(), interval 10 hour) where denpyou_id = @p0 and order_no = 0", orderId);
             Execute("update d_denpyou_kokyaku set kanryou_date = date_add(curdate(), interval 12 hour) where denpyou_id = @p0 and order_no = 19", orderId);
             Execute("update d_denpyou set denpyou_status = 50 where id = @p0", orderId);

@@ -1,5 +1,8 @@
 using System;
+using System.Linq;
 using Belmeren.dss.Forms2;
+using Belmeren.Mivetia.Delivery;
+using Xunit;
 
 namespace Belmeren.Tests.Delivery
 {
@@ -77,6 +80,18 @@ namespace Belmeren.Tests.Delivery
             AddStop(id, 0, "荷受商店", "港区芝1-1", DateTime.Today.AddHours(9));
             AddStop(id, 19, "荷届倉庫", "品川区東品川2-2", DateTime.Today.AddHours(17));
             return id;
+        }
+
+        /// <summary>
+        /// Allocates the spot order to the driver of the code as the delivery screen does (the code typed, then
+        /// Alocate), which must succeed; returns the order's spot delivery as loaded before.
+        /// </summary>
+        public static SpotDelivery Allocate(int orderId, string code)
+        {
+            var delivery = SpotDeliveries.Create().Single(d => d.OrderId == orderId);
+            delivery.DriverInput = code;
+            Assert.True(delivery.Alocate(SignedIn));
+            return delivery;
         }
 
         /// <summary>A stop (d_denpyou_kokyaku) of an order in Tokyo (prefecture 13).</summary>

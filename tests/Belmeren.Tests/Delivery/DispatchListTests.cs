@@ -59,11 +59,7 @@ namespace Belmeren.Tests.Delivery
         /// <summary>An order allocated to the driver of the code.</summary>
         private static int NewOrderFor(string code)
         {
-            var orderId = NewOrder(10);
-            var delivery = SpotDeliveries.Create().Single(d => d.OrderId == orderId);
-            delivery.DriverInput = code;
-            Assert.True(delivery.Alocate(SignedIn));
-            return delivery.OrderId;
+            return Allocate(NewOrder(10), code).OrderId;
         }
 
         [Fact]

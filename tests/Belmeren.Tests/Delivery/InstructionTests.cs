@@ -24,19 +24,12 @@ namespace Belmeren.Tests.Delivery
             Execute("insert ignore into m_kokyaku (id, kokyaku_mei) values (999, '依頼商事'), (1000, '荷受商店'), (1019, '荷届倉庫')");
             var code = "5" + Unique(3);
             _driverId = NewDriver(code, "指示 六郎");
-            _todayOrder = Allocated(NewOrder(10), code);
+            _todayOrder = NewOrder(10);
+            Allocate(_todayOrder, code);
             _tomorrowOrder = NewOrder(10);
             Execute("update d_denpyou_kokyaku set yotei_date = date_add(yotei_date, interval 1 day) where denpyou_id = @p0", _tomorrowOrder);
             Execute("update d_denpyou set custom_option = '{\"IsHighwayNight\":true}' where id = @p0", _tomorrowOrder);
-            Allocated(_tomorrowOrder, code);
-        }
-
-        private static int Allocated(int orderId, string code)
-        {
-            var delivery = SpotDeliveries.Create().Single(d => d.OrderId == orderId);
-            delivery.DriverInput = code;
-            Assert.True(delivery.Alocate(SignedIn));
-            return orderId;
+            Allocate(_tomorrowOrder, code);
         }
 
         private Instruction NewInstruction()

@@ -132,9 +132,7 @@ namespace Belmeren.Tests.Delivery
         {
             var code = "7" + Unique(3);
             NewDriver(code, "削除 三郎");
-            var delivery = Load(NewOrder(10));
-            delivery.DriverInput = code;
-            Assert.True(delivery.Alocate(SignedIn));
+            var delivery = Allocate(NewOrder(10), code);
 
             Assert.True(Load(delivery.OrderId).Delete(SignedIn));
 

@@ -1,6 +1,4 @@
 using System;
-using Belmeren.Database;
-using MySql.Data.MySqlClient;
 
 namespace Belmeren.Tests.Gantt
 {
@@ -18,29 +16,14 @@ namespace Belmeren.Tests.Gantt
             lock (_random) return 800000 + _random.Next(1, 99999999);
         }
 
-        public static int Run(string sql, params object[] values)
+        public static void Run(string sql, params object[] values)
         {
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
-            using (var command = Command(sql, values))
-            {
-                return db.ExecuteNonQuery(command);
-            }
+            Bill.BillTesting.Execute(sql, values);
         }
 
         public static object Read(string sql, params object[] values)
         {
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
-            using (var command = Command(sql, values))
-            {
-                return db.ExecuteScalar(command);
-            }
-        }
-
-        private static MySqlCommand Command(string sql, object[] values)
-        {
-            var command = new MySqlCommand(sql);
-            for (var i = 0; i < values.Length; i++) command.Parameters.AddWithValue("@p" + i, values[i]);
-            return command;
+            return Bill.BillTesting.Read(sql, values);
         }
 
         /// <summary>A driver group of its own.</summary>

@@ -54,9 +54,7 @@ namespace Belmeren.Tests.Master
         /// <summary>A driver at work (in group 0: the delivery chart reads every driver's group); returns its id.</summary>
         public static int NewDriver()
         {
-            var code = "R" + Guid.NewGuid().ToString("N").Substring(0, 8);
-            BillTesting.Execute("insert into m_rider (rider_code, rider_mei, rider_mei_kana, group_id, taishoku_flg, sakujo_flg) values (@p0, '定期 太郎', 'テイキ タロウ', 0, 0, 0)", code);
-            return Convert.ToInt32(BillTesting.Read("select id from m_rider where rider_code = @p0", code));
+            return Delivery.DeliveryTesting.NewDriver("R" + Guid.NewGuid().ToString("N").Substring(0, 8), "定期 太郎");
         }
     }
 }

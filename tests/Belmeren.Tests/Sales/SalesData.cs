@@ -6,7 +6,6 @@ using System.Threading;
 using Belmeren.Database;
 using Belmeren.dss.Forms2;
 using GrapeCity.ActiveReports;
-using MySql.Data.MySqlClient;
 
 namespace Belmeren.Tests.Sales
 {
@@ -93,7 +92,7 @@ namespace Belmeren.Tests.Sales
                     "values (@p0, @p1, @p2, @p3, 13, '千代田区丸の内1-1', 'ビル', 1, 2, 30, 30, 1)", code, name, kana, person);
             Execute("insert into m_kokyaku_tel (kokyaku_code, kokyaku_tel_id, tel) values (@p0, 1, @p1)", code, telephone);
             Execute("insert into m_kokyaku_kubun (kokyaku_code, kokyaku_kubun_id) values (@p0, 1), (@p0, 5)", code);
-            return Convert.ToInt32(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code));
+            return Bill.BillTesting.CustomerId(code);
         }
 
         /// <summary>
@@ -157,30 +156,12 @@ namespace Belmeren.Tests.Sales
 
         public static void Execute(string sql, params object[] values)
         {
-            using (var command = Command(sql, values))
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
-            {
-                db.ExecuteNonQuery(command);
-            }
+            Bill.BillTesting.Execute(sql, values);
         }
 
         private static object Scalar(string sql, params object[] values)
         {
-            using (var command = Command(sql, values))
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
-            {
-                return db.ExecuteScalar(command);
-            }
-        }
-
-        private static MySqlCommand Command(string sql, object[] values)
-        {
-            var command = new MySqlCommand(sql);
-            for (var index = 0; index < values.Length; index++)
-            {
-                command.Parameters.AddWithValue("@p" + index.ToString(CultureInfo.InvariantCulture), values[index] ?? DBNull.Value);
-            }
-            return command;
+            return Bill.BillTesting.Read(sql, values);
         }
 
         /// <summary>An amount as the reports and ledgers write it (ja-JP currency).</summary>

@@ -43,18 +43,6 @@ namespace Belmeren.Tests.Vehicles2
             }, null) { OperatorInfo = _data.Operator };
         }
 
-        private static List<string> Closes(VehicleViewModel viewModel, out Action<InteractionMessage> receiver)
-        {
-            var closes = new List<string>();
-            receiver = message =>
-            {
-                var action = message as WindowActionMessage;
-                if (action != null && action.Action == WindowAction.Close) closes.Add(action.MessageKey);
-            };
-            Messaging.Listen(viewModel.Messenger, receiver);
-            return closes;
-        }
-
         /// <summary>The test's vehicles as the search finds them.</summary>
         private ObservableCollection<Vehicle> Found()
         {
@@ -69,7 +57,7 @@ namespace Belmeren.Tests.Vehicles2
             var group = _data.NewGroup("第一");
             var viewModel = NewVehicle();
             Action<InteractionMessage> receiver;
-            var closes = Closes(viewModel, out receiver);
+            var closes = VehicleTesting.Closes(viewModel, out receiver);
             Assert.Equal("車両登録", viewModel.HeaderTitle);
             Assert.Equal("登 録(F11)", viewModel.RegisterCaption);
             Assert.Equal("01 / 01", viewModel.PageCaption);
@@ -128,7 +116,7 @@ namespace Belmeren.Tests.Vehicles2
             var list = Found();
             var viewModel = new VehicleViewModel(list[0], list) { OperatorInfo = _data.Operator };
             Action<InteractionMessage> receiver;
-            var closes = Closes(viewModel, out receiver);
+            var closes = VehicleTesting.Closes(viewModel, out receiver);
             Assert.Equal("車両編集", viewModel.HeaderTitle);
             Assert.Equal("更 新(F11)", viewModel.RegisterCaption);
             Assert.Equal("1 / 2", viewModel.PageCaption);
@@ -170,7 +158,7 @@ namespace Belmeren.Tests.Vehicles2
             var list = Found();
             var viewModel = new VehicleViewModel(list[0], list) { OperatorInfo = _data.Operator };
             Action<InteractionMessage> receiver;
-            var closes = Closes(viewModel, out receiver);
+            var closes = VehicleTesting.Closes(viewModel, out receiver);
 
             var asked = VehicleTesting.Answering(() => viewModel.DeleteCommand.Execute(), "いいえ");
             Assert.Equal(new[] { "この車両情報を削除します。よろしいですか？" }, asked);

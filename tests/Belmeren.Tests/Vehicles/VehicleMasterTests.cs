@@ -24,18 +24,6 @@ namespace Belmeren.Tests.Vehicles2
             _data.Dispose();
         }
 
-        private static List<string> Closes(Livet.ViewModel viewModel, out Action<InteractionMessage> receiver)
-        {
-            var closes = new List<string>();
-            receiver = message =>
-            {
-                var action = message as WindowActionMessage;
-                if (action != null && action.Action == WindowAction.Close) closes.Add(action.MessageKey);
-            };
-            Messaging.Listen(viewModel.Messenger, receiver);
-            return closes;
-        }
-
         private static int Deleted(string table, int id)
         {
             return Convert.ToInt32(BillTesting.Read("select sakujo_flg from " + table + " where id = @p0", id));
@@ -48,7 +36,7 @@ namespace Belmeren.Tests.Vehicles2
             var cover = _data.NewOption("幌", 6);
             var viewModel = new VehicleOptionViewModel(VehicleOptions.Create()) { OperatorInfo = _data.Operator };
             Action<InteractionMessage> receiver;
-            var closes = Closes(viewModel, out receiver);
+            var closes = VehicleTesting.Closes(viewModel, out receiver);
             var last = viewModel.Options.Max(option => option.OrderNo);
             Assert.False(viewModel.AddCommand.CanExecute);
 
@@ -85,7 +73,7 @@ namespace Belmeren.Tests.Vehicles2
             var bus = _data.NewType("バス", 6);
             var viewModel = new VehicleTypeViewModel(VehicleTypes.Create()) { OperatorInfo = _data.Operator };
             Action<InteractionMessage> receiver;
-            var closes = Closes(viewModel, out receiver);
+            var closes = VehicleTesting.Closes(viewModel, out receiver);
             var last = viewModel.Types.Max(type => type.OrderNo);
 
             viewModel.NewName = _data.Prefix + "ダンプ";

@@ -6,6 +6,8 @@ using System.Threading;
 using System.Windows.Forms;
 using Belmeren.dss.Forms2;
 using Belmeren.Tests.Bill;
+using Livet.Messaging;
+using Livet.Messaging.Windows;
 
 namespace Belmeren.Tests.Vehicles2
 {
@@ -25,6 +27,22 @@ namespace Belmeren.Tests.Vehicles2
             {
                 Prefix = "VT" + s_random.Next(10000, 99999);
             }
+        }
+
+        /// <summary>
+        /// The message keys of the window closes the view model asks for, in order. The receiver listening for them
+        /// must be kept alive.
+        /// </summary>
+        public static List<string> Closes(Livet.ViewModel viewModel, out Action<InteractionMessage> receiver)
+        {
+            var closes = new List<string>();
+            receiver = message =>
+            {
+                var action = message as WindowActionMessage;
+                if (action != null && action.Action == WindowAction.Close) closes.Add(action.MessageKey);
+            };
+            Messaging.Listen(viewModel.Messenger, receiver);
+            return closes;
         }
 
         /// <summary>The signed-in operator (division 0001, admin).</summary>
