@@ -108,9 +108,10 @@ namespace Belmeren.MapServer
         /// phrase by PBKDF2, the IV before the cipher text, in URL-safe Base64 without padding.
         /// </summary>
         /// <summary>
-        /// The fields of a request (the key first), or null when it cannot be read or holds another key.
+        /// The fields of a request (the key first), or null when it cannot be read or holds another key
+        /// than <paramref name="key"/> (the area and operator requests' own by default).
         /// </summary>
-        internal static string[] Open(string param)
+        internal static string[] Open(string param, string key = Key)
         {
             string text;
             try
@@ -126,7 +127,7 @@ namespace Belmeren.MapServer
                 return null;
             }
             var fields = text.Split(',');
-            return fields[0] == Key ? fields : null;
+            return fields[0] == key ? fields : null;
         }
 
         /// <summary>

@@ -13,7 +13,8 @@ namespace Belmeren.MapServer
     /// Listens on 127.0.0.1. Map requests go to /map/ (the MapServerURL setting), area price
     /// requests to /area/ (the AreaPriceURL setting) and operator requests to /sys/m_operator_*.php (the
     /// OperatorSelectUrl and OperatorUpdateUrl settings): form posts answered with XML. Tax requests go to
-    /// /sys/ and the news page to /info, asked with a query string.
+    /// /sys/, the news page to /info and mails to /mail/send (the MailSendGateWay setting), asked with a
+    /// query string.
     /// </summary>
     public sealed class Server : IDisposable
     {
@@ -24,16 +25,19 @@ namespace Belmeren.MapServer
         private readonly TaxService _tax = new TaxService();
         private readonly NewsService _news = new NewsService();
         private readonly OperatorService _operator = new OperatorService();
+        private readonly MailService _mail;
         private readonly Thread _thread;
 
         /// <param name="port">Port on 127.0.0.1.</param>
         /// <param name="placesPath">The table of places (places.txt).</param>
-        public Server(int port, string placesPath)
+        /// <param name="mailbox">The folder the mail gateway delivers to.</param>
+        public Server(int port, string placesPath, string mailbox)
         {
             var places = new PlaceTable(placesPath);
             _search = new SearchService(places);
             _route = new RouteService(places);
             _area = new AreaService(places);
+            _mail = new MailService(mailbox);
             _listener.Prefixes.Add(string.Format("http://127.0.0.1:{0}/", port));
             _listener.Start();
             _thread = new Thread(Listen) { IsBackground = true, Name = "MapServer" };
@@ -93,7 +97,8 @@ namespace Belmeren.MapServer
                     return;
                 }
                 var bytes = Encoding.UTF8.GetBytes(answer);
-                response.ContentType = answer.StartsWith("<html", StringComparison.Ordinal) ? "text/html; charset=utf-8" : "text/xml; charset=utf-8";
+                response.ContentType = answer.StartsWith("<html", StringComparison.Ordinal) ? "text/html; charset=utf-8"
+                    : answer.StartsWith("<", StringComparison.Ordinal) ? "text/xml; charset=utf-8" : "text/plain; charset=utf-8";
                 response.ContentLength64 = bytes.Length;
                 response.OutputStream.Write(bytes, 0, bytes.Length);
                 response.Close();
@@ -134,6 +139,12 @@ namespace Belmeren.MapServer
                     return null;
                 }
                 return path == "/sys/m_operator_select.php" ? _operator.Select(param) : _operator.Update(param);
+            }
+            if (path == "/mail/send")
+            {
+                string param;
+                fields.TryGetValue("Param", out param);
+                return _mail.Send(param);
             }
             if (path == "/info")
             {

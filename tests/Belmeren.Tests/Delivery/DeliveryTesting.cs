@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Linq;
 using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Delivery;
@@ -52,13 +53,14 @@ namespace Belmeren.Tests.Delivery
         }
 
         /// <summary>
-        /// A driver (m_rider) with the given code who is at work (d_rider), and returns its id.
+        /// A driver (m_rider) with the given code who is at work (d_rider), and returns its id. Given a mail
+        /// address (maybe empty), the driver uses mail.
         /// </summary>
-        public static int NewDriver(string code, string name, string vehicleNo = "")
+        public static int NewDriver(string code, string name, string vehicleNo = "", string mail = null)
         {
             // In group 0 (no group of its own): the delivery chart reads every driver's group.
-            Execute("insert into m_rider (rider_code, rider_mei, tel, fax, cellular_tel, vehicle_no, group_id, use_mail, sakujo_flg, taishoku_flg) " +
-                    "values (@p0, @p1, '03-1234-5678', '03-1234-5679', '090-1111-2222', @p2, 0, 0, 0, 0)", code, name, vehicleNo);
+            Execute("insert into m_rider (rider_code, rider_mei, tel, fax, cellular_tel, vehicle_no, group_id, cellular_mail, use_mail, sakujo_flg, taishoku_flg) " +
+                    "values (@p0, @p1, '03-1234-5678', '03-1234-5679', '090-1111-2222', @p2, 0, @p3, @p4, 0, 0)", code, name, vehicleNo, mail, mail != null);
             var id = Convert.ToInt32(Scalar("select max(id) from m_rider where rider_code = @p0", code));
             Execute("insert into d_rider (rider_id, rider_kintai_id, rider_state_id, rider_state_begin_date, rider_state_begin_time) " +
                     "values (@p0, 1, 1, curdate(), curtime())", id);
@@ -100,6 +102,16 @@ namespace Belmeren.Tests.Delivery
             Execute("insert into d_denpyou_kokyaku (denpyou_id, kokyaku_id, order_no, kokyaku_mei, juusho1_id, juusho2, juusho3, tel, tantousha_mei, yotei_date, tachiyori_kubun_id) " +
                     "values (@p0, @p1, @p2, @p3, 13, @p4, '', '03-0000-0000', '担当', @p5, @p6)",
                     orderId, 1000 + orderNo, orderNo, name, address, (object)schedule ?? DBNull.Value, stopType);
+        }
+
+        /// <summary>
+        /// The mails the stand-in mail gateway (the MailSendGateWay setting) has delivered: the files of its
+        /// mailbox, the folder belmeren-mailbox-&lt;port&gt; in the temp folder.
+        /// </summary>
+        public static string[] Mails()
+        {
+            var folder = Path.Combine(Path.GetTempPath(), "belmeren-mailbox-" + new Uri(SystemInfo.Value("MailSendGateWay")).Port);
+            return Directory.Exists(folder) ? Directory.GetFiles(folder).Select(File.ReadAllText).ToArray() : new string[0];
         }
 
         /// <summary>The update date the seeded orders are loaded with.</summary>

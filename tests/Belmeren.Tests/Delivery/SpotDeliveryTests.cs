@@ -64,6 +64,25 @@ namespace Belmeren.Tests.Delivery
         }
 
         [Fact]
+        public void TheAllocationMailGoesToADriverWithAMailAddressOnly()
+        {
+            var code = "7" + Unique(3);
+            var address = "d" + Unique() + "@example.jp";
+            NewDriver(code, "メール 四郎", mail: address);
+            var mailed = Allocate(NewOrder(10), code);
+            var other = "7" + Unique(3);
+            NewDriver(other, "宛先なし 五郎", mail: "");
+            var unmailed = Allocate(NewOrder(10), other);
+
+            Assert.True(Load(mailed.OrderId).SendMail(SignedIn));
+            Assert.False(Load(unmailed.OrderId).SendMail(SignedIn));
+
+            var mails = Mails();
+            Assert.Contains(mails, m => m.Contains("To: " + address) && m.Contains(mailed.OrderCode));
+            Assert.DoesNotContain(mails, m => m.Contains(unmailed.OrderCode));
+        }
+
+        [Fact]
         public void AnOrderChangedSinceItWasLoadedIsLeftAlone()
         {
             var code = "7" + Unique(3);
