@@ -20,8 +20,8 @@ namespace Belmeren.Mivetia.Sales
     {
         /// <summary>
         /// Returns the sorted, distinct customer codes for the selected sources. target1 selects
-        /// finished slips below the sales type, target2 selects invoices ending in the period with
-        /// a positive balance, and target3 selects finished slips below the receipt type.
+        /// fixed slips below the sales type, target2 selects invoices ending in the period with
+        /// a positive balance, and target3 selects fixed slips below the receipt type.
         /// </summary>
         public static IEnumerable<string> GetAccountCodeCollection(
             DateTime beginDate, DateTime endDate, 
@@ -118,7 +118,7 @@ namespace Belmeren.Mivetia.Sales
                 // @finish is shared by the slip blocks. It must be bound whenever either target1
                 // or target3 is set, or the query fails on an unbound parameter.
                 if ( target1 | target3 )
-                    command.Parameters.AddWithValue( "@finish", SlipStatus.Finish );
+                    command.Parameters.AddWithValue( "@finish", SlipStatus.Fixed );
                 if ( target1 )
                     command.Parameters.AddWithValue( "@sales", SlipTypes.BestDiscount );
                 if ( target3 )

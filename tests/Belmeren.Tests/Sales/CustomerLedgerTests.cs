@@ -94,11 +94,12 @@ namespace Belmeren.Tests.Sales
         [Fact]
         public void TheConditionsPickCustomersInUseOrWithABalanceInThePeriod()
         {
-            // A June delivery of 南運輸, finished but not yet fixed by a bill.
-            SalesData.AddSlip("SLS-B4", SalesData.SouthId, SalesData.South, new DateTime(2024, 6, 5), 901, 2, sales: 1000m, tax: 100m, status: 50);
+            // June deliveries: 南運輸's fixed, 北商事's finished but not yet fixed.
+            SalesData.AddSlip("SLS-B4", SalesData.SouthId, SalesData.South, new DateTime(2024, 6, 5), 901, 2, sales: 1000m, tax: 100m);
+            SalesData.AddSlip("SLS-A4", SalesData.NorthId, SalesData.North, new DateTime(2024, 6, 6), 901, 2, sales: 1000m, tax: 100m, status: 50);
             var viewModel = Open(new DateTime(2024, 6, 1), new DateTime(2024, 6, 30));
 
-            viewModel.IsUsed = true;
+            // The default condition: customers in use, i.e. with fixed slips in the period.
             Pick(viewModel);
             Assert.Equal(new[] { SalesData.South }, viewModel.ClientCodes);
 
