@@ -1,14 +1,15 @@
-// Stand-in for the page report and its document: the document asks its LocateDataSource handlers for the data and lists the records on pages.
+// Stand-in for the page report and its document: the report reads its layout file (only the page size is used), the document asks its LocateDataSource handlers for the data and lists the records on pages of that size.
 using System;
 using System.Collections;
 using System.ComponentModel;
 using System.Globalization;
 using System.Linq;
+using System.Xml.Linq;
 using GrapeCity.ActiveReports.Document;
 
 namespace GrapeCity.ActiveReports
 {
-	/// <summary>A page report. Its layout is not read here; its document lists the data it is given.</summary>
+	/// <summary>A page report. Of its layout only the page size is used; its document lists the data it is given.</summary>
 	public class PageReport : IDisposable
 	{
 		private PageDocument _document;
@@ -17,9 +18,29 @@ namespace GrapeCity.ActiveReports
 		{
 		}
 
-		/// <summary>A report whose layout is in the file; the layout is not read here.</summary>
+		/// <summary>
+		/// A report whose layout is in the file. The file is read as XML, as the engine reads it, so a
+		/// missing or unreadable layout fails here; its PageWidth and PageHeight give the paper size.
+		/// </summary>
 		public PageReport (System.IO.FileInfo definitionFile)
 		{
+			var layout = XDocument.Load (definitionFile.FullName);
+			PageWidth = Inches (layout, "PageWidth", PageWidth);
+			PageHeight = Inches (layout, "PageHeight", PageHeight);
+		}
+
+		/// <summary>The paper size in inches: the layout's, else A4.</summary>
+		internal float PageWidth { get; } = 8.267716f;
+
+		internal float PageHeight { get; } = 11.69291f;
+
+		/// <summary>The length the layout gives (in, cm or mm) in inches.</summary>
+		private static float Inches (XDocument layout, string name, float otherwise)
+		{
+			var value = layout.Descendants ().FirstOrDefault (e => e.Name.LocalName == name)?.Value.Trim ();
+			if (value == null) return otherwise;
+			var number = float.Parse (value.Substring (0, value.Length - 2), CultureInfo.InvariantCulture);
+			return value.EndsWith ("mm") ? number / 25.4f : value.EndsWith ("cm") ? number / 2.54f : number;
 		}
 
 		/// <summary>The document of the report, made when first asked for.</summary>
@@ -48,15 +69,17 @@ namespace GrapeCity.ActiveReports.Document
 
 	/// <summary>
 	/// The document of a page report. <see cref="Run" /> raises LocateDataSource and puts one line per
-	/// record (its properties as "name: value") on A4 pages.
+	/// record (its properties as "name: value") on pages of the report's paper size.
 	/// </summary>
 	public class PageDocument : IDisposable
 	{
 		private const int LinesPerPage = 60;
+		private readonly PageReport _report;
 
 		/// <summary>A document for the report; the report's data comes through LocateDataSource.</summary>
 		public PageDocument (PageReport report)
 		{
+			_report = report;
 		}
 
 		public PagesCollection Pages { get; } = new PagesCollection ();
@@ -78,7 +101,7 @@ namespace GrapeCity.ActiveReports.Document
 			Page page = null;
 			for (var i = 0; i < records.Count || page == null; i++) {
 				if (i % LinesPerPage == 0) {
-					page = new Page (Pages.Count + 1, 8.267716f, 11.69291f);
+					page = new Page (Pages.Count + 1, _report.PageWidth, _report.PageHeight);
 					Pages.Add (page);
 				}
 				if (i >= records.Count) break;

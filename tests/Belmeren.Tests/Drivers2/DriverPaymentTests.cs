@@ -1,9 +1,12 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Common;
 using Belmeren.Mivetia.Drivers2;
+using GrapeCity.ActiveReports;
+using GrapeCity.ActiveReports.Document;
 using Xunit;
 
 namespace Belmeren.Tests.Drivers2
@@ -17,7 +20,7 @@ namespace Belmeren.Tests.Drivers2
     /// The list's search and print run their work through the WPF dispatcher's Invoke, which Mono's
     /// WindowsBase does not implement, so they are checked through what that work calls: the bills
     /// of the month before (DriverBillHistories.Create), their sums (GetSummaries) and each card's
-    /// lines (GetDriverItems).
+    /// lines (GetDriverItems), which the print lays out on the card layout it opens.
     /// </remarks>
     [Collection("Database")]
     public class DriverPaymentTests : IDisposable
@@ -112,6 +115,37 @@ namespace Belmeren.Tests.Drivers2
             Assert.True(names.IndexOf("消費税") < names.IndexOf("D2源泉税"));
             Assert.Equal(names.IndexOf("D2源泉税") + 1, names.IndexOf("控除後小計"));
             Assert.Equal(10000m + 1000m - 1021m, lines.Single(i => i.ItemName == "控除後小計").Price);
+        }
+
+        /// <summary>
+        /// The print opens the card layout of the paper size set (A4, or B4) from the Reports folder
+        /// of the program's output and lays the drivers' card lines out on its pages, as the preview
+        /// (PageReportWindow) gives them to the document.
+        /// </summary>
+        [Fact]
+        public void ThePaymentCardsArePrintedOnTheA4OrTheB4LayoutOfTheOutputsReportsFolder()
+        {
+            var group = Drivers2Testing.NewGroup("D2班");
+            var driver = NewDriver("D2001", "支払一郎", group, DriverType.Corporation);
+            Drivers2Testing.NewSlip(driver, new DateTime(2024, 5, 10, 9, 0, 0), 15000m, 10000m);
+            Drivers2Testing.Issue(_operator, driver, new DateTime(2024, 5, 31));
+            var items = PaidInJune().SelectMany(b => b.GetDriverItems()).ToList();
+
+            foreach (var (size, width, height) in new[] { ("A4", 210f, 297f), ("B4", 257f, 364f) })
+            {
+                var layout = new FileInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports", $"DriverBillCards{size}.rdlx"));
+                using (var report = new PageReport(layout))
+                {
+                    var document = new PageDocument(report);
+                    document.LocateDataSource += (sender, e) => e.Data = items;
+                    document.Run();
+
+                    var page = Assert.Single(document.Pages);
+                    Assert.Equal(new[] { width / 25.4f, height / 25.4f }, new[] { page.Width, page.Height });
+                    Assert.Contains("支払一郎", page.ToString());
+                    Assert.Contains("基本請負額", page.ToString());
+                }
+            }
         }
     }
 }
