@@ -1,3 +1,4 @@
+Imports System.IO
 Imports System.Threading
 Imports Belmeren.Mivetia.Common
 Imports Belmeren.Mivetia.Drivers
@@ -77,6 +78,21 @@ Namespace Drivers
             bill.SubmitDate = DriverData.EndDate
             Assert.True(New DriverBillRegister(bill).Regist(FormTesting.SignedIn.OperatorId))
             Assert.Empty(DriverData.SearchBills())
+        End Sub
+
+        ''' <summary>
+        ''' The window's 機能 menu: its Excel export and its print of the whole list run the view model's commands
+        ''' (the window is WPF, so its XAML is read for the command each item binds).
+        ''' </summary>
+        <Fact>
+        Public Sub TheFunctionMenusExcelExportAndListPrintAreTheViewModelsCommands()
+            Dim window = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../009_BelmerenMivetiaDrivers/src/DriverBillSearchWindow.xaml"))
+            Using viewModel As New DriverBillSearchViewModel With {.OperatorInfo = FormTesting.SignedIn}
+                Dim bound = Function(header As String) GetType(DriverBillSearchViewModel).GetProperty(
+                    window.Descendants().Single(Function(e) CStr(e.Attribute("Header")) = header).Attribute("Command").Value.Replace("{Binding ", "").TrimEnd("}"c))?.GetValue(viewModel)
+                Assert.Same(viewModel.ExportExcelCommand, bound("抽出データ エクセル出力"))
+                Assert.Same(viewModel.PrintCommand, bound("一覧表 全て印刷"))
+            End Using
         End Sub
 
     End Class
