@@ -27,13 +27,11 @@ namespace Belmeren.Tests.Reports
         [Fact]
         public void ThePreviewExportsItsReportToThePdfFileTheSaveDialogGives()
         {
-            var window = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
-                "../../../../010_BelmerenMivetiaReports/src/ReportWindow.xaml"));
+            var window = Xaml("ReportWindow.xaml");
             var actions = window.Descendants().Where(e => e.Name.LocalName == "InteractionMessageTrigger")
                 .ToLookup(e => (string)e.Attribute("MessageKey"), e => e.Elements().Single().Name.LocalName);
             Assert.Contains("InformationDialogInteractionMessageAction", actions["MessageBox"]);
-            var command = window.Descendants().Select(e => (string)e.Attribute("Command"))
-                .Single(c => c != null && c.Contains("Pdf")).Replace("{Binding ", "").TrimEnd('}');
+            var command = PdfCommand(window);
             var stops = new DataTable();
             stops.Columns.Add("customer_name", typeof(string));
             stops.Columns.Add("customer_address", typeof(string));
@@ -57,5 +55,20 @@ namespace Belmeren.Tests.Reports
             Assert.StartsWith("%PDF", File.ReadAllText(file));
             File.Delete(file);
         }
+
+        /// <summary>The page report preview's PDF control runs its view model's PDF command.</summary>
+        [Fact]
+        public void ThePageReportPreviewsPdfControlRunsItsViewModelsCommand()
+        {
+            Assert.NotNull(typeof(PageReportViewModel).GetProperty(PdfCommand(Xaml("PageReportWindow.xaml"))));
+        }
+
+        private static XDocument Xaml(string name) =>
+            XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../010_BelmerenMivetiaReports/src", name));
+
+        /// <summary>The property that the window's PDF control binds.</summary>
+        private static string PdfCommand(XDocument window) =>
+            window.Descendants().Select(e => (string)e.Attribute("Command"))
+                .Single(c => c != null && c.Contains("Pdf")).Replace("{Binding ", "").TrimEnd('}');
     }
 }
