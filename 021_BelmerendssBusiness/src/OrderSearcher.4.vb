@@ -264,7 +264,7 @@ Partial Public NotInheritable Class OrderSearcher
         ' those rows carry the same price.
         sql.AppendLine("select distinct")
         sql.AppendLine("    DD.denpyou_id as denpyou_id,  ")
-        sql.AppendLine("    0 as rider_count,  ")
+        sql.AppendLine("    (select count(null)) as rider_count,  ")
         sql.AppendLine("    -- 配送者01  ")
         sql.AppendLine("    '' as rider01_code,  ")
         sql.AppendLine("    '' as rider01_mei,  ")

@@ -128,7 +128,7 @@ Partial Public NotInheritable Class OrderSearcher
         ' below 20 is missing from the result.
         sql.AppendLine("'select distinct ")
         sql.AppendLine("    DD.id as denpyou_id, ")
-        sql.AppendLine("    0 as rider_count, ")
+        sql.AppendLine("    (select count(null)) as rider_count, ")
         sql.AppendLine("    -- 配送者01 ")
         sql.AppendLine("    \'\' as rider01_code, ")
         sql.AppendLine("    \'\' as rider01_mei,  ")

@@ -70,5 +70,14 @@ namespace Belmeren.Tests.Order2
             Assert.Equal(1, Deleted);
             Assert.Equal(new[] { _orderIds[1] }, Search());
         }
+
+        /// <summary>An order saved without a driver has a seeking-car row: its drivers come from the search's second select.</summary>
+        [Fact]
+        public void AnOrderSavedWithoutADriverIsListed()
+        {
+            BillTesting.Execute("insert into d_denpyou_seeking_car (denpyou_id, seeking_price) values (@p0, 3000)", _orderIds[1]);
+
+            Assert.Equal(_orderIds, Search());
+        }
     }
 }
