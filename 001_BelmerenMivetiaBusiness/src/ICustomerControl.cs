@@ -4,7 +4,7 @@ namespace Belmeren.dss.Business
     /// <summary>
     ///     客先コントロールのインターフェースです。
     /// </summary>
-    internal interface ICustomerControl
+    public interface ICustomerControl
     {
         /// <summary>
         /// Applies an edit state to a customer control.

@@ -28,7 +28,7 @@ using GrapeCity.Win.Editors.Fields;
 namespace Belmeren.Mivetia.Order2
 {
     [ToolboxItem(true), Description("顧客情報を表示・設定するコントロールです。"), ToolboxBitmap(typeof(Control)), DesignerGenerated]
-    public sealed class CustomerControl : UserControl, INotifyPropertyChanged
+    public sealed class CustomerControl : UserControl, INotifyPropertyChanged, ICustomerControl
     {
         public delegate void AfterEditorEventHandler(object sender, CustomerEventArgs e);
 

@@ -138,6 +138,27 @@ Namespace Order2
         End Sub
 
         <Fact>
+        Public Sub AClientTypedAgainIsRefusedAndItsBoxShowsTheError()
+            Dim client = Unique("依頼")
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(), Sub(form)
+                EnterCustomers(form, client, Unique("荷届"))
+                PriceAndRegister(form)
+            End Sub)
+            Dim first = OrderOf(client)
+
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(), Sub(form)
+                EnterCustomers(form, client, Unique("荷届"))
+                Find(Of ColorBoxComboBox)(Find(Of ChargeControl)(form, "charge"), "cboPattern").SelectedValue = _pattern
+
+                Dim captions = Press(form, 11, DialogResult.Yes)
+
+                Assert.Equal({"登録確認"}, captions)
+                Assert.Equal(Belmeren.dss.Forms2.EditState.Error, Find(Of CustomerControl)(form, "cstClient").EditState)
+            End Sub)
+            Assert.Equal(first, OrderOf(client))
+        End Sub
+
+        <Fact>
         Public Sub AClientsPastOrderIsCopiedFromTheHistory()
             Dim client = Unique("依頼")
             Dim deliver = Unique("荷届")
