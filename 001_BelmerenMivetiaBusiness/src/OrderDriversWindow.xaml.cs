@@ -80,8 +80,8 @@ namespace Belmeren.Mivetia.Business
             // Both collections are replaced rather than filled, so bindings follow through the
             // property change.
             Drivers = Belmeren.dss.Business.Drivers.Create(OperatorInfo, DriverAciveType.All, false, false);
-            // Loads the assignments for a fixed order number, not for OrderId.
-            OrderDrivers = Belmeren.dss.Business.OrderDrivers.GetCollection(29121);
+            // Loads the assignments of OrderId, which the window's order id field sets.
+            OrderDrivers = Belmeren.dss.Business.OrderDrivers.GetCollection(OrderId);
         }
 
         /// <summary>
