@@ -211,7 +211,8 @@ namespace Belmeren.Mivetia.Telterio
 				{
 					// 送り先名簿 (delivery_No=19)、料金、時間指定、時間帯をセットする
 					SpotOrder order = new SpotOrder();
-					SetOrder(db, order, targetItems);
+					if(!SetOrder(db, order, targetItems))
+						continue;
 
 					// 備考を設定する
 					order.OrderNote = string.Join(System.Environment.NewLine,
@@ -240,7 +241,7 @@ namespace Belmeren.Mivetia.Telterio
 			return items;
 		}
 
-		static void SetOrder(MySqlFacade db, SpotOrder order, IEnumerable<MelbefenDeliveryItem> items)
+		static bool SetOrder(MySqlFacade db, SpotOrder order, IEnumerable<MelbefenDeliveryItem> items)
 		{
 			// All header values come from the first line of the group; the rest only add fees and
 			// note lines.
@@ -363,6 +364,7 @@ namespace Belmeren.Mivetia.Telterio
 					  "伝票登録エラー",
 					  System.Windows.MessageBoxButton.OK,
 					  System.Windows.MessageBoxImage.Error);
+				return false;
 			}
 			spot = items2.FirstOrDefault();
 
@@ -407,6 +409,7 @@ namespace Belmeren.Mivetia.Telterio
 				Reserve = sub_id
 			};
 			order.ReceiptScheduler = new Scheduler() { ScheduledDate=target.DeliveryDate };
+			return true;
 		}
 	}
 }

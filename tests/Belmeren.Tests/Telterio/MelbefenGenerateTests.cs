@@ -158,6 +158,24 @@ namespace Belmeren.Tests.Telterio
             Assert.Equal(2000m, Price(second, 7));
         }
 
+        /// <summary>An order number that no prefix set names is not registered: the window says so and goes on.</summary>
+        [Fact]
+        public void AnOrderNumberWithoutAPrefixSetIsNotRegistered()
+        {
+            Execute("update m_prefix_party set prefix_code = 'TLX-' where prefix_code = 'TLT-'");
+            try
+            {
+                Registered();
+            }
+            finally
+            {
+                Execute("update m_prefix_party set prefix_code = 'TLT-' where prefix_code = 'TLX-'");
+            }
+
+            Assert.Contains(WpfStandIns.Shown, text => text.EndsWith("に対応する接頭辞コードが見つかりません。伝票登録を中止します。"));
+            Assert.Equal(0L, Line().Item1);
+        }
+
         /// <summary>
         /// An order number already stored (and not deleted) comes unchecked, with a warning; a deleted one is read again.
         /// </summary>
