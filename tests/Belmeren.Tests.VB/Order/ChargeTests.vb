@@ -1,3 +1,5 @@
+Imports System.IO
+Imports System.Xml.Linq
 Imports Belmeren.dss.Business
 Imports Belmeren.Mivetia.Order
 Imports Belmeren.Tests.VB.Forms
@@ -61,6 +63,24 @@ Namespace Order
             Assert.Equal(8000000D, charge.PriceTollWay.GetValueOrDefault())
             Assert.Equal({"高速料金: 高速料金の上限値 10,000,000 円を超えるため、往復料金の設定はできません。"}, WpfStandIns.Shown)
             GC.KeepAlive(receiver)
+        End Sub
+
+        ''' <summary>
+        ''' The pattern picked in the panel's combo reaches its view model through the binding ChargeControl.xaml
+        ''' declares (WPF does not run here: the binding is applied as WPF applies it).
+        ''' </summary>
+        <Fact>
+        Public Sub APatternPickedInTheComboReachesTheViewModel()
+            Dim xaml = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "020_BelmerenMivetiaOrder", "src", "ChargeControl.xaml"))
+            Dim combo = xaml.Descendants().Single(Function(e) e.Attributes().Any(Function(a) a.Name.LocalName = "Name" AndAlso a.Value = "comboPattern"))
+            Dim binding = combo.Attributes().Single(Function(a) a.Name.LocalName.StartsWith("Selected") AndAlso a.Value.StartsWith("{Binding "))
+            Dim viewModel As New ChargeViewModel(SignedIn)
+            viewModel.Initialize()
+            Dim picked = viewModel.Patterns.Last()
+
+            CallByName(viewModel, binding.Value.Substring(9).TrimEnd("}"c), CallType.Let, If(binding.Name.LocalName = "SelectedItem", CObj(picked), picked.Id))
+
+            Assert.Same(picked, viewModel.PatternInfo)
         End Sub
 
     End Class
