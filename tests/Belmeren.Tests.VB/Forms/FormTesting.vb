@@ -174,6 +174,13 @@ Namespace Forms
             Return DirectCast(found(0), T)
         End Function
 
+        ''' <summary>Types the code into a customer control's code box and presses Enter, as a user picks a customer by code.</summary>
+        Public Sub TypeCode(ByVal customerControl As Control, ByVal code As String)
+            Dim box = Find(Of Belmeren.Tools.Controls2.ExGcTextBox)(customerControl, "txtCustomerCode")
+            box.Text = code
+            GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+        End Sub
+
         ''' <summary>
         ''' Runs an action while every modal dialog it opens is answered with the next of the answers
         ''' (the last one repeats). Returns the captions of the dialogs in the order they opened.

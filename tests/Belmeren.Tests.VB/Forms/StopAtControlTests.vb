@@ -57,9 +57,7 @@ Namespace Forms
         <Fact>
         Public Sub AStopOverCustomerIsFoundByTheCodeTyped()
             Using form = Host()
-                Dim box = Find(Of ExGcTextBox)(Find(Of CustomerControl)(form, "cstStopAt"), "txtCustomerCode")
-                box.Text = CStr(Scalar("select kokyaku_code from m_kokyaku where id = @p0", _customerId))
-                GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {New KeyEventArgs(Keys.Enter)})
+                TypeCode(Find(Of CustomerControl)(form, "cstStopAt"), CStr(Scalar("select kokyaku_code from m_kokyaku where id = @p0", _customerId)))
 
                 Dim found = Find(Of CustomerControl)(form, "cstStopAt").Customer
                 Assert.Equal(_customerId, found.Id)

@@ -68,6 +68,36 @@ Namespace Master
             Assert.Equal(storedTitle, Scalar("select title from b_teikibin where id = @p0", _regular.RegularId))
         End Sub
 
+        <Fact>
+        Public Sub ANewRegularIsSavedWithTheClientTypedFirst()
+            Dim clientCode = CStr(Scalar("select kokyaku_code from m_kokyaku where id = @p0", _regular.ClientId))
+            Dim deliverCode = Unique("D")
+            NewCustomer(deliverCode, "定期新規荷届", "テイキ", "架空町2-2")
+            Dim title = Unique("新規定期便")
+            Open(New RegularForm(New Regular()), Sub(form)
+                TypeCode(Find(Of CustomerControl)(form, "cstClient"), clientCode)
+                Fix(form, "cstClient")
+                Fix(form, "cstReceipt")
+                TypeCode(Find(Of CustomerControl)(form, "cstDeliver"), deliverCode)
+                Fix(form, "cstDeliver")
+                TypeCode(Find(Of CustomerControl)(form, "cstAccount"), clientCode)
+                Find(Of ExGcNumber)(Find(Of ScheduleControl)(form, "schReceipt"), "numHour").Value = 9D
+                Find(Of ExGcNumber)(Find(Of ScheduleControl)(form, "schDeliver"), "numHour").Value = 17D
+                Find(Of ExGcTextBox)(form, "txtTitle").Text = title
+
+                Dim captions = Answering(Sub() Find(Of Button)(form, "btnRegist").PerformClick(), DialogResult.Yes, DialogResult.Yes, DialogResult.OK)
+
+                Assert.Equal({"定期便登録", "登録確認", "定期便登録"}, captions)
+            End Sub)
+            Dim regularId = Scalar("select id from b_teikibin where title = @p0", title)
+            Assert.Equal(_regular.ClientId, CInt(Scalar("select kokyaku_id from b_teikibin_kokyaku where teikibin_id = @p0 and order_no = -1", regularId)))
+            Assert.Equal(_regular.ClientId, CInt(Scalar("select kokyaku_id from b_teikibin_kokyaku where teikibin_id = @p0 and order_no = 0", regularId)))
+        End Sub
+
+        Private Shared Sub Fix(ByVal form As Control, ByVal panel As String)
+            Answering(Sub() Find(Of Button)(Find(Of CustomerControl)(form, panel), "btnCustomerFix").PerformClick())
+        End Sub
+
     End Class
 
 End Namespace
