@@ -1815,6 +1815,46 @@ namespace Belmeren.dss.Business
 				sql0.AppendLine("	@invoice_number ");
 				sql0.AppendLine(") ");
 
+				// A stored driver writes its own row, with the values the insert takes.
+				if (this.DriverId != 0)
+				{
+					sql0.Clear();
+					sql0.SetMethodAndDatabaseName(MethodBase.GetCurrentMethod());
+					sql0.AppendLine("update m_rider set ");
+					sql0.AppendLine("	rider_code = @driver_code, ");
+					sql0.AppendLine("	taishoku_flg = @taishoku_flg, ");
+					sql0.AppendLine("	rider_mei = @rider_mei, ");
+					sql0.AppendLine("	rider_mei_kana = @rider_mei_kana, ");
+					sql0.AppendLine("	cellular_tel = @cellular_tel, ");
+					sql0.AppendLine("	cellular_mail = @cellular_mail, ");
+					sql0.AppendLine("	line_id = @line_id, ");
+					sql0.AppendLine("	use_line_id = @use_line_id, ");
+					sql0.AppendLine("	use_mail = @use_mail, ");
+					sql0.AppendLine("	group_id = @group_id, ");
+					sql0.AppendLine("	charge_group = @charge_group, ");
+					sql0.AppendLine("	rider_standby_id = @rider_standby_id, ");
+					sql0.AppendLine("	vehicle_mei = @vehicle_mei, ");
+					sql0.AppendLine("	vehicle_no = @vehicle_no, ");
+					sql0.AppendLine("	vehicle_mei2 = @vehicle_mei2, ");
+					sql0.AppendLine("	vehicle_no2 = @vehicle_no2, ");
+					sql0.AppendLine("	safety_check_date = @safety_check_date, ");
+					sql0.AppendLine("	contract_date = @contract_date, ");
+					sql0.AppendLine("	tel = @tel, ");
+					sql0.AppendLine("	fax = @fax, ");
+					sql0.AppendLine("	yuubin_bangou = @yuubin_bangou, ");
+					sql0.AppendLine("	juusho1_id = @juusho1_id, ");
+					sql0.AppendLine("	juusho2 = @juusho2, ");
+					sql0.AppendLine("	juusho3 = @juusho3, ");
+					sql0.AppendLine("	note = @note, ");
+					sql0.AppendLine("	tax_included = @tax_included, ");
+					sql0.AppendLine("	is_exclusive = @is_exclusive, ");
+					sql0.AppendLine("	driver_type = @driver_type, ");
+					sql0.AppendLine("	update_date = now(), ");
+					sql0.AppendLine("	update_operator_id = @operator_id, ");
+					sql0.AppendLine("	invoice_number = @invoice_number ");
+					sql0.AppendLine("where id = @driver_id ");
+				}
+
 				using (var command = new MySqlCommand(sql0.ToString()))
 				{
 					command.Parameters.AddWithValue("@driver_code", this.DriverCode);
@@ -1827,7 +1867,7 @@ namespace Belmeren.dss.Business
 					command.Parameters.AddWithValue("@use_line_id", this.UseLineId);
 					command.Parameters.AddWithValue("@use_mail", this.UseMail);
 					command.Parameters.AddWithValue("@group_id", groupId);
-					command.Parameters.AddWithValue("@charge_group", this.AccountGroup);
+					command.Parameters.AddWithValue("@charge_group", string.IsNullOrEmpty(this.AccountGroup) ? (object)DBNull.Value : this.AccountGroup);
 					command.Parameters.AddWithValue("@rider_standby_id", placeId);
 					command.Parameters.AddWithValue("@vehicle_mei", this.VehicleName);
 					command.Parameters.AddWithValue("@vehicle_no", this.VehicleNo);
@@ -1847,6 +1887,7 @@ namespace Belmeren.dss.Business
 					command.Parameters.AddWithValue("@driver_type", this.DriverType);
 					command.Parameters.AddWithValue("@operator_id", info.OperatorId);
 					command.Parameters.AddWithValue("@invoice_number", this.InvoiceNumber);
+					command.Parameters.AddWithValue("@driver_id", this.DriverId);
 
 					db.ExecuteNonQuery(command);
 				}
@@ -1854,13 +1895,23 @@ namespace Belmeren.dss.Business
 				// The new id is read on the same facade right after the insert; last_insert_id is
 				// per connection, so this read must stay on the same db and directly after the
 				// insert, before the allowance, payment and payee writes that key on it.
-				this.DriverId = Convert.ToInt32(db.ExecuteScalar("select last_insert_id(); "));
+				if (this.DriverId == 0)
+				{
+					this.DriverId = Convert.ToInt32(db.ExecuteScalar("select last_insert_id(); "));
+				}
 
 				// Allowances, payments and payee are written only after DriverId is known, and all
 				// share one transaction that is committed once below; a failure in any of them
-				// rolls back the driver row as well.
-				this.UpdateAllowances(db);
-				this.UpdatePaiments(info, db);
+				// rolls back the driver row as well. A stored driver loaded without its allowance or
+				// salary lists keeps the rows it has.
+				if (this.Allowances != null)
+				{
+					this.UpdateAllowances(db);
+				}
+				if (this.Paiments != null)
+				{
+					this.UpdatePaiments(info, db);
+				}
 				this.UpdatePayee(db);
 
 				db.Commit();

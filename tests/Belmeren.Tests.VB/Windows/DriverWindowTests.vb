@@ -72,6 +72,25 @@ Public Class DriverWindowTests
     End Sub
 
     <Fact>
+    Public Sub AStoredDriverChangedAndThenRetiredKeepsItsOneRow()
+        Dim id = NewDriver("変更前ドライバー")
+        Dim code = Convert.ToString(ReadSql("select rider_code from m_rider where id = @p0", id))
+        Using New AnsweredDialogs("Belmeren.dss.Business.DriverEditViewModel.Regist")
+            Using vm As New DriverEditViewModel With {.OperatorInfo = NewOperator(), .DriverId = id}
+                vm.Driver.Name = "変更後ドライバー"
+                vm.RegistCommand.Execute()
+            End Using
+            Using vm As New DriverEditViewModel With {.OperatorInfo = NewOperator(), .DriverId = id}
+                vm.Driver.IsRetired = True
+                vm.RegistCommand.Execute()
+            End Using
+        End Using
+
+        Assert.Equal(1, Convert.ToInt32(ReadSql("select count(*) from m_rider where rider_code = @p0", code)))
+        Assert.Equal("変更後ドライバー", Convert.ToString(ReadSql("select rider_mei from m_rider where id = @p0 and taishoku_flg = 1", id)))
+    End Sub
+
+    <Fact>
     Public Sub AChosenDriverIsAcceptedAndAnUnchosenOneIsNot()
         Dim id = NewDriver("選択ドライバー")
         Using vm As New DriverSelectViewModel With {.OperatorInfo = NewOperator()}
