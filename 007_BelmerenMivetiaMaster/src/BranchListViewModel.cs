@@ -240,16 +240,16 @@ namespace Belmeren.Mivetia.Master
 		{
 			Messenger.Raise(new InformationMessage("営業所を削除します。", "営業所検索", "MessageBox"));
 
-			// The query is lazy and is re-run by Count and by each ElementAt. Removing from the
-			// last index down keeps the lower indices pointing at the same items. Removal affects
-			// only the in-memory collection.
+			// The checked branches the grid shows are deleted from the master, as the edit window
+			// deletes one, and the list is searched again.
 			var delItems = DataPresenterHelper.GetFilteredInItems<Branch>(DataPresenter).Where(b => b.IsChecked);
 			if (delItems.Any())
 			{
-				for (var i = delItems.Count() - 1; i >= 0; --i)
+				foreach (var item in delItems.ToList())
 				{
-					Branches.Remove(delItems.ElementAt(i));
+					item.Delete(OperatorInfo.OperatorId);
 				}
+				Search();
 
 				// Removing rows changes what each command can do, so every CanExecute is
 				// re-evaluated.
