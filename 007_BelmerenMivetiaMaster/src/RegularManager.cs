@@ -221,9 +221,10 @@ namespace  Belmeren.Mivetia.Master
         /// <returns>成功したかどうか。</returns>
         public static Boolean RegistCloseManthly( MySqlFacade db, Regular regular, OperatorInfo info, Decimal price ) {
             // This overwrites the caller's Regular: the slip type and charge table are changed in
-            // place and stay that way after the call.
-            regular.SlipType = SlipTypes.Close;
+            // place and stay that way after the call. The charges take the regular's own type,
+            // before the slip type becomes Close.
             regular.ChargeTable = DataTableFactory.CreateRegularCharge( regular, price );
+            regular.SlipType = SlipTypes.Close;
 
             // Both delivery and receipt schedules finish at the end of today by the server's
             // clock, not the client's.

@@ -91,6 +91,7 @@ namespace Belmeren.Tests.Master
             Assert.Equal((int)SlipTypes.Close, Convert.ToInt32(row["denpyou_shubetsu_id"]));
             Assert.Equal(regular.AccountId, Convert.ToInt32(row["account_id"]));
             Assert.Equal(12000m, Convert.ToDecimal(BillTesting.Read("select price from d_denpyou_ryoukin where denpyou_id = @p0 and ryoukin_kubun_id = @p1", regular.OrderId, (int)PriceTypes.SalesSubtotalTF)));
+            Assert.Equal(12000m, Convert.ToDecimal(BillTesting.Read("select price from d_denpyou_ryoukin where denpyou_id = @p0 and ryoukin_kubun_id = @p1", regular.OrderId, (int)PriceTypes.RegularMonthly)));
         }
 
         [Fact]
