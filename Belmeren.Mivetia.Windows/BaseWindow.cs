@@ -183,6 +183,12 @@ namespace Belmeren.Mivetia.Windows
         public void Dispose()
         {
             Dispose(true);
+            // A window whose Dispose(bool) leaves the base's out still lets its view model go, once.
+            if (!_disposed)
+            {
+                _disposed = true;
+                (DataContext as IDisposable)?.Dispose();
+            }
             GC.SuppressFinalize(this);
         }
 
