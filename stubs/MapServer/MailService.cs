@@ -11,7 +11,7 @@ namespace Belmeren.MapServer
     /// Answers the program's Mailer.SendMail, which has written the mail to d_mailsend and asks with the
     /// Param field: its encrypted text "prefix,division,mail id" (the driver overload adds the driver's
     /// code and phone digits, not read here). With the prefix of the MailEncryptPrefix setting and a
-    /// d_mailsend row of that id, the mail is delivered to the mailbox folder as one file "id.txt" (From,
+    /// d_mailsend row of that id with a recipient (mail_to), the mail is delivered to the mailbox folder as one file "id.txt" (From,
     /// To and Subject lines, an empty line, the body) and the answer is SendOK; anything else is answered
     /// SendNG, which the program counts as a failed send. The database is that of the "Belmeren"
     /// connection string of the server's own settings.
@@ -46,7 +46,7 @@ namespace Belmeren.MapServer
                     command.Parameters.AddWithValue("@id", id);
                     using (var table = db.GetDataTable(command))
                     {
-                        if (table.Rows.Count == 0)
+                        if (table.Rows.Count == 0 || string.IsNullOrWhiteSpace(table.Rows[0]["mail_to"] as string))
                         {
                             return "SendNG";
                         }

@@ -47,6 +47,26 @@ namespace Belmeren.Tests.Gantt
         }
 
         /// <summary>
+        /// The week's change mail (変更メール, sent as the day's 確定 sends it) goes to each driver with a mail
+        /// address and is counted; a driver without one gets none (the gateway refuses a mail with no
+        /// recipient) and is not counted.
+        /// </summary>
+        [Fact]
+        public void TheChangeMailGoesToTheDriversWithAMailAddressOnly()
+        {
+            var group = NewGroup();
+            var address = "g" + NewId() + "@example.jp";
+            var mailed = NewDriver(group, mail: address);
+            var unmailed = NewDriver(group);
+            var before = Delivery.DeliveryTesting.Mails();
+
+            var drivers = Drivers.Create(Today, true).Where(d => d.Id == mailed || d.Id == unmailed);
+
+            Assert.Equal(1, Drivers.SendDeliveryChangeMail(drivers, new OperatorInfo()));
+            Assert.Contains("To: " + address + "\n", Assert.Single(Delivery.DeliveryTesting.Mails().Except(before)));
+        }
+
+        /// <summary>
         /// The week's import of restraint times: a CSV of day, driver code and hours is stored, and
         /// read back per driver (hours past 24 kept).
         /// </summary>

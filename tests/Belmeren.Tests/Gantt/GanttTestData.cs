@@ -34,12 +34,12 @@ namespace Belmeren.Tests.Gantt
             return id;
         }
 
-        /// <summary>A driver in service in the group, attending today, with the vehicle numbers given.</summary>
-        public static int NewDriver(int groupId, string vehicle = "")
+        /// <summary>A driver in service in the group, attending today, with the vehicle numbers and mail address given.</summary>
+        public static int NewDriver(int groupId, string vehicle = "", string mail = null)
         {
             var id = NewId();
-            Run("insert into m_rider (id, rider_code, rider_mei, rider_mei_kana, group_id, vehicle_no) values (@p0, @p1, @p2, 'テスト', @p3, @p4)",
-                id, "D" + id, "運転手" + id, groupId, vehicle);
+            Run("insert into m_rider (id, rider_code, rider_mei, rider_mei_kana, group_id, vehicle_no, cellular_mail) values (@p0, @p1, @p2, 'テスト', @p3, @p4, @p5)",
+                id, "D" + id, "運転手" + id, groupId, vehicle, mail);
             Run("insert into d_rider (rider_id, rider_kintai_id) values (@p0, 1)", id);
             return id;
         }
