@@ -1,4 +1,4 @@
-// Stand-in for the page report and its document: the report reads its layout file (only the page size is used), the document asks its LocateDataSource handlers for the data and lists the records on pages of that size.
+// Stand-in for the page report and its document: the report reads its layout file (only the page size is used), the document made for a report is that report's Document; it asks its LocateDataSource handlers for the data and lists the records on pages of that size.
 using System;
 using System.Collections;
 using System.ComponentModel;
@@ -43,9 +43,10 @@ namespace GrapeCity.ActiveReports
 			return value.EndsWith ("mm") ? number / 25.4f : value.EndsWith ("cm") ? number / 2.54f : number;
 		}
 
-		/// <summary>The document of the report, made when first asked for.</summary>
+		/// <summary>The document of the report: the last one made for it, else one made when first asked for.</summary>
 		public PageDocument Document {
-			get { return _document ?? (_document = new PageDocument (this)); }
+			get { return _document ?? new PageDocument (this); }
+			internal set { _document = value; }
 		}
 
 		public void Dispose ()
@@ -76,10 +77,11 @@ namespace GrapeCity.ActiveReports.Document
 		private const int LinesPerPage = 60;
 		private readonly PageReport _report;
 
-		/// <summary>A document for the report; the report's data comes through LocateDataSource.</summary>
+		/// <summary>A document for the report, which becomes the report's Document; the report's data comes through LocateDataSource.</summary>
 		public PageDocument (PageReport report)
 		{
 			_report = report;
+			report.Document = this;
 		}
 
 		public PagesCollection Pages { get; } = new PagesCollection ();

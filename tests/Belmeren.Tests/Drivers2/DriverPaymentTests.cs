@@ -5,6 +5,7 @@ using System.Linq;
 using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Common;
 using Belmeren.Mivetia.Drivers2;
+using Belmeren.Mivetia.Reports;
 using GrapeCity.ActiveReports;
 using GrapeCity.ActiveReports.Document;
 using Xunit;
@@ -125,16 +126,11 @@ namespace Belmeren.Tests.Drivers2
         [Fact]
         public void ThePaymentCardsArePrintedOnTheA4OrTheB4LayoutOfTheOutputsReportsFolder()
         {
-            var group = Drivers2Testing.NewGroup("D2班");
-            var driver = NewDriver("D2001", "支払一郎", group, DriverType.Corporation);
-            Drivers2Testing.NewSlip(driver, new DateTime(2024, 5, 10, 9, 0, 0), 15000m, 10000m);
-            Drivers2Testing.Issue(_operator, driver, new DateTime(2024, 5, 31));
-            var items = PaidInJune().SelectMany(b => b.GetDriverItems()).ToList();
+            var items = CardItemsOfOneDriver();
 
             foreach (var (size, width, height) in new[] { ("A4", 210f, 297f), ("B4", 257f, 364f) })
             {
-                var layout = new FileInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports", $"DriverBillCards{size}.rdlx"));
-                using (var report = new PageReport(layout))
+                using (var report = new PageReport(CardLayout(size)))
                 {
                     var document = new PageDocument(report);
                     document.LocateDataSource += (sender, e) => e.Data = items;
@@ -146,6 +142,47 @@ namespace Belmeren.Tests.Drivers2
                     Assert.Contains("基本請負額", page.ToString());
                 }
             }
+        }
+
+        /// <summary>
+        /// The preview's PDF button (PageReportViewModel.PdfCommand) writes the report's document,
+        /// which is the one the preview window made for the report, fed the cards and loaded into
+        /// its viewer (done here as the WPF window does it): the PDF holds the cards (its texts are
+        /// written as UTF-16 hex strings).
+        /// </summary>
+        [Fact]
+        public void ThePaymentCardsPdfHoldsTheCardsThePreviewShows()
+        {
+            var items = CardItemsOfOneDriver();
+            var file = Path.Combine(Path.GetTempPath(), "cards-" + Guid.NewGuid() + ".pdf");
+            using (var viewModel = new PageReportViewModel { Report = new PageReport(CardLayout("A4")), OperatorInfo = _operator, Items = items })
+            {
+                var shown = new PageDocument(viewModel.Report);
+                shown.LocateDataSource += (sender, e) => e.Data = viewModel.Items;
+                shown.Run();
+
+                var dialogs = Vehicles2.VehicleTesting.Answering(() => viewModel.PdfCommand.Execute(), file, "OK");
+                Assert.Equal(2, dialogs.Count);
+            }
+            var pdf = File.ReadAllText(file);
+            File.Delete(file);
+            Assert.Contains(string.Concat("支払一郎".Select(c => ((int)c).ToString("X4"))), pdf);
+        }
+
+        /// <summary>The card lines of one driver (支払一郎) whose bill was issued in May.</summary>
+        private List<DriverItem> CardItemsOfOneDriver()
+        {
+            var group = Drivers2Testing.NewGroup("D2班");
+            var driver = NewDriver("D2001", "支払一郎", group, DriverType.Corporation);
+            Drivers2Testing.NewSlip(driver, new DateTime(2024, 5, 10, 9, 0, 0), 15000m, 10000m);
+            Drivers2Testing.Issue(_operator, driver, new DateTime(2024, 5, 31));
+            return PaidInJune().SelectMany(b => b.GetDriverItems()).ToList();
+        }
+
+        /// <summary>The card layout of the paper size in the Reports folder of the program's output.</summary>
+        private static FileInfo CardLayout(string size)
+        {
+            return new FileInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports", $"DriverBillCards{size}.rdlx"));
         }
     }
 }

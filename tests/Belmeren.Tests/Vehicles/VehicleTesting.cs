@@ -101,8 +101,9 @@ namespace Belmeren.Tests.Vehicles2
         /// <summary>
         /// Runs the action while each message box it opens (NativeMethods.SHMessageBoxCheck's
         /// dialog) is answered by the button whose text starts with the next answer ("はい",
-        /// "いいえ", "OK"; the last one repeats). Returns the texts of the boxes in the order they
-        /// opened.
+        /// "いいえ", "OK"; the last one repeats). A save dialog (Mono's) is answered by a full file
+        /// path: it is typed as the file name and saved. Returns the texts of the boxes in the order
+        /// they opened.
         /// </summary>
         public static List<string> Answering(Action action, params string[] answers)
         {
@@ -119,6 +120,11 @@ namespace Belmeren.Tests.Vehicles2
                     var controls = Descendants(dialog).ToList();
                     texts.Add(string.Join(" ", controls.OfType<Label>().Select(label => label.Text)));
                     var answer = answers.Length == 0 ? "OK" : answers[Math.Min(texts.Count, answers.Length) - 1];
+                    if (System.IO.Path.IsPathRooted(answer))
+                    {
+                        controls.OfType<ComboBox>().First(c => c.GetType() == typeof(ComboBox) && c.DropDownStyle == ComboBoxStyle.DropDown).Text = answer;
+                        answer = "Save";
+                    }
                     controls.OfType<Button>().First(button => button.Text.StartsWith(answer, StringComparison.Ordinal)).PerformClick();
                 };
                 timer.Start();
