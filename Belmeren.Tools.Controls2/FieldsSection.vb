@@ -3,14 +3,14 @@ Imports System.Windows
 Imports Infragistics.Windows.DataPresenter
 
 ''' <summary>
-''' 一覧画面の表示項目 (項目ごとの表示・非表示) を保存する構成セクションの基本クラスです。
-''' 派生クラスごとに、その型の名前のセクションとして利用者の構成ファイルに保存します。
+''' 一覧画面の列情報 (項目ごとの表示状態・幅・位置) を保存する構成セクションの基本クラスです。
+''' 派生クラスごとに、その型の名前のセクションとしてアプリケーションの構成ファイル (*.exe.config) に保存します。
 ''' </summary>
 Public MustInherit Class FieldsSection
     Inherits ConfigurationSection
 
     ''' <summary>
-    ''' 表示項目 ("項目名=Visible;項目名=Collapsed;..." の形)
+    ''' 列情報 ("項目名|表示状態|幅|位置;..." の形、<see cref="GetFieldInfoString"/> をつないだもの)
     ''' </summary>
     <ConfigurationProperty("fields", DefaultValue:="")>
     Public Property Fields As String
@@ -52,6 +52,23 @@ Public MustInherit Class FieldsSection
     End Sub
 
     ''' <summary>
+    ''' 項目の今の列情報を <see cref="GetFieldInfoString"/> でつないだ文字列にします。
+    ''' </summary>
+    Friend Shared Function GetFieldInfoStrings(fields As FieldCollection) As String
+        Return String.Concat(fields.Select(AddressOf GetFieldInfoString))
+    End Function
+
+    ''' <summary>
+    ''' GetFieldInfoStrings の文字列のとおりに列を戻します。文字列にない項目、項目にない名前はそのままです。
+    ''' </summary>
+    Friend Shared Sub SetFieldsFromInfoStrings(fields As FieldCollection, info As String)
+        If String.IsNullOrEmpty(info) Then Return
+        For Each values In info.Split(";"c).Select(Function(entry) entry.Split("|"c))
+            If values.Length >= 4 AndAlso fields.IndexOf(values(0)) <> -1 Then SetField(fields(values(0)), values)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' 構成の T のセクションを返します。構成がないか、セクションがなければ Nothing です。
     ''' </summary>
     Public Shared Function GetSection(Of T As FieldsSection)(config As System.Configuration.Configuration) As T
@@ -76,32 +93,34 @@ Public MustInherit Class FieldsSection
     End Sub
 
     ''' <summary>
-    ''' 利用者の構成ファイルに保存した T のセクションの表示項目を項目に当てます。保存がなければ何もしません。
+    ''' アプリケーションの構成ファイルに保存した T のセクションの列情報を項目に当てます。保存がなければ何もしません。
     ''' </summary>
     Public Shared Sub SetFieldsFromConfigSection(Of T As {FieldsSection, New})(fields As FieldCollection)
         Dim section = GetSection(Of T)(OpenConfiguration())
         If section IsNot Nothing Then
-            SetFieldsFromDefaultString(fields, section.Fields)
+            SetFieldsFromInfoStrings(fields, section.Fields)
         End If
     End Sub
 
     ''' <summary>
-    ''' 項目の表示・非表示を利用者の構成ファイルの T のセクションに保存します。
+    ''' 項目の列情報をアプリケーションの構成ファイルの T のセクションに保存します。セクションがなければ加えます。
     ''' </summary>
     Public Shared Sub SaveFieldsFromConfigSection(Of T As {FieldsSection, New})(fields As FieldCollection)
         Dim config = OpenConfiguration()
         Dim section = GetSection(Of T)(config)
         If section Is Nothing Then
             section = New T()
-            section.SectionInformation.AllowExeDefinition = ConfigurationAllowExeDefinition.MachineToLocalUser
             config.Sections.Add(GetType(T).Name, section)
         End If
-        section.Fields = GetDefaultFieldsInfo(fields)
+        section.Fields = GetFieldInfoStrings(fields)
         config.Save(ConfigurationSaveMode.Modified)
     End Sub
 
+    ''' <summary>
+    ''' 画面が ConfigurationExpress.GetConfiguration で読み書きする、実行中のアプリケーションの構成ファイルを開きます。
+    ''' </summary>
     Private Shared Function OpenConfiguration() As System.Configuration.Configuration
-        Return ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.PerUserRoamingAndLocal)
+        Return ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
     End Function
 
 End Class
