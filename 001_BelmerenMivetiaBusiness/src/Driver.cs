@@ -1389,6 +1389,8 @@ namespace Belmeren.dss.Business
 			builder.AppendLine("	case when DR.rider_kintai_id = 1 THEN 1 else 0 END as is_attend, ");
 			builder.AppendLine("	mr.vehicle_mei, ");
 			builder.AppendLine("	mr.vehicle_no, ");
+			builder.AppendLine("	mr.vehicle_mei2, ");
+			builder.AppendLine("	mr.vehicle_no2, ");
 			builder.AppendLine("	mr.safety_check_date, ");
 			builder.AppendLine("	mr.contract_date, ");
 			builder.AppendLine("	coalesce(mr.note, '') as note, ");
@@ -1488,6 +1490,8 @@ namespace Belmeren.dss.Business
 								UseMail = row.ToBool("use_mail"),
 								VehicleName = row["vehicle_mei"].ToString(),
 								VehicleNo = row["vehicle_no"].ToString(),
+								VehicleName2 = row["vehicle_mei2"].ToString(),
+								VehicleNo2 = row["vehicle_no2"].ToString(),
 								Zipcode = row["yuubin_bangou"].ToString(),
 								Payee =
 									new Payee()

@@ -91,6 +91,21 @@ Public Class DriverWindowTests
     End Sub
 
     <Fact>
+    Public Sub AStoredDriverChangedKeepsItsSecondVehicle()
+        Dim id = NewDriver("保有車2ドライバー")
+        RunSql("update m_rider set vehicle_mei2 = '軽バン', vehicle_no2 = '品川480あ1234' where id = @p0", id)
+        Using New AnsweredDialogs("Belmeren.dss.Business.DriverEditViewModel.Regist")
+            Using vm As New DriverEditViewModel With {.OperatorInfo = NewOperator(), .DriverId = id}
+                Assert.Equal("軽バン", vm.Driver.VehicleName2)
+                vm.Driver.Telephone = "03-1234-5678"
+                vm.RegistCommand.Execute()
+            End Using
+        End Using
+
+        Assert.Equal("品川480あ1234", Convert.ToString(ReadSql("select vehicle_no2 from m_rider where id = @p0 and vehicle_mei2 = '軽バン'", id)))
+    End Sub
+
+    <Fact>
     Public Sub AChosenDriverIsAcceptedAndAnUnchosenOneIsNot()
         Dim id = NewDriver("選択ドライバー")
         Using vm As New DriverSelectViewModel With {.OperatorInfo = NewOperator()}
