@@ -320,7 +320,13 @@ Public NotInheritable Class ChargeViewModel
 			Return Me._PatternInfo
 		End Get
 		Set(ByVal value As PatternInfo)
+			Dim isPicked = Not Me.IsLock AndAlso value IsNot Nothing AndAlso Not Object.Equals(Me._PatternInfo, value)
 			Me._PatternInfo = value
+			' A pattern picked in the combo works the charge out anew (ChargeControl's ChangePattern) before it is
+			' announced; a stored order's pattern, set while IsLock holds for the load, keeps the order's charge.
+			If isPicked AndAlso Me.ChangePatternCommand IsNot Nothing AndAlso Me.ChangePatternCommand.CanExecute(Nothing) Then
+				Me.ChangePatternCommand.Execute(Nothing)
+			End If
 			Me.RaisePropertyChanged("PatternInfo")
 		End Set
 	End Property

@@ -67,20 +67,52 @@ Namespace Order
 
         ''' <summary>
         ''' The pattern picked in the panel's combo reaches its view model through the binding ChargeControl.xaml
-        ''' declares (WPF does not run here: the binding is applied as WPF applies it).
+        ''' declares.
         ''' </summary>
         <Fact>
         Public Sub APatternPickedInTheComboReachesTheViewModel()
-            Dim xaml = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "020_BelmerenMivetiaOrder", "src", "ChargeControl.xaml"))
-            Dim combo = xaml.Descendants().Single(Function(e) e.Attributes().Any(Function(a) a.Name.LocalName = "Name" AndAlso a.Value = "comboPattern"))
-            Dim binding = combo.Attributes().Single(Function(a) a.Name.LocalName.StartsWith("Selected") AndAlso a.Value.StartsWith("{Binding "))
             Dim viewModel As New ChargeViewModel(SignedIn)
             viewModel.Initialize()
             Dim picked = viewModel.Patterns.Last()
 
-            CallByName(viewModel, binding.Value.Substring(9).TrimEnd("}"c), CallType.Let, If(binding.Name.LocalName = "SelectedItem", CObj(picked), picked.Id))
+            PickInCombo(viewModel, picked)
 
             Assert.Same(picked, viewModel.PatternInfo)
+        End Sub
+
+        ''' <summary>
+        ''' A pattern picked in the combo runs the command ChargeControl hands its ChangePattern (a new charge with that
+        ''' pattern's unit and rates); a stored order's pattern, set while the order windows lock the panel for the
+        ''' load, does not, so the order's charge stays.
+        ''' </summary>
+        <Fact>
+        Public Sub APickedPatternRunsChangePatternAndALoadedOneKeepsTheCharge()
+            Dim firstId = NewPattern("距離制")
+            Dim pickedId = NewPattern("個数制")
+            Dim viewModel As New ChargeViewModel(SignedIn)
+            viewModel.Initialize()
+            Dim ran As New List(Of PatternInfo)
+            viewModel.ChangePatternCommand.ExecuteAction = Sub() ran.Add(viewModel.PatternInfo)
+            Dim picked = viewModel.Patterns.Single(Function(p) p.Id = pickedId)
+
+            PickInCombo(viewModel, picked)
+            viewModel.IsLock = True
+            viewModel.SetPattern(firstId, ValidEvent.Valid)
+            viewModel.IsLock = False
+
+            Assert.Equal({picked}, ran)
+            Assert.Equal(firstId, viewModel.PatternInfo.Id)
+        End Sub
+
+        ''' <summary>
+        ''' Picks the pattern through the binding ChargeControl.xaml declares on its combo (WPF does not run here: the
+        ''' binding is applied as WPF applies it).
+        ''' </summary>
+        Private Shared Sub PickInCombo(viewModel As ChargeViewModel, picked As PatternInfo)
+            Dim xaml = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "020_BelmerenMivetiaOrder", "src", "ChargeControl.xaml"))
+            Dim combo = xaml.Descendants().Single(Function(e) e.Attributes().Any(Function(a) a.Name.LocalName = "Name" AndAlso a.Value = "comboPattern"))
+            Dim binding = combo.Attributes().Single(Function(a) a.Name.LocalName.StartsWith("Selected") AndAlso a.Value.StartsWith("{Binding "))
+            CallByName(viewModel, binding.Value.Substring(9).TrimEnd("}"c), CallType.Let, If(binding.Name.LocalName = "SelectedItem", CObj(picked), picked.Id))
         End Sub
 
     End Class
