@@ -290,10 +290,17 @@ Public Class BaseOrderForm
         End Try
     End Sub
 
-    ''' <summary>地図の経路検索が終わったとき: 経路の距離 (km) を契約の距離にします。</summary>
+    ''' <summary>
+    ''' 地図の経路検索が終わったとき: 経路の距離 (km) を契約の距離と画面の距離の欄 (地図の外の numDistance、
+    ''' 登録・更新はここから読みます) にし、再 (再検索) が掛けた地図のロックを外します。
+    ''' </summary>
     Protected Overridable Sub m_mapControl_EndSearch(ByVal sender As Object, ByVal e As EventArgs)
         If _mapControl IsNot Nothing Then
             _regular.Distance = _mapControl.Distance
+            For Each box In Controls.Find("numDistance", True).OfType(Of Belmeren.Tools.Controls2.ExGcNumber)().Where(Function(c) Not _mapControl.Contains(c))
+                box.Value = _regular.Distance
+            Next
+            _mapControl.LockSearchEvent = False
         End If
     End Sub
 

@@ -1,5 +1,7 @@
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports Belmeren.dss.Business
+Imports Belmeren.dss.Map
 Imports Belmeren.Mivetia.Master
 Imports Belmeren.Tests.VB.Forms
 Imports Belmeren.Tools.Controls2
@@ -92,6 +94,23 @@ Namespace Master
             Dim regularId = Scalar("select id from b_teikibin where title = @p0", title)
             Assert.Equal(_regular.ClientId, CInt(Scalar("select kokyaku_id from b_teikibin_kokyaku where teikibin_id = @p0 and order_no = -1", regularId)))
             Assert.Equal(_regular.ClientId, CInt(Scalar("select kokyaku_id from b_teikibin_kokyaku where teikibin_id = @p0 and order_no = 0", regularId)))
+        End Sub
+
+        <Fact>
+        Public Sub TheRoutesDistanceIsShownAndStoredAndTheMapIsFreedAfterItsSearch()
+            Open(New RegularForm(_regular), Sub(form)
+                Dim map = Find(Of CustomerControl)(form, "cstAccount").Parent.Controls.OfType(Of MapControl)().Single()
+                ' 再 locks the map and searches; under Mono the search stops at SetCentering, after it has put the route's
+                ' distance in the map's box, so the test does that and raises EndSearch as the line after SetCentering does.
+                map.LockSearchEvent = True
+                Find(Of ExGcNumber)(map, "numDistance").Value = 136D
+                DirectCast(GetType(MapControl).GetField("EndSearchEvent", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(map), [Delegate]).DynamicInvoke(map, EventArgs.Empty)
+
+                Assert.Equal(136D, Find(Of ExGcNumber)(Find(Of GroupBox)(form, "grpPattern"), "numDistance").Value.GetValueOrDefault())
+                Assert.False(map.LockSearchEvent)
+                Answering(Sub() Find(Of Button)(form, "btnRegist").PerformClick(), DialogResult.Yes, DialogResult.OK)
+            End Sub)
+            Assert.Equal(136, CInt(Scalar("select distance from b_teikibin where id = @p0", _regular.RegularId)))
         End Sub
 
         Private Shared Sub Fix(ByVal form As Control, ByVal panel As String)
