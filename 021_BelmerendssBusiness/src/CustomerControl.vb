@@ -390,10 +390,8 @@ Public Class CustomerControl
             MessageBox.Show(FindForm(), ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
-        ' On a new entry the customer goes on into the next control, unless that one is fixed already
-        ' or the system setting DontCopyClientToRecipt keeps the client from being copied.
-        If NextControl IsNot Nothing AndAlso EditType = EditType.Add AndAlso NextControl.EditState <> EditState.Fixed AndAlso
-            Not (CustomerType = CustomerType.Client AndAlso SystemInfo.DontCopyClientToRecipt) Then
+        ' On a new entry the customer goes on into the next control, unless that one is fixed already.
+        If NextControl IsNot Nothing AndAlso EditType = EditType.Add AndAlso NextControl.EditState <> EditState.Fixed Then
             Dim copy As New Customer() With {.CustomerType = NextControl.CustomerType}
             _customer.CopyTo(copy)
             NextControl.SetCustomerInfo(copy)

@@ -1,7 +1,6 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports Belmeren.dss.Business
-Imports Belmeren.dss.Forms2
 Imports Belmeren.dss.Map
 Imports Belmeren.Mivetia.Master
 Imports Belmeren.Tests.VB.Forms
@@ -95,23 +94,6 @@ Namespace Master
             Dim regularId = Scalar("select id from b_teikibin where title = @p0", title)
             Assert.Equal(_regular.ClientId, CInt(Scalar("select kokyaku_id from b_teikibin_kokyaku where teikibin_id = @p0 and order_no = -1", regularId)))
             Assert.Equal(_regular.ClientId, CInt(Scalar("select kokyaku_id from b_teikibin_kokyaku where teikibin_id = @p0 and order_no = 0", regularId)))
-        End Sub
-
-        <Fact>
-        Public Sub TheClientIsNotCopiedOnToTheReceiptWhenTheSettingSaysNot()
-            Dim clientCode = CStr(Scalar("select kokyaku_code from m_kokyaku where id = @p0", _regular.ClientId))
-            Dim before = SystemInfo.Value("DontCopyClientToRecipt")
-            SystemInfo.SetValue("DontCopyClientToRecipt", "1")
-            Try
-                Open(New RegularForm(New Regular()), Sub(form)
-                    TypeCode(Find(Of CustomerControl)(form, "cstClient"), clientCode)
-                    Fix(form, "cstClient")
-
-                    Assert.Equal(0, Find(Of CustomerControl)(form, "cstReceipt").CustomerId)
-                End Sub)
-            Finally
-                SystemInfo.SetValue("DontCopyClientToRecipt", before)
-            End Try
         End Sub
 
         <Fact>
