@@ -21,6 +21,9 @@ Public NotInheritable Class Charge
     ''' <summary>料金パターンの単価 (料金区分ごと)。</summary>
     Private ReadOnly _rates As New Dictionary(Of PriceTypes, Rate)
 
+    ''' <summary>料金パターンの計算タイプ。</summary>
+    Private _calculateType As CalculateType
+
     Private _baseCount As Decimal?
     Private _stopAtCount As Decimal
     Private _outsidePercent As Decimal
@@ -135,6 +138,16 @@ Public NotInheritable Class Charge
         End Set
     End Property
 
+    ''' <summary>距離外 (伝票画面の料金欄の名前): <see cref="OutsidePercent"/> と同じ値です。</summary>
+    Public Property Outside As Decimal
+        Get
+            Return OutsidePercent
+        End Get
+        Set(value As Decimal)
+            OutsidePercent = value
+        End Set
+    End Property
+
     ''' <summary>割増率 (%)。</summary>
     Public Property ExtraPercent As Decimal
         Get
@@ -145,6 +158,16 @@ Public NotInheritable Class Charge
         End Set
     End Property
 
+    ''' <summary>中間 (伝票画面の料金欄の名前): <see cref="ExtraPercent"/> と同じ値です。</summary>
+    Public Property Extra As Decimal
+        Get
+            Return ExtraPercent
+        End Get
+        Set(value As Decimal)
+            ExtraPercent = value
+        End Set
+    End Property
+
     ''' <summary>待機時間 (分)。</summary>
     Public Property WaitMinutes As Decimal
         Get
@@ -152,6 +175,16 @@ Public NotInheritable Class Charge
         End Get
         Set(value As Decimal)
             SetCount(_waitMinutes, value, PriceTypes.WaitLoad)
+        End Set
+    End Property
+
+    ''' <summary>待機 (伝票画面の料金欄の名前): <see cref="WaitMinutes"/> と同じ値です。</summary>
+    Public Property WaitCount As Decimal
+        Get
+            Return WaitMinutes
+        End Get
+        Set(value As Decimal)
+            WaitMinutes = value
         End Set
     End Property
 
@@ -293,6 +326,23 @@ Public NotInheritable Class Charge
         Set(value As Decimal?)
             SetPrice(PriceTypes.Supplement, value)
         End Set
+    End Property
+
+    ''' <summary>オプション料金 (伝票画面の料金欄の名前): <see cref="PriceSalesOption"/> と同じ値です。</summary>
+    Public Property SalesOption As Decimal?
+        Get
+            Return PriceSalesOption
+        End Get
+        Set(value As Decimal?)
+            PriceSalesOption = value
+        End Set
+    End Property
+
+    ''' <summary>数量の単位: <see cref="SetRateManager"/> で読んだ料金パターンの計算タイプの <see cref="GetUnit"/> です。</summary>
+    Public ReadOnly Property Unit As String
+        Get
+            Return GetUnit(_calculateType)
+        End Get
     End Property
 
     ''' <summary>高速料金 (売上)。</summary>
@@ -517,7 +567,7 @@ Public NotInheritable Class Charge
     End Function
 
     ''' <summary>
-    ''' 料金パターンの単価 (料金基本マスタ) を読み込みます。接続を渡さなければ設定の接続を開きます。
+    ''' 料金パターンの単価と計算タイプ (料金基本マスタ) を読み込みます。接続を渡さなければ設定の接続を開きます。
     ''' </summary>
     Public Sub SetRateManager(patternId As Integer, Optional db As MySqlFacade = Nothing)
         If db Is Nothing Then
@@ -527,9 +577,10 @@ Public NotInheritable Class Charge
             Return
         End If
         _rates.Clear()
+        _calculateType = CalculateType.None
         Dim sql As New StringBuilder()
         SetMethodAndDatabaseName(sql, System.Reflection.MethodBase.GetCurrentMethod())
-        sql.AppendLine("select ryoukin_kbn_id, coalesce(unit_size, 0) as unit_size, coalesce(price, 0) as price ")
+        sql.AppendLine("select ryoukin_kbn_id, coalesce(unit_size, 0) as unit_size, coalesce(price, 0) as price, coalesce(calculate_type, 0) as calculate_type ")
         sql.AppendLine("from m_ryoukin_kihon ")
         sql.AppendLine("where pattern_id = @pattern_id; ")
         Using command As New MySqlCommand(sql.ToString())
@@ -537,9 +588,11 @@ Public NotInheritable Class Charge
             Using table = db.GetDataTable(command)
                 For Each row As DataRow In table.Rows
                     _rates(CType(row.ToInt32("ryoukin_kbn_id"), PriceTypes)) = New Rate(row.Item("unit_size"), row.Item("price"))
+                    _calculateType = CType(row.ToInt32("calculate_type"), CalculateType)
                 Next
             End Using
         End Using
+        NotifyChangedProperties(Me, EventArgs.Empty)
     End Sub
 
     ''' <summary>
