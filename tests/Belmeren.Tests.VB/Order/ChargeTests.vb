@@ -165,10 +165,12 @@ Namespace Order
             CallByName(viewModel, binding.Value.Substring(9).TrimEnd("}"c), CallType.Let, If(binding.Name.LocalName = "SelectedItem", CObj(picked), picked.Id))
         End Sub
 
+        ''' <summary>ChargeControl.xaml, read once.</summary>
+        Private Shared ReadOnly Xaml As XDocument = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "020_BelmerenMivetiaOrder", "src", "ChargeControl.xaml"))
+
         ''' <summary>The element of ChargeControl.xaml with the name.</summary>
         Private Shared Function Named(name As String) As XElement
-            Dim xaml = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "020_BelmerenMivetiaOrder", "src", "ChargeControl.xaml"))
-            Return xaml.Descendants().Single(Function(e) e.Attributes().Any(Function(a) a.Name.LocalName = "Name" AndAlso a.Value = name))
+            Return Xaml.Descendants().Single(Function(e) e.Attributes().Any(Function(a) a.Name.LocalName = "Name" AndAlso a.Value = name))
         End Function
 
         ''' <summary>The binding paths of the boxes (Text or Value) of a row of the panel, in the XAML's order: count, unit, price.</summary>
