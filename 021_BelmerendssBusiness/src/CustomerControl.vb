@@ -400,7 +400,7 @@ Public Class CustomerControl
     End Sub
 
     Private Sub ShowFixButton()
-        _btnFix.Text = If(_editState = EditState.Fixed, "変 更", _fixButtonCaption)
+        _btnFix.Text = If(_editState = EditState.Fixed, "変 更", If(_fixButtonCaption, "確 定"))
         _btnFix.Enabled = _editState <> EditState.None AndAlso _editState <> EditState.Reference
     End Sub
 
