@@ -1629,6 +1629,16 @@ namespace Belmeren.dss.Business {
             query.AppendLine( "                            DS.id in (select dsd.id from d_seikyuu_detail dsd where dsd.id = DS.id) and " );
             query.AppendLine( "                            DS.sakujo_flg = 0 ), @begin_date), @begin_date " );
             query.AppendLine( "                ) and @end_date " );
+            query.AppendLine( "                and DD.denpyou_shubetsu_id = 210 " ); // 現金入金
+            query.AppendLine( "                and DD.denpyou_status = 60 " );
+            query.AppendLine( "                and DD.shiharai_houhou_id = 11 " ); // 現金払い
+            query.AppendLine( "                and DD.parent_id <= 0 " ); // 親伝票であること(論理削除伝票は除く)
+            query.AppendLine( "                and DD.sakujo_flg = 0 " ); // 削除伝票は除く
+            query.AppendLine( "                and not exists ( " );
+            query.AppendLine( "                    select * from d_seikyuu_to_denpyou as DSD " );
+            query.AppendLine( "                        inner join d_seikyuu as DS on DSD.seikyuu_id = DS.id and DS.sakujo_flg = 0 " );
+            query.AppendLine( "                        where DD.id = DSD.denpyou_id " );
+            query.AppendLine( "                ) " );
             if ( !String.IsNullOrEmpty( beginCode ) && !String.IsNullOrEmpty( endCode ) ) {
                 query.AppendLine( "               and MK.kokyaku_code between @begin_code and @end_code " );
             } else if ( !String.IsNullOrEmpty( endCode ) ) {
