@@ -2379,9 +2379,8 @@ namespace Belmeren.dss.Business
             sql.AppendLine("    k.id, ");
             sql.AppendLine("    k.kokyaku_code, ");
             sql.AppendLine("    k.kaisha_code, ");
-            // Here an account_id of 0 means the customer bills itself. The other loaders treat
-            // NULL that way instead, and a NULL here stays NULL.
-            sql.AppendLine("    case when k.account_id = 0 THEN k.id else k.account_id END as account_id, ");
+            // Here an account_id of 0 or NULL means the customer bills itself.
+            sql.AppendLine("    case when coalesce( k.account_id, 0 ) = 0 THEN k.id else k.account_id END as account_id, ");
             sql.AppendLine("    coalesce( k.kokyaku_mei, '' ) as kokyaku_mei, ");
             sql.AppendLine("    coalesce( k.kokyaku_mei_kana, '' ) as kokyaku_mei_kana, ");
             sql.AppendLine("    coalesce( k.yuubin_bangou, '' ) as yuubin_bangou, ");
@@ -2407,10 +2406,10 @@ namespace Belmeren.dss.Business
             sql.AppendLine("        on k.juusho1_id = i.sub_id and i.id = @id ");
             sql.AppendLine("    inner join b_teikibin_kokyaku t ");
             sql.AppendLine("        on t.kokyaku_id = k.id and t.order_no = @order_no ");
-            // The phone join has no slot filter. A customer with several phone rows gives several
-            // result rows, and only the first is read, so Telephone may be any of them.
+            // Only the main phone slot is joined, as in the other loaders.
             sql.AppendLine("    left join m_kokyaku_tel tel  ");
             sql.AppendLine("        on k.kokyaku_code = tel.kokyaku_code ");
+            sql.AppendLine("        and tel.kokyaku_tel_id = 1 ");
             sql.AppendLine("where ");
             sql.AppendLine("    t.teikibin_id = @teikibin_id ");
             sql.AppendLine("    and k.id = @customer_id ");
@@ -2569,9 +2568,9 @@ namespace Belmeren.dss.Business
 
                 using (MySqlFacade db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
                 {
-                    // The scalar is unboxed straight to int, so it only succeeds when the driver
-                    // returns a boxed Int32 for this column.
-                    ret = (int)db.ExecuteScalar(comm);
+                    // A missing row gives null from ExecuteScalar, which leaves the result at 0.
+                    object obj = db.ExecuteScalar(comm);
+                    ret = IsNumeric(obj) ? Convert.ToInt32(obj) : 0;
                 }
             }
 
