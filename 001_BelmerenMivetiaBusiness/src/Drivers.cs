@@ -269,8 +269,7 @@ namespace Belmeren.dss.Business
 
         /// <summary>
         /// Loads one driver that has not been deleted. Returns null when no such row exists. This
-        /// uses the same column set as the list loader, apart from LineId, which is not copied
-        /// here.
+        /// uses the same column set as the list loader.
         /// </summary>
         public static Driver Create(int driverId)
         {
@@ -410,6 +409,7 @@ namespace Belmeren.dss.Business
                         IsExclusive = row.ToBool("is_exclusive"),
                         IsRetired = row.ToBool("taishoku_flg"),
                         MaxDailyWages = row.ToDecimal("max_daily_wages"),
+                        LineId = row["line_id"].ToString(),
                         Name = row["name"].ToString(),
                         Note = row["note"].ToString(),
                         PrefectureId = row.ToInt32("juusho1_id"),
@@ -627,11 +627,10 @@ namespace Belmeren.dss.Business
             // 10:30, now 12:15 gives 03:15.
             sql.AppendLine("    time_format(timediff(now(), min(log2.created)), '%H:%i' ) as passage ");
             sql.AppendLine("from log_rider_attendance log2 ");
-            // A driver with no off-duty entry at all makes the subquery null, the comparison
-            // fails, and that driver is left out of the result even when on-duty entries exist.
-            sql.AppendLine("where log2.created > ");
-            sql.AppendLine("    (select max(base.created) as created from log_rider_attendance base ");
-            sql.AppendLine("        where base.rider_id = log2.rider_id and base.rider_kintai_id = 2 group by base.rider_id order by null) ");
+            // A driver with no off-duty entry at all counts from the earliest on-duty entry.
+            sql.AppendLine("where not exists ");
+            sql.AppendLine("    (select 1 from log_rider_attendance base ");
+            sql.AppendLine("        where base.rider_id = log2.rider_id and base.rider_kintai_id = 2 and base.created >= log2.created) ");
             sql.AppendLine("    and log2.rider_kintai_id = 1 ");
             sql.AppendLine("group by log2.rider_id order by null; ");
 
