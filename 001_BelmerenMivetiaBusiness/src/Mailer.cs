@@ -182,9 +182,10 @@ namespace Belmeren.dss.Business {
 				if (divReg.RegistMailSend(db, fromAddress, driver.Address, subject, body)) {
 
 					// The last four characters of the driver's cellular number go into the
-					// payload, e.g. "09012345678" gives "5678"; a number shorter than four
-					// characters makes Substring throw.
-					string value = Cryptic.Encrypt(string.Format("{0},{1},{2},{3},{4}",prefix, divisionId, divReg.MailId, driver.DriverCode, driver.CellularTel.Substring( driver.CellularTel.Length-4 )));
+					// payload, e.g. "09012345678" gives "5678"; a shorter or missing number goes
+					// in whole or empty.
+					string tel = driver.CellularTel ?? string.Empty;
+					string value = Cryptic.Encrypt(string.Format("{0},{1},{2},{3},{4}",prefix, divisionId, divReg.MailId, driver.DriverCode, tel.Length > 4 ? tel.Substring( tel.Length-4 ) : tel));
 
 					// 送信先サーバーからのレスポンスを判定してメールが送信されたかを確認する
 					using (WebClient client = new WebClient()) {
