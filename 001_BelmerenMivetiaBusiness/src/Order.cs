@@ -1053,8 +1053,11 @@ namespace Belmeren.dss.Business {
 			order.AccountNote = row["seikyuu_bikou"].ToString();
 			order.DriverNoticeFlag = Convert.ToBoolean(row["rider_tsuuchi_flg"]);
 			order.Tag1 = row.ToBool("tag1");
-			// Only Tag1 is loaded here; Tag2 to Tag4 stay false even though the query selects
-			// them. RegisterName is also not set from regist_mei.
+			// Tag1 to Tag4 and RegisterName are loaded from the query.
+			order.Tag2 = row.ToBool("tag2");
+			order.Tag3 = row.ToBool("tag3");
+			order.Tag4 = row.ToBool("tag4");
+			order.RegisterName = row["regist_mei"].ToString();
 			order.UpdaterName = row["update_mei"].ToString();
 			order.AccountDate = ConverterModule.ToDateTime(row["account_date"]);
 			// touroku_date is converted directly, so a null registration date throws.
@@ -1083,6 +1086,7 @@ namespace Belmeren.dss.Business {
 			order.StopAtTable = DataTableFactory.CreateStopatList(order.OrderId, db);
 
 			order.PatternId = row.ToInt32("pattern_id");
+			order.RegularId = row.ToInt32("regular_id");
 			order.PaymentWay = (PaymentWay)row["shiharai_houhou_id"];
 			order.RouteConfig = row.ToInt32("route_config");
 			order.AgreedValue = row.ToDecimal("seeking_price");
