@@ -416,10 +416,10 @@ namespace Belmeren.dss.Business {
             if (schdule != null && schdule.HasFinish()) {
                 command.Parameters.AddWithValue("@kanryou_date", schdule.FinishDate);
                 command.Parameters.AddWithValue("@receipt_person", schdule.Receiver);
-                // The parameter named sign_id receives Sex and sex_id receives Sign. The values
-                // are bound crosswise to their column names.
-                command.Parameters.AddWithValue("@sign_id", schdule.Sex);
-                command.Parameters.AddWithValue("@sex_id", schdule.Sign);
+                // The parameter named sign_id receives Sign and sex_id receives Sex, matching
+                // their column names.
+                command.Parameters.AddWithValue("@sign_id", schdule.Sign);
+                command.Parameters.AddWithValue("@sex_id", schdule.Sex);
             }
             if (SystemInfo.UsePackingAndWeight) {
                 int orderNo = (int)customer.OrderNo;
