@@ -157,7 +157,7 @@ namespace Belmeren.dss.Business
             sql.AppendLine("	coalesce( f.fuka_suuryou_kubun_id, 0 ) as suuryou_kubun_id, ");
             sql.AppendLine("	coalesce( i1.value, '' ) as ryoukin_kubun, ");
             sql.AppendLine("	coalesce( i2.value, '' ) as suuryou_kubun, ");
-            sql.AppendLine("	coalesce( f.unit_name, 0 ) as unit_name, ");
+            sql.AppendLine("	coalesce( f.unit_name, '' ) as unit_name, ");
             sql.AppendLine("	coalesce( f.price, 0 ) as price ");
             sql.AppendLine("from ");
             // Left joins keep a surcharge even when its category id has no matching name row; the
