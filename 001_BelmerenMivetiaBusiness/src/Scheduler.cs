@@ -131,13 +131,14 @@ namespace Belmeren.dss.Business
         /// </summary>
         public void Clear()
         {
-            // The backing fields are cleared directly, so bindings on the dates and receiver are
-            // not notified; only Sex and Sign go through their setters.
-            _ArrivalDate = null;
-            _FinishDate = null;
+            // Reserve is cleared directly and raises no notification; the dates, receiver, Sex and
+            // Sign notify bound views.
+            ArrivalDate = null;
+            FinishDate = null;
             _Receiver = string.Empty;
+            RaisePropertyChanged("Receiver");
             _Reserve =  0;
-            _ScheduledDate = null;
+            ScheduledDate = null;
             Sex = ItemDef.Sex.Male;
             Sign = ItemDef.SignTypes.Seal;
         }
