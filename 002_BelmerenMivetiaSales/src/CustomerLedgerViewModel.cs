@@ -622,6 +622,12 @@ namespace Belmeren.Mivetia.Sales.ViewModels
                                                                            IsUsed,
                                                                            HasBalance,
                                                                            IsPaymented);
+                        // No matching customers: nothing is shown and the caption is reset.
+                        if (ClientCodes == null || !ClientCodes.Any())
+                        {
+                            ClientInfo = null;
+                            Ledgers = new ObservableCollection<CustomerLedger>();
+                        }
                         // 得意先情報及び売掛の動きが存在する場合は売掛台帳の抽出
                         if (ClientInfo != null &&
                             !string.IsNullOrEmpty(ClientInfo.CustomerCode))
