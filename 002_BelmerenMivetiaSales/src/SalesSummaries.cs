@@ -58,9 +58,8 @@ namespace Belmeren.Mivetia.Sales {
                         // appear with all totals at zero.
                         if (patterns.Any(pattern => pattern.IsChecked)) {
                             if (patterns.Any(pattern => pattern.Name == patternName && pattern.IsChecked)) {
-                                // The Summary initializer never sets Tax, so Tax is always zero
-                                // here and is always recomputed from Sales at the end-date rate.
-                                // The query's tax column is never read on this path.
+                                // Tax comes from the query's tax column and is recomputed from
+                                // Sales at the end-date rate only when that value is zero.
                                 var @s = new Summary {
                                     Advance = row.ToDecimal("advance"),
                                     BestDiscount = row.ToDecimal("bestdiscount"),
@@ -69,7 +68,8 @@ namespace Belmeren.Mivetia.Sales {
                                     Discount = row.ToDecimal("discount"),
                                     PatternName = patternName,
                                     Receipt = row.ToDecimal("receipt"),
-                                    Sales = row.ToDecimal("sales")
+                                    Sales = row.ToDecimal("sales"),
+                                    Tax = row.ToDecimal("tax")
                                 };
                                 if( @s.Tax == 0 ) {
                                     @s.Tax = Tax.Calculate(@s.Sales, taxRate);
@@ -188,9 +188,8 @@ namespace Belmeren.Mivetia.Sales {
                 query.AppendLine("    0 as receipt, ");
             }
             query.AppendLine("    sum(coalesce((select price from d_denpyou_ryoukin ddr where ddr.denpyou_id = DD.id and ddr.ryoukin_kubun_id = 81), 0) ) as bestdiscount, ");
-            // The join on ddr49 can match several charge lines per slip (49, 78 and 81). Each
-            // matched line repeats the slip, which multiplies count and the per-slip subquery
-            // sums.
+            // ddr49 sums the nonzero charge lines 49, 78 and 81 per slip, so each slip joins
+            // once.
             query.AppendLine("    sum(coalesce(ddr49.price, 0)) as total ");
             query.AppendLine();
             query.AppendLine("from d_denpyou as DD ");
@@ -234,8 +233,9 @@ namespace Belmeren.Mivetia.Sales {
             // Only slips with status 60 and no deletion flag are counted.
             query.AppendLine("        and DD.denpyou_status = 60 ");
             query.AppendLine("        and DD.sakujo_flg = 0 ");
-            query.AppendLine("    inner join d_denpyou_ryoukin as ddr49 ");
-            query.AppendLine("        on DD.id = ddr49.denpyou_id and ddr49.ryoukin_kubun_id in (49, 78, 81) and ddr49.price != 0 ");
+            query.AppendLine("    inner join (select denpyou_id, sum(price) as price from d_denpyou_ryoukin ");
+            query.AppendLine("        where ryoukin_kubun_id in (49, 78, 81) and price != 0 group by denpyou_id) as ddr49 ");
+            query.AppendLine("        on DD.id = ddr49.denpyou_id ");
             query.AppendLine("    inner join m_kokyaku as mk ");
             query.AppendLine("        on DDK.kokyaku_id = mk.id ");
             query.AppendLine("group by ");
@@ -325,7 +325,9 @@ namespace Belmeren.Mivetia.Sales {
             query.AppendLine("    coalesce((select pattern_name from m_ryoukin_kihon as mrk where mrk.pattern_id = DD.pattern_id limit 1), '') as pattern_name, ");
             query.AppendLine("    coalesce(count(DD.id), 0) as count, ");
             query.AppendLine("    sum(coalesce((select price from d_denpyou_ryoukin ddr where ddr.denpyou_id = DD.id and ddr.ryoukin_kubun_id = 19), 0) ) as sales, ");
-            // In SQL, a comparison with null is never true, so this column always yields 0.
+            // In SQL, a comparison with null is never true, so this column always yields 0 and each
+            // billed pattern's tax is worked out from its sales. A statement's tax covers all of its
+            // patterns and receipts, so it can't stand for the tax of one row.
             query.AppendLine("    case when MAX(dsdetail.tax) != null then MAX(dsdetail.tax) else 0 end as tax, ");
             query.AppendLine("    sum(coalesce((select price from d_denpyou_ryoukin ddr where ddr.denpyou_id = DD.id and ddr.ryoukin_kubun_id = 29), 0) ) as advance, ");
             query.AppendLine("    sum(coalesce((select price from d_denpyou_ryoukin ddr where ddr.denpyou_id = DD.id and ddr.ryoukin_kubun_id = 42), 0) ) as discount, ");
@@ -361,8 +363,9 @@ namespace Belmeren.Mivetia.Sales {
             } else if (!string.IsNullOrEmpty(endCustomerCode)) {
                 query.AppendLine("        and DDK.kokyaku_code <= @end_kokyaku_code ");
             }
-            query.AppendLine("	inner join d_denpyou_ryoukin as ddr49 ");
-            query.AppendLine("		on DD.id = ddr49.denpyou_id and ddr49.ryoukin_kubun_id in (49, 78, 81) and ddr49.price != 0 ");
+            query.AppendLine("	inner join (select denpyou_id from d_denpyou_ryoukin ");
+            query.AppendLine("		where ryoukin_kubun_id in (49, 78, 81) and price != 0 group by denpyou_id) as ddr49 ");
+            query.AppendLine("		on DD.id = ddr49.denpyou_id ");
             query.AppendLine("	inner join m_kokyaku as mk ");
             query.AppendLine("		on DDK.kokyaku_id = mk.id ");
             query.AppendLine("group by ");
