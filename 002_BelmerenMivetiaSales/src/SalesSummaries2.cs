@@ -156,10 +156,10 @@ namespace Belmeren.Mivetia.Sales
 			// The carried-over balance is the remaining balance on the last bill before the range
 			// plus receipt-slip amounts dated after that bill's end date and before beginDate. For
 			// example, a last bill ending on the 20th with 50,000 remaining and a receipt line of
-			// -30,000 on the 25th gives 20,000 for a range starting on the 1st. This sum assumes
-			// each bill detail row matches at most one wk row; several matching slips multiply
+			// -30,000 on the 25th gives 20,000 for a range starting on the 1st. wk is summed per
+			// customer before the join, so several matching slips do not multiply
 			// present_balance.
-			sb.AppendLine("	sum(coalesce(dsd.present_balance, 0)) + sum(coalesce(wk.price, 0)) as price ");
+			sb.AppendLine("	sum(coalesce(dsd.present_balance, 0)) + coalesce(max(wk.price), 0) as price ");
 			sb.AppendLine("from d_seikyuu ds ");
 			sb.AppendLine("	inner join d_seikyuu_detail dsd ");
 			sb.AppendLine("		on ds.id = dsd.id and dsd.present_balance != 0 and ds.sakujo_flg = 0 ");
@@ -168,8 +168,7 @@ namespace Belmeren.Mivetia.Sales
 			sb.AppendLine("	left join ");
 			sb.AppendLine("		(select ");
 			sb.AppendLine("			ddk.kokyaku_id, ");
-			sb.AppendLine("			dd.account_date, ");
-			sb.AppendLine("			ddr.price ");
+			sb.AppendLine("			sum(ddr.price) as price ");
 			sb.AppendLine("		from d_denpyou dd ");
 			sb.AppendLine("			inner join d_denpyou_kokyaku ddk ");
 			// ddk.order_no = -9999 picks the single slip-customer link this code treats as the
@@ -177,11 +176,17 @@ namespace Belmeren.Mivetia.Sales
 			// to several rows would be counted once per link.
 			sb.AppendLine("				on dd.id = ddk.denpyou_id and dd.denpyou_shubetsu_id = 210 and ddk.order_no = -9999 and dd.sakujo_flg = 0 ");
 			sb.AppendLine("			inner join d_denpyou_ryoukin ddr ");
-			sb.AppendLine("				on dd.id = ddr.denpyou_id and ddr.ryoukin_kubun_id = 78 and ddr.price != 0) as wk ");
+			sb.AppendLine("				on dd.id = ddr.denpyou_id and ddr.ryoukin_kubun_id = 78 and ddr.price != 0 ");
+			sb.AppendLine("			inner join m_kokyaku mk_wk ");
+			sb.AppendLine("				on mk_wk.id = ddk.kokyaku_id ");
 			// Both comparisons are strict: slips dated on the bill's end date belong to that bill,
 			// and slips dated on beginDate belong to the range. Moving either bound would count a
 			// slip twice or drop it.
-			sb.AppendLine("		on wk.kokyaku_id = mk.id and wk.account_date > ds.end_date and wk.account_date < @beginDate ");
+			sb.AppendLine("		where dd.account_date < @beginDate and dd.account_date > ");
+			sb.AppendLine("			(select max(ds_wk.end_date) from d_seikyuu ds_wk ");
+			sb.AppendLine("				where ds_wk.account_code = mk_wk.kokyaku_code and ds_wk.end_date < @beginDate and ds_wk.sakujo_flg = 0) ");
+			sb.AppendLine("		group by ddk.kokyaku_id) as wk ");
+			sb.AppendLine("		on wk.kokyaku_id = mk.id ");
 			sb.AppendLine("				 ");
 			// Only the newest non-deleted bill before beginDate is used for each account code.
 			// Customers with no earlier bill produce no row, so any receipt slips they have before
@@ -470,15 +475,17 @@ namespace Belmeren.Mivetia.Sales
 			sb.AppendLine("			and dd.account_date between @beginDate and @endDate ");
 			sb.AppendLine("			and dd.denpyou_shubetsu_id = 210 ");
 			sb.AppendLine("			and ddka.order_no = -9999 and dd.sakujo_flg = 0 ");
-			// Each of the three left joins can match several charge lines on the same slip. With
-			// more than one match per join, the rows multiply and every sum repeats: two receipt
-			// lines and two fee lines give four rows, doubling each total.
-			sb.AppendLine("	left join d_denpyou_ryoukin ddr_recept ");
-			sb.AppendLine("		on ddr_recept.denpyou_id = dd.id and ddr_recept.ryoukin_kubun_id in (71, 73, 75) ");
-			sb.AppendLine("	left join d_denpyou_ryoukin ddr_fee ");
-			sb.AppendLine("		on ddr_fee.denpyou_id = dd.id and ddr_fee.ryoukin_kubun_id in (72, 77) ");
-			sb.AppendLine("	left join d_denpyou_ryoukin ddr_offset ");
-			sb.AppendLine("		on ddr_offset.denpyou_id = dd.id and ddr_offset.ryoukin_kubun_id = 76 ");
+			// Each of the three left joins is summed per slip before joining, so every join
+			// matches at most one row per slip and no sum repeats.
+			sb.AppendLine("	left join (select denpyou_id, sum(price) as price from d_denpyou_ryoukin ");
+			sb.AppendLine("		where ryoukin_kubun_id in (71, 73, 75) group by denpyou_id) ddr_recept ");
+			sb.AppendLine("		on ddr_recept.denpyou_id = dd.id ");
+			sb.AppendLine("	left join (select denpyou_id, sum(price) as price from d_denpyou_ryoukin ");
+			sb.AppendLine("		where ryoukin_kubun_id in (72, 77) group by denpyou_id) ddr_fee ");
+			sb.AppendLine("		on ddr_fee.denpyou_id = dd.id ");
+			sb.AppendLine("	left join (select denpyou_id, sum(price) as price from d_denpyou_ryoukin ");
+			sb.AppendLine("		where ryoukin_kubun_id = 76 group by denpyou_id) ddr_offset ");
+			sb.AppendLine("		on ddr_offset.denpyou_id = dd.id ");
 			sb.AppendLine("group by ddka.kokyaku_id ");
 
 			using (var command = new MySqlCommand(sb.ToString()))
