@@ -82,19 +82,29 @@ namespace Belmeren.Mivetia.Sales.ViewModels
             return true;
         }
         /// <summary>
-        /// Search has no try/finally; if Create throws, IsWorking stays true and both commands
-        /// remain disabled.
+        /// Search reports any error from Create and always clears IsWorking so both commands
+        /// are enabled again.
         /// </summary>
         public async void Search()
         {
             IsWorking = true;
-            await System.Threading.Tasks.Task.Run(() =>
+            try
             {
-                // Summaries is assigned on a worker thread, so the change notification is raised
-                // off the UI thread.
-                Summaries = SalesSummaries2.Create(TergetDate);
-            });
-            IsWorking = false;
+                await System.Threading.Tasks.Task.Run(() =>
+                {
+                    // Summaries is assigned on a worker thread, so the change notification is raised
+                    // off the UI thread.
+                    Summaries = SalesSummaries2.Create(TergetDate);
+                });
+            }
+            catch (System.Exception e)
+            {
+                MessageWindow.Show("検索処理時にエラーが発生しました。", "売上集計一覧", e.StackTrace, MessageBoxButton.OK, MessageBoxImage.Error);
+            }
+            finally
+            {
+                IsWorking = false;
+            }
         }
         /// <summary>
         /// Shared can-execute for grid commands: not busy, a grid is attached, it has records, and
