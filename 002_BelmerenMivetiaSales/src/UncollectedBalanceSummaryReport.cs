@@ -557,12 +557,12 @@ namespace Belmeren.Mivetia.Sales
             this.LineDetail.Left = 0f;
             this.LineDetail.LineWeight = 1f;
             this.LineDetail.Name = "LineDetail";
-            this.LineDetail.Top = 1.299213f;
+            this.LineDetail.Top = 0.17f;
             this.LineDetail.Width = 10.70866f;
             this.LineDetail.X1 = 0f;
             this.LineDetail.X2 = 10.70866f;
-            this.LineDetail.Y1 = 1.299213f;
-            this.LineDetail.Y2 = 1.299213f;
+            this.LineDetail.Y1 = 0.17f;
+            this.LineDetail.Y2 = 0.17f;
             // 
             // txtTantoushaMei
             // 
