@@ -202,13 +202,15 @@ namespace Belmeren.Mivetia.Sales {
             try {
                 await Task.Run(() => {
                     Application.Current.Dispatcher.Invoke(() => {
-                        // The query runs through the dispatcher on the UI thread. Unlike the
-                        // collection schedule screen, no exception is caught here, and IsWorking
-                        // is still reset in finally.
+                        // The query runs through the dispatcher on the UI thread. An exception is
+                        // shown to the user below, and IsWorking is still reset in finally.
                         Summaries = UncollectedBalanceSummaries.Create(BeginDate, EndDate, BeginCustomerCode,
                             EndCustomerCode, Delay);
                     });
                 });
+            }
+            catch (Exception ex) {
+                MessageWindow.Show("検索処理時にエラーが発生しました。", "未収金一覧", ex.StackTrace, MessageBoxButton.OK, MessageBoxImage.Error);
             }
             finally {
                 IsWorking = false;
