@@ -539,6 +539,7 @@ namespace Belmeren.Mivetia.Order2
                 _stopAtControl.DataTableChanged -= this.m_stopAtControl_DataTableChanged;
                 _stopAtControl.Searched -= this.m_stopAtControl_Searched;
             }
+            base.OnClosed(e);
         }
 
         protected override void OnLoad(EventArgs e)
@@ -1076,10 +1077,9 @@ namespace Belmeren.Mivetia.Order2
         public virtual void SwapClientRecipt()
         {
             this.m_client.Swap(this.m_receipt);
-            if (this.m_receipt.EditState == EditState.Fixed)
+            if (this.m_receipt.EditState == EditState.Fixed && this._mapControl != null)
             {
-                // This runs with no null check on the map, so it expects a map already set
-                // whenever the pickup is fixed.
+                // The start point is updated only when a map exists.
                 this._mapControl.SetStartPoint(this.m_receipt.FullAddress);
             }
         }
