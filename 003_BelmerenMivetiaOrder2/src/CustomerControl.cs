@@ -1228,9 +1228,9 @@ namespace Belmeren.Mivetia.Order2
                 updateForm.OperatorInfo = this.OperatorInfo;
                 if (updateForm.ShowDialog() == DialogResult.OK)
                 {
-                    // The customer is reloaded by its own Id after saving. For an unregistered
-                    // customer this is Id 0.
-                    this.SetCustomerInfo(Customer.Create(this.Customer.Id));
+                    // The customer is reloaded by the Id of the saved record. For an unregistered
+                    // customer this is the Id it was given when saved.
+                    this.SetCustomerInfo(Customer.Create(tmpCustomer.Id));
 
                     // The snapshot is taken from the saved data, so fixing afterwards keeps this
                     // customer's Id.
