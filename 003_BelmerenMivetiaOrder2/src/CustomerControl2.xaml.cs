@@ -295,18 +295,22 @@ namespace Belmeren.Mivetia.Order2
                     else
                     {
                         // The message box gets a new topmost window as its owner so it shows in
-                        // front of the order screen. That window is never shown and never closed
-                        // here.
-                        System.Windows.MessageBox.Show(new Window() { Topmost = true }, "該当する顧客は見つかりませんでした。", "顧客検索");
+                        // front of the order screen. That window is never shown and is closed
+                        // once the message has been dismissed.
+                        var owner = new Window() { Topmost = true };
+                        System.Windows.MessageBox.Show(owner, "該当する顧客は見つかりませんでした。", "顧客検索");
+                        owner.Close();
                     }
                     table.Reset();
                 }
             }
             catch (TimeoutException)
             {
+                var owner = new Window() { Topmost = true };
                 System.Windows.MessageBox.Show(
-                    new Window() { Topmost = true }, "ネットワークの接続に時間がかかっております。再度お試しください。",
+                    owner, "ネットワークの接続に時間がかかっております。再度お試しください。",
                     "ネットワークエラー", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
             }
             finally
             {
@@ -381,7 +385,9 @@ namespace Belmeren.Mivetia.Order2
             if (table.AsEnumerable().Any() == false)
             {
                 // 該当する得意先はありません。
-                MessageBox.Show(new Window() { Topmost = true }, "該当する顧客および重複する顧客は見つかりませんでした。", "顧客検索");
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "該当する顧客および重複する顧客は見つかりませんでした。", "顧客検索");
+                owner.Close();
                 result = true;
             }
             else
