@@ -1836,8 +1836,8 @@ namespace Belmeren.Mivetia.Order2
                     {
                         Address = Strings.Trim($"{row["juusho1"]}{row["juusho2"]} {row["juusho3"]}"),
                         Name = Strings.Trim($"{row["kokyaku_mei"]} {row["shiten_mei"]}"),
-                        Person = row["kokyaku_mei"].ToString(),
-                        Telephone = row["tantousha_mei"].ToString(),
+                        Person = row["tantousha_mei"].ToString(),
+                        Telephone = row["tel"].ToString(),
                         OrderNo = row.ToInt32("order_no"),
                         StopAtType = (StopAtType)Conversions.ToByte(row["tachiyori_kubun_id"]),
                     });
@@ -2541,6 +2541,7 @@ namespace Belmeren.Mivetia.Order2
                 catch (Exception ex)
                 {
                     db.Rollback();
+                    result = false;
                     LogMessage.Show(Message.MessageText.ErrorDatabaseUpdate, Tools.Utilities.CommonModule.GetCurrentMethodName(MethodBase.GetCurrentMethod()), ex, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1);
                 }
             }
@@ -3379,7 +3380,7 @@ namespace Belmeren.Mivetia.Order2
             this.tblBase.ColumnStyles.Add(new global::System.Windows.Forms.ColumnStyle(global::System.Windows.Forms.SizeType.Percent, 100F));
             this.tblBase.Controls.Add(this.tlpCommands, 0, 7);
             this.tblBase.Controls.Add(this.tlpBottom, 0, 5);
-            this.tblBase.Controls.Add(this.tlpMain, 3, 3);
+            this.tblBase.Controls.Add(this.tlpMain, 0, 3);
             this.tblBase.Controls.Add(this.tlpHeader, 0, 1);
             this.tblBase.Dock = global::System.Windows.Forms.DockStyle.Fill;
             this.tblBase.Location = new global::System.Drawing.Point(0, 0);
