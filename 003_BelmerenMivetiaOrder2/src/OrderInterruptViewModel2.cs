@@ -792,7 +792,7 @@ namespace Belmeren.Mivetia.Order2
                 }
                 else if (win.SelectedDeliver != null)
                 {
-                    DeliverViewModel.Customer = win.SelectedOrder.Deliver;
+                    DeliverViewModel.Customer = win.SelectedDeliver;
                 }
             }
         }
@@ -1021,7 +1021,6 @@ namespace Belmeren.Mivetia.Order2
 
                     win.ShowDialog();
 
-                    ChargeViewModel.Charge.BaseCount = (decimal)win.Distance;
                     if (info.IsDistance)
                     {
                         ChargeViewModel.Charge.BaseCount = (decimal)win.Distance;
@@ -1239,6 +1238,7 @@ namespace Belmeren.Mivetia.Order2
             AccountDate = null;
             SelectedBranch = null;
             CarNumber = "";
+            CarNumber2 = "";
             AccountNote = "";
             OrderNote = SystemInfo.DefaultOrderNote;
             IsDriverNotice = true;
@@ -1787,7 +1787,7 @@ namespace Belmeren.Mivetia.Order2
                 var table = StopAtPlainViewModel.StopAtList.Table;
                 if (table.Rows.Count > 0)
                 {
-                    Parallel.ForEach(table.AsEnumerable(), row =>
+                    foreach (var row in table.AsEnumerable())
                     {
                         var cust = GetCustomerFromRow(row);
                         if (cust.Id == customerId)
@@ -1796,7 +1796,7 @@ namespace Belmeren.Mivetia.Order2
                             // also marks them unchanged.
                             SetRowFromCustomer(row, customer);
                         }
-                    });
+                    }
                 }
             }
 
