@@ -412,15 +412,15 @@ namespace Belmeren.Mivetia.Order2 {
           ServiceName = "常駐便名";
           CharterMonthPriceName = "常駐便月極金額";
           CharterSinglePriceName = "常駐便一便金額";
-          CharterOverDistanceName = "常駐便超過(時間)";
-          CharterOverTimeName = "常駐便超過(距離)";
+          CharterOverDistanceName = "常駐便超過(距離)";
+          CharterOverTimeName = "常駐便超過(時間)";
         }
         else {
           ServiceName = "定期便名";
           CharterMonthPriceName = "定期便月極金額";
           CharterSinglePriceName = "定期便一便金額";
-          CharterOverDistanceName = "定期便超過(時間)";
-          CharterOverTimeName = "定期便超過(距離)";
+          CharterOverDistanceName = "定期便超過(距離)";
+          CharterOverTimeName = "定期便超過(時間)";
         }
       }
     }
