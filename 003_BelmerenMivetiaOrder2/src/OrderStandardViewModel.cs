@@ -1133,7 +1133,7 @@ namespace Belmeren.Mivetia.Order2
                 }
                 if (win.SelectedDeliver != null)
                 {
-                    DeliverViewModel.Customer = win.SelectedOrder.Deliver;
+                    DeliverViewModel.Customer = win.SelectedDeliver;
                 }
             }
         }
@@ -2388,15 +2388,14 @@ namespace Belmeren.Mivetia.Order2
                 if (stopAtTable.Rows.Count > 0)
                 {
                     // Rows are compared by the id column, read through GetCustomerFromRow.
-                    var task = System.Threading.Tasks.Parallel.ForEach(stopAtTable.AsEnumerable(),
-                        row =>
+                    foreach (DataRow row in stopAtTable.AsEnumerable())
                         {
                             if (GetCustomerFromRow(row).Id == customerId)
                             {
                                 SetRowFromCustomer(row, customer);
                             }
 
-                        });
+                        }
                 }
             }
             if (AccountViewModel.CustomerId == customerId)
