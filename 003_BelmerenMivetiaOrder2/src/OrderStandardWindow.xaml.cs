@@ -441,7 +441,7 @@ namespace Belmeren.Mivetia.Order2 {
 						return;
 					}
 					var tax = Tax.Create(this.ViewModel.AccountDate.GetValueOrDefault(DateTime.Now));
-					chargeControler.PriceTollway = Tax.GetInclusive(this._mapControler.TollwayCharge, tax.Rate);
+					chargeControler.PriceSalesTollway = Tax.GetInclusive(this._mapControler.TollwayCharge, tax.Rate);
 				} else {
 					// 高速料金通行料非請求
 					if (pattern.Tallway == 0) {
