@@ -878,7 +878,7 @@ namespace Belmeren.Mivetia.Order2
 				}
 				else if (window.SelectedDeliver != null)
 				{
-					DeliverViewModel.Customer = window.SelectedOrder.Deliver;
+					DeliverViewModel.Customer = window.SelectedDeliver;
 				}
 			}
 		}
@@ -1863,13 +1863,13 @@ namespace Belmeren.Mivetia.Order2
 				{
 					// Stop-over rows that refer to the edited customer are rewritten with the
 					// reloaded data.
-					Parallel.ForEach(dataTable.AsEnumerable(), row =>
+					foreach (var row in dataTable.AsEnumerable())
 					{
 						if (GetCustomerFromRow(row).Id == customerId)
 						{
 							SetRowFromCustomer(row, customer);
 						}
-					});
+					}
 				}
 			}
 
@@ -2072,6 +2072,11 @@ namespace Belmeren.Mivetia.Order2
 			if (!ReceiptViewModel.ValidateInput())
 			{
 				MessageBox.Show(new Window { Topmost=true }, ReceiptViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				return false;
+			}
+			if (!DeliverViewModel.ValidateInput())
+			{
+				MessageBox.Show(new Window { Topmost=true }, DeliverViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
 				return false;
 			}
 			if (!AccountViewModel.ValidateInput())
