@@ -899,7 +899,7 @@ namespace Belmeren.Mivetia.Order2
                 else if (history.SelectedDeliver != null)
                 {
                     // Choosing only a drop-off replaces the drop-off.
-                    DeliverViewModel.Customer = history.SelectedOrder.Deliver;
+                    DeliverViewModel.Customer = history.SelectedDeliver;
                 }
             }
         }
@@ -1153,7 +1153,6 @@ namespace Belmeren.Mivetia.Order2
                     window.ShowDialog();
 
                     // The route distance becomes the base count of the charge.
-                    this.ChargeViewModel.Charge.BaseCount = (decimal)window.Distance;
                     // This assignment applies only to distance-based patterns.
                     if (pattern.IsDistance)
                     {
@@ -2042,13 +2041,13 @@ namespace Belmeren.Mivetia.Order2
                 {
                     // Rows are matched by customer id, so every stop that refers to the edited
                     // customer is refreshed, not only the first one.
-                    Parallel.ForEach(table.AsEnumerable(), row =>
+                    foreach (var row in table.AsEnumerable())
                     {
                         if (GetCustomerFromRow(row).Id == customerId)
                         {
                             SetRowFromCustomer(row, customer);
                         }
-                    });
+                    }
                 }
             }
 
@@ -2091,13 +2090,14 @@ namespace Belmeren.Mivetia.Order2
                 }
                 var patternId = this.ClientViewModel.Customer.DefaultPatternId;
                 // A client default pattern of 0 keeps the current pattern. An id missing from the
-                // list sets PatternInfo to null.
+                // list also keeps the current pattern.
                 if (patternId != 0)
                 {
                     var info = this.ChargeViewModel.Patterns.Where(p => p.Id == patternId);
                     // FirstOrDefault returns null when no loaded pattern has the client's default
                     // id.
-                    this.ChargeViewModel.PatternInfo = info.FirstOrDefault();
+                    var found = info.FirstOrDefault();
+                    if (found != null) this.ChargeViewModel.PatternInfo = found;
                 }
             }
             finally
