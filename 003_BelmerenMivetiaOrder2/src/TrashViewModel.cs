@@ -111,7 +111,7 @@ namespace Belmeren.Mivetia.Order2
 			}
 			// フィルターしているアイテムを取得
 			IEnumerable<DeleteOrder> view = DataPresenter.GetFilteredInItems<DeleteOrder>();
-			return view.Any();
+			return view.Any() && SelectedOrder != null;
 		}
 
 		private void Restore()
