@@ -26,9 +26,9 @@ namespace Belmeren.Tools.Presentation
             // Text that does not parse as a whole number in the current culture comes back as 0.
             if (Int32.TryParse(inputedValue, System.Globalization.NumberStyles.Currency, null, out int number))
             {
-                return number;
+                return (decimal)number;
             }
-            return 0;
+            return 0m;
         }
     }
 }
