@@ -18,6 +18,7 @@ namespace Belmeren.Tools.Presentation
             base.OnAttached();
             AssociatedObject.CellChanged += OnCellChanged;
             AssociatedObject.Unloaded += OnUnloaded;
+            AssociatedObject.Loaded += OnLoaded;
         }
 
         protected override void OnDetaching()
@@ -25,6 +26,7 @@ namespace Belmeren.Tools.Presentation
             base.OnDetaching();
             AssociatedObject.CellChanged -= OnCellChanged;
             AssociatedObject.Unloaded -= OnUnloaded;
+            AssociatedObject.Loaded -= OnLoaded;
         }
 
         public static void OnCellChanged(object sender, CellChangedEventArgs e)
@@ -43,7 +45,13 @@ namespace Belmeren.Tools.Presentation
 
         private void OnUnloaded(object? sender, RoutedEventArgs e)
         {
-            OnDetaching();
+            AssociatedObject.CellChanged -= OnCellChanged;
+        }
+
+        private void OnLoaded(object? sender, RoutedEventArgs e)
+        {
+            AssociatedObject.CellChanged -= OnCellChanged;
+            AssociatedObject.CellChanged += OnCellChanged;
         }
 
         /// <summary>
