@@ -34,6 +34,7 @@ namespace Belmeren.Tools.Presentation
             base.OnAttached();
             AssociatedObject.PreviewMouseDoubleClick += OnMouseDoubleClick;
             AssociatedObject.Unloaded += OnUnloaded;
+            AssociatedObject.Loaded += OnLoaded;
         }
 
         protected override void OnDetaching()
@@ -41,6 +42,7 @@ namespace Belmeren.Tools.Presentation
             base.OnDetaching();
             AssociatedObject.PreviewMouseDoubleClick -= OnMouseDoubleClick;
             AssociatedObject.Unloaded -= OnUnloaded;
+            AssociatedObject.Loaded -= OnLoaded;
         }
 
         /// <summary>
@@ -78,7 +80,13 @@ namespace Belmeren.Tools.Presentation
 
         private void OnUnloaded(object? sender, RoutedEventArgs e)
         {
-            OnDetaching();
+            AssociatedObject.PreviewMouseDoubleClick -= OnMouseDoubleClick;
+        }
+
+        private void OnLoaded(object? sender, RoutedEventArgs e)
+        {
+            AssociatedObject.PreviewMouseDoubleClick -= OnMouseDoubleClick;
+            AssociatedObject.PreviewMouseDoubleClick += OnMouseDoubleClick;
         }
     }
 }
