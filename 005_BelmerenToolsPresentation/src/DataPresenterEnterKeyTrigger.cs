@@ -16,6 +16,7 @@ namespace Belmeren.Tools.Presentation
             base.OnAttached();
             AssociatedObject.KeyUp += AssociatedObject_KeyUp;
             AssociatedObject.Unloaded += AssociatedObject_Unloaded;
+            AssociatedObject.Loaded += AssociatedObject_Loaded;
         }
 
         // イベントハンドラ解除を行うデタッチ処理
@@ -24,6 +25,7 @@ namespace Belmeren.Tools.Presentation
             base.OnDetaching();
             AssociatedObject.KeyUp -= AssociatedObject_KeyUp;
             AssociatedObject.Unloaded -= AssociatedObject_Unloaded;
+            AssociatedObject.Loaded -= AssociatedObject_Loaded;
         }
 
         // KeyUp ハンドラ:Enter を検知してトリガーアクションを実行
@@ -36,11 +38,18 @@ namespace Belmeren.Tools.Presentation
             }
         }
 
-        // DataPresenter が Unload された際は状態を解除（Detach 相当）
+        // DataPresenter が Unload された際はキーハンドラを解除
         private void AssociatedObject_Unloaded(object sender, RoutedEventArgs e)
         {
-            // Unloading detaches for good; nothing re-attaches when the grid is loaded again.
-            OnDetaching();
+            // Unloading removes the key handler; it is registered again when the grid is loaded again.
+            AssociatedObject.KeyUp -= AssociatedObject_KeyUp;
+        }
+
+        // DataPresenter が再度 Load された際はキーハンドラを再登録
+        private void AssociatedObject_Loaded(object sender, RoutedEventArgs e)
+        {
+            AssociatedObject.KeyUp -= AssociatedObject_KeyUp;
+            AssociatedObject.KeyUp += AssociatedObject_KeyUp;
         }
     }
 }
