@@ -28,6 +28,7 @@ namespace Belmeren.Tools.Presentation
             base.OnAttached();
             AssociatedObject.FieldChooserOpening += OnFieldChooserOpening;
             AssociatedObject.Unloaded += OnUnloaded;
+            AssociatedObject.Loaded += OnLoaded;
         }
 
         protected override void OnDetaching()
@@ -35,6 +36,7 @@ namespace Belmeren.Tools.Presentation
             base.OnDetaching();
             AssociatedObject.FieldChooserOpening -= OnFieldChooserOpening;
             AssociatedObject.Unloaded -= OnUnloaded;
+            AssociatedObject.Loaded -= OnLoaded;
         }
 
         /// <summary>
@@ -60,7 +62,13 @@ namespace Belmeren.Tools.Presentation
 
         private void OnUnloaded(object sender, RoutedEventArgs e)
         {
-            OnDetaching();
+            AssociatedObject.FieldChooserOpening -= OnFieldChooserOpening;
+        }
+
+        private void OnLoaded(object sender, RoutedEventArgs e)
+        {
+            AssociatedObject.FieldChooserOpening -= OnFieldChooserOpening;
+            AssociatedObject.FieldChooserOpening += OnFieldChooserOpening;
         }
 
         /// <summary>
