@@ -17,8 +17,13 @@ namespace Belmeren.Tools.Presentation
 		{
 			FieldInfo fi = enumObj.GetType().GetField(enumObj.ToString());
 
-			// Only the first custom attribute is read, and it is expected to be a
-			// DescriptionAttribute.
+			if (fi == null)
+			{
+				return enumObj.ToString();
+			}
+
+			// Only the first custom attribute is read; when it is not a DescriptionAttribute, the
+			// member's own name is shown.
 			object[] attrs = fi.GetCustomAttributes(false);
 
 			if (attrs.Length == 0)
@@ -29,7 +34,7 @@ namespace Belmeren.Tools.Presentation
 			{
 				DescriptionAttribute attr = attrs[0] as DescriptionAttribute;
 
-				return attr.Description;
+				return attr != null ? attr.Description : enumObj.ToString();
 			}
 		}
 
