@@ -16,7 +16,7 @@ namespace Belmeren.Tools.Presentation
 		/// Group 1 is the operator and group 2 the rest, with leading spaces skipped. "&gt;=" and
 		/// "&lt;=" are listed before "&gt;" and "&lt;" so they are matched whole.
 		/// </summary>
-		private static readonly Regex INEQUALITY_SIGN_REGEX = new Regex (@"(>=|<=|<|>|!=)\s{0,}(.{1,})");
+		private static readonly Regex INEQUALITY_SIGN_REGEX = new Regex (@"(>=|<=|<>|<|>|!=)\s{0,}(.{1,})");
 
 		private const string GREATER_EQUALS = ">=";
 		private const string GREATER_THAN = ">";
