@@ -245,9 +245,10 @@ namespace Belmeren.Tools.Presentation
 			if (!(sender is GcNumber gcNumber)) return;
 
 			// Every intermediate text is checked. With MinValue 10, typing "1" on the way to "15"
-			// is compared as 1.
+			// is compared as 1 and let through: only a negative value below the minimum is
+			// rejected, since further digits can only take it lower.
 			if (decimal.TryParse (e.Result, out var value)) {
-				if (value < gcNumber.MinValue) {
+				if (value < gcNumber.MinValue && value < 0) {
 					// Cancelling rejects the keystroke or paste, so the text keeps its previous
 					// value.
 					e.Cancel = true;
