@@ -13,7 +13,7 @@ namespace Belmeren.Tools.Presentation
         {
             // The child is measured against zero space and zero is reported, so the decorator
             // takes no room in layout.
-            Child.Measure(new Size(0, 0));
+            Child?.Measure(new Size(0, 0));
             return new Size(0.0, 0.0);
         }
     }
