@@ -129,15 +129,27 @@ namespace Belmeren.Tools.Presentation
             }
         }
 
+        private static readonly Regex KanaFilter =
+            new Regex(@"\p{IsHiragana}|\p{IsCJKUnifiedIdeographs}|[｡-ﾟ]|[!-/]");
+
         private static void OnPreviewTextInput(
             object sender, TextCompositionEventArgs e)
         {
             CheckKana(sender);
+            if (!string.IsNullOrEmpty(e.Text) && KanaFilter.IsMatch(e.Text))
+            {
+                e.Handled = true;
+            }
         }
 
         private static void OnTextBoxPasting(object sender, DataObjectPastingEventArgs e)
         {
             CheckKana(sender);
+            var pasted = e.DataObject.GetData(typeof(string)) as string;
+            if (pasted != null && KanaFilter.IsMatch(pasted))
+            {
+                e.DataObject = new DataObject(KanaFilter.Replace(pasted, ""));
+            }
         }
 
         /// <summary>
@@ -154,8 +166,7 @@ namespace Belmeren.Tools.Presentation
 
             // Assigning Text moves the caret, so its position is saved and restored.
             int index = textbox.CaretIndex;
-            Regex reg = new Regex(@"\p{IsHiragana}|\p{IsCJKUnifiedIdeographs}|[｡-ﾟ]|[!-/]");
-            textbox.Text = reg.Replace(textbox.Text, m => "");
+            textbox.Text = KanaFilter.Replace(textbox.Text, m => "");
             textbox.CaretIndex = index;
         }
 
@@ -229,10 +240,10 @@ namespace Belmeren.Tools.Presentation
         {
             if (!(sender is TextBox)) return;
 
-            // Only top-row and numpad digits, Delete, Backspace and Tab pass; arrows, Enter,
-            // minus, decimal point and all other keys are swallowed.
+            // Only top-row digits without Shift, numpad digits, Delete, Backspace and Tab pass;
+            // arrows, Enter, minus, decimal point and all other keys are swallowed.
             if ((
-                Key.D0 <= e.Key && e.Key <= Key.D9
+                Key.D0 <= e.Key && e.Key <= Key.D9 && (e.KeyboardDevice.Modifiers & ModifierKeys.Shift) == 0
                 || Key.NumPad0 <= e.Key && e.Key <= Key.NumPad9
                 || Key.Delete == e.Key
                 || Key.Back == e.Key
