@@ -50,9 +50,9 @@ namespace Belmeren.Tools.Presentation
 			if (_count < 1 || _sum == TimeSpan.Zero) return "0分";
 
 			string ret;
-			if (_sum.TotalHours > 24)
+			if (_sum.TotalHours >= 24)
 			{
-				// Over a day, whole hours are shown instead of wrapping, so 26 h 5 min shows as
+				// From a full day on, whole hours are shown instead of wrapping, so 26 h 5 min shows as
 				// "26時間5分".
 				ret = string.Format("{0}時間{1}分", Math.Floor(_sum.TotalHours), _sum.Minutes);
 			}
