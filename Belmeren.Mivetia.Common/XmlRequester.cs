@@ -27,9 +27,9 @@ namespace Belmeren.Mivetia.Common
             query.Append("mojimoji,"); // key
             query.Append(value); // value
             query.Append(",");
-            // "hh" is the 12-hour clock with no AM/PM marker, so 09:00 and 21:00 both format as
-            // "09".
-            query.Append(DateTime.Now.ToString("yyyyMMddhhmmss"));
+            // "HH" is the 24-hour clock, so 09:00 and 21:00 format as
+            // "09" and "21".
+            query.Append(DateTime.Now.ToString("yyyyMMddHHmmss"));
             var encrypted = Cryptic.Encrypt(query.ToString());
             // Encrypted text is URL-encoded as UTF-8, leaving only ASCII, which is why the body
             // bytes are taken with Encoding.ASCII.
