@@ -939,6 +939,8 @@ public sealed class DeliveryMainViewModel:BaseViewModel
     {
       var dlry=DelivererViewModel.SelectedDeliverer;
 
+      if(dlry==null) return;
+
       //スポット伝票アクティブ時
       if(ActivePane.DataContext==SpotViewModel)
       {
@@ -1049,6 +1051,8 @@ public sealed class DeliveryMainViewModel:BaseViewModel
           {
             return;
           }
+
+          if(vehicle==null) return;
 
           //車両番号を変更
           dly.CarNumber=vehicle.Code;
@@ -1196,9 +1200,16 @@ public sealed class DeliveryMainViewModel:BaseViewModel
       SetTitle();
     });
 
-    // The IsWorking flags are reset only on the path where all tasks complete. An exception in any
-    // task skips the reset and the timer restart.
-    await Task.WhenAll(ctask,dtask,stask,ttask);
+    // An exception in any task is reported, and the IsWorking flags are still reset and the timer
+    // restarted.
+    try
+    {
+      await Task.WhenAll(ctask,dtask,stask,ttask);
+    }
+    catch(Exception ex)
+    {
+      Messenger.Raise(new InformationMessage(ex.Message,"配車",MessageBoxImage.Warning,"MessageBox"));
+    }
 
     CharterViewModel.IsWorking=false;
     DelivererViewModel.IsWorking=false;
