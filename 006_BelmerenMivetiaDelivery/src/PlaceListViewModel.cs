@@ -194,8 +194,8 @@ namespace Belmeren.Mivetia.Delivery
             if (DataPresenter == null) return false;
 
             string message;
-            // One shared key holds at most one error. Any valid name or address edit on any row
-            // clears the whole dictionary and re-enables Update.
+            // One shared key holds at most one error. A valid name or address edit clears the
+            // whole dictionary only when no row is left with an empty or duplicate value.
             if (_errors.TryGetValue("LoadingPlace", out message))
             { return false; }
             return true;
@@ -323,7 +323,7 @@ namespace Belmeren.Mivetia.Delivery
                     Messenger.Raise(new InformationMessage(_errors["LoadingPlace"],
                         "入出庫場所登録", "MessageBox"));
                 }
-                else
+                else if (!HasInvalidPlace())
                 {
                     _errors.Clear();
                 }
@@ -338,7 +338,7 @@ namespace Belmeren.Mivetia.Delivery
                     Messenger.Raise(new InformationMessage(_errors["LoadingPlace"],
                         "入出庫場所登録", "MessageBox"));
                 }
-                else
+                else if (!HasInvalidPlace())
                 {
                     _errors.Clear();
                 }
@@ -350,6 +350,12 @@ namespace Belmeren.Mivetia.Delivery
                 UpdateCommand.RaiseCanExecuteChanged();
             });
             CompositeDisposable.Add(listener);
+        }
+
+        private bool HasInvalidPlace()
+        {
+            return _Places.Any(p => string.IsNullOrEmpty(p.Name) || string.IsNullOrEmpty(p.Address)
+                || _Places.Count(other => (other.Name == p.Name)) > 1);
         }
 
         public void Initialize()
