@@ -98,11 +98,11 @@ namespace Belmeren.Mivetia.Delivery
                     };
 
                     ser = new XmlSerializer(typeof(ReportCreateSetting));
-                    // FileMode.Truncate requires the file to already exist; if it is missing this
-                    // throws FileNotFoundException, which these catch blocks do not handle.
+                    // FileMode.Create creates the file when it is missing and truncates it
+                    // otherwise.
                     using (var stream = new FileStream(
                         ApplicationDeployment.CurrentDeployment.DataDirectory +
-                        "\\report_create_setting.xml", FileMode.Truncate,
+                        "\\report_create_setting.xml", FileMode.Create,
                         FileAccess.Write))
                     {
                         ser.Serialize(stream, setting);
@@ -152,7 +152,7 @@ namespace Belmeren.Mivetia.Delivery
                 {
                     ser = new XmlSerializer(typeof(ReportCreateSetting));
                     // FileMode.Open throws FileNotFoundException when no settings have been saved
-                    // yet; this exception is not among those caught here.
+                    // yet; that case is caught below and the defaults are kept.
                     using (
                         var stream = new FileStream(
                             ApplicationDeployment.CurrentDeployment.DataDirectory +
@@ -209,6 +209,9 @@ namespace Belmeren.Mivetia.Delivery
             {
             }
             catch (FileLoadException)
+            {
+            }
+            catch (FileNotFoundException)
             {
             }
         }
