@@ -58,10 +58,9 @@ namespace Belmeren.Mivetia.Delivery
 
                 if (_Instruction != null)
                 {
-                    // Handlers are attached only to a non-empty collection, so a list that starts
-                    // empty never rebuilds the combined view on later changes.
-                    if (_Instruction.Schedules != null &&
-                        _Instruction.Schedules.Any())
+                    // The collection handler is attached whenever the list exists, so a list that
+                    // starts empty still rebuilds the combined view on later changes.
+                    if (_Instruction.Schedules != null)
                     {
                         _Instruction.Schedules.CollectionChanged += ScheduleChanged;
 
@@ -253,8 +252,8 @@ namespace Belmeren.Mivetia.Delivery
         }
 
         /// <summary>
-        /// async void so it can be bound as a command; exceptions from the update are not caught
-        /// here.
+        /// async void so it can be bound as a command; exceptions from the update are caught and
+        /// reported here.
         /// </summary>
         public async void Update()
         {
@@ -276,6 +275,12 @@ namespace Belmeren.Mivetia.Delivery
                 // still reported.
                 await Task.Run(() =>
                     DispatcherHelper.UIDispatcher?.Invoke(() => Instruction.Update(OperatorInfo.OperatorId)));
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show("更新処理時にエラーが発生しました。\n\n" + ex.Message,
+                                "運行指示書更新", MessageBoxButton.OK, MessageBoxImage.Error);
+                return;
             }
             finally
             {
