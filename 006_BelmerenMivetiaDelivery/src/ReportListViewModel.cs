@@ -28,6 +28,7 @@ namespace Belmeren.Mivetia.Delivery
 		private Driver _SelectedDriver;
 		private Instruction _SelectedReport;
 		private bool _ShowRetired;
+		private readonly List<IDisposable> _ReportListeners = new List<IDisposable>();
 		#endregion
 
 		#region Constructor
@@ -131,10 +132,14 @@ namespace Belmeren.Mivetia.Delivery
                     RaisePropertyChanged("Reports");
                     if (_Reports != null)
                     {
-                        // This drops every listener held in CompositeDisposable, including the
-                        // group listeners added by the DriverGroups setter, not only those for the
-                        // previous reports.
-                        CompositeDisposable.Clear();
+                        // This drops only the listeners for the previous reports; the group
+                        // listeners added by the DriverGroups setter stay registered.
+                        foreach (var listener in _ReportListeners)
+                        {
+                        	CompositeDisposable.Remove(listener);
+                        	listener.Dispose();
+                        }
+                        _ReportListeners.Clear();
                         foreach (var report in _Reports)
                         {
                         	// Checking or unchecking any report changes whether Delete and the
@@ -150,6 +155,7 @@ namespace Belmeren.Mivetia.Delivery
                         	var weakEvent = new Livet.EventListeners.WeakEvents.PropertyChangedWeakEventListener(report, e);
 
                         	CompositeDisposable.Add(weakEvent);
+                        	_ReportListeners.Add(weakEvent);
                         }
                         // A new result set always selects its first row, or null when it is empty,
                         // which in turn refreshes DetailCommand.

@@ -42,6 +42,14 @@ namespace Livet
 			}
 		}
 
+		/// <summary>Forgets the object without disposing it; false when it was not held.</summary>
+		public bool Remove(IDisposable item)
+		{
+			lock (_lock) {
+				return _items.Remove(item);
+			}
+		}
+
 		public IEnumerator<IDisposable> GetEnumerator()
 		{
 			lock (_lock) {
