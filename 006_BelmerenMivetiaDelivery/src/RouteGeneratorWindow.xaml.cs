@@ -118,7 +118,7 @@ namespace Belmeren.Mivetia.Delivery
 						// スタート地点設定
 						mapControl.SetStartPoint(places.FirstOrDefault());
 						// 経由地点設定
-						var stops = places.Where(sc => sc != places.FirstOrDefault() && sc != places.LastOrDefault());
+						var stops = places.Skip(1).Take(places.Count() - 2);
 						if (stops.Any())
 						{
 							mapControl.SetStopAtPoint(stops);
@@ -159,15 +159,18 @@ namespace Belmeren.Mivetia.Delivery
 							schedules = _viewModel.Instruction.Schedules
 								.Where(sc => sc.OperatedDate.Date == days[i + 1] && sc.Work != "休憩" && !string.IsNullOrEmpty(sc.Place))
 								.ToArray();
-							// First() throws if the next day has no schedule with a place.
-							mapControl.SetGoalPoint(schedules.Select(sc => sc.Place).First());
-
-							mapControl.SearchInstruction();
-							points = MapPresenter.GetPoints(mapControl.MapRoute);
-
-							if (points.Any())
+							// The linking route is skipped if the next day has no schedule with a place.
+							if (schedules.Any())
 							{
-								routes.Add(points);
+								mapControl.SetGoalPoint(schedules.Select(sc => sc.Place).First());
+
+								mapControl.SearchInstruction();
+								points = MapPresenter.GetPoints(mapControl.MapRoute);
+
+								if (points.Any())
+								{
+									routes.Add(points);
+								}
 							}
 						}
 					}
@@ -218,7 +221,7 @@ namespace Belmeren.Mivetia.Delivery
 				// is 24, so it becomes 8:00 the next day with an offset of 0.
 				if (restInterval >= 24)
 				{
-					time = time.Date.AddDays(1);
+					time = time.AddDays(1);
 					restInterval -= 24;
 				}
 
