@@ -55,6 +55,7 @@ namespace Belmeren.Mivetia.Delivery
                 }
                 catch (Exception)
                 {
+                    isSend = false;
                     db.Rollback();
                 }
             }
