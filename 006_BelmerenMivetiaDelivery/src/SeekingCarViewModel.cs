@@ -81,6 +81,8 @@ namespace Belmeren.Mivetia.Delivery
                     listener.Add("IsChecked", (sender, e) =>
                     {
                         this.SeekingCarCommand.RaiseCanExecuteChanged();
+                        this.AllCheckGroupsCommand.RaiseCanExecuteChanged();
+                        this.AllUnCheckGroupsCommand.RaiseCanExecuteChanged();
                     });
 
                     this.CompositeDisposable.Add(listener);
@@ -348,9 +350,13 @@ namespace Belmeren.Mivetia.Delivery
 
             foreach (DataRow row in table.AsEnumerable())
             {
-                // First throws if a row names a group that is not in DriverGroups, so every
-                // notified target must be a seeking-car group returned by the load above.
-                var target = this.DriverGroups.First(group => group.GroupId == row.ToInt32("group_id"));
+                // A row naming a group that is not in DriverGroups (no longer a seeking-car group)
+                // is skipped.
+                var target = this.DriverGroups.FirstOrDefault(group => group.GroupId == row.ToInt32("group_id"));
+                if (target == null)
+                {
+                    continue;
+                }
                 target.IsSendMail = row.ToBool("is_sendmail");
                 if (target.IsSendMail)
                 {
