@@ -107,8 +107,8 @@ namespace Belmeren.Mivetia.Delivery
             st.AppendLine("        ELSE COALESCE(ddn.number2, '') ");
             st.AppendLine("    END AS car_number2, ");
             st.AppendLine("    DD.denpyou_bikou, ");
-            st.AppendLine("    DD.touroku_date, ");
-            st.AppendLine("    DD.update_date, ");
+            st.AppendLine("    CASE WHEN CAST(DD.touroku_date AS CHAR) = '0000-00-00 00:00:00' THEN NULL ELSE DD.touroku_date END AS touroku_date, ");
+            st.AppendLine("    CASE WHEN CAST(DD.update_date AS CHAR) = '0000-00-00 00:00:00' THEN NULL ELSE DD.update_date END AS update_date, ");
             st.AppendLine("    DD.custom_option, ");
             st.AppendLine("    COALESCE(ddcancel.cancel_price, 0) AS cancel_price, ");
             // passage_time is the number of minutes since the current status began. It falls back
@@ -376,7 +376,7 @@ namespace Belmeren.Mivetia.Delivery
             foreach (DataRow dr in table.Rows)
             {
                 // The nullable columns were turned into NULL in SQL. touroku_date and update_date
-                // are cast directly, so a NULL in either one throws here.
+                // fall back to DateTime.MinValue when NULL.
                 var d = new SpotDelivery
                 {
                     Agreed = dr.ToDecimal("agreed_value"),
@@ -418,10 +418,10 @@ namespace Belmeren.Mivetia.Delivery
                     ReceiptId = dr.ToInt32("receipt_id"),
                     ReceiptName = dr["receipt_name"].ToString(),
                     ReceiptReserve = dr["receipt_reserve"].ToString(),
-                    RegistDate = (DateTime)dr["touroku_date"],
+                    RegistDate = dr.IsNull("touroku_date") ? DateTime.MinValue : (DateTime)dr["touroku_date"],
                     StopatCount = dr.ToInt32("spotat_count"),
                     StopatInfo = dr["spotat_list"].ToString(),
-                    UpdateDate = (DateTime)dr["update_date"]
+                    UpdateDate = dr.IsNull("update_date") ? DateTime.MinValue : (DateTime)dr["update_date"]
                 };
 
                 // The highway flags are kept in the serialized custom_option column rather than in
