@@ -132,11 +132,12 @@ namespace Belmeren.Mivetia.Delivery
                 RaisePropertyChanged();
 
                 // Car numbers are written back only once the order is past ARRIVE and differ from
-                // the loaded value, so setting the number while loading, or on an order still at
-                // or before ARRIVE, issues no database write.
+                // the loaded or last saved value, so setting the number while loading, or on an
+                // order still at or before ARRIVE, issues no database write.
                 if (Status > SlipStatus.ARRIVE && _CarNumber != _OriginCarNumber)
                 {
                     this.UpdateCarNumber();
+                    _OriginCarNumber = _CarNumber;
                 }
             }
         }
@@ -521,11 +522,12 @@ namespace Belmeren.Mivetia.Delivery
                 _ReceiptSchedule = value;
                 RaisePropertyChanged();
 
-                // A schedule equal to the loaded one is not written; a null schedule reaches
-                // UpdateReceiptSchedule but is ignored there.
+                // A schedule equal to the loaded or last saved one is not written; a null schedule
+                // reaches UpdateReceiptSchedule but is ignored there.
                 if (_ReceiptSchedule != OriginReceiptSchedule)
                 {
                     UpdateReceiptSchedule(_ReceiptSchedule);
+                    _OriginReceiptSchedule = _ReceiptSchedule;
                 }
             }
         }
