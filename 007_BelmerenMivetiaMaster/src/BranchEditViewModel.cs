@@ -101,10 +101,8 @@ namespace Belmeren.Mivetia.Master
 
                     // 営業所コードを編集したときにエラー状態にするための処理
                     PropertyChangedWeakEventListener propertyChangedWeakEventListener = new PropertyChangedWeakEventListener(this._Branch);
-                    // Code and Name both write the same _errors slot keyed by "Branch", so the
-                    // last edited field decides the error. Example: a duplicate code sets the
-                    // error, then a valid name edit sets it back to null even though the code is
-                    // still duplicated.
+                    // Code and Name both write the same _errors slot keyed by "Branch"; a valid
+                    // name edit keeps the code error while the code is still empty or duplicated.
                     propertyChangedWeakEventListener.Add(nameof(Common.Branch.Code), (sender, e) =>
                     {
                         if (string.IsNullOrEmpty(this._Branch.Code))
@@ -147,7 +145,11 @@ namespace Belmeren.Mivetia.Master
                             }
                             else
                             {
-                                this._errors[nameof(this.Branch)] = null;
+                                this._errors[nameof(this.Branch)] = string.IsNullOrEmpty(this._Branch.Code)
+                                    ? "営業所番号は空にできません。"
+                                    : this.Branches.Any(b => b != this._Branch && b.Code == this._Branch.Code)
+                                        ? "編集した営業所番号は他で使用中です。"
+                                        : null;
                             }
                         }
 
@@ -287,6 +289,7 @@ namespace Belmeren.Mivetia.Master
                 // new-registration mode, which enables Regist and disables Update and Delete.
                 this.Branch?.Clear();
                 this.IsNewly = true;
+                this.RaiseCanExecuteChanged();
             }
         }
 
