@@ -1035,7 +1035,7 @@ namespace Belmeren.Mivetia.Master {
             this.tblBase.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100F));
             this.tblBase.Controls.Add(this.tlpCommands, 0, 5);
             this.tblBase.Controls.Add(this.tlpBottom, 0, 3);
-            this.tblBase.Controls.Add(this.tlpMain, 3, 1);
+            this.tblBase.Controls.Add(this.tlpMain, 0, 1);
             this.tblBase.Controls.Add(this.pnlTitle, 0, 0);
             this.tblBase.Dock = System.Windows.Forms.DockStyle.Fill;
             this.tblBase.Location = new System.Drawing.Point(0, 0);
