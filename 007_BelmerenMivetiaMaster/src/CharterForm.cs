@@ -514,7 +514,7 @@ namespace Belmeren.Mivetia.Master
         {
             //片方でも入力してなかったらメッセージして中断する
             if ((numMonthly.Value + numSingly.Value) == null ||
-                (numMonthly.Value + numSingly.Value) <= 0)
+                (numMonthly.Enabled ? numMonthly.Value : numSingly.Value) <= 0)
             {
                 // 4 and 7 are the Win32 MB_YESNO and IDNO values. The last argument is the
                 // registry key under which SHMessageBoxCheck stores a "don't show again" answer.
