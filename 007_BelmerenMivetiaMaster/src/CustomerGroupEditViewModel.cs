@@ -173,9 +173,19 @@ namespace Belmeren.Mivetia.Master
             {
                 #region 顧客グループを削除します。
 
-                // The result is not checked here, so the success message and close always follow
-                // once the call returns.
-                this.Group.Delete(OperatorInfo.OperatorId);
+                // On failure a message is shown and the window stays open; the success message and
+                // close follow only when the row was deleted.
+                if (!this.Group.Delete(OperatorInfo.OperatorId))
+                {
+                    // [他のユーザーにより変更済み]
+                    this.Messenger.Raise(new InformationMessage(
+                        "顧客グループは他のユーザーにより変更されています。確認ください。",
+                        "顧客グループ登録",
+                        MessageBoxImage.Exclamation,
+                        "MessageBox"
+                    ));
+                    return;
+                }
 
                 #endregion 顧客グループを削除します。
 
