@@ -121,7 +121,6 @@ namespace Belmeren.Mivetia.Master
 
                 if (this._Prefectures != null)
                 {
-                    this._Prefectures.Clear();
                     this._Prefectures = null;
                 }
 
