@@ -157,8 +157,8 @@ namespace Belmeren.Mivetia.Master
         {
             if (IsWorking)
                 return false;
-            // Only a non-empty date selection is required; no driver is checked here although
-            // Regist dereferences SelectedDriver.
+            // Only a non-empty date selection is required; with no driver selected the slips are
+            // registered without a driver.
             return _SelectedDates != null && _SelectedDates.Any();
         }
 
@@ -183,7 +183,7 @@ namespace Belmeren.Mivetia.Master
                         Order = this.Order
                     };
                     // count is written on the worker thread and read after the await.
-                    count = order.RegisterRegulars(this.SelectedDates, this.SelectedDriver.DriverId, this.Agreed);
+                    count = order.RegisterRegulars(this.SelectedDates, this.SelectedDriver?.DriverId ?? 0, this.Agreed);
                 });
                 // -1 means no message is shown, while 0 is reported as a failure; the window
                 // closes in every case that returns normally.
