@@ -119,10 +119,11 @@ namespace Belmeren.Mivetia.Master
                                 /* エラーメッセージ表示 */
                                 this.Messenger.Raise(new InformationMessage(_errors["SelectedPlace"], "待機場所登録", "MessageBox"));
                             }
-                            else
+                            else if (!this._Places.Any(item => string.IsNullOrEmpty(item.PlaceName)) && this._Places.GroupBy(item => item.PlaceName).All(g => g.Count() == 1))
                             {
-                                // Clears every error, including the PlaceName entry used by
-                                // CanAdd, not just the SelectedPlace one.
+                                // Once no row has an empty or duplicate name, clears every error,
+                                // including the PlaceName entry used by CanAdd, not just the
+                                // SelectedPlace one.
                                 _errors.Clear();
                             }
                             this.UpdateCommand.RaiseCanExecuteChanged();
@@ -206,6 +207,12 @@ namespace Belmeren.Mivetia.Master
             this.Messenger.Raise(new InformationMessage("待機場所を追加します。\nこの機能で待機場所を追加しても「更新」を実行しない限りマスタには反映されません。", "待機場所登録", "MessageBox"));
             // The new item has Id 0 until saved, and is passed true as its third argument.
             this.Places.Add(new StandbyPlace(this.PlaceName, this.Priority, true));
+            // Rebinds the item listeners so the new row is watched too; the loaded snapshot is kept.
+            var originPlaces = _OriginPlaces;
+            var places = this._Places;
+            this._Places = null;
+            this.Places = places;
+            _OriginPlaces = originPlaces;
             // Resetting PlaceName also clears its error entry through the setter.
             this.PlaceName = null;
             this.Priority = 0;
