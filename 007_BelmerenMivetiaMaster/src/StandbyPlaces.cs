@@ -184,10 +184,14 @@ namespace  Belmeren.Mivetia.Master
         #region Equals
         
         /// <summary>
-        /// An instance with Id 0, meaning not yet saved, equals nothing, not even itself. Except
+        /// An instance with Id 0, meaning not yet saved, equals only itself. Except
         /// and other set operations therefore always keep such rows as distinct.
         /// </summary>
         public Boolean Equals(StandbyPlace other) {
+            if ( ReferenceEquals( this, other ) ) {
+                return true;
+            }
+
             if ( Id != 0 ) {
                 return (Id == other?.Id);
             }
@@ -201,7 +205,7 @@ namespace  Belmeren.Mivetia.Master
 
         /// <summary>
         /// All unsaved rows hash to 0 and collide. Equality still separates them because Equals
-        /// returns false for Id 0.
+        /// returns false for distinct instances with Id 0.
         /// </summary>
         public override Int32 GetHashCode() {
             return Id.GetHashCode();
@@ -268,7 +272,7 @@ namespace  Belmeren.Mivetia.Master
 
             // Rows to delete are those in origin with no saved match in source, matched by Id
             // through Equals. Unsaved rows from origin are always included because Id 0 equals
-            // nothing. That gives them Id 0 in the delete list, which matches no row.
+            // no other row. That gives them Id 0 in the delete list, which matches no row.
             IEnumerable<StandbyPlace> deleteList = origin.Except( source.Where( place => place.Id != 0 ) );
 
             String deleteIdArray = "";
