@@ -481,8 +481,8 @@ namespace Belmeren.Mivetia.Bill
         {
             if (Biller == null)
                 return;
-            // CorporateSeal and Id are not copied back. After an update the caller's instance
-            // keeps its previous seal image.
+            // Id is not copied back, since an update does not change it.
+            Origin.CorporateSeal = Biller.CorporateSeal;
             Origin.Address = Biller.Address;
             Origin.BankAccount = Biller.BankAccount;
             Origin.Fax = Biller.Fax;
