@@ -29,8 +29,8 @@ namespace Belmeren.Mivetia.Bill
 
         public override OperatorInfo OperatorInfo
         {
-            // The getter dereferences the view model without the null check the setter uses.
-            get => _viewModel.OperatorInfo;
+            // The getter applies the same null check the setter uses.
+            get => _viewModel != null ? _viewModel.OperatorInfo : default(OperatorInfo);
             set
             {
                 if (_viewModel != null)
