@@ -441,13 +441,12 @@ namespace Belmeren.Mivetia.Bill
 
             try
             {
-                // This result is discarded. The report below is built from the full Histories
-                // list, not from the filtered rows.
-                DataPresenterHelper.GetFilteredInItems<Customer>(DataPresenter);
+                // The report below is built from the rows that pass the grid's filters.
+                var filteredHistories = DataPresenterHelper.GetFilteredInItems<PaymentHistory>(DataPresenter).ToList();
 
                 // The header shows the searched date range, for example "2024/01/15 ～ 2024/02/15".
                 using (PaymentSummaryReport report = new PaymentSummaryReport
-                    ($"{BeginDate:yyyy/MM/dd} ～ {EndDate:yyyy/MM/dd}", Histories))
+                    ($"{BeginDate:yyyy/MM/dd} ～ {EndDate:yyyy/MM/dd}", filteredHistories))
                 {
                     ReportWindow.PrintPreview(report, "入金履歴一覧発行", OperatorInfo, false);
                 }
