@@ -499,12 +499,12 @@ namespace Belmeren.Mivetia.Bill
             this.LineDetail.Left = 0F;
             this.LineDetail.LineWeight = 1F;
             this.LineDetail.Name = "LineDetail";
-            this.LineDetail.Top = 1.299213F;
+            this.LineDetail.Top = 0.1968504F;
             this.LineDetail.Width = 10.70866F;
             this.LineDetail.X1 = 0F;
             this.LineDetail.X2 = 10.70866F;
-            this.LineDetail.Y1 = 1.299213F;
-            this.LineDetail.Y2 = 1.299213F;
+            this.LineDetail.Y1 = 0.1968504F;
+            this.LineDetail.Y2 = 0.1968504F;
             // 
             // txtPayPlanDate
             // 
