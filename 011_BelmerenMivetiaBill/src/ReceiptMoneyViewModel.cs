@@ -423,6 +423,10 @@ namespace Belmeren.Mivetia.Bill
                 // 未確定入金額
                 this.NonReqested = ReceiptManager.GetNonRequested(code);
             }
+            else
+            {
+                Customer = null;
+            }
         }
 
         protected override void SetTitle()
