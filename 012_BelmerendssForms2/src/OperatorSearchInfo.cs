@@ -78,9 +78,8 @@ namespace Belmeren.dss.Forms2
                 dataSet.ReadXml(reader, XmlReadMode.InferSchema);
             }
 
-            // If the reply infers no table, this indexer throws instead of returning an empty
-            // table.
-            return dataSet.Tables[0];
+            // If the reply infers no table, an empty table is returned.
+            return dataSet.Tables.Count > 0 ? dataSet.Tables[0] : new DataTable();
         }
 
         /// <summary>
