@@ -24,7 +24,9 @@ namespace Belmeren.dss.Forms2
     {
         /// <summary>
         /// The single instance is built the first time any static member of this class is used, so
-        /// that first access also runs the constructor's database read and can fail there.
+        /// that first access also runs the constructor's database reads. A failed read leaves the
+        /// settings and prefectures empty until Reset reloads them; the reservation types are not
+        /// read again.
         /// </summary>
         private static readonly SystemInfo s_SystemInfo = new SystemInfo();
 
@@ -88,9 +90,6 @@ namespace Belmeren.dss.Forms2
             // _Reserves and _Prefectures stay null.
             _hasInstance = true;
 
-            _Reserves = Belmeren.dss.Forms2.Reserves.Create();
-            _Prefectures = Prefectures.Create();
-
             // 電源モードの変更を記録する
             Win32.SystemEvents.PowerModeChanged += (obj, e) => { _PowerMode = e.Mode; };
 
@@ -98,7 +97,15 @@ namespace Belmeren.dss.Forms2
             // "DefaultPref" from the dictionary that SetInfo fills. The cached typed fields such
             // as _TaxType or _RedMinuteNotyet are not filled here; they keep their type defaults
             // until Reset calls SetPoperties.
-            SetInfo();
+            try
+            {
+                _Reserves = Belmeren.dss.Forms2.Reserves.Create();
+                _Prefectures = Prefectures.Create();
+                SetInfo();
+            }
+            catch (MySqlException) { }
+            catch (WebException) { }
+            catch (TimeoutException) { }
             SetDefaultPrefectureId();
         }
 
@@ -2986,9 +2993,10 @@ namespace Belmeren.dss.Forms2
         public static string GetOmitPrefectureName(string address)
         {
             string wAddress = address;
+            if (wAddress == null) { return wAddress; }
             // The default prefecture is not removed when the address is exactly the prefecture
             // name, so a bare "東京都" is returned unchanged while "東京都新宿区" becomes "新宿区".
-            if ((wAddress ?? "") != (s_SystemInfo._DefaultPrefecture ?? ""))
+            if (!string.IsNullOrEmpty(s_SystemInfo._DefaultPrefecture) && (wAddress ?? "") != (s_SystemInfo._DefaultPrefecture ?? ""))
             {
                 wAddress = wAddress.Replace(s_SystemInfo._DefaultPrefecture, "");
             }
