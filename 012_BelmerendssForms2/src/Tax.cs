@@ -121,10 +121,13 @@ namespace Belmeren.dss.Forms2
                 // Rates are cached per calendar day, so any time of day for the same date hits the
                 // same entry; a cached hit returns only the rate, with Inclusive and Sales left at
                 // 0.
-                if (_dictionary.TryGetValue(date.Date, out rate) == true)
+                lock (_dictionary)
                 {
-                    tax = new Tax() { Inclusive = 0, Rate = rate, Result = true, Sales = 0 };
-                    return tax;
+                    if (_dictionary.TryGetValue(date.Date, out rate) == true)
+                    {
+                        tax = new Tax() { Inclusive = 0, Rate = rate, Result = true, Sales = 0 };
+                        return tax;
+                    }
                 }
 
                 // The date is appended as yyyy/MM/dd, for example 2024-04-01 becomes
@@ -142,15 +145,18 @@ namespace Belmeren.dss.Forms2
                         // The root element must be named "Tax" and the child element names must
                         // match the XmlElement attributes above, or deserialization throws
                         // InvalidOperationException.
-                        XmlSerializer serializer = new XmlSerializer(typeof(Tax), new XmlRootAttribute("Tax"));
+                        XmlSerializer serializer = _serializer;
                         tax = (Tax)serializer.Deserialize(reader);
                         try
                         {
                             // Two callers may fetch the same date concurrently; the second Add
                             // throws ArgumentException for the duplicate key, which is swallowed
-                            // so the already cached rate stands. The dictionary itself has no
-                            // lock.
-                            _dictionary.Add(date.Date, tax.Rate);
+                            // so the already cached rate stands. Access to the dictionary is
+                            // locked.
+                            lock (_dictionary)
+                            {
+                                _dictionary.Add(date.Date, tax.Rate);
+                            }
                         }
                         catch (ArgumentException)
                         {
@@ -201,7 +207,7 @@ namespace Belmeren.dss.Forms2
                     {
                         XmlTextReader reader = new XmlTextReader(stream);
                         reader.XmlResolver = null;
-                        XmlSerializer serializer = new XmlSerializer(typeof(Tax), new XmlRootAttribute("Tax"));
+                        XmlSerializer serializer = _serializer;
                         tax = (Tax)serializer.Deserialize(reader);
                     }
                 }
@@ -283,6 +289,8 @@ namespace Belmeren.dss.Forms2
         /// 日単位の消費税を保持するための辞書
         /// </summary>
         private static readonly Dictionary<DateTime, decimal> _dictionary = new Dictionary<DateTime, decimal>();
+        /// <summary>消費税情報の逆シリアル化に用いるシリアライザ</summary>
+        private static readonly XmlSerializer _serializer = new XmlSerializer(typeof(Tax), new XmlRootAttribute("Tax"));
         /// <summary>税込</summary>
         private decimal _Inclusive = 0;
         /// <summary>税率</summary>
