@@ -76,6 +76,8 @@ namespace Belmeren.Mivetia.Telterio
 						pplistener.Add("IsChecked", (sender, e) =>
 						{
 							DeleteCommand.RaiseCanExecuteChanged();
+							AllCheckCommand.RaiseCanExecuteChanged();
+							AllUncheckCommand.RaiseCanExecuteChanged();
 						});
 						CompositeDisposable.Add(pplistener);
 					}
@@ -717,6 +719,8 @@ namespace Belmeren.Mivetia.Telterio
 			base.RaiseCanExecuteChanged();
 			AccountSearchCommand.RaiseCanExecuteChanged();
 			AddCommand.RaiseCanExecuteChanged();
+			AllCheckCommand.RaiseCanExecuteChanged();
+			AllUncheckCommand.RaiseCanExecuteChanged();
 			ClientSearchCommand.RaiseCanExecuteChanged();
 			DeleteCommand.RaiseCanExecuteChanged();
 			ReceiptSearchCommand.RaiseCanExecuteChanged();
