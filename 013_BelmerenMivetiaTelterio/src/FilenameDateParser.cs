@@ -34,9 +34,9 @@ namespace Belmeren.Mivetia.Telterio
 
             // 候補のパターン（優先順）
             // 1) 月日 e.g. 1月10日, 12月17
-            var mdWithYearRe = new Regex(@"(?<month>\d{1,2})\s*月\s*(?<day>\d{1,2})(?:\s*日)?", RegexOptions.Compiled);
-            // This month-day pattern is tried first, so a name containing both "2018年1月10日" and a
-            // full date still takes its year from the reference date, not from the name.
+            var mdWithYearRe = new Regex(@"(?<!年\s*\d*)(?<month>\d{1,2})\s*月\s*(?<day>\d{1,2})(?:\s*日)?", RegexOptions.Compiled);
+            // This month-day pattern is tried first, but a month that follows "年" is skipped so a
+            // name such as "2018年1月10日" takes its year from the name via the next pattern.
             var m = mdWithYearRe.Match(full);
             if (m.Success && TryGroupsToInts(m, out var _, out var month, out var day))
             {
