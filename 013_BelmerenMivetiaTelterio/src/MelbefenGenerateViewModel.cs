@@ -913,14 +913,15 @@ namespace Belmeren.Mivetia.Telterio
 			// user's file yields nothing.
 			DeliveryItems.Clear();
 
+			List<MelbefenDeliveryItem> items = null;
 			await Task.Run(() =>
 			{
-				List<MelbefenDeliveryItem> items = new MelbefenImporter().Import(fileName, this);
+				items = new MelbefenImporter().Import(fileName, this);
+			});
 
-				// The importer receives this view model, and the collection is swapped from the
-				// worker thread. Assigning DeliveryItems rebuilds the row listeners.
-				DeliveryItems = new ObservableCollection<MelbefenDeliveryItem>(items);
-			}).ConfigureAwait(false);
+			// The importer receives this view model, and the collection is swapped on the
+			// UI thread. Assigning DeliveryItems rebuilds the row listeners.
+			DeliveryItems = new ObservableCollection<MelbefenDeliveryItem>(items);
 
 			// The importer leaves rows unchecked when their order number is already registered.
 			// Any unchecked row therefore triggers this warning.
