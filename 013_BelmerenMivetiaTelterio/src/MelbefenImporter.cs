@@ -56,13 +56,13 @@ namespace Belmeren.Mivetia.Telterio
                     }
 
                     // 住所は都道府県名を除いた部分と番地以降を連結する
-                    var prefId = Prefectures.GetPrefectureIdByPrefix(row.Cells[5].Value.ToString());
+                    var prefId = Prefectures.GetPrefectureIdByPrefix(row.Cells[5].Value?.ToString() ?? "");
                     // When no prefecture matches the address prefix, prefName is empty and
                     // Remove(0, 0) leaves the whole address in place.
                     var prefName = SystemInfo.PrefectureCollection.FirstOrDefault(p => p.Id == prefId).Name ?? "";
                     // Example: "東京都港区" plus "1-2-3" gives "港区1-2-3" when the prefecture name is
-                    // "東京都". Columns 5 to 8 have no null check, so an empty cell there throws.
-                    var address = row.Cells[5].Value.ToString().Remove(0, prefName.Length) + row.Cells[6].Value.ToString();
+                    // "東京都". An empty cell in columns 3 to 8 is read as an empty string.
+                    var address = (row.Cells[5].Value?.ToString() ?? "").Remove(0, prefName.Length) + (row.Cells[6].Value?.ToString() ?? "");
 
                     // CMVVM対応　先にプロパティ値を作って、Addする
                     var item = new MelbefenDeliveryItem()
@@ -71,12 +71,12 @@ namespace Belmeren.Mivetia.Telterio
                         ReceivedDate = ReceivedDate,
                         ReceivedId = SystemInfo.MelbefenClient,
                         OrderNumber = row.Cells[0].Value.ToString(),
-                        CustomerName = row.Cells[3].Value.ToString(),
-                        CustomerZip = row.Cells[4].Value.ToString(),
+                        CustomerName = row.Cells[3].Value?.ToString() ?? "",
+                        CustomerZip = row.Cells[4].Value?.ToString() ?? "",
                         CustomerPrefectureId = prefId,
                         CustomerAddress = address,
-                        CustomerPhone = row.Cells[7].Value.ToString(),
-                        ProductCode = row.Cells[8].Value.ToString(),
+                        CustomerPhone = row.Cells[7].Value?.ToString() ?? "",
+                        ProductCode = row.Cells[8].Value?.ToString() ?? "",
                         ProductName = row.Cells[9].Value == null ? "" : row.Cells[9].Value.ToString(),
                         ProductCount = row.Cells[10].Value == null ? 0 : ConverterModule.ToInt32(row.Cells[10].Value),
                         TotalSize = row.Cells[11].Value == null ? 0 : ConverterModule.ToDecimal(row.Cells[11].Value),
