@@ -73,7 +73,7 @@ LIMIT 1;";
 				cmd.Parameters.AddWithValue("@prefecture_id", prefId);
 				cmd.Parameters.AddWithValue("@municipality", municipalityNorm);
 				cmd.Parameters.AddWithValue("@size", size);
-				cmd.Parameters.AddWithValue("@weight", weight);
+				cmd.Parameters.AddWithValue("@weight", weight >= 80m ? 80m : weight);
 				cmd.Parameters.AddWithValue("@price_type", 0);
 				cmd.Parameters.AddWithValue("@target_date", targetDate.Date);
 				cmd.Parameters.AddWithValue("@is_ibaraki", prefId == 8 ? 1 : 0);
