@@ -70,7 +70,10 @@ namespace Belmeren.Mivetia.Drivers2
                             }
                             else
                             {
-                                this._errors["Allowances"] = null;
+                                // Another row may still hold an empty or shared name, so the error
+                                // is kept until every row is valid.
+                                if (!this.HasInvalidNames())
+                                    this._errors["Allowances"] = null;
                             }
                             this.UpdateCommand.RaiseCanExecuteChanged();
                         });
@@ -199,7 +202,8 @@ namespace Belmeren.Mivetia.Drivers2
                 }
                 else
                 {
-                    this._errors["Allowances"] = null;
+                    if (!this.HasInvalidNames())
+                        this._errors["Allowances"] = null;
                 }
                 this.UpdateCommand.RaiseCanExecuteChanged();
             });
@@ -441,6 +445,12 @@ namespace Belmeren.Mivetia.Drivers2
         private bool ExistsNewName()
         {
             return this.Allowances.Any(a => a.Name == NewName);
+        }
+
+        private bool HasInvalidNames()
+        {
+            return this.Allowances.Any(f => string.IsNullOrEmpty(f.Name))
+                || this.Allowances.GroupBy(f => f.Name).Any(g => g.Count() > 1);
         }
 
         /// <summary>
