@@ -134,6 +134,8 @@ namespace Belmeren.Mivetia.Drivers2
         private async void Print()
         {
             IsWorking = true;
+            try
+            {
             // All the work is marshalled back to the UI thread at Send priority, so the UI thread
             // stays blocked while the cards are built and previewed.
             await Task.Run(() =>
@@ -176,9 +178,17 @@ namespace Belmeren.Mivetia.Drivers2
                     }
                 }, DispatcherPriority.Send);
             });
-            // If building or previewing throws, IsWorking is not reset, so both commands stay
-            // disabled.
-            IsWorking = false;
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show($"問題が発生しました。\n\n{ex.Message}\n\n暫く時間を置いてから再度操作するか、管理者に確認ください。", "ドライバー支払一覧", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+            }
+            finally
+            {
+                // IsWorking is reset even if building or previewing throws, so both commands
+                // become available again.
+                IsWorking = false;
+            }
         }
         #endregion
 
@@ -232,10 +242,10 @@ namespace Belmeren.Mivetia.Drivers2
                         }
                     });
                 });
-                this.Bills = bills;
                 // A duplicate summary key surfaces as ArgumentException, which the handler below
                 // reports as duplicate allowance names.
                 this.Summaries = DriverBillHistories.GetSummaries(bills);
+                this.Bills = bills;
             }
             catch (MySqlException mysqlex)
             {
