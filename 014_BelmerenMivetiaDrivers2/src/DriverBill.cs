@@ -649,9 +649,10 @@ namespace Belmeren.Mivetia.Drivers2
                 {
                     return;
                 }
-                // Unlike the other amounts, changing the advance does not rerun Calculate; Total
-                // stays stale until something else triggers it.
+                // Like the other amounts, changing the advance reruns Calculate so Total stays in
+                // step.
                 this._Advance = value;
+                this.Calculate();
                 this.RaisePropertyChanged("Advance");
             }
         }
@@ -776,13 +777,13 @@ namespace Belmeren.Mivetia.Drivers2
             // is internal, since the subtotal already contains the tax.
             if (this._IsTaxInclude || (SystemInfo.TaxType == Belmeren.dss.Forms2.TaxType.Inside))
             {
-                // Writes the field directly, so no change notification is raised for SalesTax or
-                // TaxRate here.
-                this._SalesTax = 0;
+                // Sets SalesTax through its property so a change notification is raised; TaxRate
+                // is written directly and raises none here.
+                this.SalesTax = 0;
             }
             else
             {
-                this._SalesTax = Tax.Calculate(this.SubTotal, this._TaxRate);
+                this.SalesTax = Tax.Calculate(this.SubTotal, this._TaxRate);
             }
 
             // 控除対象
