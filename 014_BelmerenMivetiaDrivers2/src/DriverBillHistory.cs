@@ -952,9 +952,9 @@ namespace Belmeren.Mivetia.Drivers2 {
 		public List<KeyValuePair<string, object>> GetSummaries() {
 			List<KeyValuePair<string, object>> ret = new List<KeyValuePair<string, object>>();
 			ret.Add(new KeyValuePair<string, object>("基本請負額", this.ContractBase));
-			// AgreedDiscount is negative, so this subtraction adds its size back: agreed 50000 and
-			// discount -5000 show 55000.
-			ret.Add(new KeyValuePair<string, object>("請負金額", this.AgreedTotal - this.AgreedDiscount));
+			// AgreedDiscount is negative, so this addition subtracts the discount: agreed 50000 and
+			// discount -5000 show 45000.
+			ret.Add(new KeyValuePair<string, object>("請負金額", this.AgreedTotal + this.AgreedDiscount));
 
 			if(this.Extra1 != 0) {
 				ret.Add(new KeyValuePair<string, object>(SystemInfo.DriverBillExtraCharge1, this.Extra1));
@@ -1149,12 +1149,11 @@ namespace Belmeren.Mivetia.Drivers2 {
 					} catch(MySqlException e) {
 						db.Rollback();
 						// MySQL error 1213 is a deadlock; the statement is retried by recursion
-						// with no retry limit, and the return value of the retry is discarded, so
-						// the caller gets the value of ret from this failed attempt, which is
-						// false.
+						// with no retry limit, and the return value of the retry is passed on to
+						// the caller.
 						if(e.Number == 1213) {
 							// デッドロック発生
-							this.Update(info);
+							ret = this.Update(info);
 						} else if(e.Number == 1064 || e.Number == 1149) {
 							// 文法エラー
 							MessageBox.Show("不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message,
