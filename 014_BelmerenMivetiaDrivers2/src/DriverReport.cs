@@ -99,10 +99,9 @@ namespace Belmeren.Mivetia.Drivers2
         public DriverReport()
         {
             // Assigned through the property so the break totals are computed once at start. The
-            // disposable is created after this, but an empty collection never reaches the listener
-            // code.
-            this.Rests = new ObservableCollection<Rest>();
+            // disposable is created first, because the listener code runs for every collection.
             this._CompositeDisposable = new LivetCompositeDisposable();
+            this.Rests = new ObservableCollection<Rest>();
         }
 
         /// <summary>
@@ -787,7 +786,7 @@ namespace Belmeren.Mivetia.Drivers2
                 this.SetBreakTime();
 
                 // 休憩時間が変更された場合は休憩時間を再計算します。
-                if (_Rests != null && _Rests.Any())
+                if (_Rests != null)
                 {
                     // Old per-rest listeners are dropped, so rests from the previous collection no
                     // longer trigger recalculation.
@@ -807,8 +806,7 @@ namespace Belmeren.Mivetia.Drivers2
                     }
 
                     // Adding or removing rests rebuilds the listeners. This handler is attached
-                    // only when the new collection is non-empty, so rests added to an empty
-                    // collection get no listeners.
+                    // even when the new collection is empty, so rests added later get listeners.
                     _Rests.CollectionChanged += PrintCollectionChanged;
                 }
             }
@@ -897,8 +895,9 @@ namespace Belmeren.Mivetia.Drivers2
         {
 
             // Every listener is rebuilt on any collection change so that removed rests stop
-            // notifying and new ones start. The break total itself is not recomputed here.
+            // notifying and new ones start. The break total is recomputed as well.
             this._CompositeDisposable.Clear();
+            this.SetBreakTime();
 
             foreach (var rest in _Rests)
             {
