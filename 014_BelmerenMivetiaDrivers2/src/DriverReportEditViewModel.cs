@@ -355,8 +355,8 @@ namespace Belmeren.Mivetia.Drivers2
           }
 
           // Copies the checked states of the loaded report onto the shared inspection items, or
-          // attaches those items when the report has none. Items whose Key is not in the report
-          // keep their current IsChecked value.
+          // attaches those items unchecked when the report has none. Items whose Key is not in the
+          // report are left unchecked.
           SetInspections();
 
           // Called again although the DriverReport setter already did it, so the caption is
@@ -644,6 +644,8 @@ namespace Belmeren.Mivetia.Drivers2
       {
         if (DriverReport.DailyInspections == null)
         {
+          foreach (var item in DailyInspections1.Concat(DailyInspections2))
+            item.IsChecked = false;
           DriverReport.DailyInspections = DailyInspections1.Concat(DailyInspections2);
         }
         else
@@ -656,6 +658,8 @@ namespace Belmeren.Mivetia.Drivers2
             var record = records.FirstOrDefault(d => d.Key == item.Key);
             if (record != null)
               item.IsChecked = record.IsChecked;
+            else
+              item.IsChecked = false;
           }
         }
       }
