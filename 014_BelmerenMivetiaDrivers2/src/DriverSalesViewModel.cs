@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Linq;
 using System.Threading.Tasks;
+using System.Windows;
 
 using Livet.Commands;
 using Belmeren.dss.Business;
@@ -104,19 +105,29 @@ namespace Belmeren.Mivetia.Drivers2
 
         /// <summary>
         /// async void, so exceptions from the search are not observed by the caller. IsWorking
-        /// stays true if Create throws, which keeps CanSearch false.
+        /// is reset even if Create throws, so CanSearch becomes true again.
         /// </summary>
         public async void Search()
         {
             IsWorking = true;
 
-            // The query runs off the UI thread, and Saleses is assigned from that worker thread.
-            await Task.Run(() =>
+            try
             {
-                Saleses = DriverSaleses.Create(TergetDate, SelectedGroup);
-            });
-
-            IsWorking = false;
+                // The query runs off the UI thread, and Saleses is assigned from that worker thread.
+                await Task.Run(() =>
+                {
+                    Saleses = DriverSaleses.Create(TergetDate, SelectedGroup);
+                });
+            }
+            catch (Exception ex)
+            {
+                // A failed search is reported and leaves the previous results in place.
+                MessageBox.Show($"問題が発生しました。\n\n{ex.Message}\n\n暫く時間を置いてから再度操作するか、管理者に確認ください。", "ドライバー売上一覧", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+            }
+            finally
+            {
+                IsWorking = false;
+            }
         }
 
         #endregion SearchCommand
