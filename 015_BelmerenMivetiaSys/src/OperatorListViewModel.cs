@@ -19,6 +19,8 @@ namespace Belmeren.Mivetia.Sys
 
 		Operator _ActiveOperator;
 
+		PropertyChangedWeakEventListener _ActiveOperatorListener;
+
 		/// <summary>
 		/// ActiveOperatorを取得・設定します。
 		/// </summary>
@@ -30,6 +32,13 @@ namespace Belmeren.Mivetia.Sys
 			}
 			set
 			{
+				if ( _ActiveOperatorListener != null )
+				{
+					CompositeDisposable.Remove( _ActiveOperatorListener );
+					_ActiveOperatorListener.Dispose();
+					_ActiveOperatorListener = null;
+				}
+
 				_ActiveOperator = value;
 
 				RaisePropertyChanged( "ActiveOperator" );
@@ -52,6 +61,7 @@ namespace Belmeren.Mivetia.Sys
 						UpdateCommand.RaiseCanExecuteChanged();
 					} );
 					CompositeDisposable.Add( listener );
+					_ActiveOperatorListener = listener;
 				}
 			}
 		}
