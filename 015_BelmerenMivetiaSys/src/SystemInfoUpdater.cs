@@ -1018,7 +1018,7 @@ namespace Belmeren.Mivetia.Sys {
     /// </summary>
     private void SetKeyValues( string key, object value ) {
       this._KeyValues.Add( @"'" + key + @"'",
-          value.ToString() ?? "" );
+          value?.ToString() ?? "" );
     }
 
     private void UpdateAddress() {
