@@ -1921,14 +1921,14 @@ namespace Belmeren.Mivetia.Sys.ViewModels
             }
             set
             {
-                // The checks run in order: empty, not numeric per Information.IsNumeric, then hour
+                // The checks run in order: empty, not a whole number, then hour
                 // of 24 or more. The value is stored regardless of the result. There is no
                 // equal-value early return, so every set re-validates.
                 if (String.IsNullOrEmpty(value))
                 {
                     _errors["EndHour"] = "終了時刻（時間）が設定されていません。";
                 }
-                else if (!Information.IsNumeric(value))
+                else if (!IsInteger(value))
                 {
                     _errors["EndHour"] = "数値を入力してください。";
                 }
@@ -1969,7 +1969,7 @@ namespace Belmeren.Mivetia.Sys.ViewModels
                 {
                     _errors["EndMinute"] = "終了時刻（分）が設定されていません。";
                 }
-                else if (!Information.IsNumeric(value))
+                else if (!IsInteger(value))
                 {
                     _errors["EndMinute"] = "数値を入力してください。";
                 }
@@ -2010,7 +2010,7 @@ namespace Belmeren.Mivetia.Sys.ViewModels
                 {
                     _errors["StartHour"] = "開始時刻（時間）が設定されていません。";
                 }
-                else if (!Information.IsNumeric(value))
+                else if (!IsInteger(value))
                 {
                     _errors["StartHour"] = "数値を入力してください。";
                 }
@@ -2051,7 +2051,7 @@ namespace Belmeren.Mivetia.Sys.ViewModels
                 {
                     _errors["StartMinute"] = "開始時刻（分）が設定されていません。";
                 }
-                else if (!Information.IsNumeric(value))
+                else if (!IsInteger(value))
                 {
                     _errors["StartMinute"] = "数値を入力してください。";
                 }
@@ -3858,6 +3858,7 @@ namespace Belmeren.Mivetia.Sys.ViewModels
                 IsWebAttendanceVisible = IsWebAttendanceVisible,
                 IsValidateAccountDate = IsValidateAccountDate,
                 IsValidateDeliverInfo = IsValidateDeliverInfo,
+                IsValidateDuplicateCustomer = IsValidateDuplicateCustomer,
                 IsValidateUpdateCustomerInfo = IsValidateUpdateCustomerInfo,
                 IsVisibleBillPeriod = IsVisibleBillPeriod,
                 IsVisibleBillPrintDateTime = IsVisibleBillPrintDateTime,
@@ -4382,18 +4383,26 @@ namespace Belmeren.Mivetia.Sys.ViewModels
             }
         }
         /// <summary>
+        /// 文字列が整数に変換できるかどうかを確認します。
+        /// </summary>
+        private static Boolean IsInteger(String value)
+        {
+            Int32 parsed;
+            return Int32.TryParse(value, out parsed);
+        }
+        /// <summary>
         /// 営業時間情報の入力内容を検証します。
         /// </summary>
         /// <returns>入力差外容が適切な場合は true。それ以外は false。</returns>
         private Boolean ValidateOpenTime()
         {
             // The check returns false without touching any errors when any of the four parts is
-            // not numeric. The per-field errors set by the setters stay in place in that case.
+            // not a whole number. The per-field errors set by the setters stay in place in that case.
             Boolean result = false;
-            if (!Information.IsNumeric(_StartHour) ||
-                !Information.IsNumeric(_StartMinute) ||
-                !Information.IsNumeric(_EndHour) ||
-                !Information.IsNumeric(_EndMinute))
+            if (!IsInteger(_StartHour) ||
+                !IsInteger(_StartMinute) ||
+                !IsInteger(_EndHour) ||
+                !IsInteger(_EndMinute))
             {
                 return result;
             }
@@ -4447,15 +4456,14 @@ namespace Belmeren.Mivetia.Sys.ViewModels
             {
                 return result;
             }
-            // Both values are padded to two digits so the string comparison follows numeric order.
-            // For example, receipt "5" and delivery "30" become "05" and "30", which compare in
-            // the right order.
+            // Both values are padded to two digits for display. For example, receipt "5" and
+            // delivery "30" become "05" and "30". The ordering check compares them as numbers.
             _DefReceiptSchduleMinuits = Int32.Parse(_DefReceiptSchduleMinuits).ToString("00");
             _defDeliverSchduleMinuits = Int32.Parse(_defDeliverSchduleMinuits).ToString("00");
             String message = "引取予定時間より配送予定時間の方が早いため、予定時間を登録できません。修正して下さい。";
-            // Receipt equal to delivery is accepted. Only a delivery value that sorts before the
+            // Receipt equal to delivery is accepted. Only a delivery value smaller than the
             // receipt value is rejected.
-            result = String.Compare(_DefReceiptSchduleMinuits, _defDeliverSchduleMinuits) <= 0;
+            result = Int32.Parse(_DefReceiptSchduleMinuits) <= Int32.Parse(_defDeliverSchduleMinuits);
             if (result)
             {
                 // Only the ordering message is removed here. An empty-value error on the same key
