@@ -25,6 +25,11 @@ namespace Belmeren.Mivetia.Vehicles2
         private VehicleOption _ActiveOption;
 
         /// <summary>
+        /// 現在アクティブなオプションのリスナー。
+        /// </summary>
+        private PropertyChangedWeakEventListener _ActiveOptionListener;
+
+        /// <summary>
         /// 新オプション。
         /// </summary>
         private string _NewSummary;
@@ -77,15 +82,21 @@ namespace Belmeren.Mivetia.Vehicles2
             {
                 _ActiveOption = value;
                 RaisePropertyChanged();
+                if (_ActiveOptionListener != null)
+                {
+                    this.CompositeDisposable.Remove(_ActiveOptionListener);
+                    _ActiveOptionListener.Dispose();
+                    _ActiveOptionListener = null;
+                }
                 if (_ActiveOption != null)
                 {
-                    // Each selection adds another listener kept until CompositeDisposable is
-                    // disposed.
-                    var listener = new PropertyChangedWeakEventListener(_ActiveOption);
+                    // Each selection replaces the listener of the previous selection.
+                    var option = _ActiveOption;
+                    var listener = new PropertyChangedWeakEventListener(option);
                     listener.Add("IsChecked", (sender, e) => { DeleteCommand.RaiseCanExecuteChanged(); });
                     listener.Add("Summary", (sender, e) =>
                     {
-                        if (string.IsNullOrEmpty(_ActiveOption.Summary))
+                        if (string.IsNullOrEmpty(option.Summary))
                         {
                             // Unlike the group screen, the warning is shown on every empty summary
                             // edit.
@@ -99,6 +110,7 @@ namespace Belmeren.Mivetia.Vehicles2
 
                         UpdateCommand.RaiseCanExecuteChanged();
                     });
+                    _ActiveOptionListener = listener;
                     this.CompositeDisposable.Add(listener);
                 }
             }
