@@ -751,7 +751,7 @@ namespace Belmeren.Mivetia.Vehicles2
             // SHMessageBoxCheck shows a Yes/No box that also offers "don't show again"; the last
             // string is the key under which Windows remembers that choice, so changing it makes
             // every user see the box again.
-            if (NativeMethods.SHMessageBoxCheck(WindowHelper.GetCurrentWindowHandle(), "チェックされた車両情報を削除します。よろしいですか？", "車両検索", (Int32)NativeMethods.SHMB.MB_YESNO, 0, "Belmeren.Mivetia.Order.VehicleSearchViewModel.Delete") != (Int32)NativeMethods.AnswerValue.ID_YES)
+            if (NativeMethods.SHMessageBoxCheck(WindowHelper.GetCurrentWindowHandle(), "チェックされた車両情報を削除します。よろしいですか？", "車両検索", (Int32)NativeMethods.SHMB.MB_YESNO, (Int32)NativeMethods.AnswerValue.ID_YES, "Belmeren.Mivetia.Order.VehicleSearchViewModel.Delete") != (Int32)NativeMethods.AnswerValue.ID_YES)
                 return;
 
             // This query is lazy and is evaluated again on every Count and ElementAt call, so it
