@@ -28,6 +28,7 @@ namespace Belmeren.Mivetia.Vehicles2
         private const int IDNO = 7;
 
         private VehicleType _ActiveType;
+        private PropertyChangedWeakEventListener _ActiveTypeListener;
         private string _NewName;
         private ObservableCollection<VehicleType> _OriginTypes;
         private ObservableCollection<VehicleType> _Types;
@@ -58,8 +59,14 @@ namespace Belmeren.Mivetia.Vehicles2
             {
                 _ActiveType = value;
                 RaisePropertyChanged("ActiveType");
-                // Each selected entry gets its own weak listener, added to CompositeDisposable so
-                // it is disposed along with this view model.
+                // Only the selected entry has a weak listener; the previous one is disposed on change,
+                // and the current one is added to CompositeDisposable so it is disposed along with this view model.
+                if (_ActiveTypeListener != null)
+                {
+                    CompositeDisposable.Remove(_ActiveTypeListener);
+                    _ActiveTypeListener.Dispose();
+                    _ActiveTypeListener = null;
+                }
                 if (_ActiveType != null)
                 {
                     // PropertyChangedの購読を管理
@@ -91,6 +98,7 @@ namespace Belmeren.Mivetia.Vehicles2
                         UpdateCommand.RaiseCanExecuteChanged();
                     });
                     CompositeDisposable.Add(listener);
+                    _ActiveTypeListener = listener;
                 }
             }
         }
