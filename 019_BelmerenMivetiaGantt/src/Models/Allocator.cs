@@ -88,6 +88,7 @@ namespace Belmeren.Mivetia.Gantt.Models
                         // endDate is expected to be beginDate + 6 days.
                         if (order.Schedule.Date == beginDate)
                         {
+                            order.Parrent = driver.PreviewDeliveries;
                             driver.PreviewDeliveries.Add(order);
                         }
                         else if (order.Schedule.Date == beginDate.AddDays(1))
@@ -96,22 +97,27 @@ namespace Belmeren.Mivetia.Gantt.Models
                         }
                         else if (order.Schedule.Date == beginDate.AddDays(2))
                         {
+                            order.Parrent = driver.NextDeliveries;
                             driver.NextDeliveries.Add(order);
                         }
                         else if (order.Schedule.Date == beginDate.AddDays(3))
                         {
+                            order.Parrent = driver.Next2Deliveries;
                             driver.Next2Deliveries.Add(order);
                         }
                         else if (order.Schedule.Date == beginDate.AddDays(4))
                         {
+                            order.Parrent = driver.Next3Deliveries;
                             driver.Next3Deliveries.Add(order);
                         }
                         else if (order.Schedule.Date == beginDate.AddDays(5))
                         {
+                            order.Parrent = driver.Next4Deliveries;
                             driver.Next4Deliveries.Add(order);
                         }
                         else if (order.Schedule.Date == endDate)
                         {
+                            order.Parrent = driver.Next5Deliveries;
                             driver.Next5Deliveries.Add(order);
                         }
                     }
