@@ -544,8 +544,8 @@ namespace Belmeren.Mivetia.Gantt.Models
 
 			sql.AppendLine("from ");
 
-			// The unassigned branch requires the client row (order_no -1). The driver branch has
-			// no client join, yet client_mei is still selected.
+			// The unassigned branch requires the client row (order_no -1). The driver branch joins
+			// it optionally, so client_mei falls back to an empty string.
 			if (driverId == 0)
 			{
 				sql.AppendLine("	d_denpyou dd ");
@@ -597,6 +597,8 @@ namespace Belmeren.Mivetia.Gantt.Models
 				sql.AppendLine("			ddk.order_no between 0 and 19 and  ");
 				sql.AppendLine("			not (dd.denpyou_shubetsu_id in (120, 121) and ddk.order_no = 19) and ");
 				sql.AppendLine("			dd.sakujo_flg = 0 ");
+				sql.AppendLine("	left join d_denpyou_kokyaku client ");
+				sql.AppendLine("		on dd.id = client.denpyou_id and client.order_no = -1 ");
 				sql.AppendLine("	inner join item ");
 				sql.AppendLine("		on item.id = 24 and item.sub_id = ddk.juusho1_id ");
 				sql.AppendLine("	left join d_denpyou_number ddn ");
@@ -610,7 +612,7 @@ namespace Belmeren.Mivetia.Gantt.Models
 			}
 
 			// The SQL order is replaced in memory by the multi-key sort below.
-			sql.AppendLine("order by rider_code, schedule, denpyou_code ");
+			sql.AppendLine("order by driver_code, schedule, denpyou_code ");
 
 			using (var cmd = new MySqlCommand(sql.ToString()))
 			{
