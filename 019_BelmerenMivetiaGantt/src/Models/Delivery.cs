@@ -577,8 +577,8 @@ namespace Belmeren.Mivetia.Gantt.Models {
 				this._Parrent = value;
 				// IsModified is recalculated before SetInfo so the tooltip gets the "*変更あり"
 				// marker. It compares by reference against the parent captured at construction, so
-				// moving back to the original slot clears the flag.
-				this.IsModified = this._OriginParrent != value;
+				// moving back to the original slot clears the flag when the schedule is also original.
+				this.IsModified = this._OriginParrent != value || this._OriginSchedule != this._Schedule;
 
 				this.SetInfo();
 			}
@@ -673,10 +673,9 @@ namespace Belmeren.Mivetia.Gantt.Models {
 				this._Schedule = value;
 				this.RaisePropertyChanged();
 
-				// Only the latest change decides IsModified. Restoring the original schedule
-				// clears the flag even if the parent still differs from the original, and the
-				// reverse also holds.
-				this.IsModified = this._OriginSchedule != value;
+				// IsModified stays set while either the schedule or the parent differs from the
+				// original.
+				this.IsModified = this._OriginSchedule != value || this._OriginParrent != this._Parrent;
 
 				this.SetInfo();
 			}
