@@ -406,7 +406,7 @@ namespace Belmeren.Mivetia.Gantt.Models {
 						// Resetting here can fire a listener from another list that holds this
 						// delivery and clear the driver flag.
 						delivery.IsModified = false;
-						// This listener is not kept in _compositeDisposable.
+						// This listener is kept in _compositeDisposable.
 						var l = new PropertyChangedWeakEventListener(delivery, (sender, e) => {
 							if (delivery!=null) {
 								if (e.PropertyName=="IsModified") {
@@ -414,6 +414,7 @@ namespace Belmeren.Mivetia.Gantt.Models {
 								}
 							}
 						});
+						this._compositeDisposable.Add(l);
 					}
 				}
 				// Notifies after the weight and delivery setup, so bindings see the finished
@@ -446,6 +447,7 @@ namespace Belmeren.Mivetia.Gantt.Models {
 								}
 							}
 						});
+						this._compositeDisposable.Add(l);
 					}
 				}
 				this.RaisePropertyChanged("Next3Deliveries");
@@ -476,6 +478,7 @@ namespace Belmeren.Mivetia.Gantt.Models {
 								}
 							}
 						});
+						this._compositeDisposable.Add(l);
 					}
 				}
 				this.RaisePropertyChanged("Next4Deliveries");
@@ -506,6 +509,7 @@ namespace Belmeren.Mivetia.Gantt.Models {
 								}
 							}
 						});
+						this._compositeDisposable.Add(l);
 					}
 				}
 				this.RaisePropertyChanged("Next5Deliveries");
@@ -524,7 +528,7 @@ namespace Belmeren.Mivetia.Gantt.Models {
 				this._NextDeliveries = value;
 				if (this._NextDeliveries!=null) {
 					this._NextDeliveries.CollectionChanged += OnOtherCollectionChanged;
-					// Same setup as the day 2 to 5 lists, but here the listeners are kept in
+					// Same setup as the day 2 to 5 lists, with the listeners kept in
 					// _compositeDisposable as for today.
 					this.NextWeight = this._NextDeliveries.Where(d => !d.IsClosed).Sum(d => d.Weight);
 					foreach (var delivery in this._NextDeliveries) {
@@ -570,6 +574,7 @@ namespace Belmeren.Mivetia.Gantt.Models {
 								}
 							}
 						});
+						this._compositeDisposable.Add(l);
 					}
 				}
 				this.RaisePropertyChanged("PreviewDeliveries");
