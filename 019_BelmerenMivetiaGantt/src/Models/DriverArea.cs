@@ -105,9 +105,9 @@ namespace Belmeren.Mivetia.Gantt.Models
                 cmd.Parameters.AddWithValue("@address", address);
                 cmd.Parameters.AddWithValue("@driver_id", DriverId);
 
-                // True only when exactly one row is counted; a count of 0, or 2 or more when areas
-                // overlap, both give false.
-                result = (System.Convert.ToInt32(db.ExecuteScalar(cmd)) == 1);
+                // True when one or more rows are counted, including when areas overlap; a count
+                // of 0 gives false.
+                result = (System.Convert.ToInt32(db.ExecuteScalar(cmd)) >= 1);
             }
 
             return result;
