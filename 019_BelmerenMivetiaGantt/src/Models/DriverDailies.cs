@@ -164,6 +164,7 @@ namespace Belmeren.Mivetia.Gantt.Models
             using (MySqlFacade db = MySqlFacade.Create(Belmeren.Database.ConnectionInfo.ConnectionString))
             {
                 Update(dialies, db);
+                db.Commit();
             }
         }
 
