@@ -298,18 +298,27 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 
 			this.IsWorking = true;
 
-			// ContactOrders is replaced on a worker thread, so its property-change notifications
-			// are raised off the UI thread.
-			await Task.Run(() =>
+			try
 			{
-				// 現在のフォームを破棄して再作成する。
-				this.ContactOrders = Models.ContactOrders.ReCreate(this.Client.Id, this.CurrentDate);
-			});
+				// ContactOrders is replaced on a worker thread, so its property-change notifications
+				// are raised off the UI thread.
+				await Task.Run(() =>
+				{
+					// 現在のフォームを破棄して再作成する。
+					this.ContactOrders = Models.ContactOrders.ReCreate(this.Client.Id, this.CurrentDate);
+				});
 
-			// IsWorking is reset only after the message box is closed; if ReCreate throws, it
-			// stays true, because there is no finally.
-			MessageBox.Show("連絡内容を再読み込みしました。", "車番連絡表");
-			this.IsWorking = false;
+				// IsWorking is reset only after the message box is closed.
+				MessageBox.Show("連絡内容を再読み込みしました。", "車番連絡表");
+			}
+			catch (Exception ex)
+			{
+				MessageBox.Show(ex.Message, "車番連絡表", MessageBoxButton.OK, MessageBoxImage.Error);
+			}
+			finally
+			{
+				this.IsWorking = false;
+			}
 		}
 
 		#endregion
@@ -479,15 +488,24 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 
 			this.IsWorking = true;
 
-			// Saves every order in the list, not only the modified ones; as in Search, IsWorking
-			// is not reset if this throws.
-			await Task.Run(() =>
+			try
 			{
-				Models.ContactOrders.Update(this.ContactOrders);
-			});
+				// Saves every order in the list, not only the modified ones.
+				await Task.Run(() =>
+				{
+					Models.ContactOrders.Update(this.ContactOrders);
+				});
 
-			MessageBox.Show("連絡内容を更新しました。", "車番連絡表");
-			this.IsWorking = false;
+				MessageBox.Show("連絡内容を更新しました。", "車番連絡表");
+			}
+			catch (Exception ex)
+			{
+				MessageBox.Show(ex.Message, "車番連絡表", MessageBoxButton.OK, MessageBoxImage.Error);
+			}
+			finally
+			{
+				this.IsWorking = false;
+			}
 		}
 
 		#endregion
