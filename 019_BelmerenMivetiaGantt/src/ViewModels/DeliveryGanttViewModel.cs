@@ -99,7 +99,7 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
                     var drivers = this.Drivers.Where(dr => checkedGroups.Contains(dr.GroupId));
                     if (drivers.Any())
                     {
-                        maxCnt = drivers.Max(driver => driver.Deliveries.Where(d => ((this.IsShowCharter && d.DeliverType == DeliverType.Charter) || (this.IsShowReceipt && d.DeliverType == DeliverType.Receipt) || (this.IsShowDeliver && d.DeliverType == DeliverType.Deliver)) && (this.IsShowSpot && d.DeliverType != DeliverType.Charter)).Count());
+                        maxCnt = drivers.Max(driver => driver.Deliveries.Where(d => ((this.IsShowCharter && d.DeliverType == DeliverType.Charter) || (this.IsShowReceipt && d.DeliverType == DeliverType.Receipt) || (this.IsShowDeliver && d.DeliverType == DeliverType.Deliver)) && (this.IsShowSpot || d.DeliverType == DeliverType.Charter)).Count());
                     }
                 }
 
@@ -835,7 +835,6 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
                     // Deliveries in the unassigned list get DriverId 0. That is the same value
                     // Search reads back with Deliveries.Create(…, 0).
                     delivery.DriverId = 0;
-                    deliveries.Add(delivery);
                 }
             }            
 
