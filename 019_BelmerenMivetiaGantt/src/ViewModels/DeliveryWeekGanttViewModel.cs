@@ -447,7 +447,6 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
                 var unassigned = Deliveries.Where(p => p.IsModified);
                 if (unassigned.Any())
                 {
-                    deliveries.AddRange(unassigned);
                     foreach (var item in unassigned)
                     {
                         // Deliveries that were edited and left in the unassigned list are sent
