@@ -225,19 +225,26 @@ namespace Belmeren.Mivetia.Gantt.ViewModels {
           , MessageBoxButton.YesNo
           , MessageBoxImage.None
           , MessageBoxResult.No) != MessageBoxResult.Yes) { return; }
+      Exception error = null;
       try {
         Mouse.OverrideCursor = Cursors.Wait;
         IsWorking = true;
         await Task.Run(() => {
           DriverDailies.Update(records);
         });
+      } catch (Exception ex) {
+        error = ex;
       } finally {
         DispatcherHelper.UIDispatcher?.Invoke(() => { }, System.Windows.Threading.DispatcherPriority.ApplicationIdle);
         IsWorking = false;
         Mouse.OverrideCursor = null;
         var complete = new Window() { Topmost = true };
-        // This message runs inside finally, so it appears even when the save throws.
-        MessageBox.Show(complete, "更新しました。", "運行ID組み合わせ");
+        // This message runs inside finally; the completion text appears only when the save succeeded.
+        if (error == null) {
+          MessageBox.Show(complete, "更新しました。", "運行ID組み合わせ");
+        } else {
+          MessageBox.Show(complete, error.Message, "運行ID組み合わせ", MessageBoxButton.OK, MessageBoxImage.Error);
+        }
       }
     }
 
