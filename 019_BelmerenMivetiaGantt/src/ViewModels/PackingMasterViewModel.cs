@@ -92,9 +92,9 @@ namespace Belmeren.Mivetia.Gantt.ViewModels {
             } else if (Packings.Where(p => p.Name == packing.Name).Count() > 1) {
               _errors["Packings"] = "編集した荷姿名は他で使用中です。";
               if (Application.Current != null) MessageBox.Show(_errors["Packings"], "荷姿(商品)マスタ", MessageBoxButton.OK, MessageBoxImage.Exclamation);
-            } else {
-              // A single "Packings" error slot holds only the result of the latest rename, so a
-              // valid rename clears an error raised by another row.
+            } else if (!Packings.Any(p => string.IsNullOrEmpty(p.Name)) && !Packings.GroupBy(p => p.Name).Any(g => g.Count() > 1)) {
+              // The single "Packings" error slot is cleared only when no empty or duplicate name
+              // remains in any row.
               _errors["Packings"] = null;
             }
             UpdateCommand.RaiseCanExecuteChanged();
@@ -153,10 +153,11 @@ namespace Belmeren.Mivetia.Gantt.ViewModels {
           if (Packings.Where(p => p.Name == newPacking.Name).Count() > 1) {
             _errors["Packings"] = "編集した荷姿名は他で使用中です。";
             MessageBox.Show(_errors["Packings"], "荷姿(商品)マスタ", MessageBoxButton.OK, MessageBoxImage.Exclamation);
-          } else {
+          } else if (!Packings.Any(p => string.IsNullOrEmpty(p.Name)) && !Packings.GroupBy(p => p.Name).Any(g => g.Count() > 1)) {
             _errors["Packings"] = null;
           }
         }
+        UpdateCommand.RaiseCanExecuteChanged();
       });
       CompositeDisposable.Add(listener);
       RaiseCanExecuteChanged();
