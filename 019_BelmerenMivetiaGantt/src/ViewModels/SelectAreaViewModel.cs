@@ -337,8 +337,8 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 			if (this.IsWorking)
 				return false;
 
-			// Assumes DeliveryArea has been set; an area without a name can never be accepted.
-			if (String.IsNullOrEmpty(this._DeliveryArea.Name))
+			// An area that is not set or has no name can never be accepted.
+			if (this._DeliveryArea == null || String.IsNullOrEmpty(this._DeliveryArea.Name))
 				return false;
 
 			// Accept is enabled only when the serialized copy differs from the original, so an
