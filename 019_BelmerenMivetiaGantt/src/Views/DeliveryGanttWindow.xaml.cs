@@ -424,10 +424,12 @@ namespace Belmeren.Mivetia.Gantt.Views
                     if (collection[index] != _dragItem.Content)
                     {
                         // ドラッグ配送を削除して、挿入位置配送後に挿入
+                        // RemoveDelivery runs before the insert, so when dragged deliveries sat
+                        // before the drop target in this same list, the index is moved back to
+                        // the slot just after the target.
+                        var before = collection.Take(index).Count(d => editedContent.Contains(d));
+                        if (before > 0) index -= before - 1;
                         RemoveDelivery(editedContent);                        
-                        // RemoveDelivery runs before the insert, so when the dragged deliveries
-                        // came from this same list the index can now point one or more slots
-                        // further along than it did at hit-test time.
                         InsertDelivery(editedContent, collection, index);
                         return;
                     }
@@ -653,15 +655,15 @@ namespace Belmeren.Mivetia.Gantt.Views
             {
                 delivery.Parrent = deliveries;
                 // Falls back to appending when the index is past the end, which can happen after
-                // removals shrink the list. Inserting at the same index one after another reverses
-                // the order of the contents.
+                // removals shrink the list. The index advances after each insert so the contents
+                // keep their order.
                 if (deliveries.Count <= index)
                 {
                     deliveries.Add(delivery);
                 }
                 else
                 {
-                    deliveries.Insert(index, delivery);
+                    deliveries.Insert(index++, delivery);
                 }
             }
         }
