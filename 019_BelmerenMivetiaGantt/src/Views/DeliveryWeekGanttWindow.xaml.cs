@@ -1041,12 +1041,12 @@ namespace Belmeren.Mivetia.Gantt.Views
 			// 挿入
 			foreach (var content in contents)
 			{
-				// 同時刻は複数あるので登録完了。そのまま終了
+				// 同時刻は複数あるので登録済みのものは飛ばす
 				if (content.IsMoved)
 				{
-					// Stops at the first delivery that is already placed, so contents after it are
-					// not looked at in this call.
-					return;
+					// Skips a delivery that is already placed and goes on with the rest of the
+					// contents in this call.
+					continue;
 				}
 				if (content.Schedule.Date == date)
 				{
