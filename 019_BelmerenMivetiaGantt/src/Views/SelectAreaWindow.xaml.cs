@@ -35,15 +35,22 @@ namespace Belmeren.Mivetia.Gantt.Views
         /// </summary>
         private ListView _startView;
 
+        /// <summary>
+        /// The row and position where the left button was pressed in a list.
+        /// </summary>
+        private DragItem _dragItem;
+
         public SelectAreaWindow()
         {
             InitializeComponent();
 
             //Drag dropの設定
             listAddresses.PreviewMouseLeftButtonDown += ListView_PreviewMouseLeftButtonDown;
+            listAddresses.PreviewMouseMove += ListView_PreviewMouseMove;
             listAddresses.DragOver += ListView_DragOver;
             listAddresses.Drop += ListView_Drop;
             listExclusions.PreviewMouseLeftButtonDown += ListView_PreviewMouseLeftButtonDown;
+            listExclusions.PreviewMouseMove += ListView_PreviewMouseMove;
             listExclusions.DragOver += ListView_DragOver;
             listExclusions.Drop += ListView_Drop;
         }
@@ -98,14 +105,36 @@ namespace Belmeren.Mivetia.Gantt.Views
         private void ListView_PreviewMouseLeftButtonDown(object sender, MouseButtonEventArgs e)
         {
             var item = sender as ListView;
-            if (item != null
-                && item.SelectedItem != null)
+            var element = e.OriginalSource as DependencyObject;
+            _dragItem = null;
+            if (item != null && element != null)
             {
-                _startView = item;
-                // DoDragDrop blocks until the drop finishes, so the drop handlers run while
-                // _startView still points at this list.
-                DragDrop.DoDragDrop(item, item.SelectedItems, DragDropEffects.Move);
+                _dragItem = new DragItem
+                {
+                    Item = ItemsControl.ContainerFromElement(item, element) as ListViewItem,
+                    Position = e.GetPosition(item)
+                };
             }
+        }
+
+        private void ListView_PreviewMouseMove(object sender, MouseEventArgs e)
+        {
+            var item = sender as ListView;
+            if (item == null
+                || _dragItem == null
+                || _dragItem.Item == null
+                || e.LeftButton != MouseButtonState.Pressed
+                || ItemsControl.ItemsControlFromItemContainer(_dragItem.Item) != item
+                || !CheckDistance(_dragItem.Position, e.GetPosition(item), SystemParameters.MinimumHorizontalDragDistance)
+                || item.SelectedItem == null)
+            {
+                return;
+            }
+            _dragItem = null;
+            _startView = item;
+            // DoDragDrop blocks until the drop finishes, so the drop handlers run while
+            // _startView still points at this list.
+            DragDrop.DoDragDrop(item, item.SelectedItems, DragDropEffects.Move);
         }
 
         /// <summary>
