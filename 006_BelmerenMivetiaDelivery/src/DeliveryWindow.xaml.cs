@@ -388,7 +388,7 @@ namespace Belmeren.Mivetia.Delivery {
 					// deployment data directory. Otherwise that state goes into the
 					// DeliverySection of App.config.
 					var serializer = new XmlSerializer(typeof(DeliverySetting));
-					using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + _xmlSetting, FileMode.Truncate, FileAccess.Write)) {
+					using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + _xmlSetting, FileMode.Create, FileAccess.Write)) {
 						serializer.Serialize(fs, setting);
 					}
 				}
@@ -445,7 +445,7 @@ namespace Belmeren.Mivetia.Delivery {
 					}
 
 					var serializer = new XmlSerializer(typeof(DeliverySetting));
-					using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + _xmlSetting, FileMode.Open, FileAccess.Read)) {
+					using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + _xmlSetting, FileMode.OpenOrCreate, FileAccess.Read)) {
 						try {
 							// XmlSerializer reports malformed XML as an InvalidOperationException
 							// wrapping an XmlException. That case is ignored and the grids keep

@@ -61,10 +61,10 @@ namespace Belmeren.Mivetia.Delivery
 					};
 					var serializer = new XmlSerializer(typeof(ReportCreateSetting));
 					// When network deployed, settings go to an XML file in the deployment data
-					// folder; FileMode.Truncate needs the file to already exist, and a missing
-					// file throws an IOException that neither catch below handles.
+					// folder; FileMode.Create creates the file when it is missing and truncates it
+					// otherwise.
 					var filepath = ApplicationDeployment.CurrentDeployment.DataDirectory + @"\report_create_setting.xml";
-					using (var stream = new FileStream(filepath, FileMode.Truncate, FileAccess.Write))
+					using (var stream = new FileStream(filepath, FileMode.Create, FileAccess.Write))
 					{
 						serializer.Serialize(stream, setting);
 					}
@@ -104,8 +104,8 @@ namespace Belmeren.Mivetia.Delivery
 					var serializer = new XmlSerializer(typeof(ReportCreateSetting));
 					var filepath = ApplicationDeployment.CurrentDeployment.DataDirectory + @"\report_create_setting.xml";
 
-					// FileMode.Open also requires the file; a missing file throws an IOException
-					// that is not caught here.
+					// FileMode.Open also requires the file; a missing file is caught below and the
+					// default groups are kept.
 					using (var stream = new FileStream(filepath, FileMode.Open, FileAccess.Read))
 					{
 						try
@@ -155,6 +155,9 @@ namespace Belmeren.Mivetia.Delivery
 			{
 			}
 			catch (FileLoadException)
+			{
+			}
+			catch (FileNotFoundException)
 			{
 			}
 		}
