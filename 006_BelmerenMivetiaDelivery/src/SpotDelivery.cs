@@ -158,10 +158,11 @@ namespace Belmeren.Mivetia.Delivery
                 RaisePropertyChanged();
 
                 // Same rule as CarNumber, for the second number only: an order past ARRIVE whose
-                // value differs from the loaded one.
+                // value differs from the loaded or last saved one.
                 if (Status > SlipStatus.ARRIVE && _CarNumber2 != _OriginCarNumber2)
                 {
                     this.UpdateCarNumber2();
+                    _OriginCarNumber2 = _CarNumber2;
                 }
             }
         }
@@ -551,6 +552,7 @@ namespace Belmeren.Mivetia.Delivery
                 if (_DeliverSchedule != OriginDeliverSchedule)
                 {
                     this.UpdateDeliverSchedule(_DeliverSchedule);
+                    _OriginDeliverSchedule = _DeliverSchedule;
                 }
             }
         }
