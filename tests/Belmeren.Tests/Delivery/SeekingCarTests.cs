@@ -67,5 +67,24 @@ namespace Belmeren.Tests.Delivery
             Assert.False(viewModel.DriverGroups.Single(g => g.GroupId == mailed).IsChecked);
             Assert.True(viewModel.DriverGroups.Single(g => g.GroupId == other).IsChecked);
         }
+
+        [Fact]
+        public void ARequestOpensAgainAfterAMailedGroupStoppedSeekingCars()
+        {
+            var mailed = NewGroup("求車D" + Unique(4));
+            var orderId = NewOrder(10);
+            var delivery = SpotDeliveries.Create().Single(d => d.OrderId == orderId);
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                DeliverManager.UpdateSeekingCar(db, delivery.OrderId, new[] { mailed }, "品川100あ1", "4tウイング", 20000m, false, 0m, "", SignedIn.OperatorId);
+            }
+            Execute("update d_denpyou_seeking_car set is_sendmail = 1 where denpyou_id = @p0", delivery.OrderId);
+            Execute("update m_driver_group set is_seeking_car = 0 where id = @p0", mailed);
+
+            var viewModel = new SeekingCarViewModel { OperatorInfo = SignedIn, Delivery = delivery };
+            viewModel.Initialize();
+
+            Assert.DoesNotContain(viewModel.DriverGroups, g => g.GroupId == mailed);
+        }
     }
 }

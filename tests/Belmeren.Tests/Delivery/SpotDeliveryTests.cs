@@ -43,6 +43,27 @@ namespace Belmeren.Tests.Delivery
         }
 
         [Fact]
+        public void AnOrderWithoutAnUpdateDateStillLoads()
+        {
+            var orderId = NewOrder(10);
+            Execute("update d_denpyou set update_date = null where id = @p0", orderId);
+
+            Assert.NotNull(Load(orderId));
+        }
+
+        [Fact]
+        public void ACarNumberChangedBackPastArrivalIsSavedBack()
+        {
+            var delivery = Load(NewOrder(30));
+            var loaded = delivery.CarNumber;
+
+            delivery.CarNumber = "品川100あ5678";
+            delivery.CarNumber = loaded;
+
+            Assert.Equal(loaded, Load(delivery.OrderId).OriginCarNumber);
+        }
+
+        [Fact]
         public void AllocatingGivesTheOrderToTheDriverOfTheCodeTyped()
         {
             var code = "7" + Unique(3);
