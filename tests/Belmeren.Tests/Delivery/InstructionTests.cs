@@ -152,5 +152,23 @@ namespace Belmeren.Tests.Delivery
             Instructions.Delete(new[] { edited }, SignedIn.OperatorId);
             Assert.Empty(Instructions.Create(DateTime.Today, DateTime.Today.AddDays(2), _driverId));
         }
+
+        [Fact]
+        public void TheListStillFiltersItsDriversByGroupAfterASearch()
+        {
+            var name = "指示組" + Unique(4);
+            Execute("insert into m_driver_group (group_mei, order_no, is_send_mail, is_seeking_car, sakujo_flg) values (@p0, 1, 0, 0, 0)", name);
+            Execute("update m_rider set group_id = (select max(id) from m_driver_group where group_mei = @p0) where id = @p1", name, _driverId);
+            var viewModel = new ReportListViewModel { OperatorInfo = SignedIn };
+            viewModel.Initialize();
+            Assert.True(System.Threading.SpinWait.SpinUntil(() => !viewModel.IsWorking, 10000));
+            Assert.Contains(viewModel.Drivers, d => d.DriverId == _driverId);
+
+            viewModel.Reports = Instructions.Create(DateTime.Today, DateTime.Today.AddDays(2), _driverId);
+            viewModel.DriverGroups.Single(g => g.Name == name).IsChecked = false;
+
+            Assert.True(System.Threading.SpinWait.SpinUntil(() => !viewModel.IsWorking, 10000));
+            Assert.DoesNotContain(viewModel.Drivers, d => d.DriverId == _driverId);
+        }
     }
 }
