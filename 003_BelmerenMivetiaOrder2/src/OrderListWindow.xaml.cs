@@ -403,9 +403,9 @@ namespace Belmeren.Mivetia.Order2
                     };
 
                     XmlSerializer serializer = new XmlSerializer(typeof(OrderListFieldsSetting));
-                    // Truncate replaces the whole content of the existing file with the new
-                    // settings.
-                    using (FileStream stream = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\\order_list_fields_setting.xml", FileMode.Truncate, FileAccess.Write))
+                    // Create makes the file when it is missing and otherwise replaces its whole
+                    // content with the new settings.
+                    using (FileStream stream = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\\order_list_fields_setting.xml", FileMode.Create, FileAccess.Write))
                     {
                         serializer.Serialize(stream, setting);
                     }
@@ -707,8 +707,8 @@ namespace Belmeren.Mivetia.Order2
                 {
                     string fieldInfos = string.Empty;
                     XmlSerializer serializer = new XmlSerializer(typeof(OrderListFieldsSetting));
-                    // Open requires the file to exist. A missing file leads to an exception that
-                    // is not caught here.
+                    // Open requires the file to exist. A missing file is caught below and the
+                    // layout keeps its defaults.
                     using (FileStream stream = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\\order_list_fields_setting.xml", FileMode.Open, FileAccess.Read))
                     {
                         try
@@ -836,6 +836,9 @@ namespace Belmeren.Mivetia.Order2
             {   // 取得失敗時は表示順とサイズをデフォルトの状態とする
             }
             catch (FileLoadException)
+            {
+            }
+            catch (FileNotFoundException)
             {
             }
         }
