@@ -411,9 +411,9 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                     End With
 
                     Dim xmlS As New XmlSerializer(GetType(MivetiaOption))
-                    ' FileMode.Truncate opens an existing option.xml and empties it before
-                    ' writing; it does not create the file.
-                    Using stFile As New FileStream(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\option.xml", FileMode.Truncate, FileAccess.Write)
+                    ' FileMode.Create creates option.xml when it is missing and empties it
+                    ' otherwise before writing.
+                    Using stFile As New FileStream(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\option.xml", FileMode.Create, FileAccess.Write)
                         xmlS.Serialize(stFile, cd)
                     End Using
                 Else
@@ -619,6 +619,7 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
 
             Catch ex As ConfigurationErrorsException
             Catch feEx As FileLoadException
+            Catch fnfEx As FileNotFoundException
             End Try
         End If
     End Sub
