@@ -1861,7 +1861,7 @@ namespace Belmeren.Mivetia.Sys.ViewModels
                 }
 
                 // The raw value is stored before ValidateSchedule runs. ValidateSchedule then
-                // rewrites the field to two-digit form when both schedule values are numeric, for
+                // rewrites the field to two-digit form when both schedule values are whole numbers, for
                 // example "5" becomes "05".
                 _defDeliverSchduleMinuits = value;
                 RaisePropertyChanged("DefDeliverSchduleMinuits");
@@ -4450,9 +4450,9 @@ namespace Belmeren.Mivetia.Sys.ViewModels
         private Boolean ValidateSchedule()
         {
             // Validation is skipped, leaving the errors as they are, unless both schedule values
-            // are numeric.
+            // are whole numbers.
             Boolean result = false;
-            if (!Information.IsNumeric(_DefReceiptSchduleMinuits) || !Information.IsNumeric(_defDeliverSchduleMinuits))
+            if (!IsInteger(_DefReceiptSchduleMinuits) || !IsInteger(_defDeliverSchduleMinuits))
             {
                 return result;
             }
