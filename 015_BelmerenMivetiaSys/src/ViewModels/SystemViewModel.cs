@@ -3915,6 +3915,7 @@ namespace Belmeren.Mivetia.Sys.ViewModels
                 TaxRoundType = TaxRoundType,
                 UseAllowedMinutes = UseAllowedMinutes,
                 UsePackingAndWeight = UsePackingAndWeight,
+                UseReceiptAdjustment = UseReceiptAdjustment,
                 UseVICS = UseVICS
             };
             // The settings take effect only after logging in again, as the message below says.
