@@ -254,7 +254,7 @@ namespace Belmeren.Mivetia.Vehicles2
         {
             var result =
                 NativeMethods.SHMessageBoxCheck(WindowHelper.GetCurrentWindowHandle(), "この内容で更新します。よろしいですか？",
-                    "車両オプション管理", NativeMethods.MSGBOXPARAMS.MB_YESNO, 0, "Belmeren.Mivetia.Order.VehicleOptionViewModel.Update01");
+                    "車両オプション管理", NativeMethods.MSGBOXPARAMS.MB_YESNO, NativeMethods.ID_YES, "Belmeren.Mivetia.Order.VehicleOptionViewModel.Update01");
 
             // Anything other than Yes aborts before writing.
             if (result != NativeMethods.ID_YES) return;
