@@ -27,6 +27,11 @@ namespace Belmeren.Mivetia.Vehicles2
         private VehicleGroup _ActiveGroup;
 
         /// <summary>
+        /// 現在アクティブな車両グループのリスナー。
+        /// </summary>
+        private PropertyChangedWeakEventListener _ActiveGroupListener;
+
+        /// <summary>
         /// 車両グループ。
         /// </summary>
         private ObservableCollection<VehicleGroup> _Groups;
@@ -70,10 +75,15 @@ namespace Belmeren.Mivetia.Vehicles2
             {
                 _ActiveGroup = value;
                 RaisePropertyChanged();
+                if (_ActiveGroupListener != null)
+                {
+                    this.CompositeDisposable.Remove(_ActiveGroupListener);
+                    _ActiveGroupListener.Dispose();
+                    _ActiveGroupListener = null;
+                }
                 if (_ActiveGroup != null)
                 {
-                    // A new listener is made and kept on every selection change, so earlier groups
-                    // still raise these handlers until CompositeDisposable is disposed.
+                    // Each selection replaces the listener of the previous selection.
                     var listener = new PropertyChangedWeakEventListener(_ActiveGroup);
                     listener.Add("IsChecked", (sender, e) => { DeleteCommand.RaiseCanExecuteChanged(); });
                     listener.Add("Name", (sender, e) =>
@@ -98,6 +108,7 @@ namespace Belmeren.Mivetia.Vehicles2
                         // after each name change.
                         UpdateCommand.RaiseCanExecuteChanged();
                     });
+                    _ActiveGroupListener = listener;
                     this.CompositeDisposable.Add(listener);
                 }
             }
