@@ -115,5 +115,26 @@ namespace Belmeren.Tests.Sys
                 GC.KeepAlive(receiver);
             }
         }
+
+        /// <summary>
+        /// An operator selected again in the list is checked once: emptying the name warns once.
+        /// </summary>
+        [Fact]
+        public void AnOperatorSelectedAgainIsWarnedOnce()
+        {
+            var shown = new List<string>();
+            using (var vm = new OperatorListViewModel { OperatorInfo = _operator })
+            {
+                var receiver = BillTesting.Answer(vm, true, shown);
+                var self = vm.Operators.Single(o => o.Id == _operator.OperatorId);
+                vm.ActiveOperator = self;
+                vm.ActiveOperator = self;
+
+                self.Name = "";
+
+                Assert.Equal(new[] { "オペレーター名は空にできません。" }, shown);
+                GC.KeepAlive(receiver);
+            }
+        }
     }
 }
