@@ -58,6 +58,8 @@ namespace Belmeren.Tests.Sys
                 {
                     vm.DriverBillTitle1 = "配送員請求書";
                     vm.IsVisibleTotalTaxOnFooter = !vm.IsVisibleTotalTaxOnFooter;
+                    vm.IsValidateDuplicateCustomer = !vm.IsValidateDuplicateCustomer;
+                    vm.UseReceiptAdjustment = !vm.UseReceiptAdjustment;
                     vm.DriverComboBoxSortType = DriverComboBoxSortType.Kana;
                     vm.DefaultAccountDateType = DefaultAccountDateType.FinishDate;
                     vm.OrderHistoryTerm = vm.HistoryTerms.Single(t => t.Term == 12);
