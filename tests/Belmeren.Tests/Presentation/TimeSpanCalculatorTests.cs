@@ -21,6 +21,7 @@ namespace Belmeren.Tests.Presentation
             Assert.Equal("2時間", Sum(TimeSpan.FromHours(1), TimeSpan.FromHours(1)));
             Assert.Equal("45分", Sum(TimeSpan.FromMinutes(45)));
             Assert.Equal("26時間5分", Sum(TimeSpan.FromHours(20), TimeSpan.FromMinutes(365)));
+            Assert.Equal("24時間", Sum(TimeSpan.FromHours(20), TimeSpan.FromHours(4)));
         }
 
         [Fact]
