@@ -19,6 +19,7 @@ namespace Belmeren.Tools.Presentation
             base.OnAttached();
             AssociatedObject.RecordFilterDropDownOpening += OnRecordFilterDropDownOpening;
             AssociatedObject.Unloaded += OnUnloaded;
+            AssociatedObject.Loaded += OnLoaded;
         }
 
         protected override void OnDetaching()
@@ -26,6 +27,7 @@ namespace Belmeren.Tools.Presentation
             base.OnDetaching();
             AssociatedObject.RecordFilterDropDownOpening -= OnRecordFilterDropDownOpening;
             AssociatedObject.Unloaded -= OnUnloaded;
+            AssociatedObject.Loaded -= OnLoaded;
         }
 
         public static void OnRecordFilterDropDownOpening(object sender, RecordFilterDropDownOpeningEventArgs e)
@@ -51,7 +53,13 @@ namespace Belmeren.Tools.Presentation
 
         private void OnUnloaded(object? sender, RoutedEventArgs e)
         {
-            OnDetaching();
+            AssociatedObject.RecordFilterDropDownOpening -= OnRecordFilterDropDownOpening;
+        }
+
+        private void OnLoaded(object? sender, RoutedEventArgs e)
+        {
+            AssociatedObject.RecordFilterDropDownOpening -= OnRecordFilterDropDownOpening;
+            AssociatedObject.RecordFilterDropDownOpening += OnRecordFilterDropDownOpening;
         }
 
         /// <summary>
