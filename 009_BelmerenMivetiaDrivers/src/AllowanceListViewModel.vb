@@ -164,7 +164,9 @@ Public NotInheritable Class AllowanceListViewModel
                                  ElseIf Allowances.Where(Function(a) a.Name = newAllowance.Name).Count > 1 Then
                                      _errors("Allowances") = "編集した手当名は他で使用中です。"
                                      MessageBox.Show(_errors("Allowances"), "ドライバー手当管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
-                                 Else
+                                 ElseIf Not Allowances.Any(Function(a) String.IsNullOrEmpty(a.Name) OrElse Allowances.Where(Function(o) o.Name = a.Name).Count > 1) Then
+                                     ' Another row may still hold an empty or shared name, so the
+                                     ' error is kept until every row is valid.
                                      _errors("Allowances") = Nothing
                                  End If
 
