@@ -969,9 +969,10 @@ Partial Public NotInheritable Class DriverBill
             If _advance = value Then
                 Return
             End If
-            ' Setting the advance does not call Calculate, so totals derived from it are not
-            ' updated here.
+            ' Like the other amounts, setting the advance calls Calculate so the totals derived
+            ' from it stay in step.
             _advance = value
+            Call Calculate()
             Me.RaisePropertyChanged("Advance")
         End Set
     End Property
