@@ -1501,9 +1501,10 @@ Partial Public NotInheritable Class DriverBillHistory
                     db.Rollback()
 
                     ' 1213 is MySQL's deadlock error. The transaction has already been rolled
-                    ' back above, and the whole update is issued again with the same values.
+                    ' back above, and the whole update is issued again with the same values; its
+                    ' result is passed on to the caller.
                     If ex.Number = 1213 Then
-                        Call Me.Update(info)
+                        result = Me.Update(info)
 
                     ElseIf ex.Number = 1064 OrElse ex.Number = 1149 Then
                         ' 1064 42000/1064: You have an error in your SQL syntax
