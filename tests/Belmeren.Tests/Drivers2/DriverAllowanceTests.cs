@@ -101,5 +101,21 @@ namespace Belmeren.Tests.Drivers2
             Assert.Equal(last + 1, Convert.ToInt32(Drivers2Testing.Scalar("select priority from m_allowance where allowance_name = 'D2通信手当'")));
             Assert.NotEqual(0, viewModel.Allowances.Single(a => a.Name == "D2通信手当").Id);
         }
+
+        [Fact]
+        public void ANameInUseStaysAnErrorWhileAnotherRowIsRenamed()
+        {
+            var viewModel = new AllowanceListViewModel { OperatorInfo = _operator };
+            foreach (var name in new[] { "D2通信手当", "D2燃料手当", "D2住宅手当" })
+            {
+                viewModel.NewName = name;
+                viewModel.AddCommand.Execute();
+            }
+
+            viewModel.Allowances.Single(a => a.Name == "D2燃料手当").Name = "D2通信手当";
+            viewModel.Allowances.Single(a => a.Name == "D2住宅手当").Name = "D2家族手当";
+
+            Assert.Equal("編集した手当名は他で使用中です。", viewModel.Error);
+        }
     }
 }

@@ -82,5 +82,15 @@ namespace Belmeren.Tests.Drivers2
                 Assert.Equal(2, page.Count(text => text == SalesData.Money(17600m)));
             }
         }
+
+        [Fact]
+        public void AnAdvanceTypedIntoTheBillIsAddedToItsTotal()
+        {
+            var viewModel = Submit();
+
+            viewModel.Bill.Advance = 500m;
+
+            Assert.Equal(17600m + 500m, viewModel.Bill.Total);
+        }
     }
 }

@@ -177,6 +177,44 @@ namespace Belmeren.Tests.Drivers2
         }
 
         [Fact]
+        public void TheNextDriversUnstoredReportShowsNoInspectionChecked()
+        {
+            var group = Drivers2Testing.NewGroup("D2班");
+            var first = Drivers2Testing.NewDriver("D2001", "日報一郎", group);
+            var second = Drivers2Testing.NewDriver("D2002", "日報二郎", group);
+            Drivers2Testing.NewSlip(first, Drivers2Testing.Day.AddHours(9), 8000m, 5000m);
+            Drivers2Testing.NewSlip(second, Drivers2Testing.Day.AddHours(10), 8000m, 5000m);
+            Drivers2Testing.Execute("insert into m_daily_inspection (`key`, comment, order_no) values ('D2K01', '点検1', -99)");
+
+            using (var session = Edit(first, DriverReports.Create(Drivers2Testing.Day, new dss.Business.DriverGroup { GroupId = group })))
+            {
+                session.ViewModel.AllCheck();
+                session.ViewModel.Update();
+                session.ViewModel.NextCommand.Execute();
+
+                Assert.Equal(second, session.ViewModel.DriverReport.DriverId);
+                Assert.False(session.ViewModel.DailyInspections1.Single(i => i.Key == "D2K01").IsChecked);
+            }
+        }
+
+        [Fact]
+        public void ARestAddedToANewReportCountsAsABreak()
+        {
+            var group = Drivers2Testing.NewGroup("D2班");
+            var driver = Drivers2Testing.NewDriver("D2001", "日報一郎", group);
+
+            using (var session = Edit(driver, DriverReports.Create(Drivers2Testing.Day, driver)))
+            {
+                var report = session.ViewModel.DriverReport;
+                report.BeginDate = Drivers2Testing.Day.AddHours(8);
+                report.EndDate = Drivers2Testing.Day.AddHours(17);
+                report.Rests.Add(new Rest { StartTime = Drivers2Testing.Day.AddHours(12), EndTime = Drivers2Testing.Day.AddHours(13) });
+
+                Assert.Equal(new[] { "1時間", "8時間" }, new[] { report.BreakTime, report.ActualWorkTime });
+            }
+        }
+
+        [Fact]
         public void TheDailyReportPrintsTheDayTheBreaksAndTheCustomersVisited()
         {
             var group = Drivers2Testing.NewGroup("D2班");
