@@ -473,6 +473,11 @@ namespace Belmeren.Mivetia.Gantt.Views
 										// order as it is.
 										if(deliveries[index] != this._dragItem.Content) 
 										{
+											// Dragged deliveries before the target in this list are
+											// removed first, so the index goes back to just after
+											// the target.
+											var before = deliveries.Take(index).Count(c => contents.Contains(c));
+											if (before > 0) index -= before - 1;
 											// 削除
 											this.RemoveDelivery(contents, date);
 											// 挿入
@@ -636,6 +641,10 @@ namespace Belmeren.Mivetia.Gantt.Views
 					{
 						if(dlvs[index] != this._dragItem.Content) 
 						{
+							// Dragged deliveries before the target in this list are removed
+							// first, so the index goes back to just after the target.
+							var before = dlvs.Take(index).Count(c => contents.Contains(c));
+							if (before > 0) index -= before - 1;
 							// 削除
 							this.RemoveDelivery(contents);
 							// 挿入
@@ -1023,15 +1032,15 @@ namespace Belmeren.Mivetia.Gantt.Views
 			foreach (var content in contents)
 			{
 				content.Parrent = deliveries;
-				// Every content goes to the same index, so items end up in reverse of the contents
-				// order. An index past the end appends.
+				// The index advances after each insert so the contents keep their order. An index
+				// past the end appends.
 				if (deliveries.Count <= index)
 				{
 					deliveries.Add(content);
 				}
 				else
 				{
-					deliveries.Insert(index, content);
+					deliveries.Insert(index++, content);
 				}
 			}
 		}
@@ -1058,7 +1067,7 @@ namespace Belmeren.Mivetia.Gantt.Views
 					}
 					else
 					{
-						deliveries.Insert(index, content);
+						deliveries.Insert(index++, content);
 						content.IsMoved = true;
 					}									
 				}
