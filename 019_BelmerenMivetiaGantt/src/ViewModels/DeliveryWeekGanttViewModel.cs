@@ -3205,7 +3205,7 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
                         ((IsShowCharter && d.DeliverType == DeliverType.Charter)
                         || (IsShowReceipt && d.DeliverType == DeliverType.Receipt)
                         || (IsShowDeliver && d.DeliverType == DeliverType.Deliver))
-                        && (IsShowSpot && d.DeliverType != DeliverType.Charter)).Count());
+                        && (IsShowSpot || d.DeliverType == DeliverType.Charter)).Count());
                     }
                 }
 
