@@ -47,6 +47,25 @@ namespace Belmeren.Tests.Gantt
         }
 
         /// <summary>
+        /// A later day's delivery moved to another time on the week marks its driver changed, also
+        /// after a garbage collection (what follows the deliveries must stay alive with the driver).
+        /// </summary>
+        [Fact]
+        public void ALaterDaysDeliveryMovedMarksItsDriverChanged()
+        {
+            var driver = NewDriver(NewGroup());
+            var order = NewOrder(Today.AddDays(2), driver);
+            var row = Drivers.Create(Today, true).Single(d => d.Id == driver);
+            GC.Collect();
+            GC.WaitForPendingFinalizers();
+
+            var stop = row.Next2Deliveries.First(d => d.OrderId == order);
+            stop.Schedule = stop.Schedule.AddHours(1);
+
+            Assert.True(row.IsModified);
+        }
+
+        /// <summary>
         /// The week's change mail (変更メール, sent as the day's 確定 sends it) goes to each driver with a mail
         /// address and is counted; a driver without one gets none (the gateway refuses a mail with no
         /// recipient) and is not counted.
@@ -195,6 +214,30 @@ namespace Belmeren.Tests.Gantt
 
             Packing.Delete(stored.Id);
             Assert.DoesNotContain(Packings.Create(), p => p.Id == stored.Id);
+        }
+
+        /// <summary>
+        /// A packing renamed to another's name keeps the save blocked when a third one is then
+        /// renamed validly: the duplicate is still there.
+        /// </summary>
+        [Fact]
+        public void ADuplicatePackingNameStillBlocksTheSaveAfterAnotherRename()
+        {
+            using (var vm = new PackingMasterViewModel { OperatorInfo = new OperatorInfo() })
+            {
+                var names = new[] { "荷姿" + NewId(), "荷姿" + NewId(), "荷姿" + NewId() };
+                foreach (var name in names)
+                {
+                    vm.NewName = name;
+                    vm.AddCommand.Execute();
+                }
+                var added = names.Select(n => vm.Packings.Single(p => p.Name == n)).ToList();
+
+                added[0].Name = names[1];
+                added[2].Name = names[2] + "改";
+
+                Assert.Equal("編集した荷姿名は他で使用中です。", vm.Error);
+            }
         }
     }
 }
