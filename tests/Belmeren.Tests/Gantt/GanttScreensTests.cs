@@ -66,6 +66,27 @@ namespace Belmeren.Tests.Gantt
         }
 
         /// <summary>
+        /// An unassigned stop dropped on a driver's next day (its date moved to that day) and then
+        /// dropped back on the unassigned list is still saved with its new date on 確定.
+        /// </summary>
+        [Fact]
+        public void AStopMovedToAnotherDayAndBackUnassignedIsSavedWithItsNewDate()
+        {
+            var driver = NewDriver(NewGroup());
+            var order = NewOrder(Today);
+            var row = Drivers.Create(Today, true).Single(d => d.Id == driver);
+            var unassigned = Deliveries.Create(Today.AddDays(-1), new DateTime(2099, 12, 31), 0);
+            var stop = unassigned.Single(d => d.OrderId == order && d.OrderNo == 0);
+
+            stop.Schedule = Today.AddDays(1);
+            stop.Parrent = row.NextDeliveries;
+            stop.Parrent = unassigned;
+
+            Assert.True(Deliveries.Accept(new[] { row }, unassigned.Where(d => d.IsModified).ToList(), new OperatorInfo(), SlipStatus.Dispatch));
+            Assert.Equal(Today.AddDays(1), Convert.ToDateTime(Read("select yotei_date from d_denpyou_kokyaku where denpyou_id = @p0 and order_no = 0", order)));
+        }
+
+        /// <summary>
         /// The week's change mail (変更メール, sent as the day's 確定 sends it) goes to each driver with a mail
         /// address and is counted; a driver without one gets none (the gateway refuses a mail with no
         /// recipient) and is not counted.
