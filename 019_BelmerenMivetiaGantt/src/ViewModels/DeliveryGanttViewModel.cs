@@ -1515,8 +1515,8 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
                     setting.SlipStatus = this.SelectedStatus;
 
                     var serializer = new XmlSerializer(typeof(DeliveryGanttSetting));
-                    // FileMode.Truncate opens only an existing file and empties it before writing.
-                    using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\\delivery_gantt_setting.xml", FileMode.Truncate, FileAccess.Write))
+                    // FileMode.Create creates the file when it is missing and empties it otherwise.
+                    using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\\delivery_gantt_setting.xml", FileMode.Create, FileAccess.Write))
                     {
                         serializer.Serialize(fs, setting);
                     }
@@ -1858,6 +1858,9 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
                 // 無視
             }
             catch (FileLoadException)
+            {
+            }
+            catch (FileNotFoundException)
             {
             }
         }

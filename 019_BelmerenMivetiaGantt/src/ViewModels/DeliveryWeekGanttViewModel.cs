@@ -3408,9 +3408,8 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 
                     var serializer = new XmlSerializer(typeof(DeliveryGanttSetting));
 
-                    // FileMode.Truncate needs the file to exist already. When it does not, the
-                    // resulting exception is not among the ones caught here and leaves Dispose.
-                    using (var streamWriter = new FileStream($"{ApplicationDeployment.CurrentDeployment.DataDirectory}\\delivery_gantt_setting.xml", FileMode.Truncate, FileAccess.Write))
+                    // FileMode.Create creates the file when it is missing and empties it otherwise.
+                    using (var streamWriter = new FileStream($"{ApplicationDeployment.CurrentDeployment.DataDirectory}\\delivery_gantt_setting.xml", FileMode.Create, FileAccess.Write))
                     {
                         serializer.Serialize(streamWriter, setting);
                     }
@@ -3766,8 +3765,8 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
                 {
                     var serializer = new XmlSerializer(typeof(DeliveryGanttSetting));
 
-                    // FileMode.Open throws FileNotFoundException when no settings file exists yet,
-                    // and that exception is not caught here.
+                    // FileMode.Open throws FileNotFoundException when no settings file exists yet;
+                    // that case is caught below and the defaults are kept.
                     using (var stream = new FileStream($"{ApplicationDeployment.CurrentDeployment.DataDirectory}" + "\\delivery_gantt_setting.xml", FileMode.Open, FileAccess.Read))
                     {
                         try
@@ -3856,6 +3855,9 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
             {// NOP
             }
             catch (FileLoadException)
+            {// NOP
+            }
+            catch (FileNotFoundException)
             {// NOP
             }
         }
