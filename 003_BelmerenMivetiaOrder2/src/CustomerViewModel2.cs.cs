@@ -1581,7 +1581,7 @@ namespace Belmeren.Mivetia.Order2
 					if (form.ShowDialog() == System.Windows.Forms.DialogResult.OK)
 					{
 						// 顧客を再取得する
-						Customer = Customer.Create(CustomerId);
+						Customer = Customer.Create(c.Id);
 
 						// 編集
 						IsAfterEdit = true;
