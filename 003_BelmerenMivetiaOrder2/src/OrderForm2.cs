@@ -1466,8 +1466,8 @@ public class OrderForm2 : BaseOrderForm2
 				LightweightCustomer lightweightCustomer2 = new LightweightCustomer();
 				lightweightCustomer2.Address = string.Format("{0}{1} {2}", item["juusho1"], item["juusho2"], item["juusho3"]).Trim();
 				lightweightCustomer2.Name = string.Format("{0} {1}", item["kokyaku_mei"], item["shiten_mei"]).Trim();
-				lightweightCustomer2.Person = item["kokyaku_mei"].ToString();
-				lightweightCustomer2.Telephone = item["tantousha_mei"].ToString();
+				lightweightCustomer2.Person = item["tantousha_mei"].ToString();
+				lightweightCustomer2.Telephone = item["tel"].ToString();
 				lightweightCustomer2.OrderNo = DataRowExtension.ToInt32(item, "order_no");
 				// The stop-off kind is narrowed to a byte before the cast. Values above 255 wrap
 				// around.
@@ -1492,9 +1492,9 @@ public class OrderForm2 : BaseOrderForm2
 	}
 
 	/// <summary>
-	/// Opens the route map from pickup through the stop-offs to the destination. The distance is
-	/// written to the charge's base count. A non-zero area price replaces the base price. A pattern
-	/// with no toll setting sets the toll field to zero.
+	/// Opens the route map from pickup through the stop-offs to the destination. For a distance
+	/// pattern the distance is written to the charge's base count. A non-zero area price replaces
+	/// the base price. A pattern with no toll setting sets the toll field to zero.
 	/// </summary>
 	public override void SearchRoute()
 	{
@@ -1514,7 +1514,6 @@ public class OrderForm2 : BaseOrderForm2
 				mapSeissWindow.SetStopAtPoint(this.stopInform.GetAddresses());
 				mapSeissWindow.SetGoalPoint(this.m_deliver.FullAddress);
 				mapSeissWindow.ShowDialog();
-				this.charge.BaseCount = (decimal)mapSeissWindow.Distance;
 				if (patternInfo.HasDistance)
 				{
 					this.charge.BaseCount = (decimal)mapSeissWindow.Distance;
@@ -2122,6 +2121,7 @@ public class OrderForm2 : BaseOrderForm2
 			catch (global::System.Exception ex)
 			{
 				mySqlFacade.Rollback();
+				result = false;
 				LogMessage.Show(global::Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseUpdate, CommonModule.GetCurrentMethodName(System.Reflection.MethodBase.GetCurrentMethod()), ex, global::System.Windows.Forms.MessageBoxButtons.OK, global::System.Windows.Forms.MessageBoxIcon.Hand, global::System.Windows.Forms.MessageBoxDefaultButton.Button1);
 			}
 		}
@@ -2838,7 +2838,7 @@ public class OrderForm2 : BaseOrderForm2
 		this.tblBase.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100f));
 		this.tblBase.Controls.Add(this.tlpCommands, 0, 7);
 		this.tblBase.Controls.Add(this.tlpBottom, 0, 5);
-		this.tblBase.Controls.Add(this.tlpMain, 3, 3);
+		this.tblBase.Controls.Add(this.tlpMain, 0, 3);
 		this.tblBase.Controls.Add(this.tlpHeader, 0, 1);
 		this.tblBase.Dock = System.Windows.Forms.DockStyle.Fill;
 		this.tblBase.Location = new System.Drawing.Point(0, 0);
