@@ -1841,7 +1841,8 @@ namespace Belmeren.Mivetia.Order2
                 if (defPatternId != 0)
                 {
                     var target = ChargeViewModel.Patterns.Where(p => p.Id == defPatternId);
-                    ChargeViewModel.PatternInfo = target.FirstOrDefault();
+                    var found = target.FirstOrDefault();
+                    if (found != null) ChargeViewModel.PatternInfo = found;
                 }
             }
             finally

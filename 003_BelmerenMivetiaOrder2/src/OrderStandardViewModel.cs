@@ -2443,7 +2443,8 @@ namespace Belmeren.Mivetia.Order2
                     var patterns = from p in ChargeViewModel.Patterns
                                    where p.Id == patternId
                                    select p;
-                    ChargeViewModel.PatternInfo = patterns.FirstOrDefault();
+                    var found = patterns.FirstOrDefault();
+                    if (found != null) ChargeViewModel.PatternInfo = found;
                 }
             }
             finally

@@ -1902,11 +1902,12 @@ namespace Belmeren.Mivetia.Order2
 
 				var patternId = ClientViewModel.Customer.DefaultPatternId;
 				// A pattern id of 0 means the client has no default pattern, so the current
-				// pattern is kept. An id that is not in Patterns sets PatternInfo to null.
+				// pattern is kept. An id that is not in Patterns also keeps the current pattern.
 				if (patternId != 0)
 				{
 					var patterns = ChargeViewModel.Patterns.Where(p => p.Id == patternId);
-					ChargeViewModel.PatternInfo = patterns.FirstOrDefault();
+					var found = patterns.FirstOrDefault();
+					if (found != null) ChargeViewModel.PatternInfo = found;
 				}
 			}
 			finally
