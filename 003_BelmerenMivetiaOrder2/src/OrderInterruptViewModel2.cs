@@ -2070,6 +2070,12 @@ namespace Belmeren.Mivetia.Order2
                 return false;
             }
 
+            if (!DeliverViewModel.ValidateInput())
+            {
+                MessageBox.Show(owner, DeliverViewModel.ErrorMessage, "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                return false;
+            }
+
             if (!AccountViewModel.ValidateInput())
             {
                 MessageBox.Show(owner, AccountViewModel.ErrorMessage, "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);

@@ -2579,10 +2579,14 @@ namespace Belmeren.Mivetia.Order2
                 MessageBox.Show(win, this.ReceiptViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return false;
             }
+            if (DeliverViewModel.ValidateInput() == false)
+            {
+                var win = new Window() { Topmost = true };
+                MessageBox.Show(win, this.DeliverViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                return false;
+            }
             if (AccountViewModel.ValidateInput() == false)
             {
-                // The delivery customer is not validated here. Only the client, receipt and
-                // billing party are.
                 var win = new Window() { Topmost = true };
                 MessageBox.Show(win, this.AccountViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
                 return false;

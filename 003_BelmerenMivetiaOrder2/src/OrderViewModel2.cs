@@ -2238,8 +2238,6 @@ namespace Belmeren.Mivetia.Order2
         /// </summary>
         public bool ValidateCustomers()
         {
-            // The delivery party is not validated here, so its input rules are left to
-            // registration itself.
             if (this.ClientViewModel.ValidateInput() == false)
             {
                 MessageBox.Show(new Window() { Topmost = true }, this.ClientViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
@@ -2249,6 +2247,12 @@ namespace Belmeren.Mivetia.Order2
             if (this.ReceiptViewModel.ValidateInput() == false)
             {
                 MessageBox.Show(new Window() { Topmost = true }, this.ReceiptViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                return false;
+            }
+
+            if (this.DeliverViewModel.ValidateInput() == false)
+            {
+                MessageBox.Show(new Window() { Topmost = true }, this.DeliverViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 return false;
             }
 
