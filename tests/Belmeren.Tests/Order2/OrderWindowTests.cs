@@ -80,6 +80,19 @@ namespace Belmeren.Tests.Order2
             Register(vm.RegisterCommand);
         }
 
+        [Fact]
+        public void AClientWhoseDefaultPatternIsNotListedKeepsThePattern()
+        {
+            var vm = new OrderViewModel2(null, _operator);
+            var pattern = vm.ChargeViewModel.PatternInfo;
+            var client = Customer.Create(BillTesting.CustomerId(BillTesting.NewAccount(_name)));
+            client.DefaultPatternId = System.Linq.Enumerable.Max(vm.ChargeViewModel.Patterns, p => p.Id) + 1;
+
+            vm.ClientViewModel.Customer = client;
+
+            Assert.Same(pattern, vm.ChargeViewModel.PatternInfo);
+        }
+
         /// <summary>
         /// The same stored customer in every place, pick-up at 10:00 and delivery at 15:00 today, a base price
         /// of 8000 and the driver.
