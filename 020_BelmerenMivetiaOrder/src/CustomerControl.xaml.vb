@@ -267,7 +267,9 @@ Public NotInheritable Class CustomerControl : Inherits System.Windows.Controls.U
                             ValidateDuplicate(customer)
                         Else
                             'メッセージボックスを表示し、　詳細仕様書5.1.2 共通部品のCへ制御を移す
-                            MessageBox.Show(New Window() With {.Topmost = True}, "該当する顧客は見つかりませんでした。", "顧客検索")
+                            Dim owner As New Window() With {.Topmost = True}
+                            MessageBox.Show(owner, "該当する顧客は見つかりませんでした。", "顧客検索")
+                            owner.Close()
                         End If
                     End If
 
@@ -276,7 +278,9 @@ Public NotInheritable Class CustomerControl : Inherits System.Windows.Controls.U
                 End Using
             End Using
         Catch ex As TimeoutException
-            MessageBox.Show(New Window With {.Topmost = True}, "ネットワークの接続に時間がかかっております。再度お試しください。", "ネットワークエラー", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+            Dim owner As New Window With {.Topmost = True}
+            MessageBox.Show(owner, "ネットワークの接続に時間がかかっております。再度お試しください。", "ネットワークエラー", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+            owner.Close()
         Finally
             ' Runs on every path, so the search menu closes and the wait cursor is cleared
             ' even when the query fails.
@@ -327,7 +331,9 @@ Public NotInheritable Class CustomerControl : Inherits System.Windows.Controls.U
         Dim result As Boolean = False
         Dim table As DataTable = New CustomerDuplicateSearcher(customer).GetCustomers()
         If (Not table.AsEnumerable.Any) Then
-            MessageBox.Show(New Window() With {.Topmost = True}, "該当する顧客および重複する顧客は見つかりませんでした。", "顧客検索")
+            Dim owner As New Window() With {.Topmost = True}
+            MessageBox.Show(owner, "該当する顧客および重複する顧客は見つかりませんでした。", "顧客検索")
+            owner.Close()
             result = True
         Else
             Using wind As New CustomerDuplicateWindow() With {.OperatorInfo = _ViewModel.OperatorInfo, .Customers = table.DefaultView}

@@ -1454,9 +1454,9 @@ Public NotInheritable Class CustomerViewModel
         }
             w.OperatorInfo = Me.OperatorInfo
             If w.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                ' After OK the record is reloaded by Id, so edits made in this panel and not yet
-                ' saved are replaced by the stored data.
-                Me.Customer = dss.Business.Customer.Create(Me.CustomerId)
+                ' After OK the record is reloaded by the Id of the saved record, so edits made in
+                ' this panel and not yet saved are replaced by the stored data.
+                Me.Customer = dss.Business.Customer.Create(cu.Id)
                 IsAfterEdit = True
             End If
         End Using
