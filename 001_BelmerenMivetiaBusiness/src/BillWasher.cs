@@ -248,11 +248,10 @@ namespace Belmeren.dss.Business {
                                     var row = dtInfo.AsEnumerable().First();
                                     var lastInvoice = row.ToDecimal("previous_balance");
                                     var lastView = row.ToDecimal("previous_receipt");
-                                    // previous_receipt arrives already negated by the query.
-                                    // Example: a prior balance of 10000 with 3000 received gives
-                                    // lastView -3000 and lastInvoiceBalance 13000. The sign
-                                    // convention of the stored amounts decides whether that is
-                                    // correct, so keep the query and this line in step.
+                                    // Receipts are stored negative and the query negates their
+                                    // sum, so previous_receipt arrives positive. Example: a prior
+                                    // balance of 10000 with 3000 received gives lastView 3000
+                                    // and lastInvoiceBalance 7000.
                                     var lastInvoiceBalance = lastInvoice - lastView;
                                     var sales = row.ToDecimal("sum_sales");
 
