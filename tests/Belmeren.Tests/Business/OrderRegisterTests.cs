@@ -3,6 +3,7 @@ using System.Linq;
 using Belmeren.Database;
 using Belmeren.dss.Business;
 using Belmeren.dss.Forms2;
+using MySql.Data.MySqlClient;
 using Xunit;
 
 namespace Belmeren.Tests.Business
@@ -71,6 +72,44 @@ namespace Belmeren.Tests.Business
                 searcher = new OrderSearcher { CustomerCode = client.Code, SelectionCustomerType = (int)CustomerType.Client, IsFixed = true };
                 searcher.CreateOrders(db);
                 Assert.Empty(searcher.GetOrders(db).Rows);
+            }
+        }
+
+        [Fact]
+        public void ADeliveryFinishKeepsItsSexAndSign()
+        {
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString)) SystemInfo.Reset(db);
+            var name = "届先" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            var client = NewCustomer(CustomerType.Client, name);
+            var order = new Order { SlipType = SlipTypes.Spot, Status = Belmeren.Mivetia.Common.SlipStatus.Accepted, PaymentWay = PaymentWay.Cash, PatternId = 1 };
+            var register = new OrderRegister(order);
+            register.SetClient(client);
+            register.SetReceipt(NewCustomer(CustomerType.Receipt, name));
+            register.SetDeliver(NewCustomer(CustomerType.Deliver, name));
+            register.SetAccount(NewCustomer(CustomerType.Account, name));
+            register.DeliverScheduler.FinishDate = DateTime.Today;
+            register.DeliverScheduler.Sex = ItemDef.Sex.Female;
+            register.DeliverScheduler.Sign = ItemDef.SignTypes.Sign;
+
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                db.BeginTransaction();
+                var generator = CustomerCodeGenerator.Create(db);
+                client.Id = client.AccountId = generator.NewId;
+                client.Code = generator.NewCustomerCode;
+                Assert.Equal(1, db.ExecuteNonQuery(OrderUpdater.GetInsertCustomer(client, 1)));
+                Assert.True(register.Regist(db, 1));
+                db.Commit();
+            }
+
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            using (var command = new MySqlCommand("select sex_id, sign_id from d_denpyou_kokyaku where denpyou_id = @id and order_no = @order_no;"))
+            {
+                command.Parameters.AddWithValue("@id", order.OrderId);
+                command.Parameters.AddWithValue("@order_no", (int)DeliveryOrderNo.Deliver);
+                var stored = Assert.Single(db.GetDataTable(command).Rows.Cast<System.Data.DataRow>());
+                Assert.Equal((int)ItemDef.Sex.Female, stored.ToInt32("sex_id"));
+                Assert.Equal((int)ItemDef.SignTypes.Sign, stored.ToInt32("sign_id"));
             }
         }
 
