@@ -56,6 +56,16 @@ namespace Belmeren.Tests.Delivery
             Assert.Equal(SlipStatus.Arrange, delivery.Status);
         }
 
+        [Fact]
+        public void ADriverOnHisFirstShiftShowsTheTimeSinceHeCameIn()
+        {
+            var code = "7" + Unique(3);
+            var driverId = NewDriver(code, "初日 六郎");
+            Execute("insert into log_rider_attendance (rider_id, rider_kintai_id, created) values (@p0, 1, now() - interval 90 minute)", driverId);
+
+            Assert.Equal("01:30", Deliverers.Create().Single(d => d.DriverId == driverId).Passage);
+        }
+
         /// <summary>An order allocated to the driver of the code.</summary>
         private static int NewOrderFor(string code)
         {
