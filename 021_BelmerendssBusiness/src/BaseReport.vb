@@ -25,7 +25,7 @@ Public Class BaseReport
             Return output
         End If
 
-        output = String.Format("印刷日時 {0:yyyy/M/dd hh:mm}", Date.Now)
+        output = String.Format("印刷日時 {0:yyyy/M/dd HH:mm}", Date.Now)
 
         If SystemInfo.IsVisibleBillPrintOperator AndAlso
             OperatorInfo IsNot Nothing Then

@@ -26,7 +26,7 @@ Public NotInheritable Class DeliveryFinish
 		param.Append(",")
 		param.Append(orderId.ToString())
 		param.Append(",")
-		param.Append(DateTime.Now.ToString("yyyyMMddhhmmss"))
+		param.Append(DateTime.Now.ToString("yyyyMMddHHmmss"))
 		param.Append(",")
 		param.Append(orderNo.ToString())
 
