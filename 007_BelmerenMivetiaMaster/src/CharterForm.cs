@@ -532,7 +532,7 @@ namespace Belmeren.Mivetia.Master
             }
 
             if ((numRiderMonthly.Value + numRiderSingly.Value) == null ||
-                (numRiderMonthly.Value + numRiderSingly.Value) <= 0)
+                (numRiderMonthly.Enabled ? numRiderMonthly.Value : numRiderSingly.Value) <= 0)
             {
                 // This call shares its registry key with the customer price prompt above. A
                 // suppressed answer for one prompt therefore also applies to the other.
