@@ -52,6 +52,27 @@ namespace Belmeren.Tests.Master
         }
 
         [Fact]
+        public void WithNoDriverChosenTheCalendarRegistersTheSlipsWithoutOne()
+        {
+            var regular = RegularTesting.Register(SlipTypes.Regular, DateTime.Today, DateTime.Today.AddDays(30));
+            var shown = new List<string>();
+            var viewModel = new RegularCalendarViewModel { OperatorInfo = _operator };
+            var answers = BillTesting.Answer(viewModel, true, shown);
+            viewModel.Regular = regular;
+            viewModel.Initialize();
+            viewModel.SelectedDates = new[] { DateTime.Today.AddDays(4) };
+
+            Assert.True(viewModel.RegistCommand.CanExecute);
+            viewModel.RegistCommand.Execute();
+            VehicleTesting.WaitFor(() => !viewModel.IsWorking);
+
+            GC.KeepAlive(answers);
+            Assert.Contains("1 件の定期便伝票を登録しました。", shown);
+            var order = RegularManager.GetRegularOrders(regular.RegularId, DateTime.Today).Single();
+            Assert.Null(BillTesting.Read("select rider_id from d_denpyou_rider where denpyou_id = @p0", order.Item1));
+        }
+
+        [Fact]
         public void TheSlipsListedAreThoseNotDeletedFromTheAccountDate()
         {
             var regular = RegularTesting.Register(SlipTypes.Regular, DateTime.Today.AddDays(-10), DateTime.Today.AddDays(30));
