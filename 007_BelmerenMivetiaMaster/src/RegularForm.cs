@@ -2451,7 +2451,7 @@ namespace Belmeren.Mivetia.Master
             this.tblBase.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100F));
             this.tblBase.Controls.Add(this.tlpCommands, 0, 6);
             this.tblBase.Controls.Add(this.tlpBottom, 0, 4);
-            this.tblBase.Controls.Add(this.tlpMain, 3, 2);
+            this.tblBase.Controls.Add(this.tlpMain, 0, 2);
             this.tblBase.Controls.Add(this.pnlTitle, 0, 0);
             this.tblBase.Dock = System.Windows.Forms.DockStyle.Fill;
             this.tblBase.Location = new System.Drawing.Point(0, 0);
