@@ -63,5 +63,19 @@ namespace Belmeren.Tests.Master
             GC.KeepAlive(answers);
             Assert.Contains("待機場所名は空にできません。", shown);
         }
+
+        [Fact]
+        public void AnAddedPlaceNotYetStoredIsRefusedAnEmptiedName()
+        {
+            var shown = new List<string>();
+            var viewModel = new StandbyPlaceViewModel { OperatorInfo = _operator };
+            var answers = BillTesting.Answer(viewModel, true, shown);
+            viewModel.PlaceName = _name;
+            viewModel.AddCommand.Execute();
+
+            viewModel.Places.Single(p => p.PlaceName == _name).PlaceName = "";
+            GC.KeepAlive(answers);
+            Assert.Contains("待機場所名は空にできません。", shown);
+        }
     }
 }
