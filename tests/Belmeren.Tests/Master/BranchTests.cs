@@ -90,5 +90,20 @@ namespace Belmeren.Tests.Master
 
             Assert.Equal(1L, Convert.ToInt64(BillTesting.Read("select count(*) from m_branch where branch_code = @p0", _code)));
         }
+
+        [Fact]
+        public void ABranchNumberInUseStaysRefusedWhenTheNameIsEditedAfterIt()
+        {
+            var list = new BranchListViewModel { OperatorInfo = _operator };
+            Edit(list, true, edit => Register(edit, _code, "先の営業所" + _code));
+
+            Edit(list, true, edit =>
+            {
+                edit.Branch.Code = _code;
+                edit.Branch.Name = "後の営業所" + _code;
+                Assert.Equal("編集した営業所番号は他で使用中です。", edit.Error);
+                Assert.False(edit.RegistCommand.CanExecute);
+            });
+        }
     }
 }
