@@ -38,6 +38,16 @@ namespace Belmeren.Tests.Telterio
             }
         }
 
+        /// <summary>From 80 kg an item is looked up at 80, as the other fees are.</summary>
+        [Fact]
+        public void TheDeliveryFeeOfAnItemOver80IsLookedUpAt80()
+        {
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                Assert.Equal(5000m, MelbefenPriceCalculator.TryCalculateDeliveryFee(db, 13, null, 150, 95m, new DateTime(2024, 6, 20)));
+            }
+        }
+
         /// <summary>
         /// Collection and unpacking are charged only when the delivery style names them; from 80 kg an item up to
         /// size 300 is looked up as 300/80. Assembly is charged by the minutes the line gives, in steps.
@@ -77,6 +87,15 @@ namespace Belmeren.Tests.Telterio
             Assert.True(FilenameDateParser.TryParseDateFromFilename("melbefen_２０２４０６１０.xlsx", out date));
             Assert.Equal(new DateTime(2024, 6, 10), date);
             Assert.False(FilenameDateParser.TryParseDateFromFilename("配送データ.xlsx", out date));
+        }
+
+        /// <summary>A name with a full date in kanji form keeps the year it gives.</summary>
+        [Fact]
+        public void AFullDateInKanjiKeepsItsYear()
+        {
+            DateTime date;
+            Assert.True(FilenameDateParser.TryParseDateFromFilename("配送 2018年1月10日.xlsx", out date, new DateTime(2024, 12, 20)));
+            Assert.Equal(new DateTime(2018, 1, 10), date);
         }
 
         /// <summary>
