@@ -62,6 +62,19 @@ Namespace Master
             Assert.Equal("18:15", Scalar("select end_time from b_teikibin where id = @p0", _charter.RegularId).ToString())
         End Sub
 
+        <Fact>
+        Public Sub SwitchedToMonthlyWithNoMonthlyAmountThePriceCheckAsks()
+            Open(New CharterForm(_charter), Sub(form)
+                Find(Of RadioButton)(form, "rdoMonthly").Checked = True
+                Find(Of ExGcNumber)(form, "numMonthly").Value = 0D
+
+                Dim captions = Answering(Sub() Find(Of Button)(form, "btnRegist").PerformClick(), DialogResult.No)
+
+                Assert.Equal({"常駐便登録"}, captions)
+            End Sub)
+            Assert.Equal(120L, Convert.ToInt64(Scalar("select teikibin_shubetu_id from b_teikibin where id = @p0", _charter.RegularId)))
+        End Sub
+
         Private Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
             Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
         End Function
