@@ -158,6 +158,25 @@ namespace Belmeren.Tests.Telterio
             Assert.Equal(2000m, Price(second, 7));
         }
 
+        /// <summary>A line with an empty phone cell is read with the others, its phone empty.</summary>
+        [Fact]
+        public void ALineWithAnEmptyPhoneCellIsImportedWithTheOthers()
+        {
+            var book = Infragistics.Documents.Excel.Workbook.Load(File("melbefen_20240610.xlsx"));
+            book.Worksheets.First().Rows[4].Cells[7].Value = null;
+            var folder = System.IO.Directory.CreateDirectory(System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString("N")));
+            WpfStandIns.FileToOpen = System.IO.Path.Combine(folder.FullName, "melbefen_20240610.xlsx");
+            book.Save(WpfStandIns.FileToOpen);
+            var viewModel = new MelbefenGenerateViewModel { OperatorInfo = SignedIn };
+
+            viewModel.ImportCommand.Execute();
+            WaitWhileWorking(viewModel);
+            folder.Delete(true);
+
+            Assert.Equal(3, viewModel.DeliveryItems.Count);
+            Assert.Equal("", viewModel.DeliveryItems.Single(item => item.OrderNumber == "TLT-1002").CustomerPhone);
+        }
+
         /// <summary>An order number that no prefix set names is not registered: the window says so and goes on.</summary>
         [Fact]
         public void AnOrderNumberWithoutAPrefixSetIsNotRegistered()
