@@ -1,3 +1,5 @@
+using System;
+using System.IO;
 using Belmeren.Database;
 using Belmeren.dss.Forms2;
 using MySql.Data.MySqlClient;
@@ -43,6 +45,39 @@ namespace Belmeren.Tests.Forms2
             finally
             {
                 SystemInfo.SetValue("DefaultPref", before);
+            }
+        }
+
+        /// <summary>
+        /// A start while the database can't be reached leaves the settings empty, to be read again by
+        /// Reset, and doesn't break every later use. It runs in a domain of its own, whose settings
+        /// point the connection at a closed port, as SystemInfo is built once per domain. The domain
+        /// is left to the end of the run: unloading it makes Mono abort in later tests.
+        /// </summary>
+        [Fact]
+        public void AStartWithoutTheDatabaseLeavesTheSettingsEmpty()
+        {
+            var config = Path.GetTempFileName();
+            File.WriteAllText(config, File.ReadAllText(AppDomain.CurrentDomain.SetupInformation.ConfigurationFile).Replace("Port=3306", "Port=1"));
+            var domain = AppDomain.CreateDomain("unreachable", null,
+                new AppDomainSetup { ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, ConfigurationFile = config });
+            try
+            {
+                var start = (Start)domain.CreateInstanceAndUnwrap(typeof(Start).Assembly.FullName, typeof(Start).FullName);
+                Assert.Equal(string.Empty, start.Value("DefaultPref"));
+                Assert.Equal(string.Empty, start.Value("DefaultPref"));
+            }
+            finally
+            {
+                File.Delete(config);
+            }
+        }
+
+        private sealed class Start : MarshalByRefObject
+        {
+            public string Value(string key)
+            {
+                return SystemInfo.Value(key);
             }
         }
 
