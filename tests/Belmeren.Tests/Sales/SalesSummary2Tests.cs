@@ -61,6 +61,22 @@ namespace Belmeren.Tests.Sales
             Assert.Equal(5500m + 11800m - 3300m - 2670m - 330m, south.Total);
         }
 
+        /// <summary>
+        /// The receipts between the last bill and the month are taken off that bill's balance once,
+        /// however many they are: July carries May's 11,000 less June's 4,000 and 1,000.
+        /// </summary>
+        [Fact]
+        public void ReceiptsAfterTheLastBillLowerItsBalanceCarriedOnce()
+        {
+            SalesData.AddReceipt("SLS-RB3", SalesData.SouthId, SalesData.South, new DateTime(2024, 6, 15), 71, 1000m);
+            var viewModel = new SalesSummary2ViewModel { TergetDate = new DateTime(2024, 7, 15) };
+
+            viewModel.SearchCommand.Execute();
+            SalesData.WaitWhile(() => viewModel.IsWorking);
+
+            Assert.Equal(6000m, viewModel.Summaries.Single(summary => summary.CustomerCode == SalesData.South).Balance);
+        }
+
         [Fact]
         public void TheSummaryPrintsTheMonthTheCustomersAndTheirTotals()
         {

@@ -69,6 +69,23 @@ namespace Belmeren.Tests.Sales
             Assert.Equal(17300m, south.Total);
         }
 
+        /// <summary>
+        /// A slip with a best discount besides its total is counted once, and its total takes the
+        /// discount off.
+        /// </summary>
+        [Fact]
+        public void ASlipWithABestDiscountIsCountedOnce()
+        {
+            var slip = Convert.ToInt32(Bill.BillTesting.Read("select id from d_denpyou where denpyou_code = 'SLS-A1'"));
+            SalesData.Execute("insert into d_denpyou_ryoukin (denpyou_id, ryoukin_kubun_id, price) values (@p0, 81, -100)", slip);
+
+            var north = Search(Open())[0];
+
+            Assert.Equal(2, north.Count);
+            Assert.Equal(30000m, north.Sales);
+            Assert.Equal(33400m, north.Total);
+        }
+
         [Fact]
         public void APatternLeftUncheckedDropsItsSlipsButNotTheCustomer()
         {
