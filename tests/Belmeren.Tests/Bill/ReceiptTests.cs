@@ -83,6 +83,28 @@ namespace Belmeren.Tests.Bill
         }
 
         /// <summary>
+        /// A code that names no customer, typed after a customer was shown, leaves no customer to
+        /// book the money to.
+        /// </summary>
+        [Fact]
+        public void AnUnknownCodeLeavesNoCustomerToBookTo()
+        {
+            var code = BillTesting.NewAccount("前得意先商事");
+            using (var vm = new ReceiptMoneyViewModel { OperatorInfo = _operator })
+            {
+                vm.Initialize();
+                vm.CustomerCode = code;
+                vm.Prices.Cash = 1000m;
+                Assert.True(vm.RegistCommand.CanExecute);
+
+                vm.CustomerCode = "NOSUCH999";
+
+                Assert.Null(vm.Customer);
+                Assert.False(vm.RegistCommand.CanExecute);
+            }
+        }
+
+        /// <summary>
         /// Before anything is written the screen asks: for a customer with no bill, whether to take
         /// an overpayment; when a bill was issued after the receipt date, whether to recalculate it;
         /// and for the receipt itself. A "no" to any question writes nothing.
