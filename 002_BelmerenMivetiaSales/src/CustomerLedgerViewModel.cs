@@ -639,6 +639,10 @@ namespace Belmeren.Mivetia.Sales.ViewModels
                     });
                 });
             }
+            catch (Exception ex)
+            {
+                MessageWindow.Show("検索処理時にエラーが発生しました。", "得意先台帳", ex.StackTrace, MessageBoxButton.OK, MessageBoxImage.Error);
+            }
             finally
             {
                 // Clears the busy state on success and on failure alike.
@@ -700,6 +704,10 @@ namespace Belmeren.Mivetia.Sales.ViewModels
                         Ledgers = CustomerLedgers.Create(this.ClientInfo.CustomerCode, BeginDate, EndDate);
                     }
                 });
+            }
+            catch (Exception ex)
+            {
+                MessageWindow.Show("検索処理時にエラーが発生しました。", "得意先台帳", ex.StackTrace, MessageBoxButton.OK, MessageBoxImage.Error);
             }
             finally
             {

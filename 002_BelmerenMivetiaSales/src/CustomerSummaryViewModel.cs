@@ -159,8 +159,8 @@ namespace Belmeren.Mivetia.Sales.ViewModels
             return true;
         }
         /// <summary>
-        /// Async void, so exceptions are not observed by any caller; the finally block still clears
-        /// IsWorking.
+        /// Async void, so exceptions are not observed by any caller: they are shown here, and the
+        /// finally block still clears IsWorking.
         /// </summary>
         public async void Search()
         {
@@ -177,6 +177,10 @@ namespace Belmeren.Mivetia.Sales.ViewModels
                         Customers = searcher.GetCollection(false, true, 31, false);
                     }));
                 });
+            }
+            catch (Exception e)
+            {
+                MessageWindow.Show("検索処理時にエラーが発生しました。", "顧客一覧", e.StackTrace, MessageBoxButton.OK, MessageBoxImage.Error);
             }
             finally
             {
