@@ -364,6 +364,10 @@ namespace Belmeren.Mivetia.Bill
                 sb.AppendLine("TEL : " + customer.Telephone + "   FAX : " + customer.Fax);
                 AccountInfo = sb.ToString();
             }
+            else
+            {
+                Customer = null;
+            }
         }
 
         protected override void SetTitle()
