@@ -259,11 +259,11 @@ namespace Belmeren.Mivetia.Sales {
             }
 
             try {
-                var customers = DataPresenter.GetFilteredInItems<Customer>();
+                var summaries = DataPresenter.GetFilteredInItems<UncollectedBalanceSummary>().ToList();
 
                 // The report takes the end date and the delay in days as text for its header. It
-                // prints the full Summaries list, not only the rows the grid filters let through.
-                using(var dataSource = new UncollectedBalanceSummaryReport(EndDate.ToString("yyyy/MM/dd"), Delay.ToString(), Summaries)) {
+                // prints only the rows the grid filters let through.
+                using(var dataSource = new UncollectedBalanceSummaryReport(EndDate.ToString("yyyy/MM/dd"), Delay.ToString(), summaries)) {
                     ReportWindow.PrintPreview(dataSource, "未収金一覧発行", OperatorInfo, false);
                 }
             }
