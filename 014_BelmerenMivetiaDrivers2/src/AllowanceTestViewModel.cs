@@ -136,48 +136,48 @@ namespace Belmeren.Mivetia.Drivers2
             IsWorking = true;
             try
             {
-            // All the work is marshalled back to the UI thread at Send priority, so the UI thread
-            // stays blocked while the cards are built and previewed.
-            await Task.Run(() =>
-            {
-                Application.Current.Dispatcher.Invoke(() =>
+                // All the work is marshalled back to the UI thread at Send priority, so the UI thread
+                // stays blocked while the cards are built and previewed.
+                await Task.Run(() =>
                 {
-                    var driverItems = new List<DriverItem>();
-                    foreach (var bill in this.Bills)
+                    Application.Current.Dispatcher.Invoke(() =>
                     {
-                        driverItems.AddRange(bill.GetDriverItems());
-                    }
-                    // The summary rows are appended after the drivers' rows, so the report gets
-                    // the per-driver items followed by the totals.
-                    this.SetSummaries(driverItems);
+                        var driverItems = new List<DriverItem>();
+                        foreach (var bill in this.Bills)
+                        {
+                            driverItems.AddRange(bill.GetDriverItems());
+                        }
+                        // The summary rows are appended after the drivers' rows, so the report gets
+                        // the per-driver items followed by the totals.
+                        this.SetSummaries(driverItems);
 
-                    string rdlxDriverBillCards = @"Reports\DriverBillCardsA4.rdlx";
-                    // Any setting other than "B4" falls back to A4.
-                    if (SystemInfo.PrintSizeOfDriverBillCards == "B4")
-                    {
-                        rdlxDriverBillCards = @"Reports\DriverBillCardsB4.rdlx";
-                    }
-
-                    // For a network deployment the layout file is taken from the folder of the
-                    // running assembly rather than the relative Reports path.
-                    if (ApplicationDeployment.IsNetworkDeployed)
-                    {
+                        string rdlxDriverBillCards = @"Reports\DriverBillCardsA4.rdlx";
+                        // Any setting other than "B4" falls back to A4.
                         if (SystemInfo.PrintSizeOfDriverBillCards == "B4")
                         {
-                            rdlxDriverBillCards = $@"{Directory.GetParent(System.Reflection.Assembly.GetExecutingAssembly().Location)}\DriverBillCardsB4.rdlx";
+                            rdlxDriverBillCards = @"Reports\DriverBillCardsB4.rdlx";
                         }
-                        else
-                        {
-                            rdlxDriverBillCards = $@"{Directory.GetParent(System.Reflection.Assembly.GetExecutingAssembly().Location)}\DriverBillCardsA4.rdlx";
-                        }
-                    }
 
-                    using (var report = new PageReport(new FileInfo(rdlxDriverBillCards)))
-                    {
-                        PageReportWindow.PrintPreview(report, "ドライバー支払一覧", this.OperatorInfo, driverItems);
-                    }
-                }, DispatcherPriority.Send);
-            });
+                        // For a network deployment the layout file is taken from the folder of the
+                        // running assembly rather than the relative Reports path.
+                        if (ApplicationDeployment.IsNetworkDeployed)
+                        {
+                            if (SystemInfo.PrintSizeOfDriverBillCards == "B4")
+                            {
+                                rdlxDriverBillCards = $@"{Directory.GetParent(System.Reflection.Assembly.GetExecutingAssembly().Location)}\DriverBillCardsB4.rdlx";
+                            }
+                            else
+                            {
+                                rdlxDriverBillCards = $@"{Directory.GetParent(System.Reflection.Assembly.GetExecutingAssembly().Location)}\DriverBillCardsA4.rdlx";
+                            }
+                        }
+
+                        using (var report = new PageReport(new FileInfo(rdlxDriverBillCards)))
+                        {
+                            PageReportWindow.PrintPreview(report, "ドライバー支払一覧", this.OperatorInfo, driverItems);
+                        }
+                    }, DispatcherPriority.Send);
+                });
             }
             catch (Exception ex)
             {
