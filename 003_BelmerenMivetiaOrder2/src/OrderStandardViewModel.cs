@@ -2389,13 +2389,13 @@ namespace Belmeren.Mivetia.Order2
                 {
                     // Rows are compared by the id column, read through GetCustomerFromRow.
                     foreach (DataRow row in stopAtTable.AsEnumerable())
+                    {
+                        if (GetCustomerFromRow(row).Id == customerId)
                         {
-                            if (GetCustomerFromRow(row).Id == customerId)
-                            {
-                                SetRowFromCustomer(row, customer);
-                            }
-
+                            SetRowFromCustomer(row, customer);
                         }
+
+                    }
                 }
             }
             if (AccountViewModel.CustomerId == customerId)
