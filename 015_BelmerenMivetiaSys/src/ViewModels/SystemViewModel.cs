@@ -13,7 +13,6 @@ using Belmeren.dss.Forms2;
 using Belmeren.dss.Map;
 using Belmeren.Mivetia.Windows;
 using Belmeren.Tools.Utilities;
-using Microsoft.VisualBasic;
 
 namespace Belmeren.Mivetia.Sys.ViewModels
 {
