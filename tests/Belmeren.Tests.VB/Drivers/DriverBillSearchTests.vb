@@ -86,7 +86,7 @@ Namespace Drivers
         ''' </summary>
         <Fact>
         Public Sub TheFunctionMenusExcelExportAndListPrintAreTheViewModelsCommands()
-            Dim window = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../009_BelmerenMivetiaDrivers/src/DriverBillSearchWindow.xaml"))
+            Dim window = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../Belmeren.Mivetia.Drivers/DriverBillSearchWindow.xaml"))
             Using viewModel As New DriverBillSearchViewModel With {.OperatorInfo = FormTesting.SignedIn}
                 Dim bound = Function(header As String) GetType(DriverBillSearchViewModel).GetProperty(
                     window.Descendants().Single(Function(e) CStr(e.Attribute("Header")) = header).Attribute("Command").Value.Replace("{Binding ", "").TrimEnd("}"c))?.GetValue(viewModel)
