@@ -64,7 +64,7 @@ namespace Belmeren.Tests.Reports
         }
 
         private static XDocument Xaml(string name) =>
-            XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../010_BelmerenMivetiaReports/src", name));
+            XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../Belmeren.Mivetia.Reports", name));
 
         /// <summary>The property that the window's PDF control binds.</summary>
         private static string PdfCommand(XDocument window) =>
