@@ -166,7 +166,7 @@ Namespace Order
         End Sub
 
         ''' <summary>ChargeControl.xaml, read once.</summary>
-        Private Shared ReadOnly Xaml As XDocument = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "020_BelmerenMivetiaOrder", "src", "ChargeControl.xaml"))
+        Private Shared ReadOnly Xaml As XDocument = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "Belmeren.Mivetia.Order", "ChargeControl.xaml"))
 
         ''' <summary>The element of ChargeControl.xaml with the name.</summary>
         Private Shared Function Named(name As String) As XElement
