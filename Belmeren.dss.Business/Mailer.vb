@@ -135,7 +135,8 @@ Public NotInheritable Class Mailer
 
         'Token 作成 Header + 配車区分 + MailId
         ' + DriverCode + 財電話を標準的に使われる4桁に変更
-        Dim token As String = Tools.Utilities.Cryptic.Encrypt(String.Format("{0},{1},{2},{3},{4}", header, divisionId, dr.MailId, driver.DriverCode, driver.CellularTel.Substring(driver.CellularTel.Length - 4)))
+        Dim tel As String = If(driver.CellularTel, String.Empty)
+        Dim token As String = Tools.Utilities.Cryptic.Encrypt(String.Format("{0},{1},{2},{3},{4}", header, divisionId, dr.MailId, driver.DriverCode, If(tel.Length > 4, tel.Substring(tel.Length - 4), tel)))
         Using client As New System.Net.WebClient()
             Dim param As New System.Collections.Specialized.NameValueCollection
             param.Add("Param", token)  'Parameter name是GETでパラメータを渡す時の名前
