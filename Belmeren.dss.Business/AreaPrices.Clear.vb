@@ -1,4 +1,4 @@
-' The rest of AreaPrices that AreaPrices.5.vb adds (Clear); that file is left out, as it repeats all 276 pair properties of AreaPrices.vb to AreaPrices.4.vb.
+' The rest of AreaPrices that AreaPrices.AutoProperties.vb adds (Clear); that file is left out, as it repeats all 276 pair properties of AreaPrices.vb, AreaPrices.LastWards.vb, AreaPrices.MiddleWards.vb and AreaPrices.FirstWards.vb.
 Partial Public NotInheritable Class AreaPrices
 
     ''' <summary>
