@@ -1,4 +1,4 @@
-' AreaTableWindow's members that AreaTableWindow.xaml.vb holds beside its repeat of the XAML compiler's fields (that file and .7 stay out).
+' AreaTableWindow's members that AreaTableWindow.xaml.vb holds beside its repeat of the XAML compiler's fields (that file and AreaTableWindow.InitializeComponent.xaml.vb stay out).
 Imports System.Windows
 Imports System.Windows.Controls
 
