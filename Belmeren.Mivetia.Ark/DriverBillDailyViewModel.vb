@@ -136,6 +136,7 @@ Public NotInheritable Class DriverBillDailyViewModel
     End Property
 
     Private _Order As DriverOrder
+    Private _OrderListener As PropertyChangedWeakEventListener
     Public Property Order As DriverOrder
         Get
             Return Me._Order
@@ -144,16 +145,20 @@ Public NotInheritable Class DriverBillDailyViewModel
             If Not (Object.Equals(Me._Order, value)) Then
                 Me._Order = value
                 RaisePropertyChanged(NameOf([Order]))
+                Me._OrderListener?.Dispose()
+                Me._OrderListener = Nothing
                 If Not (Me._Order Is Nothing) Then
-                    ' Each selected slip gets its own weak listener so edits to that slip re-run
-                    ' the sums. The listeners are held in CompositeDisposable and released with
-                    ' the view model.
+                    ' The selected slip gets a weak listener so edits to that slip re-run the
+                    ' sums. The previous slip's listener is released when the selection changes;
+                    ' the current one is held in CompositeDisposable and released with the view
+                    ' model.
                     Dim wpcl As New PropertyChangedWeakEventListener(Me._Order)
                     wpcl.Add(
                         Sub(sender, e)
                             Me.SetSum()
                         End Sub)
                     CompositeDisposable.Add(wpcl)
+                    Me._OrderListener = wpcl
                 End If
             End If
         End Set
@@ -414,12 +419,14 @@ Public NotInheritable Class DriverBillDailyViewModel
         Return (Me.Orders.Any AndAlso Not Me.IsRegistered)
     End Function
 
+    ' Date of the currently loaded slips; set by Search.
+    Private _SearchedDate As Date
+
     Private Sub Register()
 
 
-        ' A null date becomes the type's default date here. CanSearch only guarantees a date at
-        ' search time.
-        Dim targetDate As Date = Me.AccountDate.GetValueOrDefault
+        ' The bill is confirmed under the date the loaded slips were searched for.
+        Dim targetDate As Date = Me._SearchedDate
         Dim code As String =
             DriverOrders.Regist(OperatorInfo, Driver.DriverId, targetDate, Driver.Rate,
                                 OrderTollway, ReallyTollway, AdvanceTollway,
@@ -431,9 +438,8 @@ Public NotInheritable Class DriverBillDailyViewModel
         ' message.
         If Not String.IsNullOrEmpty(code) Then
 
-            MessageBox.Show(New Window With {.Topmost = True},
-                            $"請求が確定されました。{vbCrLf}{vbCrLf}請求番号 : {code}",
-                            "ドライバー請求(日次)")
+            Me.ShowMessage($"請求が確定されました。{vbCrLf}{vbCrLf}請求番号 : {code}",
+                           "ドライバー請求(日次)")
 
             Me.AccountCode = code
 
@@ -467,21 +473,31 @@ Public NotInheritable Class DriverBillDailyViewModel
         ' An already confirmed day is reported and nothing is loaded, so the current figures stay
         ' as they were.
         If registered Then
-            MessageBox.Show(New Window With {.Topmost = True},
-                            "請求は確定済みです。",
-                            "ドライバー請求(日次)")
+            Me.ShowMessage("請求は確定済みです。",
+                           "ドライバー請求(日次)")
             Return
         End If
 
+        Me._SearchedDate = targetDate
         Me.Orders = DriverOrders.Create(Me.Driver.DriverId, Me.AccountDate.GetValueOrDefault(Date.Now))
         ' An empty result keeps IsRegistered unchanged and only reports that no slips were found.
         If Me.Orders.Any Then
             Me.IsRegistered = False
+            RegisterCommand.RaiseCanExecuteChanged()
         Else
-            MessageBox.Show(New Window With {.Topmost = True},
-                            "該当する伝票がありません。",
-                            "ドライバー請求(日次)")
+            Me.ShowMessage("該当する伝票がありません。",
+                           "ドライバー請求(日次)")
         End If
+    End Sub
+
+    Private Sub ShowMessage(text As String, caption As String)
+        ' The owner window is closed afterwards so it does not stay in the application's windows.
+        Dim owner As New Window With {.Topmost = True}
+        Try
+            MessageBox.Show(owner, text, caption)
+        Finally
+            owner.Close()
+        End Try
     End Sub
 
     Private Sub Clear()
@@ -509,6 +525,7 @@ Public NotInheritable Class DriverBillDailyViewModel
         ' Set last because the Cash, Advance and toll setters above call SetBalance again; this
         ' leaves the balance at zero.
         Me.Balance = 0
+        RegisterCommand.RaiseCanExecuteChanged()
     End Sub
 
     Public Sub Initialize()
