@@ -82,11 +82,11 @@ Public NotInheritable Class DriverBillDailyWindow
         MyBase.OnClosing(e)
         Try
             SaveSettings()
+        Finally
             _compositeDisposable.Dispose()
             UIChildFinder.ClearAllBindings(Me)
             ViewModel = Nothing
             Me.DataContext = Nothing
-        Catch ex As Exception
         End Try
     End Sub
     Private Sub OnDataContextChanged(sender As Object, e As DependencyPropertyChangedEventArgs) Handles Me.DataContextChanged
