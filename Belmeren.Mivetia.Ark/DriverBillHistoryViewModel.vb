@@ -366,16 +366,19 @@ Public NotInheritable Class DriverBillHistoryViewModel
     End Function
 
     Private Sub Detail()
-        Dim selectedDriver = Me.Drivers.Where(Function(d) d.DriverId = Me.Bill.DriverId).Select(Function(d) d).First
+        Dim selectedDriver = Me.Drivers.Where(Function(d) d.DriverId = Me.Bill.DriverId).Select(Function(d) d).FirstOrDefault
 
         Dim vm As New DriverBillDailyViewModel With {.OperatorInfo = Me.OperatorInfo,
                                                      .Drivers = dss.Business.Drivers.Create(Me.OperatorInfo, dss.Business.DriverAciveType.Active, True, False)}
 
         '集計月を指定ドライバーにする
         With vm
-            ' The driver is taken from the new view model's own list. First throws if the bill's
-            ' driver is not in that active list.
-            .Driver = .Drivers.Where(Function(o) o.DriverId = Me.Bill.DriverId).Select(Function(o) o).First
+            ' The driver is taken from the new view model's own list. If the bill's driver is not
+            ' in that active list, it is loaded by its id instead and added to the list, so the
+            ' driver box can show it.
+            .Driver = If(.Drivers.Where(Function(o) o.DriverId = Me.Bill.DriverId).Select(Function(o) o).FirstOrDefault,
+                         dss.Business.Driver.Create(Me.Bill.DriverId))
+            If Not .Drivers.Contains(.Driver) Then .Drivers.Add(.Driver)
             .Orders = DriverOrders.Create(Bill.DriverId, Bill.AccountDate)
             .AccountCode = Me.Bill.AccountCode
             .AccountDate = Me.Bill.AccountDate
@@ -622,6 +625,7 @@ Public NotInheritable Class DriverBillHistoryViewModel
         ' The list is cleared on the calling thread before loading, so the grid empties while the
         ' search runs.
         Me.Bills.Clear()
+        Try
         Await Task.Run(Sub()
                            Try
                                ' The new collection replaces the old one instead of being merged
@@ -634,7 +638,7 @@ Public NotInheritable Class DriverBillHistoryViewModel
                                End If
                            Catch ex As MySql.Data.MySqlClient.MySqlException
                                ' Only error 1205 is handled, and the message treats it as a
-                               ' timeout. Other MySQL errors are rethrown and end Search at the
+                               ' timeout. Other MySQL errors are rethrown and reported after the
                                ' Await.
                                If ex.Number = 1205 Then
                                    MessageBox.Show($"タイムアウトが発生しました。{vbCrLf}条件を絞り込んでから再度検索してみてください。",
@@ -647,6 +651,12 @@ Public NotInheritable Class DriverBillHistoryViewModel
                                End If
                            End Try
                        End Sub)
+        Catch ex As Exception
+            MessageBox.Show($"検索に失敗しました。{vbCrLf}{ex.Message}",
+                            "ドライバー請求履歴(日次)",
+                            MessageBoxButton.OK,
+                            MessageBoxImage.Exclamation)
+        End Try
 
         ' The empty delegate at DataBind priority lets pending binding updates finish before
         ' IsWorking is reset.
