@@ -166,11 +166,11 @@ Public Class DriverBillHistoryWindow
     End Sub
 
     Sub Reset() Implements IOperatable.Reset
-        ' Sorting is cleared before the prompt, so it is cleared even when the user answers No.
-        XamDataGrid1.FieldLayouts(0).SortedFields.Clear()
+        ' Sorting is cleared only when the user answers Yes.
         Dim messageResult As MessageBoxResult
         messageResult = MessageBox.Show(Me, "列の設定を初期化しますか?", "ドライバー請求履歴(日次)", MessageBoxButton.YesNo)
         If messageResult = MessageBoxResult.Yes Then
+            XamDataGrid1.FieldLayouts(0).SortedFields.Clear()
             ' Restores the column layout captured in OnLoaded.
             FieldsSection.SetFieldsFromDefaultString(XamDataGrid1.FieldLayouts(0).Fields, _defaultFieldsInfo)
         End If
