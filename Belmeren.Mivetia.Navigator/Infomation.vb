@@ -51,7 +51,7 @@ Public NotInheritable Class Infomation
 
             input.AppendLine("</head>")
 
-            html = Replace(html, "<head>", String.Format("<head>{0}<style type=""""text/css"""">{1}<!-- body {{font-size:small; line-height:16px; vertical-align:bottom; }} -->{2}</style>", ControlChars.NewLine, ControlChars.NewLine, ControlChars.NewLine))
+            html = Replace(html, "<head>", String.Format("<head>{0}<style type=""text/css"">{1}<!-- body {{font-size:small; line-height:16px; vertical-align:bottom; }} -->{2}</style>", ControlChars.NewLine, ControlChars.NewLine, ControlChars.NewLine))
             ' The inserted script ends with its own </head>, so the head closes after it.
             html = html.Replace("</head>", input.ToString())
 
