@@ -369,7 +369,12 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
                 If closeParent Then
                     ' 自動ログアウトが発生している場合、ナビゲータを閉じる
                     Me.Close()
+                    Dim navigatorClosed As Boolean = CType(Me.Window, IOperatable).CloseParent
                     CType(Me.Window, IOperatable).CloseParent = False
+                    ' 終了しない場合はナビゲータを再表示
+                    If Not navigatorClosed AndAlso Application.Current IsNot Nothing Then
+                        Me.Window.ShowDialog()
+                    End If
                 Else
                     ' ナビゲータの表示
                     If Application.Current Is Nothing Then Return
@@ -379,6 +384,10 @@ Public NotInheritable Class NavigatorViewModel : Inherits BaseViewModel
             Catch ex As Exception
                 MessageBox.Show(String.Format("エラーが発生しました。{0}{1}", vbNewLine, ex.Message), _
                                 "エラー", MessageBoxButton.OK, MessageBoxImage.Error)
+                ' ナビゲータの表示
+                If Application.Current IsNot Nothing AndAlso Not Me.Window.IsVisible Then
+                    Me.Window.ShowDialog()
+                End If
             End Try
         End If
     End Sub
