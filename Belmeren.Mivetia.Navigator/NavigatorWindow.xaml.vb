@@ -85,6 +85,9 @@ Public NotInheritable Class NavigatorWindow
     Private Sub SetFrame()
 
 
+        ' Until the web view is initialized, OnContentRendered loads the page itself.
+        If wv2.CoreWebView2 Is Nothing Then Return
+
         ' The page is built only once, and later toggles keep the current page.
         If Not _IsNavigationCompleted Then
 
