@@ -267,24 +267,25 @@ Public NotInheritable Class DriverAllowanceViewModel
                 RaisePropertyChanged(NameOf(SelectedBill))
 
                 If _SelectedBill IsNot Nothing Then
-                    ' The check reads the currently selected bill and runs on every property
+                    ' The check reads the changed bill and runs on every property
                     ' change while the price stays 0. That includes ticking the row, and each
                     ' change shows the message again.
-                    AddHandler _SelectedBill.PropertyChanged,
-                        Sub(sender As Object, e As PropertyChangedEventArgs)
-                            If _SelectedBill.Price = 0 Then
-                                _errors(NameOf(SelectedBill)) = "金額は 0 にできません。"
-                                MessageBox.Show(_errors(NameOf(SelectedBill)), "下払請求手当", MessageBoxButton.OK, MessageBoxImage.Exclamation)
-                            Else
-                                _errors(NameOf(SelectedBill)) = Nothing
-                            End If
-                            UpdateCommand.RaiseCanExecuteChanged()
-                        End Sub
+                    RemoveHandler _SelectedBill.PropertyChanged, AddressOf SelectedBill_PropertyChanged
+                    AddHandler _SelectedBill.PropertyChanged, AddressOf SelectedBill_PropertyChanged
                 End If
             End If
         End Set
     End Property
     Private _SelectedBill As BillAllowance
+    Private Sub SelectedBill_PropertyChanged(sender As Object, e As PropertyChangedEventArgs)
+        If DirectCast(sender, BillAllowance).Price = 0 Then
+            _errors(NameOf(SelectedBill)) = "金額は 0 にできません。"
+            MessageBox.Show(_errors(NameOf(SelectedBill)), "下払請求手当", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+        Else
+            _errors(NameOf(SelectedBill)) = Nothing
+        End If
+        UpdateCommand.RaiseCanExecuteChanged()
+    End Sub
 
     ''' <summary>選択中のドライバーを取得または設定します。</summary>
     Public Property SelectedDriver As Driver
