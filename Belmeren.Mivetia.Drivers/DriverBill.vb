@@ -57,10 +57,9 @@ Partial Public NotInheritable Class DriverBill
         ' coalesce turns a NULL deduction on the matched row into 0.
         sql.AppendLine("	coalesce(mrs1.deduction, 0) as deduction ")
         sql.AppendLine("from m_rider_salary mrs1 ")
-        ' Only the row with the latest begin_date for the rider is considered. If that row does
-        ' not span @end_date, or its sakujo_flg is not 0, nothing matches, even when an older row
-        ' would cover the date.
-        sql.AppendLine("	inner join (select mrs.rider_id, max(mrs.begin_date) as latest from m_rider_salary mrs where mrs.rider_id = @rider_id  group by mrs.rider_id) mrs2 ")
+        ' The row taken is the rider's non-deleted row with the latest begin_date among those
+        ' that span @end_date, as in DriverBillSelector.GetDriverBill.
+        sql.AppendLine("	inner join (select mrs.rider_id, max(mrs.begin_date) as latest from m_rider_salary mrs where mrs.rider_id = @rider_id and @end_date between mrs.begin_date and mrs.end_date and mrs.sakujo_flg = 0  group by mrs.rider_id) mrs2 ")
         sql.AppendLine("		on mrs1.rider_id = @rider_id and mrs1.rider_id = mrs2.rider_id and mrs1.begin_date = mrs2.latest ")
         sql.AppendLine("			and @end_date between mrs1.begin_date and mrs1.end_date and mrs1.sakujo_flg = 0; ")
 
