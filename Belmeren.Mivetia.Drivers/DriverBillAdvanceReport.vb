@@ -206,7 +206,7 @@ Public NotInheritable Class DriverBillAdvanceReport
             }
         ' Numeric summary values print as currency; anything else prints as its text.
         If (IsNumeric(value)) Then
-            txtValue.Value = CDec(value).ToString("c")
+            txtValue.Value = CDec(value).ToString("c", Me.Culture)
         Else
             txtValue.Value = value.ToString()
         End If
