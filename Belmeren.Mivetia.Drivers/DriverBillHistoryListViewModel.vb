@@ -214,6 +214,8 @@ Public Class DriverBillHistoryListViewModel : Inherits BaseViewModel
 
     Private _SelectedBill As DriverBillHistory
 
+    Private _SelectedBillListener As IDisposable
+
     Public Property SelectedBill() As DriverBillHistory
         Get
             Return Me._SelectedBill
@@ -222,6 +224,12 @@ Public Class DriverBillHistoryListViewModel : Inherits BaseViewModel
         Set(ByVal value As DriverBillHistory)
             If Object.Equals(Me._SelectedBill, value) Then
                 Return
+            End If
+
+            If Me._SelectedBillListener IsNot Nothing Then
+                MyBase.CompositeDisposable.Remove(Me._SelectedBillListener)
+                Me._SelectedBillListener.Dispose()
+                Me._SelectedBillListener = Nothing
             End If
 
             Me._SelectedBill = value
@@ -244,6 +252,7 @@ Public Class DriverBillHistoryListViewModel : Inherits BaseViewModel
                     }
 
                 MyBase.CompositeDisposable.Add(wl)
+                Me._SelectedBillListener = wl
             End If
 
             Me.DetailCommand.RaiseCanExecuteChanged()
@@ -717,12 +726,14 @@ Public Class DriverBillHistoryListViewModel : Inherits BaseViewModel
                     Else
                         ' The group filter is applied in memory after the query, by GroupId. Bills
                         ' may then be a lazy Where rather than a collection.
-                        Me.Bills = result.Where(Function(d) d.GroupId = Me.SelectedGroup.GroupId)
+                        Dim groupId = Me.SelectedGroup.GroupId
+                        Me.Bills = result.Where(Function(d) d.GroupId = groupId)
                     End If
 
                     Me.SelectedBill = Me.Bills.FirstOrDefault
                 Else
                     Me.Bills = New ObservableCollection(Of DriverBillHistory)()
+                    Me.SelectedBill = Nothing
                 End If
             End Sub
 
@@ -730,9 +741,11 @@ Public Class DriverBillHistoryListViewModel : Inherits BaseViewModel
         ' the commands that check it until the query finishes.
         Dim t As Task = Task.Run(f)
 
-        Await t
-
-        Me.IsWorking = False
+        Try
+            Await t
+        Finally
+            Me.IsWorking = False
+        End Try
 
     End Sub
 
