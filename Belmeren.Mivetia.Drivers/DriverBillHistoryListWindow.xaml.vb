@@ -125,9 +125,9 @@ Public Class DriverBillHistoryListWindow
                 Dim fieldsSetting As DriverBillHistoryListFieldsSetting = setting
                 Dim xmlSerializer = New XmlSerializer(GetType(DriverBillHistoryListFieldsSetting))
 
-                ' Truncate overwrites the existing file, which SetSettings creates with
-                ' OpenOrCreate when the window opens.
-                Using fs As New IO.FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_history_list_fields_setting.xml", IO.FileMode.Truncate, IO.FileAccess.Write)
+                ' Create overwrites the existing file, or makes it when it does not
+                ' exist yet.
+                Using fs As New IO.FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_history_list_fields_setting.xml", IO.FileMode.Create, IO.FileAccess.Write)
                     xmlSerializer.Serialize(fs, fieldsSetting)
                 End Using
             Else
