@@ -1056,7 +1056,7 @@ Partial Public NotInheritable Class DriverBillHistoryReport
         'txtFDiscount
         '
         Me.txtFDiscount.CanGrow = False
-        Me.txtFDiscount.DataField = "deduction"
+        Me.txtFDiscount.DataField = "discount"
         Me.txtFDiscount.Height = 0.1574803!
         Me.txtFDiscount.Left = 8.661417!
         Me.txtFDiscount.MultiLine = False
