@@ -196,9 +196,8 @@ Partial Public Class DriverBillHistoryWindow
                 Dim setting As DriverBillHistoryFieldsSetting = New DriverBillHistoryFieldsSetting() With {.Fields = fieldInfos, .IsShowNoCharge = _viewModel.IsShowNoCharge}
                 Dim serializer As XmlSerializer = New XmlSerializer(GetType(DriverBillHistoryFieldsSetting))
 
-                ' Truncate requires the file to exist already. SetSettings opens it with
-                ' OpenOrCreate on load, which creates it on first run.
-                Using writer As New System.IO.FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\driver_bill_history_fields_setting.xml", FileMode.Truncate, FileAccess.Write)
+                ' Create makes the file on the first save and truncates an existing one.
+                Using writer As New System.IO.FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\driver_bill_history_fields_setting.xml", FileMode.Create, FileAccess.Write)
                     serializer.Serialize(writer, setting)
                 End Using
             Else
@@ -242,6 +241,9 @@ Partial Public Class DriverBillHistoryWindow
                     ' A file created empty or left malformed makes Deserialize throw
                     ' InvalidOperationException. The handler below shows the message and leaves
                     ' the default layout.
+                    If Not File.Exists(ApplicationDeployment.CurrentDeployment.DataDirectory + "\driver_bill_history_fields_setting.xml") Then
+                        Exit Sub
+                    End If
                     Using reader As New System.IO.FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\driver_bill_history_fields_setting.xml", FileMode.OpenOrCreate, FileAccess.Read)
                         setting = CType(serializer.Deserialize(reader), DriverBillHistoryFieldsSetting)
                         If setting IsNot Nothing Then
