@@ -205,7 +205,7 @@ Partial Public NotInheritable Class DriverBillHomeDeliveryReport
         }
 
         If IsNumeric(value) Then
-            txt.Value = CDec(value).ToString("c")
+            txt.Value = CDec(value).ToString("c", Culture)
         Else
             txt.Value = value.ToString()
         End If
