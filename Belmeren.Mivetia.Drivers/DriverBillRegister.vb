@@ -171,10 +171,12 @@ Public NotInheritable Class DriverBillRegister
                 db.Rollback()
                 ' A new topmost Form is passed as the owner so the error message appears above
                 ' other windows.
-                MessageBox.Show(New Form() With {.TopMost = True},
+                Using owner As New Form() With {.TopMost = True}
+                    MessageBox.Show(owner,
                                 String.Format("下払請求データの書き込みに失敗しました。{0}{1}", vbCrLf, ex.Message),
                                 GetCurrentMethodName(MethodBase.GetCurrentMethod),
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Using
             End Try
         End Using
         Return result
