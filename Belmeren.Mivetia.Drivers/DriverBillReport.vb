@@ -234,7 +234,7 @@ Public NotInheritable Class DriverBillReport
             ' Values containing "(" stay text with a backslash inserted after each "(", so
             ' "(1,000)" becomes "(\1,000)". Other numeric values are formatted as currency.
             If IsNumeric(value) AndAlso Not value.ToString().Contains("(") Then
-                .Value = CDec(value).ToString("c")
+                .Value = CDec(value).ToString("c", Me.Culture)
             ElseIf value.ToString().Contains("(") Then
                 .Value = value.ToString().Replace("(", "(\")
             Else
