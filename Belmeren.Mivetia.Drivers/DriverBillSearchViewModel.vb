@@ -267,7 +267,7 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
         Return SelectedBill IsNot Nothing
     End Function
 
-    Private Sub [Detail]()
+    Private Async Sub [Detail]()
         Dim bill As DriverBill = SelectedBill
         Dim issued As Boolean = False
         Dim items As IEnumerable(Of DriverBill) = DataPresenterHelper.GetFilteredInItems(Of DriverBill)(DataPresenter)
@@ -283,8 +283,11 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
         End Using
 
         If issued Then
-            Search()
-            SelectedBill = bill
+            Await SearchAsync()
+            ' The search makes new rows, so the driver's row in the new list is selected. A
+            ' driver no longer listed leaves the search's first row selected.
+            Dim listed As DriverBill = Bills.FirstOrDefault(Function(b) b.DriverId = bill.DriverId)
+            If listed IsNot Nothing Then SelectedBill = listed
         End If
     End Sub
 
@@ -374,6 +377,10 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
     End Sub
 
     Private Async Sub Search()
+        Await SearchAsync()
+    End Sub
+
+    Private Async Function SearchAsync() As Task
         IsWorking = True
 
         Await Task.Run(Sub()
@@ -399,12 +406,13 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
                                SelectedBill = Bills.FirstOrDefault()
                            Else
                                Me.Bills = New ObservableCollection(Of DriverBill)()
+                               SelectedBill = Nothing
                            End If
 
                        End Sub)
 
         IsWorking = False
-    End Sub
+    End Function
 #End Region
 
 End Class
