@@ -126,9 +126,9 @@ Public Class DriverBillSearchWindow
                     .DriverGroupName = _viewModel.SelectedGroup?.Name
                     }
                 Dim s As New XmlSerializer(GetType(DriverBillSearchFieldsSetting))
-                ' Truncate empties the existing file first, so a shorter document leaves none
-                ' of the previous content behind.
-                Using fs As New FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_search_fields_setting.xml", FileMode.Truncate, FileAccess.Write)
+                ' Create empties an existing file first, so a shorter document leaves none
+                ' of the previous content behind, and makes the file when it is missing.
+                Using fs As New FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_search_fields_setting.xml", FileMode.Create, FileAccess.Write)
                     s.Serialize(fs, settings)
                 End Using
             Else
@@ -168,8 +168,8 @@ Public Class DriverBillSearchWindow
 
                     Dim fieldInfos As String = ""
                     Dim s As New XmlSerializer(GetType(DriverBillSearchFieldsSetting))
-                    ' OpenOrCreate leaves an empty file behind when none exists, so
-                    ' SaveSettings can later open it with Truncate. An empty or malformed file
+                    ' OpenOrCreate leaves an empty file behind when none exists.
+                    ' An empty or malformed file
                     ' makes Deserialize throw InvalidOperationException, which is handled
                     ' below by keeping the default layout.
                     Using fs As New FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_search_fields_setting.xml", FileMode.OpenOrCreate, FileAccess.Read)
