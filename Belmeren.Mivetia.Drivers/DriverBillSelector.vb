@@ -137,12 +137,12 @@ Public MustInherit Class DriverBillSelector
         sql.AppendLine("				-- 請求期間締日を基に給与レコードを選択する 2015/02/12 ")
         ' Only riders whose applicable salary record has a nonzero contract_base get a
         ' contract-only row. Riders without such a record are dropped by the inner join.
-        sql.AppendLine("				where @end_date between begin_date and end_date and contract_base != 0 and sakujo_flg = 0 ")
+        sql.AppendLine("				where @end_date between begin_date and end_date and sakujo_flg = 0 ")
         sql.AppendLine("				group by rider_id order by null) a ")
         ' Append rather than AppendLine, so the optional rider filter below lands inside the
         ' same ON clause. The two not exists tests that follow also continue this ON clause
         ' rather than a WHERE.
-        sql.Append("				    on s.rider_id = a.rider_id and s.begin_date = a.begin_date and s.sakujo_flg = 0 ) as mrs on mrs.rider_id = mr.id and mr.sakujo_flg = 0 ")
+        sql.Append("				    on s.rider_id = a.rider_id and s.begin_date = a.begin_date and s.sakujo_flg = 0 and s.contract_base != 0 ) as mrs on mrs.rider_id = mr.id and mr.sakujo_flg = 0 ")
         If riderId IsNot Nothing Then
             sql.AppendLine(" and mr.id = @rider_id ")
         Else
@@ -168,11 +168,10 @@ Public MustInherit Class DriverBillSelector
         sql.AppendLine("	mrs1.rider_id, ")
         sql.AppendLine("	coalesce(mrs1.deduction, 0) as deduction ")
         sql.AppendLine("from m_rider_salary mrs1 ")
-        ' The latest begin_date is taken over all of a rider's salary records, whether deleted
-        ' or not and whatever their range. The row is kept only if that same record is not
-        ' deleted and covers @end_date. A rider whose newest record starts after @end_date
-        ' gets no deduction row, unlike the salary lookup above.
-        sql.AppendLine("	inner join (select mrs.rider_id, max(mrs.begin_date) as latest from m_rider_salary mrs group by mrs.rider_id) mrs2 ")
+        ' The latest begin_date is taken over the rider's non-deleted salary records whose
+        ' range contains @end_date, as in the salary lookup above. The row is kept only if
+        ' that same record is not deleted and covers @end_date.
+        sql.AppendLine("	inner join (select mrs.rider_id, max(mrs.begin_date) as latest from m_rider_salary mrs where @end_date between mrs.begin_date and mrs.end_date and mrs.sakujo_flg = 0 group by mrs.rider_id) mrs2 ")
         sql.AppendLine("		on mrs1.rider_id = mrs2.rider_id and mrs1.begin_date = mrs2.latest ")
         sql.AppendLine("			and @end_date between mrs1.begin_date and mrs1.end_date and mrs1.sakujo_flg = 0; ")
 
@@ -602,8 +601,8 @@ Public MustInherit Class DriverBillSelector
         sql.AppendLine("-- 消費税率  ")
         sql.AppendLine("	dsr.tax_rate as tax_rate,  ")
         sql.AppendLine("-- 消費税  ")
-        ' This half always floors the tax, whatever TaxRoundType is set to.
-        sql.AppendLine("	floor(  ")
+        ' This half rounds the tax by TaxRoundType, as the first half does.
+        sql.AppendLine("	" & TaxRoundFunction() & "(  ")
         sql.AppendLine("		(coalesce(dsr.contract_base, 0)   ")
         sql.AppendLine("			+ coalesce(dsr.allowance1,  0)  ")
         sql.AppendLine("			+ coalesce(dsr.allowance2,  0)  ")
@@ -625,7 +624,7 @@ Public MustInherit Class DriverBillSelector
         sql.AppendLine("	coalesce(dsr.contract_base, 0)  ")
         sql.AppendLine("		+ coalesce(dsr.allowance1, 0)  ")
         sql.AppendLine("		+ coalesce(dsr.allowance2, 0)  ")
-        sql.AppendLine("		+ floor(  ")
+        sql.AppendLine("		+ " & TaxRoundFunction() & "(  ")
         sql.AppendLine("			(coalesce(dsr.contract_base, 0)   ")
         sql.AppendLine("				+ coalesce(dsr.allowance1, 0)  ")
         sql.AppendLine("				+ coalesce(dsr.allowance2, 0)  ")
@@ -846,6 +845,20 @@ Public MustInherit Class DriverBillSelector
 
         Return cmd
 
+    End Function
+
+    ''' <summary>
+    ''' Returns the SQL rounding function for tax from TaxRoundType; other values give floor.
+    ''' </summary>
+    Private Shared Function TaxRoundFunction() As String
+        Select Case SystemInfo.TaxRoundType
+            Case RoundType.Ceil
+                Return "ceil"
+            Case RoundType.Round
+                Return "round"
+            Case Else
+                Return "floor"
+        End Select
     End Function
 
 End Class
