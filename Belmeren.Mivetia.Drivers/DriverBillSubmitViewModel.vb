@@ -85,6 +85,8 @@ Public NotInheritable Class DriverBillSubmitViewModel : Inherits BaseViewModel
             Me.DiscountTotal = 0
             '税識別を初期化
             Me.IsHiddenTax = False
+            '発行済み表示を請求書に合わせる
+            Me.IsIssued = _Bill IsNot Nothing AndAlso _Bill.IsIssued
 
             If _Bill IsNot Nothing Then
                '該当ドライバーの全部類別伝票の細目を取得後、請求書の部類の該当ドライバーのものに絞り込む
