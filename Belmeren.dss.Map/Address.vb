@@ -146,7 +146,7 @@ Public NotInheritable Class Address
             Dim current As Boolean? = Me.Children(index).IsChecked
             If index = 0 Then
                 state = current
-            ElseIf state <> current Then
+            ElseIf Not state.Equals(current) Then
                 state = Nothing
                 Exit For
             End If
