@@ -152,7 +152,7 @@ Public NotInheritable Class AddressValidator
 			Validate = Me._search.JustifyPlaceName(address, Me._justifyAddress)
 
 			'先頭3文字が一致している場合のみOKとする
-			If address.Length >= 3 AndAlso Me._justifyAddress.Length >= 3 Then
+			If Validate AndAlso address.Length >= 3 AndAlso Me._justifyAddress.Length >= 3 Then
 				Dim addrHead As String = Left(address, 3)
 				Dim justifyHead As String = Left(Me._justifyAddress, 3)
 				Validate = addrHead = justifyHead
