@@ -51,8 +51,13 @@ Public MustInherit Class In23CityValidator
 		Dim result As Boolean = False
 
 		' The ward list is read from the database once and then kept for every later call. If
-		' that read fails, an empty list is kept, and every later check returns False.
-		If _Cities Is Nothing Then _Cities = GetCities()
+		' that read yields no wards, nothing is kept and the next call reads again.
+		Dim cityList As IEnumerable = _Cities
+		If cityList Is Nothing Then
+			Dim loaded As List(Of String) = GetCities()
+			If loaded.Count > 0 Then _Cities = loaded
+			cityList = loaded
+		End If
 
 		'住所リストをひと組ずつ処理する
 		Dim addresses = From add In addressList Where add <> ""
@@ -61,7 +66,7 @@ Public MustInherit Class In23CityValidator
 		For Each tempAddress In addresses
 			result = False
 			'東京23区か調査
-			For Each city As String In _Cities
+			For Each city As String In cityList
 				'アドレスが東京23区を含んでいる場合
 				If tempAddress.IndexOf(city, 0) = 0 Then
 					result = True
