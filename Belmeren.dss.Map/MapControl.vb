@@ -266,7 +266,7 @@ Public NotInheritable Class MapControl
             dd = AMRTV20Lib.CALCM.CALCM_LENGTH
         End If
         ' Rebuilds the config because it is replaced as a whole rather than edited field by field.
-        _RouteConfig = New RouteConfig(dd, _RouteConfig.Ferry, _RouteConfig.StartingPoint, _RouteConfig.UseTollway)
+        _RouteConfig = New RouteConfig(dd, _RouteConfig.Ferry, _RouteConfig.StartingPoint, _RouteConfig.UseTollway, _RouteConfig.UseVICS)
     End Sub
 
     ''' <summary>
@@ -441,7 +441,9 @@ Public NotInheritable Class MapControl
         Try
             MapFigure.AddFigure(Me._polyline)
         Catch ex As Exception
-            Windows.Forms.MessageBox.Show(New System.Windows.Forms.Form With {.TopMost = True}, String.Format("ルート図形の描画に失敗しました。{0}{1}{2}", vbCrLf, vbCrLf, ex.Message), "ルート検索", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Warning)
+            Using owner As New System.Windows.Forms.Form With {.TopMost = True}
+                Windows.Forms.MessageBox.Show(owner, String.Format("ルート図形の描画に失敗しました。{0}{1}{2}", vbCrLf, vbCrLf, ex.Message), "ルート検索", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Warning)
+            End Using
             Return
         End Try
         MapFigure.InMapVisible = True   ' ライン表示
