@@ -68,7 +68,7 @@ Public Module MapPresenter
                         ' The point added is the start of the segment whose end crossed the
                         ' threshold, not the crossing point itself.
                         movingPoints.Add(Enumerable.ElementAtOrDefault(points, i))
-                        targetPv += targetPv
+                        targetPv += interval * speed
                     End If
                 Next
             End If
@@ -116,7 +116,7 @@ Public Module MapPresenter
 
                     accumulatedPv += ExCalcDistance(ptX, ptY, nextPtX, nextPtY)
 
-                    If Equals(Enumerable.ElementAtOrDefault(points, i), foundPoints(foundIndex)) Then
+                    If foundIndex < foundPoints.Count AndAlso Equals(Enumerable.ElementAtOrDefault(points, i), foundPoints(foundIndex)) Then
                         distances.Add(accumulatedPv)
                         foundIndex += 1
                         accumulatedPv = 0
@@ -125,6 +125,7 @@ Public Module MapPresenter
                 Next
 
                 Dim targetPv As Integer = interval * speed
+                accumulatedPv = 0
                 For i As Integer = 0 To Enumerable.Count(points) - 2
                     Dim ptX, ptY, nextPtX, nextPtY As String
                     ptX = Enumerable.ElementAtOrDefault(points, i).X
@@ -167,7 +168,7 @@ Public Module MapPresenter
                     scheduleTimes.Add(dp.TotalSeconds / 60 / 60)
                 Next
 
-                Dim index As Integer = 1
+                Dim index As Integer = 0
                 For i As Integer = 0 To Enumerable.Count(points) - 2
                     Dim ptX, ptY, nextPtX, nextPtY As String
                     ptX = Enumerable.ElementAtOrDefault(points, i).X
@@ -201,7 +202,7 @@ Public Module MapPresenter
                     nextPtY = Enumerable.ElementAtOrDefault(points, i + 1).Y
                     accumulatedPv += ExCalcDistance(ptX, ptY, nextPtX, nextPtY)
 
-                    If indexesContainStop.Contains(i) Then
+                    If indexesContainStop.Contains(i) And i > 0 And index < speeds.Count - 1 Then
                         index += 1
                         ' At each stop index the threshold grows by the next leg's interval times
                         ' its speed, so each leg is spaced by its own speed.
