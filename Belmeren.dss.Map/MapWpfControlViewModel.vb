@@ -604,7 +604,7 @@ Public NotInheritable Class MapWpfControlViewModel
         ' Deferred query: Count and each index run the Select over RoutePoints again.
         Dim addressesQuery = RoutePoints.Select(Function(point) point.Address)
 
-        For i = 0 To addressesQuery.Count - 2
+        For i = 0 To addressesQuery.Count - 1
             builder.AppendLine(addressesQuery(i))
         Next
 
