@@ -39,13 +39,15 @@ Public Class AdobuteImporter
         ' is opened here. The pattern lookup above throws if no pattern has that name.
         Using connection = MySqlFacade.Create(ConnectionInfo.ConnectionString)
             Dim count As Integer = 0
-            ' A row is imported only when cell 1 parses as yyyyMMdd, cells 8 and 9 are not empty
-            ' and cell 11 is numeric; header and blank rows drop out here.
+            ' A row is imported only when cell 1 parses as yyyyMMdd, cells 2, 7, 8 and 9 are not
+            ' empty and cell 11 is numeric; header and blank rows drop out here.
             For Each r In sheet.Rows
                 '日付チェック
                 If ConverterModule.IsDateTime(r.Cells(1).Value, "yyyyMMdd") AndAlso
                    r.Cells(8).Value IsNot Nothing AndAlso
                    r.Cells(9).Value IsNot Nothing AndAlso
+                   r.Cells(2).Value IsNot Nothing AndAlso
+                   r.Cells(7).Value IsNot Nothing AndAlso
                    IsNumeric(r.Cells(11).Value) Then
 
                     Dim qty_400 = CType(r.Cells(11).Value, Decimal)
