@@ -50,8 +50,8 @@ Public NotInheritable Class ChargeViewModel
 	''' <summary> クラスの新しいインスタンスを作成します。 </summary>
 	''' <remarks></remarks>
 	Public Sub New(ByVal info As OperatorInfo)
-		Initialize()
 		Me.OperatorInfo = info
+		Initialize()
 		Me.ChargeNamer = New ChargeNamer
 		Me.SelectedTabIndex = 0
 		If SystemInfo.HasInstance Then
@@ -601,7 +601,7 @@ Public NotInheritable Class ChargeViewModel
 	Public ReadOnly Property TaxCommand As ViewModelCommand
 		Get
 			If Me._TaxCommand Is Nothing Then
-				Me._TaxCommand = New ViewModelCommand(AddressOf Me.Tax, AddressOf Me.CanExecute)
+				Me._TaxCommand = New ViewModelCommand(AddressOf Me.Tax, Function() Me.CanExecute() AndAlso Me.CanTax())
 			End If
 			Return Me._TaxCommand
 		End Get
