@@ -408,18 +408,21 @@ Public NotInheritable Class ClosingViewModel
         ' kept and marked "削除済".
         Dim cl = searcher.GetCollection()
 
+        ' The row put in the lists is assigned to Current afterwards, so _Origin is that row and
+        ' paging finds it at the same position.
         If cl.Any Then
+            OriginOrders(idx1) = cl.First()
+            FilteredInOrders(idx2) = cl.First()
             Current = cl.First()
         Else
             If Current.削除フラグ Then
                 Current.配送状態 = "削除済"
             End If
+            Dim row = Current
+            OriginOrders(idx1) = row
+            FilteredInOrders(idx2) = row
+            Current = row
         End If
-
-        ' When a row was reloaded, _Origin is that row, so after this paging finds it at the same
-        ' position.
-        OriginOrders(idx1) = Current
-        FilteredInOrders(idx2) = Current
 
         DeleteCommand.RaiseCanExecuteChanged()
         UpdateCommand.RaiseCanExecuteChanged()
