@@ -1300,9 +1300,9 @@ Public NotInheritable Class CustomerViewModel
                 ' Replace removes every occurrence of the prefecture name. With prefecture name N
                 ' and a selected "N" + "rest", Address becomes "rest".
                 Address = w.SelectedAddress.Replace(p.Name, "")
-                ' The house number is emptied on the model directly. This raises no SubAddress
-                ' notification and skips the change check the property setter performs.
-                _Customer.SubAddress = ""
+                ' The house number is emptied through the property, so the view is notified and
+                ' the change check runs.
+                Me.SubAddress = ""
             End If
         End Using
     End Sub
@@ -1567,6 +1567,8 @@ Public NotInheritable Class CustomerViewModel
         ' SystemInfo. Without it, the rebuild below would dereference Nothing.
         If Not SystemInfo.HasInstance Then Return
         AddressSearchCommand.RaiseCanExecuteChanged()
+        ClearCommand.RaiseCanExecuteChanged()
+        CopyClientCommand.RaiseCanExecuteChanged()
         CopyToOrderNoteCommand.RaiseCanExecuteChanged()
         EditCommand.RaiseCanExecuteChanged()
         JustifyAddressCommand.RaiseCanExecuteChanged()
