@@ -104,7 +104,7 @@ Public NotInheritable Class DriverAppointmentViewModel
                 _IsVisibleHasAppointment = Value
                 RaisePropertyChanged(NameOf(IsVisibleHasAppointment))
                 ' Only resources with an appointment in the loaded collections stay visible, and
-                ' the result is not recomputed when Update reloads another date.
+                ' Update recomputes the result when it reloads another date.
                 If Value Then
                     SetHiddenNonAppointmentDrivers()
                     ' The field is set directly so the Driver setter does not run and override
@@ -324,8 +324,8 @@ Public NotInheritable Class DriverAppointmentViewModel
     End Property
 
     ''' <summary>
-    ''' Only the appointment and journal collections are replaced. Resources, calendars, visibility
-    ''' and SelectedDate stay as they were.
+    ''' Only the appointment and journal collections are replaced. Resources, calendars and
+    ''' SelectedDate stay as they were; visibility is recomputed while the appointment filter is on.
     ''' </summary>
     Private Sub Update(selectedDate As DateTime)
         Appointments = DriverAppointments.Create(selectedDate)
@@ -334,6 +334,7 @@ Public NotInheritable Class DriverAppointmentViewModel
         ' used by the first.
         Appointments2 = DriverAppointments.Create(selectedDate)
         Journals2 = DriverJournals2.Create(selectedDate)
+        If IsVisibleHasAppointment Then SetHiddenNonAppointmentDrivers()
     End Sub
 
 #End Region
