@@ -261,6 +261,7 @@ Public NotInheritable Class DriverControlViewModel
                                                      vbNewLine, vbNewLine, orderCode, vbNewLine,
                                                      SystemInfo.Value("DriverJapaneseName"), driverCode),
                                 "登録完了", MessageBoxButton.OK, MessageBoxImage.None)
+                owner.Close()
             End If
         End If
     End Sub
