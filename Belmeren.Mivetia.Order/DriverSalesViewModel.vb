@@ -230,6 +230,7 @@ Public NotInheritable Class DriverSalesViewModel
         Me.Driver = Nothing
 
         Me.SalesList.Clear()
+        PrintCommand.RaiseCanExecuteChanged()
 
     End Sub
 
@@ -257,9 +258,18 @@ Public NotInheritable Class DriverSalesViewModel
 
     End Function
 
+    ' Driver and dates used by the last search; the report header shows these.
+    Private _SearchedDriver As dss.Business.Driver
+    Private _SearchedBeginDate As DateTime
+    Private _SearchedEndDate As DateTime
+
     Private Sub Search()
+        Dim list = DriverSalesWindowModel.GetCollection(Driver.DriverId, BeginDate, EndDate)
+        _SearchedDriver = Driver
+        _SearchedBeginDate = BeginDate
+        _SearchedEndDate = EndDate
         ' Replacing the list through the setter re-evaluates PrintCommand.
-        Me.SalesList = DriverSalesWindowModel.GetCollection(Driver.DriverId, BeginDate, EndDate)
+        Me.SalesList = list
     End Sub
 
 #End Region
@@ -267,18 +277,28 @@ Public NotInheritable Class DriverSalesViewModel
 #Region "内部メソッド"
 
     ''' <summary>
-    ''' This reads Driver, so a driver must be selected when it is called. The report always gets
+    ''' This reads the driver and dates of the last search, or the current Driver and dates if no
+    ''' search has run, in which case a driver must be selected. The report always gets
     ''' exactly one header entry.
     ''' </summary>
     Friend Function GetSalesInfo() As IEnumerable(Of DriverSalesInfo)
 
         Dim infos = New List(Of DriverSalesInfo)
 
+        Dim drv = _SearchedDriver
+        Dim bDate = _SearchedBeginDate
+        Dim eDate = _SearchedEndDate
+        If drv Is Nothing Then
+            drv = Driver
+            bDate = Me.BeginDate
+            eDate = Me.EndDate
+        End If
+
         infos.Add(New DriverSalesInfo() _
-            With {.DriverCode = Driver.DriverCode, _
-                  .DriverName = Driver.Name, _
-                  .BeginDate = Me.BeginDate, _
-                  .EndDate = Me.EndDate})
+            With {.DriverCode = drv.DriverCode, _
+                  .DriverName = drv.Name, _
+                  .BeginDate = bDate, _
+                  .EndDate = eDate})
 
 
         Return infos
