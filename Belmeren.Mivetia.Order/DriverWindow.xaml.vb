@@ -33,10 +33,14 @@ Public NotInheritable Class DriverWindow
 
 #Region "Private Methods"
     ''' <summary>
-    ''' Detail acts on the grid's selected row (DataItem), which may not be the row whose button was
-    ''' clicked.
+    ''' Detail acts on the row whose button was clicked, which becomes the grid's selected row (DataItem)
+    ''' first.
     ''' </summary>
     Public Sub ShowDetail(sender As Object, e As RoutedEventArgs)
+        Dim element = TryCast(sender, FrameworkElement)
+        If element IsNot Nothing AndAlso element.DataContext IsNot Nothing Then
+            _viewModel.DataItem = element.DataContext
+        End If
         _viewModel.DetailCommand.Execute()
     End Sub
 #End Region
