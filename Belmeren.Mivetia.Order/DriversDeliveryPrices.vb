@@ -168,9 +168,10 @@ Public NotInheritable Class DriversDeliveryPrice
                     db.Commit()
 
                 Catch ex As Exception
-                    ' A failure is rolled back and not rethrown, so the caller cannot tell whether
-                    ' the row was removed.
+                    ' A failure is rolled back and rethrown, so the caller knows the row was not
+                    ' removed.
                     db.Rollback()
+                    Throw
                 End Try
             End Using
         End Using
@@ -206,9 +207,10 @@ Public NotInheritable Class DriversDeliveryPrice
                     db.Commit()
 
                 Catch ex As Exception
-                    ' A failure is rolled back and not rethrown, so the caller cannot tell whether
-                    ' the row was inserted.
+                    ' A failure is rolled back and rethrown, so the caller knows the row was not
+                    ' inserted.
                     db.Rollback()
+                    Throw
                 End Try
             End Using
         End Using
@@ -247,9 +249,10 @@ Public NotInheritable Class DriversDeliveryPrice
                     db.Commit()
 
                 Catch ex As Exception
-                    ' A failure is rolled back and not rethrown, so the caller cannot tell whether
-                    ' the row changed.
+                    ' A failure is rolled back and rethrown, so the caller knows the row did not
+                    ' change.
                     db.Rollback()
+                    Throw
                 End Try
             End Using
         End Using
