@@ -285,6 +285,9 @@ Public NotInheritable Class HistoryViewModel
         If (Me.Orders.Any) Then
             Me.Order = Me.Orders.First
             Me.HasData = True
+        Else
+            Me.Order = Nothing
+            Me.HasData = False
         End If
     End Sub
 
