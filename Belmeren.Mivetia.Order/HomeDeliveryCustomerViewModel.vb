@@ -225,6 +225,8 @@ Public Class HomeDeliveryCustomerViewModel
         End If
 
         Me.CustomerDeliveries.Add(cdi)
+
+        RaiseCanExecuteChanged()
     End Sub
 
 #End Region
@@ -435,6 +437,10 @@ Public Class HomeDeliveryCustomerViewModel
                 ' Uses its own setting name, so this notice can be suppressed apart from the
                 ' delete prompt.
                 NativeMethods.SHMessageBoxCheck(WindowHelper.GetCurrentWindowHandle(), "顧客宅配便を更新しました。", "顧客宅配便管理", 0, 0, "Belmeren.dss.Order.HomeDeliveryCustomerViewModel.Update")
+
+                ' The reload runs only after a successful save, so a failed save keeps the edits.
+                ' The assignment also retakes the snapshot.
+                Me.CustomerDeliveries = CustomerDeliveris.Create()
             Else
                 MessageBox.Show(New Window With {.Topmost = True},
                                 "更新に失敗しました。しばらく時間を置いてから再度実行ください。",
@@ -442,10 +448,6 @@ Public Class HomeDeliveryCustomerViewModel
                                 MessageBoxButton.OK,
                                 MessageBoxImage.Exclamation)
             End If
-
-            ' The reload runs after success and failure alike, so unsaved edits are dropped after
-            ' a failed save. The assignment also retakes the snapshot.
-            Me.CustomerDeliveries = CustomerDeliveris.Create()
         Finally
             Mouse.OverrideCursor = Nothing
         End Try
