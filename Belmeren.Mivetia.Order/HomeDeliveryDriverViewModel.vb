@@ -182,6 +182,8 @@ Public Class HomeDeliveryDriverViewModel : Inherits BaseViewModel
 
 	Private _SelectedDriverDelivery As DriversDeliveryPrice
 
+	Private _selectedDriverDeliveryListener As WeakEvents.PropertyChangedWeakEventListener
+
 	Public Property SelectedDriverDelivery() As DriversDeliveryPrice
 		Get
 			Return _SelectedDriverDelivery
@@ -191,6 +193,12 @@ Public Class HomeDeliveryDriverViewModel : Inherits BaseViewModel
 			_SelectedDriverDelivery = value
 			RaisePropertyChanged("SelectedDriverDelivery")
 
+			If _selectedDriverDeliveryListener IsNot Nothing Then
+				Me.CompositeDisposable.Remove(_selectedDriverDeliveryListener)
+				_selectedDriverDeliveryListener.Dispose()
+				_selectedDriverDeliveryListener = Nothing
+			End If
+
 			If _SelectedDriverDelivery IsNot Nothing Then
 				' Toggling IsChecked on the selected row refreshes command states. The
 				' listener goes into CompositeDisposable so it is released with the view
@@ -198,6 +206,7 @@ Public Class HomeDeliveryDriverViewModel : Inherits BaseViewModel
 				Dim listener = New WeakEvents.PropertyChangedWeakEventListener(_SelectedDriverDelivery)
 				listener.Add("IsChecked", AddressOf OnOrderPropertyChanged)
 				Me.CompositeDisposable.Add(listener)
+				_selectedDriverDeliveryListener = listener
 			End If
 
 			RaiseCanExecuteChanged()
@@ -392,8 +401,8 @@ Public Class HomeDeliveryDriverViewModel : Inherits BaseViewModel
 	Private Function CanUpdate() As Boolean
 		If DriverDeliveries Is Nothing Then Return False
 
-		' Saving is disabled while the list is empty.
-		Return DriverDeliveries.Any
+		' Saving is disabled while both the list and the snapshot are empty.
+		Return DriverDeliveries.Any OrElse (_originDriverDeliveries IsNot Nothing AndAlso _originDriverDeliveries.Any)
 	End Function
 
 	Private Sub Update()
