@@ -148,7 +148,7 @@ Public Class HomeDeliveryMasterViewModel : Inherits BaseViewModel
         Deliveries.Add(reocrd)
         ' Keeps the comparison copy in step with the added row so the new row is not the only
         ' difference from it.
-        _originDeliveries.Add(DeepCopy(reocrd))  '比較用の状態に追加
+        _originDeliveries?.Add(DeepCopy(reocrd))  '比較用の状態に追加
         NewName = Nothing                            '入力欄の値を空にする
         RaiseCanExecuteChanged()
 
@@ -282,7 +282,7 @@ Public Class HomeDeliveryMasterViewModel : Inherits BaseViewModel
             For i = (delItems.Count - 1) To 0 Step -1
                 Me.Deliveries.Remove(delItems(i))
             Next
-            DeleteCommand.RaiseCanExecuteChanged()
+            RaiseCanExecuteChanged()
         End If
     End Sub
 
@@ -363,6 +363,7 @@ Public Class HomeDeliveryMasterViewModel : Inherits BaseViewModel
         AllCheckCommand.RaiseCanExecuteChanged()
         AllUncheckCommand.RaiseCanExecuteChanged()
         DeleteCommand.RaiseCanExecuteChanged()
+        PrintCommand.RaiseCanExecuteChanged()
         UpdateCommand.RaiseCanExecuteChanged()
     End Sub
 
