@@ -127,7 +127,7 @@ Public Class HomeDeliveryViewModel
             Me.RaisePropertyChanged("AccountDate")
 
             If Me._AccountDate IsNot Nothing Then
-                Me.Charge?.SetTaxRate(Me.RegistDate)
+                Me.Charge?.SetTaxRate(Me._AccountDate)
             End If
         End Set
     End Property
@@ -535,6 +535,12 @@ Public Class HomeDeliveryViewModel
             Me._SelectedDriverDelivery = value
             Me.RaisePropertyChanged("SelectedDriverDelivery")
 
+            If Me._SelectedDriverDeliveryListener IsNot Nothing Then
+                Me.CompositeDisposable.Remove(Me._SelectedDriverDeliveryListener)
+                Me._SelectedDriverDeliveryListener.Dispose()
+                Me._SelectedDriverDeliveryListener = Nothing
+            End If
+
             ' Watches Total on the selected driver line so the command states follow edits to it.
             If value IsNot Nothing Then
                 Dim l As _
@@ -544,12 +550,14 @@ Public Class HomeDeliveryViewModel
                         Me.RaiseCanExecuteChanged()
                     End Sub)
                 Me.CompositeDisposable.Add(l)
+                Me._SelectedDriverDeliveryListener = l
             End If
 
             Me.RaiseCanExecuteChanged()
         End Set
     End Property
     Private _SelectedDriverDelivery As DriverDelivery
+    Private _SelectedDriverDeliveryListener As PropertyChangedWeakEventListener
 
     Public Property SlipType As SlipTypes
         Get
@@ -907,8 +915,8 @@ L01:
         Me.SelectedDelivery = Nothing
         Me.Driver = Nothing
 
-        Me.AccountDate = Nothing
         Me.RegistDate = ServerDate.Now
+        Me.AccountDate = Me.RegistDate
         Me.AccountNote = Nothing
         Me.OrderNote = Nothing
 
@@ -1524,6 +1532,10 @@ L01:
                                                Function(p)
                                                    Return p.Id = order.配送種別ID
                                                End Function)
+
+                           If Me.Charge IsNot Nothing Then
+                               Me.Charge.Dispose()
+                           End If
 
                            Me.Charge = New Charge With _
                                {
