@@ -102,8 +102,8 @@ Public Class MileBexImporter
                                .OrderNo = DeliveryOrderNo.Account
                            }
                         ' 搬入先の指定
-                        Dim name = row.Cells(4).Value.ToString().Trim()
-                        Dim subAddress = row.Cells(3).Value.ToString().Trim()
+                        Dim name = If(row.Cells(4).Value?.ToString(), "").Trim()
+                        Dim subAddress = If(row.Cells(3).Value?.ToString(), "").Trim()
                         ' Matches a prefecture whose name starts the address in column D.
                         Dim pref As Prefecture = prefectures.FirstOrDefault(Function(p) subAddress.IndexOf(p.Name) = 0)
                         ' Falls back to the default prefecture when the matched entry's Id is
