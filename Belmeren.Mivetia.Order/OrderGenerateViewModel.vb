@@ -20,6 +20,7 @@ Public Class OrderGenerateViewModel
     End Property
 
     Private _SelectedOrder As SpotOrder
+    Private _SelectedOrderListener As Livet.EventListeners.WeakEvents.PropertyChangedWeakEventListener
     ''' <summary>データグリッドで選択した行</summary>
     Public Property SelectedOrder() As SpotOrder
         Get
@@ -31,12 +32,18 @@ Public Class OrderGenerateViewModel
                 Me.RaisePropertyChanged("SelectedOrder")
 
                 ' Only the selected row is watched, so ticking its check box re-evaluates the
-                ' commands. Each selection adds a listener to CompositeDisposable, which releases
-                ' it when the view model is disposed.
+                ' commands. Each selection replaces the previous listener, and CompositeDisposable
+                ' releases the current one when the view model is disposed.
+                If Not _SelectedOrderListener Is Nothing Then
+                    Me.CompositeDisposable.Remove(_SelectedOrderListener)
+                    _SelectedOrderListener.Dispose()
+                    _SelectedOrderListener = Nothing
+                End If
                 If Not _SelectedOrder Is Nothing Then
                     Dim listener = New Livet.EventListeners.WeakEvents.PropertyChangedWeakEventListener(_SelectedOrder)
                     listener.Add("IsChecked", New System.ComponentModel.PropertyChangedEventHandler(Sub(sender, e) Me.RaiseCanExecuteChanged))
                     Me.CompositeDisposable.Add(listener)
+                    _SelectedOrderListener = listener
                 End If
 
                 Me.RaiseCanExecuteChanged()
@@ -206,21 +213,25 @@ Public Class OrderGenerateViewModel
 
         Me.IsWorking = True
 
-        ' Cleared first so the grid is empty while the file is read. The setter then replaces the
-        ' whole collection.
-        Me.Orders.Clear()
+        Try
+            ' Cleared first so the grid is empty while the file is read. The setter then replaces the
+            ' whole collection.
+            Me.Orders.Clear()
 
-        '表示する情報を取得 / UI(というかWindows)をブロックさせないようTask内で処理
-        Await System.Threading.Tasks.Task.Run(Sub()
-                                                  ' The importer type is chosen by name at run time
-                                                  ' from SystemInfo.ImporterClassName. It must derive
-                                                  ' from ExcelImporter(Of SpotOrder) and have a
-                                                  ' parameterless constructor.
-                                                  Dim importer As ExcelImporter(Of SpotOrder) = CType(System.Activator.CreateInstance(System.Type.GetType(Belmeren.dss.Forms2.SystemInfo.ImporterClassName)), ExcelImporter(Of SpotOrder))
-                                                  Me.Orders = New System.Collections.ObjectModel.ObservableCollection(Of SpotOrder)(importer.Import(filePath, Me))
-                                              End Sub)
-
-        Me.IsWorking = False
+            '表示する情報を取得 / UI(というかWindows)をブロックさせないようTask内で処理
+            Await System.Threading.Tasks.Task.Run(Sub()
+                                                      ' The importer type is chosen by name at run time
+                                                      ' from SystemInfo.ImporterClassName. It must derive
+                                                      ' from ExcelImporter(Of SpotOrder) and have a
+                                                      ' parameterless constructor.
+                                                      Dim importer As ExcelImporter(Of SpotOrder) = CType(System.Activator.CreateInstance(System.Type.GetType(Belmeren.dss.Forms2.SystemInfo.ImporterClassName)), ExcelImporter(Of SpotOrder))
+                                                      Me.Orders = New System.Collections.ObjectModel.ObservableCollection(Of SpotOrder)(importer.Import(filePath, Me))
+                                                  End Sub)
+        Catch ex As Exception
+            System.Windows.MessageBox.Show(ex.Message, "インポート")
+        Finally
+            Me.IsWorking = False
+        End Try
     End Sub
 #End Region
 
@@ -256,33 +267,41 @@ Public Class OrderGenerateViewModel
 
         ' A new Topmost window is the owner so the box appears above other windows. No is the
         ' default, so Enter does not start generation.
+        Dim confirmOwner As New System.Windows.Window With {.Topmost = True}
         Dim answer As System.Windows.MessageBoxResult = System.Windows.MessageBox.Show(
-            New System.Windows.Window With {.Topmost = True},
+            confirmOwner,
             String.Format("チェックが ON のレコード {0} 件を対象に伝票を作成します。", targetOrders.Count),
             "伝票一括生成",
             System.Windows.MessageBoxButton.YesNo,
             System.Windows.MessageBoxImage.None,
             System.Windows.MessageBoxResult.No)
+        confirmOwner.Close()
 
         If answer <> System.Windows.MessageBoxResult.Yes Then Exit Sub
 
         '伝票を作成する / UI(というかWindows)をブロックさせないようTask内で処理
         Me.IsWorking = True
 
-        Dim newSpotOrders As IEnumerable(Of SpotOrder) = Nothing
-        Await System.Threading.Tasks.Task.Run(Sub()
-                                                  ' This runs off the UI thread, and newSpotOrders is
-                                                  ' read only after the Await.
-                                                  newSpotOrders = OrderGenerator.Execute(Me.OperatorInfo, targetOrders)
-                                              End Sub)
-        '↓ユーザーに承認を求める描画を実行するため、UIスレッドに戻る
+        Try
+            Dim newSpotOrders As IEnumerable(Of SpotOrder) = Nothing
+            Await System.Threading.Tasks.Task.Run(Sub()
+                                                      ' This runs off the UI thread, and newSpotOrders is
+                                                      ' read only after the Await.
+                                                      newSpotOrders = OrderGenerator.Execute(Me.OperatorInfo, targetOrders)
+                                                  End Sub)
+            '↓ユーザーに承認を求める描画を実行するため、UIスレッドに戻る
 
-        System.Windows.MessageBox.Show(
-          New System.Windows.Window With {.Topmost = True},
-          String.Format("{0} 件中 {1} 件の伝票を登録しました。", targetOrders.Count, newSpotOrders.Count(Function(o) o.Code <> "")),
-          "伝票一括生成")
-
-        Me.IsWorking = False
+            Dim resultOwner As New System.Windows.Window With {.Topmost = True}
+            System.Windows.MessageBox.Show(
+              resultOwner,
+              String.Format("{0} 件中 {1} 件の伝票を登録しました。", targetOrders.Count, newSpotOrders.Count(Function(o) o.Code <> "")),
+              "伝票一括生成")
+            resultOwner.Close()
+        Catch ex As Exception
+            System.Windows.MessageBox.Show(ex.Message, "伝票一括生成")
+        Finally
+            Me.IsWorking = False
+        End Try
 
     End Sub
 #End Region
