@@ -39,6 +39,7 @@ Public NotInheritable Class OrderGenerator
         ' An empty sequence returns without opening any connection.
         If orders.Any = False Then Return orders
 
+        Dim registered As New List(Of SpotOrder)
         For Each o In orders
             ' Each order gets its own connection and RepeatableRead transaction, so a failure
             ' rolls back only that order and earlier orders stay committed.
@@ -48,15 +49,17 @@ Public NotInheritable Class OrderGenerator
                     'オーダの登録
                     o.RegisterSpot(connection, info.OperatorId, SystemInfo.IsRegistOrderSameTimeDeliverer)
                     connection.Commit()
+                    registered.Add(o)
                 Catch mex As MySql.Data.MySqlClient.MySqlException
-                    ' After a MySQL error this order is rolled back, a message is shown, and the
-                    ' loop moves on to the next order.
+                    ' After a MySQL error this order is rolled back, a message is shown, and
+                    ' registration stops.
                     connection.Rollback()
 
                     MessageBox.Show($"問題が発生したため伝票の登録に失敗しました。登録を中断します。{vbCrLf}時間をおいてから再度実行してください。{mex.Message}",
                                     GetCurrentMethodName(Reflection.MethodBase.GetCurrentMethod()),
                                     MessageBoxButton.OK,
                                     MessageBoxImage.Error)
+                    Exit For
                 Catch ex As Exception
                     ' Any other error rolls back this order and rethrows, so later orders are not
                     ' registered.
@@ -66,8 +69,8 @@ Public NotInheritable Class OrderGenerator
             End Using
         Next
 
-        ' The same sequence is returned, including orders whose registration failed.
-        Return orders
+        ' Only the orders that were registered are returned.
+        Return registered
     End Function
 
     ''' <summary>
