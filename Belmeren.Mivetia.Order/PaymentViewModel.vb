@@ -251,12 +251,13 @@ Public NotInheritable Class PaymentViewModel
             Return Me.GetPaymentWay()
         End Get
         Set(ByVal value As dss.Business.PaymentWay)
-            ' The comparison is against that last passed value, not against the getter's
-            ' result. SetPaymentWay runs only when the value differs from it.
-            If Me._PaymentWay <> value Then
-                Me._PaymentWay = value
-                Me.SetPaymentWay(value)
+            ' SetPaymentWay runs on every assignment, so the flags follow the value even after
+            ' they were changed elsewhere. A change is raised when the getter's result differs.
+            Dim previous As dss.Business.PaymentWay = Me.GetPaymentWay()
+            Me._PaymentWay = value
+            Me.SetPaymentWay(value)
 
+            If previous <> Me.GetPaymentWay() Then
                 Me.RaisePropertyChanged("PaymentWay")
             End If
         End Set
