@@ -823,11 +823,13 @@ Public NotInheritable Class SpotOrder
         yotei_time = dr("deliver_yotei_time").ToString()
         ' An "HH:mm" parse with no date part gives today's date at that time, the same day the
         ' fallback below uses.
-        If DateTime.TryParseExact(yotei_time, "HH:mm", System.Globalization.CultureInfo.CurrentCulture,
+        If yotei_time = "" Then
+            yotei_date = DateTime.Today
+        ElseIf DateTime.TryParseExact(yotei_time, "HH:mm", System.Globalization.CultureInfo.CurrentCulture,
                 System.Globalization.DateTimeStyles.None, yotei_date) = False Then
             ' The fallback takes the first two colon-separated parts. "9:30" becomes today at
             ' 09:30, and "09:30:00" becomes today at 09:30 with the seconds dropped. An empty
-            ' time, which the query returns for a null yotei_time, has no second part and throws.
+            ' time, which the query returns for a null yotei_time, is taken as today at midnight.
             Dim times As String() = yotei_time.Split(System.Convert.ToChar(":"))
 
             yotei_date = DateTime.Today.Add(
@@ -844,7 +846,9 @@ Public NotInheritable Class SpotOrder
         ' yotei_date is reused here. Both branches overwrite it, so nothing from the deliver time
         ' carries over.
         yotei_time = dr("receipt_yotei_time").ToString()
-        If DateTime.TryParseExact(yotei_time, "HH:mm", System.Globalization.CultureInfo.CurrentCulture,
+        If yotei_time = "" Then
+            yotei_date = DateTime.Today
+        ElseIf DateTime.TryParseExact(yotei_time, "HH:mm", System.Globalization.CultureInfo.CurrentCulture,
                 System.Globalization.DateTimeStyles.None, yotei_date) = False Then
             Dim times As String() = yotei_time.Split(System.Convert.ToChar(":"))
 
