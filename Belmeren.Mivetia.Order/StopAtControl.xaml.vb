@@ -121,9 +121,9 @@ Public NotInheritable Class StopAtControl
 
            ' A press inside a row being edited starts no drag.
            If row.IsEditing Then Return
-           _isDragging = True
 
            If TypeOf row.Item Is DataRowView Then
+               _isDragging = True
                DraggedItem = row.Item
                ' The texts are captured on press, so the popup shows the pressed row for the
                ' whole drag.
@@ -139,7 +139,7 @@ Public NotInheritable Class StopAtControl
            If TypeOf selectedData Is DataRowView Then
                Dim _selectedRowView As DataRowView = _viewModel.DataItem
                ' 選択行に変化有り？
-               If _selectedRowView Is Nothing OrElse DraggedItem IsNot _selectedRowView Then
+               If _selectedRowView IsNot Nothing AndAlso DraggedItem IsNot _selectedRowView Then
                    Dim _dest As DataTable = _viewModel.StopAtList.Table
                    ' The row's values are copied into a new row before Remove detaches the
                    ' original, and that new row is what gets reinserted.
@@ -199,9 +199,10 @@ Public NotInheritable Class StopAtControl
                                         ByVal e As System.Windows.DependencyPropertyChangedEventArgs) Handles Me.DataContextChanged
            If e.NewValue Is Nothing Then Return
 
+           Dim previousClient As CustomerViewModel = ClientViewModel
            _viewModel = Me.DataContext
 
-           _viewModel.ClientViewModel = ClientViewModel
+           _viewModel.ClientViewModel = If(previousClient, _viewModel.ClientViewModel)
            _viewModel.EditCommand.ExecuteAction = AddressOf EditCustomer
            gridStopAt.CommandBindings.Add(New CommandBinding(_viewModel.EditCommand))
        End Sub
@@ -222,7 +223,9 @@ Public NotInheritable Class StopAtControl
            Try
                If Not _viewModel.CustomerViewModel.ValidateInput() Then
                    ' The owner is a new Topmost window, so the warning appears in front.
-                   MessageBox.Show(New Window With {.Topmost = True}, customerStopAt.ErrorMessage, "入力エラー", MessageBoxButton.OK, MessageBoxImage.Warning)
+                   Dim ownerWindow As New Window With {.Topmost = True}
+                   MessageBox.Show(ownerWindow, customerStopAt.ErrorMessage, "入力エラー", MessageBoxButton.OK, MessageBoxImage.Warning)
+                   ownerWindow.Close()
                    Return
                End If
 
