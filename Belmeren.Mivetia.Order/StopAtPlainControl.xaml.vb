@@ -72,9 +72,9 @@ Public NotInheritable Class StopAtPlainControl
         ' A Nothing table is ignored, so the previous stop list stays and CountChanged is not
         ' raised.
         If source IsNot Nothing Then
-            ' The view model keeps the DefaultView, and the Table getter reads the table back from
-            ' it.
-            _viewModel.StopAtList = source.DefaultView
+            ' The view model keeps its own view of the table, and the Table getter reads the table
+            ' back from it.
+            _viewModel.StopAtList = New DataView(source, source.DefaultView.RowFilter, source.DefaultView.Sort, source.DefaultView.RowStateFilter)
             If Not _isLockEvent Then
                 RaiseEvent CountChanged(Me, New System.Windows.RoutedEventArgs)
             End If
