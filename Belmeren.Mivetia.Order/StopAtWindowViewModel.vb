@@ -117,8 +117,10 @@ Public NotInheritable Class StopAtWindowViewModel
             ' it watches.
             MyBase.OperatorInfo = value
             SetViewModels()
-            ' A new window starts as delivery.
-            IsStopAtDeliver = True
+            ' A new window with no type chosen yet starts as delivery.
+            If Not IsStopAtReceipt AndAlso Not IsStopAtBoth Then
+                IsStopAtDeliver = True
+            End If
             Dim pcListner = New PropertyChangedWeakEventListener(_CustomerViewModel, Sub(sender As Object, e As PropertyChangedEventArgs)
                                                                                          ' Any customer property change re-evaluates
                                                                                          ' CanAccept, because the empty-customer check
