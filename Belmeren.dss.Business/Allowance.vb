@@ -189,6 +189,7 @@ Public NotInheritable Class Allowance
                 ' Rollback runs inside the Using block, so it happens before the connection is
                 ' disposed.
                 db.Rollback()
+                Throw
             End Try
         End Using
     End Sub
@@ -205,6 +206,7 @@ Public NotInheritable Class Allowance
 
             Catch ex As Exception
                 db.Rollback()
+                Throw
 
             End Try
         End Using
@@ -309,6 +311,7 @@ Public NotInheritable Class Allowance
 
             Catch ex As Exception
                 db.Rollback()
+                Throw
 
             End Try
         End Using
