@@ -72,7 +72,7 @@ Partial Public NotInheritable Class AreaTableWindow
         ' The cell is the Border that hosts the GcNumber, because the Grid row and column are
         ' attached to the Border and not to the number box.
         Dim number As GcNumber = TryCast(e.Source, GcNumber)
-        Dim border As Border = TryCast(number.Parent, Border)
+        Dim border As Border = TryCast(number?.Parent, Border)
 
         ' e.Handled is never set, so after focus moves the key still goes on to the GcNumber. Only
         ' Down, Left and Up are matched, and at most one of the three calls acts on a given key.
