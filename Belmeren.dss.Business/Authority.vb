@@ -93,7 +93,7 @@ Public NotInheritable Class Authority
     Public Overloads Function Equals(other As Authority) As Boolean Implements IEquatable(Of Authority).Equals
         ' Name is compared with the VB = operator, where Nothing and an empty string count as
         ' equal.
-        Return Me.Id = other.Id AndAlso Me.Name = other.Name
+        Return other IsNot Nothing AndAlso Me.Id = other.Id AndAlso Me.Name = other.Name
     End Function
 
 End Class
