@@ -47,6 +47,10 @@ Public NotInheritable Class BestDiscount
     _sql.AppendLine("	inner join d_denpyou_ryoukin ddr ")
     _sql.AppendLine("		on  dd.id = ddr.denpyou_id ")
     _sql.AppendLine("		and ddr.ryoukin_kubun_id = 81 ")
+    ' The largest discount (most negative stored amount) comes first; ties are broken by id.
+    _sql.AppendLine("order by ")
+    _sql.AppendLine("	ddr.price, ")
+    _sql.AppendLine("	dd.id ")
 
     Using sc As New MySqlCommand(_sql.ToString())
       sc.Parameters.AddWithValue("@account_code", _AccountCode)
@@ -54,8 +58,8 @@ Public NotInheritable Class BestDiscount
       sc.Parameters.AddWithValue("@end_date", _EndDate)
 
       Using dt As DataTable = db.GetDataTable(sc)
-        ' Only the first row is read. The query has no order by, so with several matches the
-        ' database decides which row is used.
+        ' Only the first row is read. The query orders by the largest discount first, so with
+        ' several matches the best one is used.
         If dt.Rows.Count > 0 Then
           With dt.Rows(0)
             _OrderId = .ToInt32("id")
