@@ -182,8 +182,8 @@ Partial Public NotInheritable Class BillAllDeliverReport
             ' reused for the tax amount. Moving this block above them would let those lines hide
             ' the tax again.
             If Not Forms2.SystemInfo.IsVisiblePreviousCharge And Forms2.SystemInfo.IsShowTaxOfBillHeader Then
-                ' The caption is fixed text, so it does not follow the rate held by the statement.
-                Me.lblPreviousCharge.Text = "内消費税(10%)"
+                ' The caption takes the rate in force on the statement's closing date.
+                Me.lblPreviousCharge.Text = String.Format("内消費税({0}%)", Forms2.Tax.Create(_statement.EndDate, _statement.Sales).Rate)
                 Me.lblPreviousCharge.Visible = True
                 ' "#,##0" groups thousands with no decimals, so 12345 prints as "12,345" and 0
                 ' prints as "0".
