@@ -145,7 +145,7 @@ Partial Public NotInheritable Class BillAllDeliverWpfReport
     ''' on every later page.
     ''' </summary>
     Private Sub PageHeader_Format(ByVal sender As Object, ByVal e As EventArgs) Handles PageHeader.Format
-        customerBarcode.Visible = (Me.PageNumber = 1)        'バーコード印字
+        customerBarcode.Visible = (Me.PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}"))        'バーコード印字
         txtBillerAddress.Visible = (Me.PageNumber = 1)       '請求先情報印字
         lblComment.Visible = (Me.PageNumber = 1)             '項目名印字
         lblPresentCharge.Visible = (Me.PageNumber = 1)       '項目名印字
