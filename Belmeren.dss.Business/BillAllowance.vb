@@ -282,7 +282,7 @@ Public NotInheritable Class BillAllowance
         sql.AppendLine("    ); ")
 
         Dim cmd As New MySqlCommand(sql.ToString)
-        cmd.Parameters.AddWithValue("@seikyuu_id", 0)
+        cmd.Parameters.AddWithValue("@seikyuu_id", bill.BillId)
         cmd.Parameters.AddWithValue("@driver_id", bill.DriverId)
         cmd.Parameters.AddWithValue("@allowance_name", bill.AllowanceName)
         cmd.Parameters.AddWithValue("@is_payment", bill.AllowanceType)
@@ -305,6 +305,7 @@ Public NotInheritable Class BillAllowance
         sql.AppendLine("        is_payment = @is_payment, ")
         sql.AppendLine("        is_tax = @is_tax, ")
         sql.AppendLine("        price = @price, ")
+        sql.AppendLine("        calculate_subject_type = @calculate_subject_type, ")
         sql.AppendLine("        subject_percent = @subject_percent ")
         sql.AppendLine("where ")
         ' Only the row whose id equals the object's Id is changed. An unknown Id matches no
@@ -320,6 +321,7 @@ Public NotInheritable Class BillAllowance
         cmd.Parameters.AddWithValue("@is_payment", bill.AllowanceType)
         cmd.Parameters.AddWithValue("@is_tax", bill.IsTax)
         cmd.Parameters.AddWithValue("@price", bill.Price)
+        cmd.Parameters.AddWithValue("@calculate_subject_type", bill.CalculateSubjectType)
         cmd.Parameters.AddWithValue("@subject_percent", bill.SubjectPercent)
         ' All values travel as parameters rather than being spliced into the SQL text.
         cmd.Parameters.AddWithValue("@id", bill.Id)
