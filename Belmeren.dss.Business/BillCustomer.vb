@@ -205,6 +205,8 @@ Public NotInheritable Class BillCustomer
     _post = ""
     _person = ""
     _zipcode = ""
+    _tel = ""
+    _fax = ""
 
     _prefecture = ""
     _address2 = ""
