@@ -274,8 +274,10 @@ Partial Public NotInheritable Class BillDetailForm
                 Return
             End If
 
-            If numBestDiscountPrice.Value > _statement.StatementSum.PresentChargeOriginal Then
-            ElseIf numBestDiscountPrice.Value < 0 Then
+            If numBestDiscountPrice.Value > _statement.StatementSum.PresentChargeOriginal OrElse numBestDiscountPrice.Value < 0 Then
+                MessageBox.Show(Me, "値引額が不正です。", "請求書発行")
+                Me.ActiveControl = numBestDiscountPrice
+                Return
             End If
             ' The amount and the rate are both stored on the statement before the footer and
             ' header are recalculated from it.
