@@ -533,6 +533,7 @@ Partial Public NotInheritable Class BillDetailForm
 
         ' The handler is attached before the default is assigned, so assigning SelectedValue can
         ' raise it.
+        RemoveHandler cboBiller.SelectedValueChanged, AddressOf Me.lf
         AddHandler cboBiller.SelectedValueChanged, AddressOf Me.lf
 
         '' システム設定の「請求書発行者」を設定する
