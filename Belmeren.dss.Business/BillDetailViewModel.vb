@@ -443,8 +443,9 @@ Partial Public Class BillDetailViewModel
         If index < Bills.Count - 1 Then
             Bill = Bills(index + 1)
         End If
-        ' Only this command's CanExecuteChanged is raised here.
+        ' Both navigation commands are re-evaluated here.
         NextCommand.RaiseCanExecuteChanged()
+        PreviewCommand.RaiseCanExecuteChanged()
     End Sub
 
 #End Region
@@ -496,8 +497,9 @@ Partial Public Class BillDetailViewModel
         If index > 0 Then
             Bill = Bills(index - 1)
         End If
-        ' Only this command's CanExecuteChanged is raised here.
+        ' Both navigation commands are re-evaluated here.
         PreviewCommand.RaiseCanExecuteChanged()
+        NextCommand.RaiseCanExecuteChanged()
     End Sub
 
 #End Region
@@ -514,6 +516,7 @@ Partial Public Class BillDetailViewModel
     End Property
 
     Private Sub Print()
+        If Bill Is Nothing Then Return
         Dim currentWindow As Window = WindowHelper.GetCurrentWindow()
         Try
             ' The screen is hidden during the preview. The Finally block shows it again as a modal
@@ -627,6 +630,7 @@ Partial Public Class BillDetailViewModel
             If SystemInfo.TaxType = TaxType.Outside Then
                 ' Exclusive tax: the summed line tax is replaced by tax calculated once on summed
                 ' sales, and that tax is added to Total.
+                total.Total -= total.Tax
                 total.Tax = Tax.Calculate(total.Sales, taxInfo.Rate)
                 total.Total += total.Tax
                 If SystemInfo.IsVisibleTotalTaxOnFooter Then
