@@ -118,6 +118,9 @@ Public Class BillDetailWindow : Inherits System.Windows.Window    ' = BillDetail
                     Case "Note"
                         summary.StringFormat = _viewModel.FooterNotes
                         summary.ToolTip = _viewModel.FooterNotes
+                        If String.IsNullOrEmpty(_viewModel.FooterNotes) Then
+                            summary.StringFormat = " "
+                        End If
                 End Select
 
             Next
@@ -138,6 +141,9 @@ Public Class BillDetailWindow : Inherits System.Windows.Window    ' = BillDetail
                         ' 備考のときは適用数サマリー
                         summary.StringFormat = _viewModel.FooterNotes
                         summary.ToolTip = _viewModel.FooterNotes
+                        If String.IsNullOrEmpty(_viewModel.FooterNotes) Then
+                            summary.StringFormat = " "
+                        End If
                 End Select
 
             Next
