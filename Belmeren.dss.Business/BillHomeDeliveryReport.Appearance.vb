@@ -168,7 +168,7 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
         ' the hidden box. Both operands of And are always evaluated.
         If SystemInfo.IsVisiblePreviousCharge = False And SystemInfo.IsShowTaxOfBillHeader Then
             'CaptionNameを参考欄に値が無い場合は描く
-            lblPreviousCharge.Text = "内消費税(10%)"
+            lblPreviousCharge.Text = String.Format("内消費税({0:0}%)", Forms2.Tax.Create(_statement.EndDate, _statement.Sales).Rate)
             ' Visibility is forced on here instead of being left to the designer state, because
             ' the slot is reused for the tax line.
             lblPreviousCharge.Visible = True
