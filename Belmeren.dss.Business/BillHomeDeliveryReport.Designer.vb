@@ -1388,7 +1388,7 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
         Me.Label1.Style = "background-color: LightBlue; color: MediumBlue; font-family: ＭＳ Ｐ明朝; font-size: " &
     "8pt; font-weight: normal; text-align: center; vertical-align: top; ddo-char-set:" &
     " 1"
-        Me.Label1.Text = "個数" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
+        Me.Label1.Text = "単価" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
         Me.Label1.Top = 0.0!
         Me.Label1.Width = 0.4904728!
         '
