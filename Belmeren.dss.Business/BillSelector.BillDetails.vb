@@ -100,7 +100,7 @@ Partial Public NotInheritable Class BillSelector
             sbSql.AppendLine("       case when coalesce(BT.title,'') = '' then  ")
             ' A pattern name that is blank or only full-width spaces gives no parentheses at all.
             ' Any other name is wrapped as (name).
-            sbSql.AppendLine("           (case when trim(leading '　' from MAX(MRK.pattern_name)) = '' then '' else concat( '(', coalesce(MAX(MRK.pattern_name), ''), ')' ) end) ")
+            sbSql.AppendLine("           (case when trim(leading '　' from coalesce(MAX(MRK.pattern_name), '')) = '' then '' else concat( '(', coalesce(MAX(MRK.pattern_name), ''), ')' ) end) ")
             sbSql.AppendLine("       else  ")
             sbSql.AppendLine("           concat( '(', coalesce(IM4.value,''), ')' ) ")
             sbSql.AppendLine("       end ")
