@@ -150,9 +150,10 @@ Partial Public NotInheritable Class BillSelector
             sqlcmd.AppendLine("                        select ")
             sqlcmd.AppendLine("                                DS.account_code, MAX( DS.end_date ) as end_date ")
             sqlcmd.AppendLine("                        from d_seikyuu DS ")
-            ' DSMAX gives each account's latest end_date. Joining on it keeps only the bills
-            ' of that date as balance candidates. A zero balance is filtered out later by
-            ' HAVING.
+            sqlcmd.AppendLine("                        where exists (select * from d_seikyuu_detail as DSD2 where DSD2.id = DS.id) ")
+            ' DSMAX gives each account's latest end_date among bills that have a detail row.
+            ' Joining on it keeps only the bills of that date as balance candidates. A zero
+            ' balance is filtered out later by HAVING.
             sqlcmd.AppendLine("                        group by DS.account_code order by null")
             sqlcmd.AppendLine("                    ) as DSMAX ")
             sqlcmd.AppendLine("                on DS.account_code = DSMAX.account_code and DS.end_date = DSMAX.end_date ")
