@@ -424,8 +424,8 @@ Partial Public NotInheritable Class BillSelector
         sql.AppendLine("            ds1.end_date as last_submit   ")
 
         ' Anti-join for the latest bill. A ds1 row is kept only when no non-deleted ds2 row
-        ' for the same account has a later end_date. Two bills sharing the latest end_date
-        ' both survive.
+        ' for the same account has a later end_date, or the same end_date and a higher id.
+        ' Of bills sharing the latest end_date, only the one with the highest id survives.
         sql.AppendLine("        from ( ")
 
         sql.AppendLine("            select ds.id, ds.account_code, ds.end_date, dsd.present_balance  ")
@@ -446,7 +446,7 @@ Partial Public NotInheritable Class BillSelector
 
         sql.AppendLine("        ) as ds2  ")
 
-        sql.AppendLine("        on ds1.account_code = ds2.account_code and ds1.end_date < ds2.end_date  ")
+        sql.AppendLine("        on ds1.account_code = ds2.account_code and (ds1.end_date < ds2.end_date or (ds1.end_date = ds2.end_date and ds1.id < ds2.id))  ")
 
         sql.AppendLine("        where ds2.present_balance is null  ")
 
