@@ -497,9 +497,9 @@ Partial Public NotInheritable Class BillSelector
 	''' <remarks></remarks>
 	Public Shared Function GetNonRequested(ByVal accountCode As String) As MySqlCommand
 
-		' Has no date range. Sums the total charge of every result-status monthly slip whose main
-		' customer row (order_no -9999) is this customer and that is not linked to one of its
-		' non-deleted bills. Returns no row when nothing is unbilled.
+		' Has no date range. Sums the total charge of every result-status monthly parent slip
+		' (parent_id <= 0) whose main customer row (order_no -9999) is this customer and that is
+		' not linked to one of its non-deleted bills. Returns no row when nothing is unbilled.
 		Dim sql As New StringBuilder
 		DbModule.SetMethodAndDatabaseName(sql, MethodBase.GetCurrentMethod)
 
@@ -522,6 +522,7 @@ Partial Public NotInheritable Class BillSelector
 		sql.AppendLine("					and s.sakujo_flg = 0 ")
 		sql.AppendLine("		    ) ")
 		sql.AppendLine("		and d.sakujo_flg = 0 ")
+		sql.AppendLine("		and d.parent_id <= 0 ")
 		sql.AppendLine("	inner join d_denpyou_kokyaku c ")
 		sql.AppendLine("		on  c.denpyou_id = d.id ")
 		sql.AppendLine("		and c.kokyaku_code = @account_code ")
