@@ -564,7 +564,9 @@ Public NotInheritable Class BillStatement
             PresentCharge = GetChargeSumValue(Forms2.Tax.Create(_EndDate).Rate)
         Catch ex As Exception
             ' A TopMost owner form keeps the error dialog in front of other windows.
-            MessageBox.Show(New Form With {.TopMost = True}, String.Format("前回請求金額・入金額の読み込みに失敗しました。{0}{1}", vbNewLine, ex.Message), "データベースエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using OwnerForm As New Form With {.TopMost = True}
+                MessageBox.Show(OwnerForm, String.Format("前回請求金額・入金額の読み込みに失敗しました。{0}{1}", vbNewLine, ex.Message), "データベースエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         End Try
 
         '請求金額
@@ -600,7 +602,9 @@ Public NotInheritable Class BillStatement
             '今回金額を再計算する
             Sales = _DetailTable.AsEnumerable.Select(Function(row) row.ToDecimal("sales")).Sum
         Catch ex As Exception
-            MessageBox.Show(New Form With {.TopMost = True}, String.Format("請求明細データの読み込みに失敗しました。{0}{1}", vbNewLine, ex.Message), "データベースエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using OwnerForm As New Form With {.TopMost = True}
+                MessageBox.Show(OwnerForm, String.Format("請求明細データの読み込みに失敗しました。{0}{1}", vbNewLine, ex.Message), "データベースエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         End Try
     End Sub
 
