@@ -332,8 +332,10 @@ Public NotInheritable Class BillStatementSum
 
 	Private Function GetTotalTable(ByVal billId As Integer) As DataTable
 		Dim table As DataTable = Nothing
-		Using facade As MySqlFacade = MySqlFacade.Create(ConnectionInfo.ConnectionString)
-			table = facade.GetDataTable(GetHistoryDetailSumQuery(billId))
+		Using command As MySqlCommand = GetHistoryDetailSumQuery(billId)
+			Using facade As MySqlFacade = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+				table = facade.GetDataTable(command)
+			End Using
 		End Using
 		Return table
 	End Function
