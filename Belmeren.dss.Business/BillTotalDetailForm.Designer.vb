@@ -85,7 +85,7 @@ Partial Public NotInheritable Class BillTotalDetailForm
         Me.tlpFooter.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 8.0!))
         Me.tlpFooter.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 93.0!))
         Me.tlpFooter.Controls.Add(Me.btnPrint, 1, 0)
-        Me.tlpFooter.Controls.Add(Me.cbtnClose, 5, 0)
+        Me.tlpFooter.Controls.Add(Me.cbtnClose, 3, 0)
         Me.tlpFooter.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpFooter.Location = New System.Drawing.Point(8, 417)
         Me.tlpFooter.Margin = New System.Windows.Forms.Padding(0)
