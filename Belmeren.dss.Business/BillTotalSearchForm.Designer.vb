@@ -370,7 +370,7 @@ Partial Class BillTotalSearchForm
         Me.tlpFooter.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 8.0!))
         Me.tlpFooter.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 93.0!))
         Me.tlpFooter.Controls.Add(Me.btnDetail, 1, 0)
-        Me.tlpFooter.Controls.Add(Me.btnClose, 5, 0)
+        Me.tlpFooter.Controls.Add(Me.btnClose, 3, 0)
         Me.tlpFooter.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tlpFooter.Location = New System.Drawing.Point(8, 510)
         Me.tlpFooter.Margin = New System.Windows.Forms.Padding(0)
