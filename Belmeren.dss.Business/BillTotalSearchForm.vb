@@ -45,7 +45,7 @@ Public NotInheritable Class BillTotalSearchForm
             ' yet been committed to Value.
             Me.cMultiRow.Update()
             Dim CheckedCount As Integer = _
-                 Aggregate Row As GrapeCity.Win.MultiRow.Row In Me.cMultiRow.Rows.AsParallel _
+                 Aggregate Row As GrapeCity.Win.MultiRow.Row In Me.cMultiRow.Rows _
                  Where CBool(Row.Cells(3).EditedFormattedValue) _
                 Into Count()
             ' Detail is enabled only while at least one row is ticked.
@@ -61,7 +61,7 @@ Public NotInheritable Class BillTotalSearchForm
     ''' <remarks></remarks>
     Private Sub cMultiRow_RowsAdded(ByVal sender As Object, ByVal e As System.EventArgs) Handles cMultiRow.RowsAdded
         '明細存在チェック
-        Me.btnDetail.Enabled = Me.cMultiRow.Rows.Any
+        Me.btnDetail.Enabled = Me.cMultiRow.Rows.Any(Function(r) CBool(r.Cells(3).EditedFormattedValue))
     End Sub
 
     ''' <summary>
@@ -277,7 +277,7 @@ Public NotInheritable Class BillTotalSearchForm
 
         ' Cell 3 is the tick column. Only ticked rows are copied, and their first three cells map
         ' to the table's first three columns by position.
-        For Each Cells As GrapeCity.Win.MultiRow.CellCollection In From r As GrapeCity.Win.MultiRow.Row In Me.cMultiRow.Rows Where CBool(r.Cells(3).Value) Select rowCells = r.Cells
+        For Each Cells As GrapeCity.Win.MultiRow.CellCollection In From r As GrapeCity.Win.MultiRow.Row In Me.cMultiRow.Rows Where CBool(r.Cells(3).EditedFormattedValue) Select rowCells = r.Cells
 
             'データセット
             Dim NewRow As DataRow = dt.Rows.Add()
