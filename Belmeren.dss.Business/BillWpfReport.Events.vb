@@ -45,6 +45,7 @@ Partial Public NotInheritable Class BillWpfReport
   Private WithEvents lblSeal2 As GrapeCity.ActiveReports.SectionReportModel.Label
   Private WithEvents lblSeal3 As GrapeCity.ActiveReports.SectionReportModel.Label
   Private WithEvents lblPrintDate As GrapeCity.ActiveReports.SectionReportModel.Label
+  Private _isBarcodeZipCode As Boolean
 
   Public Sub New()
     InitializeComponent()
@@ -86,12 +87,13 @@ Partial Public NotInheritable Class BillWpfReport
       txtAccountTelephone.Value = _customer.AccountTelephone
       txtAccountCode.Value = "お客様コード No. " & _customer.AccountCode
       'バーコードのセット
-      Dim rex As New Regex("^[0-9]{7}") ' バーコードの条件：「郵便番号が、半角７桁の数字で構成されている時に表示する」
-      ' Only the start is anchored and [0-9] matches ASCII digits only. Any value beginning with
-      ' seven such digits passes, and its whole text goes to the barcode. IsMatch throws if
+      Dim rex As New Regex("^[0-9]{7}\z") ' バーコードの条件：「郵便番号が、半角７桁の数字で構成されている時に表示する」
+      ' Both ends are anchored and [0-9] matches ASCII digits only. Only a value of exactly
+      ' seven such digits passes, and its text goes to the barcode. IsMatch throws if
       ' ZipCode is Nothing.
       If rex.IsMatch(_customer.ZipCode) Then
         customerBarcode.Text = _customer.ZipCode
+        _isBarcodeZipCode = True
       Else
         customerBarcode.Visible = False
       End If
@@ -154,7 +156,7 @@ Partial Public NotInheritable Class BillWpfReport
   Private Sub PageHeader_Format(ByVal sender As Object, ByVal e As System.EventArgs) Handles PageHeader.Format
     If _supporter IsNot Nothing Then
       ' The barcode and summary blocks print on the first page only.
-      customerBarcode.Visible = PageNumber = 1
+      customerBarcode.Visible = _isBarcodeZipCode AndAlso PageNumber = 1
       txtBillerAddress.Visible = PageNumber = 1
       lblComment.Visible = PageNumber = 1
 
