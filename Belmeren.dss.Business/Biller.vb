@@ -428,7 +428,7 @@ Public NotInheritable Class Biller
 
 				Using br As BinaryReader = New BinaryReader(ms)
 					ms.Seek(0, SeekOrigin.Begin)
-					Dim buffer = ms.GetBuffer()
+					Dim buffer = ms.ToArray()
 
 					Using cmd As MySqlCommand = New MySqlCommand(sb.ToString())
 						cmd.Parameters.AddWithValue("@id", sealId)
