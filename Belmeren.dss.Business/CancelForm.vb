@@ -69,9 +69,10 @@ Public NotInheritable Class CancelForm
             _SalesTax = GetSalesTax(_CancelPrice)
         Catch ex As Exception
             MessageBox.Show(Me, $"消費税額の読み込みに失敗しました。{vbCrLf}{vbCrLf}{ex.Message}", Belmeren.Tools.Utilities.Message.Caption.ErrorDatabase, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End Try
 
-        ' Also reached when the tax lookup fails, so SalesTax then keeps its previous value.
+        ' Only reached when the tax lookup succeeds; a failure keeps the dialog open.
         CloseMe(False, System.Windows.Forms.DialogResult.Yes)
     End Sub
 
