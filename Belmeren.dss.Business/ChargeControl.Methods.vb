@@ -12,10 +12,9 @@ Partial Public NotInheritable Class ChargeControl
 
     Private Sub SetAccount()
 
-        ' Once a cancel control exists, the discount shows zero and none of the account rules
-        ' below apply. The control is never set back to Nothing here, so this stays true after
-        ' leaving cancel mode.
-        If m_cancelControl IsNot Nothing Then
+        ' In cancel mode the discount shows zero and none of the account rules
+        ' below apply. Leaving cancel mode applies them again.
+        If _IsCancelMode = True Then
             numPriceCustomerDiscount.Value = 0
         Else
             '請求先値引
@@ -644,6 +643,7 @@ Partial Public NotInheritable Class ChargeControl
         If validEvent = ValidEvent.Invalid Then
             RemoveHandler cboPattern.SelectedIndexChanged, AddressOf OnSelecting
         Else
+            RemoveHandler cboPattern.SelectedIndexChanged, AddressOf OnSelecting
             AddHandler cboPattern.SelectedIndexChanged, AddressOf OnSelecting
         End If
 
