@@ -585,7 +585,7 @@ Partial Class ChargeControl
         'Label2
         '
         Label2.AutoSize = True
-        Me.Dock = System.Windows.Forms.DockStyle.Fill
+        Label2.Dock = System.Windows.Forms.DockStyle.Fill
         Label2.Location = New System.Drawing.Point(189, 56)
         Label2.Margin = New System.Windows.Forms.Padding(3, 0, 0, 0)
         Label2.Name = "Label2"
