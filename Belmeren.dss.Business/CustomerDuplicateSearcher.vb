@@ -157,9 +157,9 @@ Public NotInheritable Class CustomerDuplicateSearcher
         sql.AppendLine("    inner join item KEN ")
         sql.AppendLine("        on  KEN.id = 24 and MK.juusho1_id = KEN.sub_id ")
         sql.AppendLine("        and MK.juusho1_id = @juusho1 ")
-        ' Only addresses longer than 3 characters add the prefix condition on juusho2; shorter
+        ' Only addresses of 3 or more characters add the prefix condition on juusho2; shorter
         ' addresses are matched on prefecture alone.
-        If Me._customer.Address.Length > 3 Then
+        If Me._customer.Address.Length >= 3 Then
             sql.AppendLine("        and MK.juusho2 LIKE concat( @juusho2, '%' ) ")
         End If
         sql.AppendLine("        and MK.kokyaku_mei = @name ")
