@@ -335,7 +335,7 @@ Partial Public NotInheritable Class CustomerEditForm
         customerAccount.Clear()
         Me.SetAccountLavel()
         cdtBeginDate.Value = Convert.ToDateTime("2000/01/01 00:00")
-        cdtEndDate.Value = Date.MaxValue.AddSeconds(-1)
+        cdtEndDate.Value = Date.MaxValue.Date
         cdtHistorySearchBegin.Value = Nothing
 
         SetControlFromGetDiscount()
