@@ -98,7 +98,7 @@ Partial Public NotInheritable Class CustomerEditForm
 
         ' An address needs a local part, "@", a domain and a final dot with 2 to 4 letters, case
         ' ignored.
-        Dim regex As Regex = New Regex("\b[A-Z0-9._%+-]+@[A-Z0-9.-]+\.[A-Z]{2,4}\b", RegexOptions.IgnoreCase)
+        Dim regex As Regex = New Regex("\A[A-Z0-9._%+-]+@[A-Z0-9.-]+\.[A-Z]{2,4}\z", RegexOptions.IgnoreCase)
         Dim m As Match
         Dim s As String
 
@@ -312,10 +312,8 @@ Partial Public NotInheritable Class CustomerEditForm
 
                 result = updater.Update(db)
                 If result Then
-                    ' The origin values are refreshed only after a successful Update, so the next
+                    ' The origin values are refreshed only after the commit, so the next
                     ' save compares against what was just stored.
-                    _originAccountId = _customer.AccountId
-                    _originCustomerCode = _customer.Code
                     _customer = Customer.Create(db, _customer.Id)
                     SetControlFromData(db)
 
@@ -324,10 +322,13 @@ Partial Public NotInheritable Class CustomerEditForm
                     customerAccount.SetCustomerInfo(account)
 
                     db.Commit()
+                    _originAccountId = _customer.AccountId
+                    _originCustomerCode = _customer.Code
                 Else
                     db.Rollback()
                 End If
             Catch ex As Exception
+                result = False
                 db.Rollback()
                 MessageBox.Show(Me, String.Format(Message.MessageText.ErrorDatabaseUpdate, ex.Message), CommonModule.GetCurrentMethodName(MethodBase.GetCurrentMethod()),
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
