@@ -131,11 +131,11 @@ Public NotInheritable Class CustomerSearcher
 		_query.AppendLine("	coalesce( u.operator_mei, '' ) as update_mei, ")
 		' The bit masks used for these flags are the same ones that GetCustomerList(CustomerType)
 		' maps: 1, 2, 4, 8 and 16.
-		_query.AppendLine(String.Format("	{0} as is_client, ", (If((customerType Or 1) = 1, 1, 0))))
-		_query.AppendLine(String.Format("	{0} as is_receipt, ", (If((customerType Or 2) = 2, 1, 0))))
-		_query.AppendLine(String.Format("	{0} as is_deliver, ", (If((customerType Or 4) = 4, 1, 0))))
-		_query.AppendLine(String.Format("	{0} as is_stopat, ", (If((customerType Or 8) = 8, 1, 0))))
-		_query.AppendLine(String.Format("	{0} as is_account, ", (If((customerType Or 16) = 16, 1, 0))))
+		_query.AppendLine(String.Format("	{0} as is_client, ", (If((customerType And 1) = 1, 1, 0))))
+		_query.AppendLine(String.Format("	{0} as is_receipt, ", (If((customerType And 2) = 2, 1, 0))))
+		_query.AppendLine(String.Format("	{0} as is_deliver, ", (If((customerType And 4) = 4, 1, 0))))
+		_query.AppendLine(String.Format("	{0} as is_stopat, ", (If((customerType And 8) = 8, 1, 0))))
+		_query.AppendLine(String.Format("	{0} as is_account, ", (If((customerType And 16) = 16, 1, 0))))
 		' The VB literal passes a backslash sequence that MySQL string escaping reads as CR LF.
 		' Only CR LF pairs are removed; a lone LF stays in the value.
 		_query.AppendLine("	replace( coalesce( MK.kokyaku_mei, '' ), '\r\n', '') as kokyaku_mei, ")
@@ -218,13 +218,13 @@ Public NotInheritable Class CustomerSearcher
 		_query.AppendLine()
 
 		If Me.HasAddress Then
-			_query.AppendLine("		and MK.juusho2 is not null and MK.juusho2 != '' ")
+			_where.AppendLine("		and MK.juusho2 is not null and MK.juusho2 != '' ")
 		End If
 		If Me.HasName Then
-			_query.AppendLine("		and MK.kokyaku_mei is not null and MK.kokyaku_mei != '' ")
+			_where.AppendLine("		and MK.kokyaku_mei is not null and MK.kokyaku_mei != '' ")
 		End If
 		If SystemInfo.IsFixedCustomer Then
-			_query.AppendLine("		and MK.kakutei_flg  = 1 ")
+			_where.AppendLine("		and MK.kakutei_flg  = 1 ")
 		End If
 		_query.AppendLine()
 		'検索条件が何も入っていない時
@@ -233,7 +233,7 @@ Public NotInheritable Class CustomerSearcher
 		   AndAlso String.IsNullOrEmpty(_customer.Name) AndAlso String.IsNullOrEmpty(_customer.Kana) AndAlso String.IsNullOrEmpty(_customer.Branch) _
 		   AndAlso String.IsNullOrEmpty(_customer.Post) AndAlso String.IsNullOrEmpty(_customer.Person) AndAlso String.IsNullOrEmpty(_customer.Telephone) _
 		   AndAlso String.IsNullOrEmpty(_customer.Note) Then
-			_query.AppendLine("		and ken.sub_id = @ken_id")
+			_where.AppendLine("		and ken.sub_id = @ken_id")
 		End If
 
 		_query.AppendLine("	left join m_operator r ")
@@ -769,7 +769,7 @@ Public NotInheritable Class CustomerSearcher
 	''' <remarks></remarks>
 	Private Sub SetConditionTelephone()
 		If Not String.IsNullOrEmpty(_customer.Telephone) Then
-			_where.AppendLine("		and tels.all_tel like concat(@tel,'%') ")
+			_where.AppendLine("		and exists (select 1 from m_kokyaku_tel mktw where mktw.kokyaku_code = MK.kokyaku_code and mktw.tel like concat(@tel,'%')) ")
 		End If
 	End Sub
 
