@@ -64,7 +64,7 @@ Public NotInheritable Class DataTableFactory
             Dim slipType As PriceTypes
             Select Case regular.SlipType
 
-                Case SlipTypes.Charter
+                Case SlipTypes.Regular, SlipTypes.Charter
                     slipType = PriceTypes.RegularOnce
                 Case SlipTypes.RegularMonthly, SlipTypes.CharterMonthly
                     slipType = PriceTypes.RegularMonthly
