@@ -196,7 +196,7 @@ Public Class DeliverCharterTemplate
         CType(Me.h_denpyou_shubetsu_name, GrapeCity.Win.MultiRow.Cell).Name = "h_denpyou_shubetsu_name"
         Me.h_denpyou_shubetsu_name.SelectionMode = CType(0, GrapeCity.Win.MultiRow.MultiRowSelectionMode)
         CType(Me.h_denpyou_shubetsu_name, GrapeCity.Win.MultiRow.Cell).Size = New System.Drawing.Size(145, 20)
-        Me.h_denpyou_shubetsu_name.SortCellIndex = 21
+        Me.h_denpyou_shubetsu_name.SortCellIndex = 17
         Me.h_denpyou_shubetsu_name.SortMode = CType(0, GrapeCity.Win.MultiRow.SortMode)
         columnHeaderCellStyle5.BackColor = System.Drawing.Color.Gainsboro
         cellBorder6.Bottom = New GrapeCity.Win.MultiRow.Line(CType(6, GrapeCity.Win.MultiRow.LineStyle), System.Drawing.Color.DimGray)
@@ -215,7 +215,7 @@ Public Class DeliverCharterTemplate
         CType(Me.h_begin_time, GrapeCity.Win.MultiRow.Cell).Name = "h_begin_time"
         Me.h_begin_time.SelectionMode = CType(0, GrapeCity.Win.MultiRow.MultiRowSelectionMode)
         CType(Me.h_begin_time, GrapeCity.Win.MultiRow.Cell).Size = New System.Drawing.Size(55, 20)
-        Me.h_begin_time.SortCellIndex = 14
+        Me.h_begin_time.SortCellIndex = 5
         Me.h_begin_time.SortMode = CType(0, GrapeCity.Win.MultiRow.SortMode)
         columnHeaderCellStyle6.BackColor = System.Drawing.Color.Gainsboro
         cellBorder7.Bottom = New GrapeCity.Win.MultiRow.Line(CType(6, GrapeCity.Win.MultiRow.LineStyle), System.Drawing.Color.DimGray)
@@ -235,7 +235,7 @@ Public Class DeliverCharterTemplate
         CType(Me.h_end_time, GrapeCity.Win.MultiRow.Cell).Name = "h_end_time"
         Me.h_end_time.SelectionMode = CType(0, GrapeCity.Win.MultiRow.MultiRowSelectionMode)
         CType(Me.h_end_time, GrapeCity.Win.MultiRow.Cell).Size = New System.Drawing.Size(55, 20)
-        Me.h_end_time.SortCellIndex = 15
+        Me.h_end_time.SortCellIndex = 6
         Me.h_end_time.SortMode = CType(0, GrapeCity.Win.MultiRow.SortMode)
         columnHeaderCellStyle7.BackColor = System.Drawing.Color.Gainsboro
         cellBorder8.Bottom = New GrapeCity.Win.MultiRow.Line(CType(6, GrapeCity.Win.MultiRow.LineStyle), System.Drawing.Color.DimGray)
