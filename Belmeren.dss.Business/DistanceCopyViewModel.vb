@@ -33,7 +33,7 @@ Public NotInheritable Class DistanceCopyViewModel
         Set(ByVal value As ObservableCollection(Of DistancePrice))
             If Not Object.Equals(_DistancePrices, value) Then
                 _DistancePrices = value
-                Me.RaisePropertyChanged("AreaPrices")
+                Me.RaisePropertyChanged("DistancePrices")
             End If
         End Set
     End Property
