@@ -66,6 +66,7 @@ Public NotInheritable Class DistancePrices
 		sql.AppendLine("from ")
 		sql.AppendLine("	m_distance_price mdp ")
 		sql.AppendLine("where mdp.pattern_id = @pattern_id ")
+		sql.AppendLine("order by mdp.distance ")
 
 		Dim dt As DataTable = Nothing
 		Using cmd As MySqlCommand = New MySqlCommand(sql.ToString)
