@@ -358,6 +358,8 @@ Public NotInheritable Class DistanceWindowViewModel
                                     "距離料金", MessageBoxButton.YesNo,
                                     MessageBoxImage.Exclamation) = MessageBoxResult.No Then
                 ' Declining keeps all rows and leaves OtherPrice.Distance unchanged.
+                _MaxDistance = Me.DistancePrices.Count
+                Me.RaisePropertyChanged("MaxDistance")
                 Exit Sub
             End If
             RemovePrices(count)
