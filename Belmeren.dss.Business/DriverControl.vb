@@ -328,6 +328,8 @@ Public NotInheritable Class DriverControl
                 If _driver.DriverId = 0 Then
 
                     _driver.Rate = 0
+                    SetReadOnlyControls()
+                    SetDriver()
                 Else
                     _driver.Rate = sd.Rate
 
@@ -366,6 +368,10 @@ Public NotInheritable Class DriverControl
         AddHandler numExtra3.TextChanged, AddressOf OnValueChanged
         AddHandler numExtra4.TextChanged, AddressOf OnValueChanged
         AddHandler numRate.ValueChanged, AddressOf OnRateChanged
+        If Not _driver Is Nothing Then
+            RemoveHandler _driver.SalesChanged, AddressOf OnSalesChanged
+            AddHandler _driver.SalesChanged, AddressOf OnSalesChanged
+        End If
     End Sub
 
     Protected Overrides Sub OnHandleDestroyed(e As EventArgs)
@@ -384,7 +390,7 @@ Public NotInheritable Class DriverControl
         If Not _driver Is Nothing Then
             RemoveHandler _driver.SalesChanged, AddressOf OnSalesChanged
         End If
-
+        MyBase.OnHandleDestroyed(e)
     End Sub
 
 
@@ -486,7 +492,9 @@ Public NotInheritable Class DriverControl
         Catch ex As Exception
             ' The new TopMost form is passed as owner so the message box appears above other
             ' windows.
-            MessageBox.Show(New Form() With {.TopMost = True}, String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseSelect, ex.Message), "belmeren.dss.Business.RiderControl.SetData", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New Form() With {.TopMost = True}
+                MessageBox.Show(owner, String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseSelect, ex.Message), "belmeren.dss.Business.RiderControl.SetData", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         End Try
     End Sub
     Public Sub SetEditState(state As EditState)
