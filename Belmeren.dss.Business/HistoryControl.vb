@@ -264,10 +264,11 @@ Public NotInheritable Class HistoryControl
     End Sub
 
     ''' <summary>
-    ''' e.RowIndex is not used. A double-click, including one on a header, copies the selected row
-    ''' as a whole order.
+    ''' A double-click on a data row copies the selected row as a whole order. A double-click on a
+    ''' header does nothing.
     ''' </summary>
     Private Sub grid_CellDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles grdHistory.CellDoubleClick
+        If e.RowIndex < 0 Then Exit Sub
         Me.OnFixed(e)
     End Sub
 
