@@ -187,6 +187,7 @@ Public Class HomeDelivery
 
             Catch ex As Exception
                 db.Rollback()
+                Throw
             End Try
         End Using
     End Sub
