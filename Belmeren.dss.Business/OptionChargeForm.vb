@@ -114,7 +114,7 @@ Public NotInheritable Class OptionChargeForm
             End Select
 
             numUnit.Value = row.UnitPrice
-            txtUnit.Text = row.Count.ToString()
+            txtUnit.Text = row.Unit
 
             SetTotal()
         End If
