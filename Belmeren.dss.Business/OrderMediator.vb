@@ -318,7 +318,9 @@ Public NotInheritable Class OrderMediator
 
 
         Catch ex As Exception
-            MessageBox.Show(New Form With {.TopMost = True}, ex.Message, "OrderMediator.SetPageInfo")
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, ex.Message, "OrderMediator.SetPageInfo")
+            End Using
         End Try
     End Sub
 
