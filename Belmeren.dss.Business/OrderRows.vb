@@ -185,13 +185,13 @@ Public NotInheritable Class OrderRows
         End If
 
         Dim isSucceed As Boolean
+        Dim savedOrders = targetOrders.ToList
+        Dim originTargets As New List(Of OrderRow)
         Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
             Try
                 db.BeginTransaction()
 
-                For Each target In targetOrders
-                    target.IsModified = False
-
+                For Each target In savedOrders
                     Dim sql As StringBuilder = New StringBuilder
                     SetMethodAndDatabaseName(sql, MethodBase.GetCurrentMethod)
                     sql.AppendLine("delete from d_denpyou_ryoukin ")
@@ -207,9 +207,10 @@ Public NotInheritable Class OrderRows
                     ' written back.
                     target.ChargeTable.PrimaryKey = {target.ChargeTable.Columns(0), target.ChargeTable.Columns(1)}
                     ' The edited charges become the new baseline only when at least one row was
-                    ' written.
-                    If db.UpdateTable(target.ChargeTable, OrderSelector.GetOrderCharge(target.伝票ID)) <> 0 Then
-                        target.SetOriginCharge()
+                    ' written and the transaction is committed. A copy is written, so the slip's
+                    ' own rows stay unsaved and a retry after a rollback writes them again.
+                    If db.UpdateTable(target.ChargeTable.Copy(), OrderSelector.GetOrderCharge(target.伝票ID)) <> 0 Then
+                        originTargets.Add(target)
                     End If
 
                     ' Each saved slip gets its own update date and operator.
@@ -225,6 +226,12 @@ Public NotInheritable Class OrderRows
             End Try
         End Using
         If isSucceed Then
+            For Each target In savedOrders
+                target.IsModified = False
+                If originTargets.Contains(target) Then
+                    target.SetOriginCharge()
+                End If
+            Next
             ' columnCount is the number of checked and modified slips counted before saving.
             MessageBox.Show($"{columnCount} 件の変更内容を保存しました。", "料金変更")
         End If
