@@ -141,7 +141,7 @@ Partial Public NotInheritable Class QuadetoBillAllDeliverReport
     Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles PageHeader.Format
         ' These header parts print only on the first page.
-        customerBarcode.Visible = PageNumber = 1
+        customerBarcode.Visible = System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}") AndAlso PageNumber = 1
         txtBillerAddress.Visible = PageNumber = 1
         lblComment.Visible = PageNumber = 1
         lblPresentCharge.Visible = PageNumber = 1
