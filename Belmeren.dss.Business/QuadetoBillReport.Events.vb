@@ -180,7 +180,7 @@ Partial Public NotInheritable Class QuadetoBillReport
         If _statement Is Nothing Then Exit Sub
 
         ' ヘッダー印字
-        Me.customerBarcode.Visible = (Me.PageNumber = 1)
+        Me.customerBarcode.Visible = (Me.PageNumber = 1) AndAlso System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}")
         Me.txtBillerAddress.Visible = (Me.PageNumber = 1)
         Me.lblComment.Visible = (Me.PageNumber = 1)
         Me.lblPresentCharge.Visible = (Me.PageNumber = 1)
