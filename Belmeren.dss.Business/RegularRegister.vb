@@ -315,9 +315,12 @@ Public NotInheritable Class RegularRegister
                     Call RegistRegularCustomer(db, _client, _startTime)
                     Call RegistRegularCustomer(db, _receipt, _startTime)
                     Call RegistRegularCustomer(db, _deliver, _endTime)
-                    ' The result is not checked here, so a stopover that returns False does
-                    ' not stop the commit.
-                    Call RegistStopAt(db, operatorId)
+                    ' A stopover that returns False rolls the transaction back, so nothing is
+                    ' committed.
+                    If Not RegistStopAt(db, operatorId) Then
+                        db.Rollback()
+                        Return ret
+                    End If
                     Call RegistRegularCustomer(db, _account, _startTime)
 
                     db.Commit()
@@ -329,9 +332,11 @@ Public NotInheritable Class RegularRegister
                 db.Rollback()
                 ' A new TopMost form is used as the owner so the message appears above the
                 ' other windows.
-                MessageBox.Show(New Form With {.TopMost = True}, String.Format(ErrorDatabaseInsert, ex.Message), _
-                                CommonModule.GetCurrentMethodName(System.Reflection.MethodBase.GetCurrentMethod()), _
-                                MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Using owner As New Form With {.TopMost = True}
+                    MessageBox.Show(owner, String.Format(ErrorDatabaseInsert, ex.Message), _
+                                    CommonModule.GetCurrentMethodName(System.Reflection.MethodBase.GetCurrentMethod()), _
+                                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Using
             End Try
         End Using
 
@@ -460,7 +465,10 @@ Public NotInheritable Class RegularRegister
                     Call RegistRegularCustomer(db, _client, _startTime)
                     Call RegistRegularCustomer(db, _receipt, _startTime)
                     Call RegistRegularCustomer(db, _deliver, _endTime)
-                    Call RegistStopAt(db, operatorId)
+                    If Not RegistStopAt(db, operatorId) Then
+                        db.Rollback()
+                        Return ret
+                    End If
                     Call RegistRegularCustomer(db, _account, _startTime)
 
                     db.Commit()
@@ -470,9 +478,11 @@ Public NotInheritable Class RegularRegister
                 End If
             Catch ex As Exception
                 db.Rollback()
-                MessageBox.Show(New Form With {.TopMost = True}, String.Format(ErrorDatabaseUpdate, ex.Message), _
-                                CommonModule.GetCurrentMethodName(System.Reflection.MethodBase.GetCurrentMethod()), _
-                                MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Using owner As New Form With {.TopMost = True}
+                    MessageBox.Show(owner, String.Format(ErrorDatabaseUpdate, ex.Message), _
+                                    CommonModule.GetCurrentMethodName(System.Reflection.MethodBase.GetCurrentMethod()), _
+                                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Using
             End Try
         End Using
 
