@@ -85,11 +85,13 @@ Public NotInheritable Class RegularSearchControl
         ' end date. Callers must check for Nothing before running the query.
         If Not IsContractDateValidate() Then
             ' A new TopMost form is used as the owner so the warning appears above other windows.
-            MessageBox.Show(New Form With {.TopMost = True}, _
-              BizMessageText.WarnInvalidContractSchedule, _
-              "登録エラー", _
-              MessageBoxButtons.OK, _
-              MessageBoxIcon.Exclamation)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, _
+                  BizMessageText.WarnInvalidContractSchedule, _
+                  "登録エラー", _
+                  MessageBoxButtons.OK, _
+                  MessageBoxIcon.Exclamation)
+            End Using
             Return Nothing
         End If
 
