@@ -21,7 +21,7 @@ Public NotInheritable Class ScheduleControl
 #Region "Properties"
     <System.ComponentModel.Category("TEN'Zカスタム情報")> _
     <System.ComponentModel.Description("顧客の種別を取得または設定します。")> _
-    <System.ComponentModel.DefaultValue(GetType(CustomerType), "Receipt")> _
+    <System.ComponentModel.DefaultValue(GetType(DeliveryOrderNo), "Receipt")> _
     Public Property DeliveryOrderNo() As DeliveryOrderNo
         Set(ByVal value As DeliveryOrderNo)
             If _deliveryOrderNo = value Then Return
@@ -148,7 +148,7 @@ Public NotInheritable Class ScheduleControl
         RemoveHandler btnSign.CheckedChanged, AddressOf OnSignCheckedChanged
         RemoveHandler btnSeal.CheckedChanged, AddressOf OnSignCheckedChanged
         RemoveHandler dateFinish.ValueChanged, AddressOf OnFinishChanged
-        RemoveHandler dateFinish.ValueChanged, AddressOf OnScheduleChanged
+        RemoveHandler dateSchedule.ValueChanged, AddressOf OnScheduleChanged
         RemoveHandler txtMinutes.TextChanged, AddressOf OnMinutesChanged
         MyBase.OnHandleDestroyed(e)
     End Sub
@@ -293,11 +293,12 @@ Public NotInheritable Class ScheduleControl
     ''' <summary>
     ''' Setting each date raises ValueChanged, which sets the flags to True. Each flag is then
     ''' reassigned so it reflects only whether the loaded date exists. If Create returns Nothing,
-    ''' the held Scheduler becomes Nothing and the controls keep their old values.
+    ''' the held Scheduler and the controls keep their old values.
     ''' </summary>
     Public Sub SetData(orderId As Integer, customerId As Integer)
-        _scheduler = Scheduler.Create(orderId, customerId, _deliveryOrderNo)
-        If _scheduler Is Nothing Then Return
+        Dim created As Scheduler = Scheduler.Create(orderId, customerId, _deliveryOrderNo)
+        If created Is Nothing Then Return
+        _scheduler = created
         dateFinish.Value = _scheduler.FinishDate
         _finishFlag = _scheduler.FinishDate IsNot Nothing
         dateSchedule.Value = _scheduler.ScheduledDate
