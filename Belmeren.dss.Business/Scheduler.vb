@@ -173,10 +173,12 @@ Public NotInheritable Class Scheduler
 			End if
 		Catch ex As MySqlException
 			' A new TopMost form is used as owner so the message shows above other windows.
-			MessageBox.Show(New Windows.Forms.Form With {.TopMost = True},
-			                String.Format(Message.MessageText.ErrorDatabaseSelect, ex.Message),
-			                "belmeren.dss.Business.Scheduler.Create",
-			                MessageBoxButtons.OK, MessageBoxIcon.Error)
+			Using owner As New Windows.Forms.Form With {.TopMost = True}
+				MessageBox.Show(owner,
+				                String.Format(Message.MessageText.ErrorDatabaseSelect, ex.Message),
+				                "belmeren.dss.Business.Scheduler.Create",
+				                MessageBoxButtons.OK, MessageBoxIcon.Error)
+			End Using
 		Catch
 			Throw
 		End Try
