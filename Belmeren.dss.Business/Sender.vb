@@ -42,7 +42,7 @@ Public NotInheritable Class Sender
     ''' <returns></returns>
     Private Function GetOrderStatusBeginDate(orderId As Integer) As DateTime
         ' On any error this shows the message and then returns the default Date (01/01/0001
-        ' 00:00:00). Callers go on to encrypt and send with that value.
+        ' 00:00:00). Callers then return False without sending.
         Try
             Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
                 Return GetOrderStatusBeginDate(db, orderId)
@@ -295,11 +295,12 @@ Public NotInheritable Class Sender
         sbBody.AppendLine(url & "?Param={0}")
         Dim body = sbBody.ToString
 
-        ' This overload opens its own connection and catches its own errors. A failed read shows a
-        ' message and the mail is still sent with the default Date.
+        ' This overload opens its own connection and catches its own errors. A failed read or a
+        ' missing row gives the default Date, and the mail is then not sent.
         Try
             '伝票ID向け送信データ作成時のパラメータとして利用する、伝票状態開始日時 を取得するモジュール。
             Dim orderStatusBeginDate As DateTime = GetOrderStatusBeginDate(orderId)
+            If orderStatusBeginDate = Date.MinValue Then Return False
 
             'メール本文のパラメータを暗号化
             If Not Mailer.BodyToEncrypt(_divisionId, _driverId, orderId, orderStatusBeginDate, orderNo, body) Then Return False
@@ -354,11 +355,12 @@ Public NotInheritable Class Sender
         sbBody.AppendLine(url & "?Param={0}")
         Dim body = sbBody.ToString
 
-        ' A failed read shows a message and returns the default Date, and the mail is still sent.
+        ' A failed read or a missing date returns the default Date, and the mail is then not sent.
         ' Unlike the change mail, orderNo here is 1.
         Try
             '待機場所指示日時を取得する
             Dim standbyDirectDate As DateTime = GetStandbyDirectDate(_driverId)
+            If standbyDirectDate = Date.MinValue Then Return False
 
             'メール本文のパラメータを暗号化
             If Not Mailer.BodyToEncrypt(_divisionId, _driverId, 0, standbyDirectDate, 1, body) Then Return False
