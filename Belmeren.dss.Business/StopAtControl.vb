@@ -178,6 +178,7 @@ Partial Public NotInheritable Class StopAtControl
 
     ''' <summary>立寄先がロードされる前に発生します</summary>
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
+        MyBase.OnLoad(e)
         With Me.cstStopAt
             .Cursor = Cursors.Default
             .IsVisible = True
@@ -201,12 +202,16 @@ Partial Public NotInheritable Class StopAtControl
             If grdStopAt.DataSource Is Nothing Then Return
 
             If Me.cstStopAt.ValidateInput = False Then
-                MessageBox.Show(New Form() With {.TopMost = True}, Message.MessageText.WarnInputNotData, "立寄先", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Using owner As New Form() With {.TopMost = True}
+                    MessageBox.Show(owner, Message.MessageText.WarnInputNotData, "立寄先", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End Using
                 Exit Sub
             End If
 
             If cstStopAt.Customer.IsEmpty Then
-                MessageBox.Show(New Form() With {.TopMost = True}, "情報が何も設定されてないため、立寄先を追加できません。", "立寄先", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Using owner As New Form() With {.TopMost = True}
+                    MessageBox.Show(owner, "情報が何も設定されてないため、立寄先を追加できません。", "立寄先", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End Using
                 Exit Sub
             End If
 
@@ -446,6 +451,7 @@ Partial Public NotInheritable Class StopAtControl
     Private Sub SetRowFromCustomer(ByVal row As DataRow, ByVal sourceCustomer As Customer)
         row("id") = sourceCustomer.Id
         row("account_id") = sourceCustomer.AccountId
+        row("kokyaku_code") = sourceCustomer.Code
         row("kaisha_code") = sourceCustomer.CompanyCode
         row("kokyaku_mei") = sourceCustomer.Name
         row("kokyaku_mei_kana") = sourceCustomer.Kana
