@@ -95,9 +95,12 @@ Public NotInheritable Class StopAtInformControl
 #Region " Methods "
     Protected Overrides Sub OnHandleDestroyed(ByVal e As System.EventArgs)
         ' Detaches the handlers wired by Handles, so the grid and button stop calling in once the
-        ' handle is gone.
-        RemoveHandler Me.grdStopAt.CellMouseUp, New System.Windows.Forms.DataGridViewCellMouseEventHandler(AddressOf Me.OnCellMouseUp)
-        RemoveHandler Me.btnShow.Click, AddressOf Me.OnShowClick
+        ' handle is gone for good (not while the handle is being recreated).
+        If Not Me.RecreatingHandle Then
+            RemoveHandler Me.grdStopAt.CellMouseUp, New System.Windows.Forms.DataGridViewCellMouseEventHandler(AddressOf Me.OnCellMouseUp)
+            RemoveHandler Me.btnShow.Click, AddressOf Me.OnShowClick
+        End If
+        MyBase.OnHandleDestroyed(e)
     End Sub
 
     ''' <summary>グリッドのCellMouseUpイベントハンドラ</summary>
