@@ -306,6 +306,7 @@ Public NotInheritable Class TrafficInfoViewModel
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         MyBase.Dispose(disposing)
+        EndTimer()
         If Not disposing Then Return
 
         If ActivePost IsNot Nothing Then
@@ -386,6 +387,7 @@ Public NotInheritable Class TrafficInfoViewModel
 
         Const CaptionText = "求荷情報"
         Const template = "投稿しますか?"
+        If PatternInfo Is Nothing OrElse Required Is Nothing OrElse TransportType Is Nothing Then Return
         ' The last argument is the key under which the shell stores the user's "do not show
         ' again" choice. Renaming it brings the prompt back for everyone.
         Dim result = NativeMethods.SHMessageBoxCheck(WindowHelper.GetCurrentWindowHandle(), template, CaptionText, 4, 0, "Belmeren.Mivetia.Order.BBSViewModel.Add")
@@ -393,8 +395,8 @@ Public NotInheritable Class TrafficInfoViewModel
             Return
         End If
 
-        ' PatternInfo, Required and TransportType must not be Nothing here. CanAdd checks only
-        ' the author and the message. The post date is taken from the server clock.
+        ' The check at the top has left PatternInfo, Required and TransportType set. The post date
+        ' is taken from the server clock.
         Dim data As New Post With {.PatternId = PatternInfo.Id,
                                    .OperatorName = AuthorName,
                                    .Message = Me.NewMessage,
@@ -453,7 +455,9 @@ Public NotInheritable Class TrafficInfoViewModel
     ''' メッセージを削除するとき
     ''' </summary>
     Private Sub Delete()
-        Dim result = MessageBox.Show(New System.Windows.Window With {.Topmost = True}, "選択された投稿を削除してもよろしいですか?", "求荷情報", MessageBoxButton.YesNo)
+        Dim owner = New System.Windows.Window With {.Topmost = True}
+        Dim result = MessageBox.Show(owner, "選択された投稿を削除してもよろしいですか?", "求荷情報", MessageBoxButton.YesNo)
+        owner.Close()
         ' Only an explicit No cancels the deletion.
         If result = MessageBoxResult.No Then
             Return
