@@ -86,6 +86,40 @@ Namespace Ark
         End Sub
 
         <Fact>
+        Public Sub TheBillIsConfirmedUnderTheDayItsSlipsWereSearchedFor()
+            ArkData.Prepare()
+            Dim rider = ArkData.AddDriver("DRVA7", "日次七郎", 12000D)
+            ArkData.AddOrder("RPT-A71", rider, ArkData.Day, 5000D, 4000D, cash:=True)
+
+            Using viewModel = ArkData.Search(rider, ArkData.Day)
+                ' The date is changed after the search, without searching again.
+                viewModel.AccountDate = ArkData.Day.AddDays(1)
+                viewModel.RegisterCommand.Execute()
+                Assert.Equal("240710-0001", viewModel.AccountCode)
+            End Using
+            Assert.Equal(ArkData.Day, CDate(FormTesting.Scalar("select account_date from d_seikyuu_driver_daily where driver_id = @p0", rider)).Date)
+        End Sub
+
+        <Fact>
+        Public Sub AfterAConfirmationTheNextDaysSearchEnablesConfirmingAgain()
+            ArkData.Prepare()
+            Dim rider = ArkData.AddDriver("DRVA8", "日次八郎", 12000D)
+            ArkData.AddOrder("RPT-A81", rider, ArkData.Day, 5000D, 4000D, cash:=True)
+            ArkData.AddOrder("RPT-A82", rider, ArkData.Day.AddDays(1), 6000D, 5000D, cash:=True)
+
+            Using viewModel = ArkData.Search(rider, ArkData.Day)
+                viewModel.RegisterCommand.Execute()
+                ' What the register button reads each time it is told to read again.
+                Dim enabled As New List(Of Boolean)
+                AddHandler viewModel.RegisterCommand.CanExecuteChanged, Sub(sender, e) enabled.Add(viewModel.RegisterCommand.CanExecute)
+                viewModel.AccountDate = ArkData.Day.AddDays(1)
+                viewModel.SearchCommand.Execute()
+                Assert.Equal({"RPT-A82"}, viewModel.Orders.Select(Function(o) o.OrderCode))
+                Assert.True(enabled.Last())
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub ADaysBillsAreNumberedOnFromTheLastEvenADeletedOne()
             ArkData.Prepare()
             Dim first = ArkData.AddDriver("DRVA4", "日次四郎", 12000D)

@@ -85,6 +85,30 @@ Namespace Ark
         End Sub
 
         <Fact>
+        Public Sub ARetiredDriversBillOpensInTheDailyScreen()
+            ArkData.Prepare()
+            Dim rider = ArkData.AddDriver("DRVB6", "履歴六郎", 12000D)
+            ArkData.AddOrder("RPT-B61", rider, ArkData.Day, 5000D, 4000D, cash:=True)
+            Dim code = ArkData.Confirm(rider, ArkData.Day)
+            FormTesting.Execute("update m_rider set taishoku_flg = 1 where id = @p0", rider)
+
+            Using viewModel As New DriverBillHistoryViewModel With {.OperatorInfo = FormTesting.SignedIn}
+                Dim messages As New List(Of TransitionMessage)
+                Dim receiver As Action(Of InteractionMessage) = Sub(message) messages.Add(DirectCast(message, TransitionMessage))
+                ArkData.Listen(viewModel.Messenger, receiver)
+                viewModel.Initialize()
+                viewModel.Bills = DriverDailyBills.Create(Nothing, ArkData.Day, ArkData.Day)
+                viewModel.Bill = viewModel.Bills.Single(Function(b) b.AccountCode = code)
+                viewModel.DetailCommand.Execute()
+                GC.KeepAlive(receiver)
+
+                Dim daily = DirectCast(messages.Single().TransitionViewModel, DriverBillDailyViewModel)
+                Assert.Equal({code, "RPT-B61"}, {daily.AccountCode, daily.Orders.Single().OrderCode})
+                Assert.Equal(rider, daily.Driver.DriverId)
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AnEndBeforeTheBeginIsRefusedAndADriversBillsAreFoundAloneWithTheirExtras()
             ArkData.Prepare()
             Dim first = ArkData.AddDriver("DRVB4", "履歴四郎", 12000D)
