@@ -277,8 +277,9 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
         Using viewmodel As New DriverBillSubmitViewModel() With {.Bill = bill, .Bills = items, .Driver = dss.Business.Driver.Create(SelectedBill.DriverId), .OperatorInfo = OperatorInfo}
             Messenger.Raise(New TransitionMessage(viewmodel, "DetailCommand"))
 
-            ' Read the results before End Using disposes the view model.
-            issued = viewmodel.IsIssued
+            ' Read the results before End Using disposes the view model. The submit window
+            ' marks each bill it issues, and its IsIssued follows only the bill it shows last.
+            issued = Bills.Any(Function(b) b.IsIssued)
             bill = viewmodel.Bill
         End Using
 
