@@ -398,8 +398,9 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
                                    Me.Bills = result
                                Else
                                    ' Bills becomes a lazy Where over the result, not an
-                                   ' ObservableCollection.
-                                   Me.Bills = result.Where(Function(d) d.GroupId = SelectedGroup.GroupId)
+                                   ' ObservableCollection. It keeps the group searched for.
+                                   Dim groupId = SelectedGroup.GroupId
+                                   Me.Bills = result.Where(Function(d) d.GroupId = groupId)
                                End If
 
                                ' If the group filter removes every bill, this is Nothing and
