@@ -384,7 +384,7 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
     Private Async Function SearchAsync() As Task
         IsWorking = True
 
-        Await Task.Run(Sub()
+        Dim t As Task = Task.Run(Sub()
                            Dim driverId As Integer? = Nothing
                            ' A Nothing or 0 driver leaves driverId as Nothing, meaning bills
                            ' for every driver in the range.
@@ -413,7 +413,11 @@ Partial Public NotInheritable Class DriverBillSearchViewModel
 
                        End Sub)
 
-        IsWorking = False
+        Try
+            Await t
+        Finally
+            IsWorking = False
+        End Try
     End Function
 #End Region
 
