@@ -150,11 +150,10 @@ Public Class DriverAllowanceWindow
                     .DriverGroupName = _viewModel.SelectedGroup?.Name}
 
                 Dim serializer As New XmlSerializer(GetType(DriverAllowanceFieldsSetting))
-                ' Truncate needs an existing file. SetSettings creates it with OpenOrCreate on
-                ' the first render.
+                ' Create makes the file on the first save and truncates an existing one.
                 Using stream As New FileStream(
                     System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_allowance_fields_setting.xml",
-                    FileMode.Truncate, FileAccess.Write)
+                    FileMode.Create, FileAccess.Write)
 
                     serializer.Serialize(stream, setting)
                     ' Leaving here closes the stream and skips the configuration section, so
@@ -191,9 +190,12 @@ Public Class DriverAllowanceWindow
                 Try
                     fieldsInfo = ""
                     Dim serializer As New XmlSerializer(GetType(DriverAllowanceFieldsSetting))
-                    ' On first use this creates an empty file. Deserializing it throws
-                    ' InvalidOperationException, which shows the warning and leaves the
-                    ' default layout.
+                    ' With no file yet, the default layout stays. Deserializing an empty or
+                    ' malformed file throws InvalidOperationException, which shows the warning
+                    ' and leaves the default layout.
+                    If Not File.Exists(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_allowance_fields_setting.xml") Then
+                        Exit Sub
+                    End If
                     Using stream As New FileStream(
                         System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_allowance_fields_setting.xml",
                         FileMode.OpenOrCreate, FileAccess.Read)

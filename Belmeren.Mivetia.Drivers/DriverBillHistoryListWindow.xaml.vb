@@ -161,6 +161,10 @@ Public Class DriverBillHistoryListWindow
                     Dim fieldInfos = ""
                     Dim xmlSerializer = New XmlSerializer(GetType(DriverBillHistoryListFieldsSetting))
 
+                    ' With no file yet, the defaults stay.
+                    If Not IO.File.Exists(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_history_list_fields_setting.xml") Then
+                        Exit Try
+                    End If
                     Using fs As New IO.FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_history_list_fields_setting.xml", IO.FileMode.OpenOrCreate, IO.FileAccess.Read)
                         ' An empty or malformed file makes Deserialize throw
                         ' InvalidOperationException. The handler below shows a message and leaves

@@ -168,10 +168,12 @@ Public Class DriverBillSearchWindow
 
                     Dim fieldInfos As String = ""
                     Dim s As New XmlSerializer(GetType(DriverBillSearchFieldsSetting))
-                    ' OpenOrCreate leaves an empty file behind when none exists.
-                    ' An empty or malformed file
+                    ' With no file yet, the default layout stays. An empty or malformed file
                     ' makes Deserialize throw InvalidOperationException, which is handled
                     ' below by keeping the default layout.
+                    If Not File.Exists(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_search_fields_setting.xml") Then
+                        Return
+                    End If
                     Using fs As New FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_search_fields_setting.xml", FileMode.OpenOrCreate, FileAccess.Read)
                         Dim settings As DriverBillSearchFieldsSetting = CType(s.Deserialize(fs), DriverBillSearchFieldsSetting)
                         If settings IsNot Nothing Then

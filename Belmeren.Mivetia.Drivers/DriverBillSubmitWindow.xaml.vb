@@ -121,9 +121,8 @@ Partial Public Class DriverBillSubmitWindow
 
                    Dim setting As New DriverBillSubmitFieldsSetting With {.Fields = fieldInfos, .IsShowNoCharge = _viewModel.IsShowNoCharge}
                    Dim serializer As New XmlSerializer(GetType(DriverBillSubmitFieldsSetting))
-                   ' Truncate requires the file to exist. SetSettings opens it with OpenOrCreate
-                   ' on load, which creates it when absent.
-                   Using stream As New FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_submit_fields_setting.xml", FileMode.Truncate, FileAccess.Write)
+                   ' Create makes the file on the first save and truncates an existing one.
+                   Using stream As New FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_submit_fields_setting.xml", FileMode.Create, FileAccess.Write)
                        serializer.Serialize(stream, setting)
                    End Using
                Else
@@ -160,6 +159,10 @@ Partial Public Class DriverBillSubmitWindow
                    Try
                        Dim fieldInfos As String = ""
                        Dim serializer As New XmlSerializer(GetType(DriverBillSubmitFieldsSetting))
+                       ' With no file yet, the default layout stays.
+                       If Not File.Exists(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_submit_fields_setting.xml") Then
+                           Return
+                       End If
                        Using stream As New FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory & "\driver_bill_submit_fields_setting.xml", FileMode.OpenOrCreate, FileAccess.Read)
                            ' An empty or malformed file makes Deserialize throw
                            ' InvalidOperationException. That is handled below, and the grid keeps
