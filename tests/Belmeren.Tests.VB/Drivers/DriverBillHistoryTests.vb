@@ -81,6 +81,37 @@ Namespace Drivers
             Assert.Equal(21050D, DriverData.SearchBills().Single().Total)
         End Sub
 
+        <Fact>
+        Public Sub ASearchThatFindsNoBillLeavesNoneSelected()
+            DriverData.Prepare()
+            IssueBill("DRV34", "履歴四郎")
+
+            Using viewModel As New DriverBillHistoryListViewModel With {.OperatorInfo = FormTesting.SignedIn}
+                Search(viewModel, #5/1/2024#, #5/31/2024#, False)
+                Assert.NotNull(viewModel.SelectedBill)
+                Assert.Empty(Search(viewModel, #1/1/2001#, #1/31/2001#, False))
+                Assert.Null(viewModel.SelectedBill)
+                Assert.False(viewModel.DetailCommand.CanExecute())
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub TheListKeepsTheBillsOfTheGroupSearchedForWhenAnotherGroupIsChosen()
+            DriverData.Prepare()
+            Dim first = DriverData.AddGroup("DRV一組")
+            Dim second = DriverData.AddGroup("DRV二組")
+            ReportData.Execute("update m_rider set group_id = @p0 where id = @p1", first, IssueBill("DRV35", "履歴五郎"))
+            ReportData.Execute("update m_rider set group_id = @p0 where id = @p1", second, IssueBill("DRV36", "履歴六郎"))
+
+            Using viewModel As New DriverBillHistoryListViewModel With {.OperatorInfo = FormTesting.SignedIn}
+                viewModel.SelectedGroup = viewModel.Groups.Single(Function(g) g.GroupId = first)
+                Assert.Equal({"DRV35"}, Search(viewModel, #5/1/2024#, #5/31/2024#, False).Select(Function(b) b.DriverCode))
+                ' The paid flags the update command writes are those of the bills listed.
+                viewModel.SelectedGroup = viewModel.Groups.Single(Function(g) g.GroupId = second)
+                Assert.Equal({"DRV35"}, viewModel.Bills.Select(Function(b) b.DriverCode))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace

@@ -139,6 +139,58 @@ Namespace Drivers
             End Using
         End Sub
 
+        <Fact>
+        Public Sub TheBillPrintsADiscountWithTheMinusAfterTheYenSignAsTheReportsCultureWritesIt()
+            DriverData.Prepare()
+            Dim rider = AddDriverWithSlips("DRV29", "下払五号")
+            Dim bill = DriverData.SearchBills().Single()
+            bill.Discount1 = 300D
+
+            Using report As New DriverBillReport(ReportData.AddBiller("RPT本社"), Driver.Create(rider), False, True, False) With {.Bill = bill, .Details = Details(bill)}
+                report.Run()
+                Assert.Contains(ReportData.Japanese.NumberFormat.CurrencySymbol & "-300", ReportData.Texts(report, 1))
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub TheSubmittedBillsListTotalsTheDiscountsItLists()
+            DriverData.Prepare()
+            AddDriverWithSlips("DRV51", "下払五号")
+            AddDriverWithSlips("DRV52", "下払六号")
+            For Each bill In DriverData.SearchBills()
+                bill.SubmitDate = #6/1/2024#
+                bill.Discount1 = 300D
+                Assert.True(New DriverBillRegister(bill).Regist(FormTesting.SignedIn.OperatorId))
+            Next
+
+            Dim table As DataTable
+            Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+                table = db.GetDataTable(DriverBillSelector.GetDriverBillHistory(DriverData.BeginDate, DriverData.EndDate, Nothing, False))
+            End Using
+            Using report As New DriverBillHistoryReport("2024/05/01 ～ 2024/05/31", table)
+                report.Run()
+                ' Each bill's discount of 300, and their total in the totals line.
+                Assert.Contains("600", ReportData.Texts(report, 1))
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub TheSubmittedBillsListRoundsTheTaxOfABaseContractOnlyBillAsSet()
+            DriverData.Prepare("TaxRoundType", "ceil")
+            Dim rider = DriverData.AddDriver("DRV53", "下払七号")
+            DriverData.AddSalary(rider, 10005D)
+            Dim bill = DriverData.SearchBills().Single()
+            bill.SubmitDate = #6/1/2024#
+            Assert.True(New DriverBillRegister(bill).Regist(FormTesting.SignedIn.OperatorId))
+
+            Dim row As DataRow
+            Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+                row = db.GetDataTable(DriverBillSelector.GetDriverBillHistory(DriverData.BeginDate, DriverData.EndDate, rider, False)).Rows(0)
+            End Using
+            ' 10% of 10,005 is 1,000.5, rounded up as on the bill issued.
+            Assert.Equal({1001D, 1001D, 11006D}, {bill.SalesTax, CDec(row("sales_tax")), CDec(row("charge"))})
+        End Sub
+
     End Class
 
 End Namespace

@@ -95,6 +95,48 @@ Namespace Drivers
             End Using
         End Sub
 
+        <Fact>
+        Public Sub ADriverWhoseSalaryRowInForceHasNoBaseContractIsNotBilledTheBaseOfAnEarlierRow()
+            DriverData.Prepare()
+            Dim rider = DriverData.AddDriver("DRV04", "下払四郎")
+            DriverData.AddSalary(rider, 30000D)
+            ReportData.Execute("insert into m_rider_salary (rider_id, contract_base, rate, deduction, begin_date, end_date) values (@p0, 0, 100, 0, '2024-04-01', '2024-12-31')", rider)
+
+            Assert.Empty(DriverData.SearchBills())
+        End Sub
+
+        <Fact>
+        Public Sub ASearchThatFindsNoBillLeavesNoneSelected()
+            DriverData.Prepare()
+            DriverData.AddSlip("RPT-D014", DriverData.AddDriver("DRV05", "下払五郎"), #5/14/2024#, 9000D, 6000D)
+
+            Using viewModel = Search()
+                Assert.NotNull(viewModel.SelectedBill)
+                viewModel.BeginDate = #1/1/2001#
+                viewModel.EndDate = #1/31/2001#
+                viewModel.SearchCommand.Execute()
+                Assert.True(SpinWait.SpinUntil(Function() Not viewModel.IsWorking, 30000))
+                Assert.Null(viewModel.SelectedBill)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub TheSubmitWindowShowsTheNextBillAsNotIssuedAfterIssuingOne()
+            DriverData.Prepare()
+            DriverData.AddSlip("RPT-D015", DriverData.AddDriver("DRV06", "下払六郎"), #5/15/2024#, 9000D, 6000D)
+            DriverData.AddSlip("RPT-D016", DriverData.AddDriver("DRV07", "下払七郎"), #5/16/2024#, 9000D, 6000D)
+            Dim bills = DriverData.SearchBills().OrderBy(Function(b) b.DriverCode).ToList()
+
+            Using viewModel As New DriverBillSubmitViewModel With {.Bill = bills(0), .Bills = bills, .Driver = Belmeren.dss.Business.Driver.Create(bills(0).DriverId), .OperatorInfo = FormTesting.SignedIn}
+                ' What the issue command leaves once the first bill is registered and printed.
+                bills(0).IsIssued = True
+                viewModel.IsIssued = True
+                viewModel.NextCommand.Execute()
+                Assert.Same(bills(1), viewModel.Bill)
+                Assert.False(viewModel.IsIssued)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace

@@ -59,6 +59,19 @@ Namespace Drivers
             Assert.Equal({"基本請負額", "請負金額", "課税額小計", "消費税(10％)", "請求金額"}, billed)
         End Sub
 
+        <Fact>
+        Public Sub TheDeductionIsTheOneOfTheSalaryRowInForceAtTheClosingDateThoughALaterRowIsEntered()
+            DriverData.Prepare()
+            Dim rider = DriverData.AddDriver("DRV15", "下払七郎")
+            DriverData.AddSalary(rider, 0D, deduction:=1000D)
+            ReportData.Execute("insert into m_rider_salary (rider_id, contract_base, rate, deduction, begin_date, end_date) values (@p0, 0, 100, 2000, '2025-01-01', '2025-12-31')", rider)
+            DriverData.AddSlip("RPT-D025", rider, #5/15/2024#, 12000D, 10000D)
+
+            Dim bill = DriverData.SearchBills().Single()
+            ' 10,000 taxed (1,000), less the deduction of the row of 2024.
+            Assert.Equal({1000D, 10000D}, {bill.Deduction, bill.Total})
+        End Sub
+
     End Class
 
 End Namespace
