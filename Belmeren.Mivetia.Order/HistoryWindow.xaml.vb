@@ -244,9 +244,11 @@ Public NotInheritable Class HistoryViewModel
 
     Public Sub SetHistories(ByVal customerType As CustomerType)
         Dim client As Customer = Customer.Create(Me.CustomerId)
-        ' A customer with an empty Code gets an empty list and HasData False, and no search runs.
+        ' A customer with an empty Code gets an empty list, no Order and HasData False, and no
+        ' search runs.
         If (String.IsNullOrEmpty(client.Code)) Then
             Me.Orders = New ObservableCollection(Of OrderRow)
+            Me.Order = Nothing
             Me.HasData = False
             Return
         End If
