@@ -648,7 +648,9 @@ Public NotInheritable Class ChargeViewModel
 			' 10,000,000. For example, 4,000,000 becomes 8,000,000, while 6,000,000 would reach
 			' 12,000,000 and is refused with a message.
 			If Me.Charge.PriceTollWay * 2 > 10000000 Then
-				MessageBox.Show(New Window With {.Topmost = True}, "高速料金の上限値 10,000,000 円を超えるため、往復料金の設定はできません。", "高速料金")
+				Dim owner As New Window With {.Topmost = True}
+				MessageBox.Show(owner, "高速料金の上限値 10,000,000 円を超えるため、往復料金の設定はできません。", "高速料金")
+				owner.Close()
 			Else
 				Me.Charge.PriceTollWay *= 2
 			End If
@@ -733,7 +735,9 @@ Public NotInheritable Class ChargeViewModel
 				Me.Charge.Calculate()
 			End If
 		Catch ex As OverflowException
-			MessageBox.Show(New Window With {.Topmost = True}, String.Format("オーバーフローが発生しました。計算を初期化します。{0}{1} に類似しているローカライズされた文字列を検索します。", vbCrLf, ex.Message), "belmeren.dss.Business.ChargeControl.GetCharge", MessageBoxButton.OK, MessageBoxImage.Error)
+			Dim owner As New Window With {.Topmost = True}
+			MessageBox.Show(owner, String.Format("オーバーフローが発生しました。計算を初期化します。{0}{1} に類似しているローカライズされた文字列を検索します。", vbCrLf, ex.Message), "belmeren.dss.Business.ChargeControl.GetCharge", MessageBoxButton.OK, MessageBoxImage.Error)
+			owner.Close()
 			Me.Clear()
 		End Try
 	End Sub

@@ -385,11 +385,14 @@ Public NotInheritable Class ClosingViewModel
 
     Private Sub Delete()
 
-        ' New Window with Topmost keeps the box above other windows; the default button is No.
-        If MessageBox.Show(New Window() With {.Topmost = True},
+        ' A Topmost owner keeps the box above other windows and is closed once answered; the
+        ' default button is No.
+        Dim owner As New Window() With {.Topmost = True}
+        Dim answer = MessageBox.Show(owner,
                            "伝票を削除します。よろしいですか?", "月極伝票削除",
-                           MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) =
-           MessageBoxResult.No Then
+                           MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No)
+        owner.Close()
+        If answer = MessageBoxResult.No Then
             Return
         End If
 
@@ -544,10 +547,12 @@ Public NotInheritable Class ClosingViewModel
 
     Private Sub Update()
 
-        If MessageBox.Show(New Window() With {.Topmost = True},
+        Dim owner As New Window() With {.Topmost = True}
+        Dim answer = MessageBox.Show(owner,
                            "伝票を更新します。よろしいですか?", "月極伝票更新",
-                           MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) =
-           MessageBoxResult.No Then
+                           MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No)
+        owner.Close()
+        If answer = MessageBoxResult.No Then
             Return
         End If
 

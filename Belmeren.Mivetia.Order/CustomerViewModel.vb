@@ -1511,11 +1511,13 @@ Public NotInheritable Class CustomerViewModel
                         Address = appropriate.Replace(PrefectureName, "")
                     End If
                 Else
-                    MessageBox.Show(New Window With {.Topmost = True},
+                    Dim owner As New Window With {.Topmost = True}
+                    MessageBox.Show(owner,
                                     "指定された住所は、地図サーバーに登録されておりません。確認してください。",
                                     "住所確認",
                                     MessageBoxButton.OK,
                                     MessageBoxImage.Exclamation)
+                    owner.Close()
                     ' On failure the whole entry becomes the house number: SubAddress is set to
                     ' Address followed by SubAddress, trimmed at both ends, and only then is
                     ' Address emptied. For Address "X " and SubAddress "1-2" the result is

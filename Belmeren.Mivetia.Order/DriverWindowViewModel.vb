@@ -174,7 +174,9 @@ Public NotInheritable Class DriverWindowViewModel
 
     Private Sub Detail()
         If DataItem Is Nothing Then
-            MessageBox.Show(New Window With {.Topmost = True}, "処理対象となる配送者が選択されていません。", "配車エラー")
+            Dim owner As New Window With {.Topmost = True}
+            MessageBox.Show(owner, "処理対象となる配送者が選択されていません。", "配車エラー")
+            owner.Close()
             Return
         End If
 
@@ -225,7 +227,9 @@ Public NotInheritable Class DriverWindowViewModel
 
     Private Sub StandBy()
         If DataItem Is Nothing Then
-            MessageBox.Show(New Window With {.Topmost = True}, "処理対象となる配送者が選択されていません。", "配車エラー")
+            Dim owner As New Window With {.Topmost = True}
+            MessageBox.Show(owner, "処理対象となる配送者が選択されていません。", "配車エラー")
+            owner.Close()
             Return
         End If
         Dim update As Boolean = False
@@ -371,10 +375,12 @@ Public NotInheritable Class DriverWindowViewModel
     End Sub
 
     Private Overloads Sub ShowErrorMessage(ex As Exception)
-        ' A Topmost owner keeps the message above the other open windows.
-        MessageBox.Show(New Window With {.Topmost = True},
+        ' A Topmost owner keeps the message above the other open windows; it is closed afterwards.
+        Dim owner As New Window With {.Topmost = True}
+        MessageBox.Show(owner,
             String.Format("エラーが発生しました。{0}{1}", vbCrLf, ex.Message),
             Belmeren.Tools.Utilities.Message.Caption.ErrorNormal, MessageBoxButton.OK, MessageBoxImage.Error)
+        owner.Close()
     End Sub
 
 #End Region

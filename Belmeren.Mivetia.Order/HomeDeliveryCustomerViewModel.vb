@@ -218,9 +218,11 @@ Public Class HomeDeliveryCustomerViewModel
         ' The pair of CustomerId and DeliveryId must be unique. The check runs against the
         ' in-memory list, so unsaved rows count too.
         If Me.CustomerDeliveries.Any(Function(d) d.DeliveryId = cdi.DeliveryId AndAlso d.CustomerId = cdi.CustomerId) Then
-            MessageBox.Show(New Window With {.Topmost = True},
+            Dim owner As New Window With {.Topmost = True}
+            MessageBox.Show(owner,
                             "その顧客と宅配便の組み合わせは登録済みのため追加できません。",
                             "顧客宅配便管理")
+            owner.Close()
             Return
         End If
 
@@ -424,10 +426,13 @@ Public Class HomeDeliveryCustomerViewModel
     End Function
 
     Private Sub Update()
-        If MessageBox.Show(New Window With {.Topmost = True},
+        Dim owner As New Window With {.Topmost = True}
+        Dim answer = MessageBox.Show(owner,
                            "顧客宅配便を更新しますが、よろしいですか?",
                            "顧客宅配便管理",
-                           MessageBoxButton.YesNo) <> MessageBoxResult.Yes Then
+                           MessageBoxButton.YesNo)
+        owner.Close()
+        If answer <> MessageBoxResult.Yes Then
             Return
         End If
 
@@ -442,11 +447,13 @@ Public Class HomeDeliveryCustomerViewModel
                 ' The assignment also retakes the snapshot.
                 Me.CustomerDeliveries = CustomerDeliveris.Create()
             Else
-                MessageBox.Show(New Window With {.Topmost = True},
+                Dim failedOwner As New Window With {.Topmost = True}
+                MessageBox.Show(failedOwner,
                                 "更新に失敗しました。しばらく時間を置いてから再度実行ください。",
                                 "顧客宅配便管理",
                                 MessageBoxButton.OK,
                                 MessageBoxImage.Exclamation)
+                failedOwner.Close()
             End If
         Finally
             Mouse.OverrideCursor = Nothing
