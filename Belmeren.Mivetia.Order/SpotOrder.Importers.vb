@@ -310,7 +310,10 @@ Public Class CalveBexImporter
 			For Each row In sheet.Rows
 				Dim value = row.Cells(0).Value
 				Dim accountDate As Date
-				If IsDate(value) OrElse IsNumeric(value) Then
+				' A row without its loading place code (cell 35) or delivery code (cell 20) is skipped.
+				If (IsDate(value) OrElse IsNumeric(value)) AndAlso
+				   row.Cells(35).Value IsNot Nothing AndAlso
+				   row.Cells(20).Value IsNot Nothing Then
 					' Real date values are checked first. Numbers are read as OLE Automation
 					' date serials, where any fraction becomes the time of day.
 					If IsDate(value) Then
@@ -340,13 +343,13 @@ Public Class CalveBexImporter
 					info.Receipt.OrderNo = DeliveryOrderNo.Receipt
 					info.Account = accountInfo
 					'------------------------------------------------------------------------------------
-					Dim sCompany As String = row.Cells(5).Value.ToString.Trim
-					Dim deliverPref As Prefecture = prefs.FirstOrDefault(Function(p As Prefecture) p.Name = row.Cells(3).Value.ToString)
+					Dim sCompany As String = GetCellString(row.Cells, 5).Trim
+					Dim deliverPref As Prefecture = prefs.FirstOrDefault(Function(p As Prefecture) p.Name = GetCellString(row.Cells, 3))
 					' An Id of 0 or less means no prefecture matched the name, so the system
 					' default prefecture is used instead.
 					If deliverPref.Id <= 0 Then deliverPref = prefs.First(Function(p As Prefecture) p.Id = Belmeren.dss.Forms2.SystemInfo.DefaultPrefectureId)
-					' The literal text "NULL" is treated as an empty remark.
-					Dim sRemark As String = If(Equals(row.Cells(4).Value, "NULL"), "", row.Cells(4).Value.ToString.Trim)
+					' An empty cell and the literal text "NULL" are treated as an empty remark.
+					Dim sRemark As String = If(Equals(row.Cells(4).Value, "NULL"), "", GetCellString(row.Cells, 4).Trim)
 					Dim deliverCode As String = row.Cells(20).Value.ToString
 					Dim deliverInfo = Customer.Create(deliverCode, con)
 					' A delivery code that is not in the master still produces a delivery
