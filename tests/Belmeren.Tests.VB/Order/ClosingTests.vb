@@ -91,6 +91,22 @@ Namespace Order
             Assert.False(viewModel.DeleteCommand.CanExecute)
         End Sub
 
+        ''' <summary>A deleted slip stays on its page, and Next moves on to the following slip.</summary>
+        <Fact>
+        Public Sub ADeletedSlipKeepsItsPageAndNextMovesOn()
+            Dim first = MonthlySlip(Nothing)
+            Dim second = MonthlySlip(Nothing)
+            Dim rows As New ObservableCollection(Of OrderRow) From {first, second}
+            Dim viewModel As New ClosingViewModel With {.OperatorInfo = SignedIn, .OriginOrders = rows, .FilteredInOrders = New ObservableCollection(Of OrderRow)(rows)}
+            viewModel.Current = first
+
+            viewModel.DeleteCommand.Execute()
+            Assert.True(viewModel.IsDeleted)
+            Assert.Equal("01 / 02", viewModel.PageCaption)
+            viewModel.NextCommand.Execute()
+            Assert.Equal(second.伝票ID, viewModel.Current.伝票ID)
+        End Sub
+
     End Class
 
 End Namespace

@@ -188,6 +188,19 @@ Namespace Order
             Assert.Equal(8000D, Price(code, Belmeren.dss.Business.PriceTypes.Basic))
         End Sub
 
+        ''' <summary>Adobute's sheet with a row that lacks its store code: that row is left out, the others are read.</summary>
+        <Fact>
+        Public Sub AdobuteSheetLeavesOutARowWithoutItsStoreCode()
+            Customer("AD000001", "アドテスト店")
+            Customer("AD000002", "アドテスト納品先")
+            Customer("DAISORDC", "アドテスト倉庫")
+            Pattern("ダイソー便", 1000D)
+
+            Dim viewModel = Import("AdobuteImporter", "adobute-nostore.xlsx")
+            Assert.Empty(WpfStandIns.Shown)
+            Assert.Equal({2}, viewModel.Orders.Select(Function(o) o.RowNumber))
+        End Sub
+
         ''' <summary>
         ''' MileBex's book: only the sheets 名張, 三重 and ケミカル are read, each for its own client (by id); the
         ''' delivery place is typed on the row, its prefecture taken from the address. Paid in cash.

@@ -77,6 +77,26 @@ Namespace Order
             Assert.Equal(asReceipt, viewModel.Order.伝票ID)
         End Sub
 
+        ''' <summary>
+        ''' The history control lets go of the order shown once the role switched on has no orders, so accepting
+        ''' hands back none.
+        ''' </summary>
+        <Fact>
+        Public Sub TheHistoryControlLetsGoOfTheOrderWhenTheRoleHasNone()
+            Dim customer = NewCustomer("履歴テスト荷主")
+            NewOrder(customer, customer, customer)
+
+            Dim viewModel As New HistoryViewModel()
+            viewModel.CustomerId = customer
+            viewModel.BeginDate = Date.Today.AddMonths(-1)
+            viewModel.IsReceipt = True
+            Assert.True(viewModel.HasData)
+            viewModel.IsStopAt = True
+            Assert.Empty(viewModel.Orders)
+            Assert.False(viewModel.HasData)
+            Assert.Null(viewModel.Order)
+        End Sub
+
     End Class
 
 End Namespace
