@@ -254,7 +254,9 @@ Public Class HomeDeliveryDriverViewModel : Inherits BaseViewModel
 		Dim matchedItems = DriverDeliveries.Where(Function(d) d.DeliveryId = item.DeliveryId AndAlso d.DriverId = item.DriverId)
 		If matchedItems.Any Then
 			Dim msg = "以前のドライバー宅配料金の終了日を、新規料金開始日の前日に変更します。{0}よろしいですか?"
-			Dim result = MessageBox.Show(New Window With {.Topmost = True}, String.Format(msg, vbNewLine), "ドライバー宅配料金管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No)
+			Dim owner As New Window With {.Topmost = True}
+			Dim result = MessageBox.Show(owner, String.Format(msg, vbNewLine), "ドライバー宅配料金管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No)
+			owner.Close()
 			' Any answer other than Yes cancels, and nothing is added or changed.
 			If result <> MessageBoxResult.Yes Then Return
 
@@ -406,7 +408,9 @@ Public Class HomeDeliveryDriverViewModel : Inherits BaseViewModel
 	End Function
 
 	Private Sub Update()
-		Dim result = MessageBox.Show(New Window With {.Topmost = True}, "ドライバー宅配料金を更新しますが、よろしいですか?", "ドライバー宅配料金管理", MessageBoxButton.YesNo)
+		Dim owner As New Window With {.Topmost = True}
+		Dim result = MessageBox.Show(owner, "ドライバー宅配料金を更新しますが、よろしいですか?", "ドライバー宅配料金管理", MessageBoxButton.YesNo)
+		owner.Close()
 		If result <> MessageBoxResult.Yes Then Return
 
 		Mouse.OverrideCursor = Cursors.Wait
