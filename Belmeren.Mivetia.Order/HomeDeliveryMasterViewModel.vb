@@ -64,10 +64,14 @@ Public Class HomeDeliveryMasterViewModel : Inherits BaseViewModel
                             .Add("Name", Sub(sender, e)
                                              If (String.IsNullOrEmpty(delivery.Name) = True) Then
                                                  _errors("Deliveries") = "宅配便名は空にできません。"
-                                                 MessageBox.Show(New Window() With {.Topmost = True}, _errors("Deliveries"), "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                                 Dim owner As New Window() With {.Topmost = True}
+                                                 MessageBox.Show(owner, _errors("Deliveries"), "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                                 owner.Close()
                                              ElseIf (Deliveries.Cast(Of HomeDelivery).Count(Function(d) d.Name = delivery.Name) > 1) Then
                                                  _errors("Deliveries") = "編集した宅配便名は他で使用中です。"
-                                                 MessageBox.Show(New Window() With {.Topmost = True}, _errors("Deliveries"), "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                                 Dim owner As New Window() With {.Topmost = True}
+                                                 MessageBox.Show(owner, _errors("Deliveries"), "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                                 owner.Close()
                                              Else
                                                  _errors("Deliveries") = Nothing
                                              End If
@@ -131,7 +135,9 @@ Public Class HomeDeliveryMasterViewModel : Inherits BaseViewModel
         ' CanAdd only requires a non-empty name, so uniqueness is checked here, when the
         ' command runs.
         If (ExistsNewName()) Then
-            MessageBox.Show(New Window() With {.Topmost = True}, $"その手当名はすでに使用されているため追加できません。{vbCrLf}名前を変更してください。", "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+            Dim owner As New Window() With {.Topmost = True}
+            MessageBox.Show(owner, $"その手当名はすでに使用されているため追加できません。{vbCrLf}名前を変更してください。", "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+            owner.Close()
             Return
         End If
         ' The last argument identifies this notice so that a user's choice to stop showing it
@@ -160,10 +166,14 @@ Public Class HomeDeliveryMasterViewModel : Inherits BaseViewModel
             .Add("Name", Sub(sender, e)
                              If (String.IsNullOrEmpty(reocrd.Name) = True) Then
                                  _errors("Deliveries") = "宅配便名は空にできません。"
-                                 MessageBox.Show(New Window() With {.Topmost = True}, _errors("Deliveries"), "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                 Dim owner As New Window() With {.Topmost = True}
+                                 MessageBox.Show(owner, _errors("Deliveries"), "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                 owner.Close()
                              ElseIf (Deliveries.Cast(Of HomeDelivery).Count(Function(d) d.Name = reocrd.Name) > 1) Then
                                  _errors("Deliveries") = "編集した宅配便名は他で使用中です。"
-                                 MessageBox.Show(New Window() With {.Topmost = True}, _errors("Deliveries"), "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                 Dim owner As New Window() With {.Topmost = True}
+                                 MessageBox.Show(owner, _errors("Deliveries"), "宅配便管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                 owner.Close()
                              Else
                                  _errors("Deliveries") = Nothing
                              End If
@@ -322,7 +332,10 @@ Public Class HomeDeliveryMasterViewModel : Inherits BaseViewModel
     End Function
 
     Private Sub Update()
-        If (MessageBox.Show(New Window() With {.Topmost = True}, "宅配便を更新しますが、よろしいですか?", "宅配便管理", MessageBoxButton.YesNo) = MessageBoxResult.Yes) Then
+        Dim owner As New Window() With {.Topmost = True}
+        Dim answer = MessageBox.Show(owner, "宅配便を更新しますが、よろしいですか?", "宅配便管理", MessageBoxButton.YesNo)
+        owner.Close()
+        If (answer = MessageBoxResult.Yes) Then
             Mouse.OverrideCursor = Cursors.Wait
             Try
                 If (HomeDeliveries.Update(Deliveries) = True) Then
