@@ -726,6 +726,7 @@ Public Class HomeDeliveryViewModel
                          MessageBoxButton.YesNo, _
                          MessageBoxImage.None, _
                          MessageBoxResult.Yes)
+        owner.Close()
 
         If result = MessageBoxResult.No Then
             Return
@@ -896,6 +897,7 @@ Public Class HomeDeliveryViewModel
                          MessageBoxButton.YesNo, _
                          MessageBoxImage.None, _
                          MessageBoxResult.No)
+        owner.Close()
 
         If result = MessageBoxResult.No Then
             Return
@@ -957,6 +959,7 @@ L01:
             MessageBoxButton.YesNo, _
             MessageBoxImage.None, _
             MessageBoxResult.No)
+        owner.Close()
     End Sub
 
     Public ReadOnly Property DeleteDeliveryCommand As ViewModelCommand
@@ -1080,6 +1083,7 @@ L01:
                          MessageBoxButton.YesNo, _
                          MessageBoxImage.None, _
                          MessageBoxResult.Yes)
+        owner.Close()
 
         If result = MessageBoxResult.No Then
             Return
@@ -1586,6 +1590,7 @@ L01:
                     "宅配便登録", _
                     MessageBoxButton.OK, _
                     MessageBoxImage.Exclamation)
+                owner.Close()
             End If
         End If
 
@@ -1604,6 +1609,7 @@ L01:
                     "宅配便登録", _
                     MessageBoxButton.OK, _
                     MessageBoxImage.Exclamation)
+                owner.Close()
             End If
         End If
 
