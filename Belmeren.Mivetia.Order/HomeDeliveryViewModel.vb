@@ -613,6 +613,12 @@ Public Class HomeDeliveryViewModel
             Me._TemplateDelivery = value
             Me.RaisePropertyChanged("TemplateDelivery")
 
+            If Me._TemplateDeliveryListener IsNot Nothing Then
+                Me.CompositeDisposable.Remove(Me._TemplateDeliveryListener)
+                Me._TemplateDeliveryListener.Dispose()
+                Me._TemplateDeliveryListener = Nothing
+            End If
+
             If Me._TemplateDelivery Is Nothing Then
                 Return
             End If
@@ -627,11 +633,13 @@ Public Class HomeDeliveryViewModel
                 End Sub)
 
             Me.CompositeDisposable.Add(l)
+            Me._TemplateDeliveryListener = l
 
             Me.AddDeliveryCommand.RaiseCanExecuteChanged()
         End Set
     End Property
     Private _TemplateDelivery As HomeDelivery
+    Private _TemplateDeliveryListener As PropertyChangedWeakEventListener
 
     Public Property UpdateDate As Date?
         Get
