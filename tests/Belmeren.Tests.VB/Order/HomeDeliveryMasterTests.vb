@@ -93,6 +93,24 @@ Namespace Order
             Assert.Equal(New Date(2024, 5, 1), CDate(Scalar("select begin_date from m_driver_takuhaibin where driver_id = @p0 and takuhaibin_id = @p1 and sitabarai = 350", driverId, serviceId)))
         End Sub
 
+        ''' <summary>Every driver's price deleted on screen is deleted from the master by the update.</summary>
+        <Fact>
+        Public Sub DeletingEveryDriverPriceDeletesThemFromTheMaster()
+            Dim serviceId = Service(Unique("宅配"))
+            Dim driverId = NewDriver("宅配ドライバー", code:=Unique("H"), kana:="タクハイ")
+            Execute("insert into m_driver_takuhaibin (driver_id, takuhaibin_id, is_tax, sitabarai, begin_date, end_date) values (@p0, @p1, 0, 300, '2024-04-01', '9999-12-31 23:59:59')", driverId, serviceId)
+
+            Dim viewModel As New HomeDeliveryDriverViewModel With {.OperatorInfo = SignedIn}
+            For Each price In viewModel.DriverDeliveries
+                price.IsChecked = True
+            Next
+            Answering(Sub() viewModel.DeleteCommand.Execute(), DialogResult.Yes)
+            Assert.Empty(viewModel.DriverDeliveries)
+            Assert.True(viewModel.UpdateCommand.CanExecute)
+            Answering(Sub() viewModel.UpdateCommand.Execute(), DialogResult.OK)
+            Assert.Equal("0", Scalar("select count(*) from m_driver_takuhaibin where driver_id = @p0", driverId).ToString())
+        End Sub
+
         ''' <summary>A customer's service is saved with the service's price; the same pair can't be added twice.</summary>
         <Fact>
         Public Sub ACustomersServiceIsSavedOnceForThePair()
