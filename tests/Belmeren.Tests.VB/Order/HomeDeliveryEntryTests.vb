@@ -64,6 +64,42 @@ Namespace Order
             Assert.True(viewModel.ClientViewModel.Customer Is Nothing OrElse viewModel.ClientViewModel.Customer.IsEmpty)
         End Sub
 
+        ''' <summary>The charge of a slip billed on a day before the rate changed is taxed at that day's rate.</summary>
+        <Fact>
+        Public Sub TheBillingDateSetsTheTaxRateOfTheCharge()
+            HomeDeliveryMasterTests.Service(Unique("宅配"))
+
+            Dim viewModel As New HomeDeliveryViewModel With {.IsNewly = True}
+            viewModel.OperatorInfo = SignedIn
+            viewModel.AccountDate = New Date(2019, 9, 30)
+            Assert.Equal(8D, viewModel.Charge.TaxRate)
+        End Sub
+
+        ''' <summary>
+        ''' A client billed monthly, picked after cash was ticked for the client before (billed monthly too), is
+        ''' shown paying monthly.
+        ''' </summary>
+        <Fact>
+        Public Sub AClientBilledMonthlyPickedAfterCashWasTickedPaysMonthly()
+            HomeDeliveryMasterTests.Service(Unique("宅配"))
+            Dim codes = {Unique("HD"), Unique("HD")}
+            For Each code In codes
+                Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, juusho3, shiten_mei, busho_mei, shime_bi, shiharai_bi, shiharai_site, shiharai_houhou_id, furikomi_id, shuuryou_houkoku_umu_flg, sakujo_flg) values (@p0, '宅配支払テスト', 'タクハイ', 13, '千代田区1-1', '', '', '', 20, 30, 1, 2, 0, 0, 0)", code)
+                Execute("update m_kokyaku set account_id = id where kokyaku_code = @p0", code)
+            Next
+            If Scalar("select count(*) from m_ryoukin_kihon").ToString() = "0" Then
+                Execute("insert into m_ryoukin_kihon (pattern_id, ryoukin_kbn_id, pattern_name, unit_size, price, calculate_type) values (1, 1, '宅配便', 1, 0, 4)")
+            End If
+
+            Dim viewModel As New HomeDeliveryViewModel With {.IsNewly = True}
+            viewModel.OperatorInfo = SignedIn
+            viewModel.ClientViewModel.Customer = Customer.Create(codes(0))
+            Assert.True(viewModel.PaymentViewModel.IsMonthlyCharge)
+            viewModel.PaymentViewModel.IsCash = True
+            viewModel.ClientViewModel.Customer = Customer.Create(codes(1))
+            Assert.True(viewModel.PaymentViewModel.IsMonthlyCharge)
+        End Sub
+
     End Class
 
 End Namespace
