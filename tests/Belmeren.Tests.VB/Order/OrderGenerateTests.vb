@@ -223,6 +223,27 @@ Namespace Order
             Assert.Equal(4, CInt(OrderValue(viewModel.Orders(1).Code, "client_id")))
         End Sub
 
+        ''' <summary>A MileBex row whose delivery place has no name is read with the other rows, its place unnamed.</summary>
+        <Fact>
+        Public Sub MileBexRowWithoutAPlaceNameIsReadWithTheOthers()
+            CustomerWithId(2, "名張テスト")
+            CustomerWithId(4, "ケミカルテスト")
+
+            Dim viewModel = Import("MileBexImporter", "milebex-noname.xlsx")
+            Assert.Equal({"名張テスト倉庫", ""}, viewModel.Orders.Select(Function(o) o.Deliver.Name))
+        End Sub
+
+        ''' <summary>A Quaveto row with a prefecture the master doesn't know is told, and the window takes the next file.</summary>
+        <Fact>
+        Public Sub QuavetoRowWithAnUnknownPrefectureIsToldAndTheWindowStaysReady()
+            Customer("QV000000", "取込請求先")
+            Customer("QV000001", "取込依頼主", "QV000000")
+
+            Dim viewModel = Import("QuavetoImporter", "quaveto-prefecture.xlsx")
+            Assert.Single(WpfStandIns.Shown)
+            Assert.True(viewModel.ImportCommand.CanExecute)
+        End Sub
+
         ''' <summary>
         ''' Dalvenex's sheet: header rows are skipped, load and unload times (AM, 早朝, a clock time) are added to the
         ''' dates, finished orders register with their driver; the first row with a bad value (here an unknown
