@@ -93,7 +93,7 @@ Partial Public NotInheritable Class BillSelector
             strSQL.AppendLine("			case when coalesce(BT.title,'') = '' then ")
             ' Pattern names that contain nothing but full-width spaces produce no bracketed
             ' suffix.
-            strSQL.AppendLine("			    (case when trim(leading '　' from MAX(MRK.pattern_name)) = '' then '' else concat( '(', coalesce(MAX(MRK.pattern_name), ''), ')' ) end) ")
+            strSQL.AppendLine("			    (case when trim(leading '　' from coalesce(MAX(MRK.pattern_name), '')) = '' then '' else concat( '(', coalesce(MAX(MRK.pattern_name), ''), ')' ) end) ")
             strSQL.AppendLine(" 			else  ")
             strSQL.AppendLine("			    concat( '(', coalesce(IM4.value,''), ')' ) ")
             strSQL.AppendLine("			end ")
