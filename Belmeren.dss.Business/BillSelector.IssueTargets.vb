@@ -147,13 +147,14 @@ Partial NotInheritable Class BillSelector
             End If
             mb.AppendLine(" ")
 
-            ' A bill matches only on its customer's latest end_date across all bills, and only if
-            ' it has a detail row. No period filter applies in this branch.
+            ' A bill matches only on its customer's latest end_date across the bills that have a
+            ' detail row, and only if it has one itself. No period filter applies in this branch.
             mb.AppendLine("                inner join d_seikyuu_detail as DSD on DS.id = DSD.id ")
             mb.AppendLine("                inner join ( ")
             mb.AppendLine("                        select ")
             mb.AppendLine("                                DS.account_code, MAX( DS.end_date ) as end_date ")
             mb.AppendLine("                        from d_seikyuu DS ")
+            mb.AppendLine("                        where exists (select * from d_seikyuu_detail as DSD2 where DSD2.id = DS.id) ")
             ' ORDER BY NULL stops older MySQL versions from sorting the grouped result, which no
             ' later step needs.
             mb.AppendLine("                        group by DS.account_code order by null")
