@@ -116,9 +116,9 @@ Partial Public NotInheritable Class BillSelector
 			sql.AppendLine("                select ")
 			sql.AppendLine("                        MK.kokyaku_code ")
 			sql.AppendLine("                from m_kokyaku as MK ")
-			' This block has no date filter and ignores sakujo_flg. Any customer whose latest bill
-			' by end_date has a detail row qualifies, whatever the balance. The code filter sits
-			' in the ON clause, which an inner join treats like WHERE.
+			' This block has no date filter and ignores sakujo_flg. Any customer with a bill that
+			' has a detail row qualifies by the latest such bill by end_date, whatever the balance.
+			' The code filter sits in the ON clause, which an inner join treats like WHERE.
 			sql.AppendLine("                   inner Join d_seikyuu as DS on DS.account_code = MK.kokyaku_code ")
 
 			'前回請求残高 
@@ -136,6 +136,7 @@ Partial Public NotInheritable Class BillSelector
 			sql.AppendLine("                        select ")
 			sql.AppendLine("                                DS.account_code, MAX( DS.end_date ) as end_date ")
 			sql.AppendLine("                        from d_seikyuu DS ")
+			sql.AppendLine("                        where exists (select * from d_seikyuu_detail as DSD2 where DSD2.id = DS.id) ")
 			sql.AppendLine("                        group by DS.account_code order by null")
 			sql.AppendLine("                    ) as DSMAX ")
 			sql.AppendLine("                on DS.account_code = DSMAX.account_code and DS.end_date = DSMAX.end_date ")
