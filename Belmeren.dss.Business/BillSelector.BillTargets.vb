@@ -147,13 +147,14 @@ Partial Public NotInheritable Class BillSelector
                 sql.AppendLine("                        and MK.kokyaku_code >= @begin_code ")
             End If
             sql.AppendLine(" ")
-            ' A customer qualifies here when their latest-end_date invoice has a d_seikyuu_detail
-            ' row. The billing period dates are not used.
+            ' A customer qualifies here by their invoice of the latest end_date among invoices
+            ' that have a d_seikyuu_detail row. The billing period dates are not used.
             sql.AppendLine("                inner join d_seikyuu_detail as DSD on DS.id = DSD.id ")
             sql.AppendLine("                inner join ( ")
             sql.AppendLine("                        select ")
             sql.AppendLine("                                DS.account_code, MAX( DS.end_date ) as end_date ")
             sql.AppendLine("                        from d_seikyuu DS ")
+            sql.AppendLine("                        where exists (select * from d_seikyuu_detail as DSD2 where DSD2.id = DS.id) ")
             ' ORDER BY NULL stops MySQL sorting the grouped rows. Nothing here relies on that
             ' order.
             sql.AppendLine("                        group by DS.account_code order by null")
