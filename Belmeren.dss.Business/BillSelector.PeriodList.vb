@@ -217,12 +217,13 @@ Partial Public NotInheritable Class BillSelector
             sql.AppendLine(" ")
             sql.AppendLine("                inner join d_seikyuu_detail as DSD on DS.id = DSD.id ")
             ' This branch is not limited to the billing period. It takes customers in the code
-            ' range whose latest d_seikyuu row by end_date has a detail row, and the
-            ' sakujo_flg filter is not applied.
+            ' range by their latest d_seikyuu row by end_date among rows that have a detail row,
+            ' and the sakujo_flg filter is not applied.
             sql.AppendLine("                inner join ( ")
             sql.AppendLine("                        select ")
             sql.AppendLine("                                DS.account_code, MAX( DS.end_date ) as end_date ")
             sql.AppendLine("                        from d_seikyuu DS ")
+            sql.AppendLine("                        where exists (select * from d_seikyuu_detail as DSD2 where DSD2.id = DS.id) ")
             ' ORDER BY NULL stops MySQL from sorting the grouped rows implicitly.
             sql.AppendLine("                        group by DS.account_code order by null")
             sql.AppendLine("                    ) as DSMAX ")
