@@ -314,12 +314,12 @@ Partial Public NotInheritable Class BillSelector
         sqlcmd.AppendLine("               		ds1.end_date as last_submit  ")
         sqlcmd.AppendLine("               from  ")
         ' This anti-join keeps each ds1 bill for which no later non-deleted bill of the same
-        ' account exists. That leaves the latest bill per account without a sort or temporary
-        ' table.
+        ' account exists, nor one of the same end_date with a higher id. That leaves one latest
+        ' bill per account without a sort or temporary table.
         sqlcmd.AppendLine("               			(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds1 ")
         sqlcmd.AppendLine("               left join  ")
         sqlcmd.AppendLine("               			(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds2 ")
-        sqlcmd.AppendLine("               			on ds1.account_code = ds2.account_code and ds1.end_date < ds2.end_date ")
+        sqlcmd.AppendLine("               			on ds1.account_code = ds2.account_code and (ds1.end_date < ds2.end_date or (ds1.end_date = ds2.end_date and ds1.id < ds2.id)) ")
         sqlcmd.AppendLine("               where ds2.present_balance is null ")
         sqlcmd.AppendLine("        ) as DS ")
         sqlcmd.AppendLine("                on DS.account_code = mk.kokyaku_code ")
