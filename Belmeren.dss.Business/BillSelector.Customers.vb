@@ -42,12 +42,12 @@ Partial Public NotInheritable Class BillSelector
 		sql.AppendLine("	ds1.end_date as last_submit   ")
 		sql.AppendLine("from   ")
 		' This self anti-join keeps a bill row only when the same account has no non-deleted bill
-		' with a later end_date, so temp_ds holds each account's latest balance. Two bills sharing
-		' the latest end_date both survive.
+		' with a later end_date, nor one with the same end_date and a higher id, so temp_ds holds
+		' each account's latest balance once.
 		sql.AppendLine("	(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds1  ")
 		sql.AppendLine("left join   ")
 		sql.AppendLine("	(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds2  ")
-		sql.AppendLine("	on ds1.account_code = ds2.account_code and ds1.end_date < ds2.end_date  ")
+		sql.AppendLine("	on ds1.account_code = ds2.account_code and (ds1.end_date < ds2.end_date or (ds1.end_date = ds2.end_date and ds1.id < ds2.id))  ")
 		sql.AppendLine("where ds2.present_balance is null; ")
 		sql.AppendLine("create temporary table WK1 (key denpyou_id_idx(kokyaku_code)) engine = InnoDB as ")
 		sql.AppendLine("-- -------------------------------------------------------- ")
