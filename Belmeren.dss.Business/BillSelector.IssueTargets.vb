@@ -596,9 +596,9 @@ Partial NotInheritable Class BillSelector
             .AppendLine("left join   ")
             .AppendLine("	(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds2  ")
             ' This is a self anti-join: a bill is kept when no later non-deleted bill with a
-            ' detail row exists for the same customer. Two bills that share the latest end_date
-            ' are both kept.
-            .AppendLine("	on ds1.account_code = ds2.account_code and ds1.end_date < ds2.end_date  ")
+            ' detail row exists for the same customer, nor one of the same end_date with a higher
+            ' id. Of two bills that share the latest end_date, the one with the higher id is kept.
+            .AppendLine("	on ds1.account_code = ds2.account_code and (ds1.end_date < ds2.end_date or (ds1.end_date = ds2.end_date and ds1.id < ds2.id))  ")
             .AppendLine("where ds2.present_balance is null; ")
 
             Return New MySqlCommand(.ToString)
