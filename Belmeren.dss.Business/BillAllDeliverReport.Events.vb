@@ -195,7 +195,7 @@ Partial Public NotInheritable Class BillAllDeliverReport
   ''' </summary>
   Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageHeader.Format
     ' The customer, biller, balance and bank blocks print only on the first page.
-    customerBarcode.Visible = PageNumber = 1
+    customerBarcode.Visible = PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}")
     txtBillerAddress.Visible = PageNumber = 1
     lblComment.Visible = PageNumber = 1
     lblPresentCharge.Visible = PageNumber = 1
