@@ -217,7 +217,7 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
     Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageHeader.Format
         ' This runs for every page, so header items are switched on for page 1 and off for every
         ' later page.
-        customerBarcode.Visible = (PageNumber = 1)
+        customerBarcode.Visible = (PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}"))
         txtBillerAddress.Visible = (PageNumber = 1)
         lblComment.Visible = (PageNumber = 1)
         lblPresentCharge.Visible = (PageNumber = 1)
