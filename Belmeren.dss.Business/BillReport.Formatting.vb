@@ -293,9 +293,10 @@ Partial Public NotInheritable Class BillReport
             ' visibility alone.
             txtPreviousCharge.Visible = SystemInfo.IsVisiblePreviousCharge
             ' When previous charge is turned off but tax in the header is turned on, the
-            ' previous-charge slot is reused for a fixed tax caption.
+            ' previous-charge slot is reused for a tax caption at the rate in force on the
+            ' statement's closing date.
             If Not SystemInfo.IsVisiblePreviousCharge And SystemInfo.IsShowTaxOfBillHeader Then
-                lblPreviousCharge.Text = "内消費税(10%)"
+                lblPreviousCharge.Text = String.Format("内消費税({0:0}%)", Tax.Create(_statement.EndDate, _statement.Sales).Rate)
                 lblPreviousCharge.Visible = True
             End If
             lblPreviousReceipt.Text = If(SystemInfo.IsVisiblePreviousReceipt, SystemInfo.PreviousReceiptName, "")
