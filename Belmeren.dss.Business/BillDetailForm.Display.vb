@@ -178,7 +178,7 @@ Partial Public NotInheritable Class BillDetailForm : Inherits BaseBillingForm : 
             '   消費税の表示文
             numPreviousCharge.Value = _statement.Tax
             numPreviousCharge.Visible = True
-            lblPreviousCharge.Text = "内消費税(10%)"
+            lblPreviousCharge.Text = String.Format("内消費税({0:0}%)", Tax.Create(_statement.EndDate, _statement.Sales).Rate)
             lblPreviousCharge.Visible = True
         End If
         numPreviousReceipt.Value = _statement.PreviousReceipt
