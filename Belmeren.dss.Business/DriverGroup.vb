@@ -174,11 +174,11 @@ Public NotInheritable Class DriverGroup
 	End Property
 
     ''' <summary>
-    ''' other must not be Nothing, or reading its GroupId throws. IsSendMail and IsSeekingCar are
-    ''' ignored, and VB's = treats a Nothing Name as equal to an empty one.
+    ''' Nothing is never equal. IsSendMail and IsSeekingCar are ignored, and VB's = treats a
+    ''' Nothing Name as equal to an empty one.
     ''' </summary>
     Public Overloads Function Equals(other As DriverGroup) As Boolean Implements IEquatable(Of DriverGroup).Equals
-        Return GroupId = other.GroupId AndAlso IsChecked = other.IsChecked AndAlso Name = other.Name AndAlso OrderNo = other.OrderNo
+        Return other IsNot Nothing AndAlso GroupId = other.GroupId AndAlso IsChecked = other.IsChecked AndAlso Name = other.Name AndAlso OrderNo = other.OrderNo
     End Function
 
 End Class
