@@ -278,10 +278,10 @@ Public Class [Operator]
 	''' <param name="other"></param>
 	''' <returns></returns>
 	Public Overloads Function Equals( other As [Operator] ) As Boolean Implements IEquatable(Of [Operator]).Equals
-		' other must not be Nothing. IsAdmin, PatternList and the Use* booleans are not
+		' Nothing is never equal. IsAdmin, PatternList and the Use* booleans are not
 		' compared, though the Use* flags still count through Authorities. VB string "="
 		' treats Nothing and "" as equal for Name, UserId and Password.
-		Return AuthorityId = other.AuthorityId AndAlso Me.Authorities = other.Authorities AndAlso GroupId = other.GroupId AndAlso Id = other.Id AndAlso Name = other.Name AndAlso UserId = other.UserId AndAlso Password = other.Password
+		Return other IsNot Nothing AndAlso AuthorityId = other.AuthorityId AndAlso Me.Authorities = other.Authorities AndAlso GroupId = other.GroupId AndAlso Id = other.Id AndAlso Name = other.Name AndAlso UserId = other.UserId AndAlso Password = other.Password
 	End Function
 #End Region
 End Class
