@@ -184,12 +184,11 @@ Public NotInheritable Class VehicleHistory
 
     ''' <summary>
     ''' Compares every property, including the screen flag IsChecked, so ticking a row makes it
-    ''' unequal to an otherwise identical entry. other must not be Nothing, because its members are
-    ''' read without a check and a Nothing argument throws NullReferenceException. Note and Place
-    ''' use VB's string =, where Nothing equals "".
+    ''' unequal to an otherwise identical entry. Nothing is never equal. Note and Place use VB's
+    ''' string =, where Nothing equals "".
     ''' </summary>
     Public Overloads Function Equals(ByVal other As VehicleHistory) As Boolean Implements IEquatable(Of VehicleHistory).Equals
-        Return Me.EnterDate = other.EnterDate _
+        Return other IsNot Nothing AndAlso Me.EnterDate = other.EnterDate _
             AndAlso Me.HistoryId = other.HistoryId _
             AndAlso Me.IsChecked = other.IsChecked _
             AndAlso Me.LeaveDate = other.LeaveDate _
