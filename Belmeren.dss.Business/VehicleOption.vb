@@ -107,12 +107,10 @@ Public NotInheritable Class VehicleOption
 #Region " Methods "
 
     ''' <summary>
-    ''' other must not be Nothing, because its members are read without a check and a Nothing
-    ''' argument throws NullReferenceException. Summary is compared with VB's string =, which treats
-    ''' Nothing as "".
+    ''' Nothing is never equal. Summary is compared with VB's string =, which treats Nothing as "".
     ''' </summary>
     Public Overloads Function Equals(ByVal other As VehicleOption) As Boolean Implements IEquatable(Of VehicleOption).Equals
-        Return Me.Apply = other.Apply AndAlso _
+        Return other IsNot Nothing AndAlso Me.Apply = other.Apply AndAlso _
         Me.IsChecked = other.IsChecked AndAlso _
         Me.OptionId = other.OptionId AndAlso _
         Me.OrderNo = other.OrderNo AndAlso _
