@@ -83,8 +83,8 @@ Public NotInheritable Class VehicleType
 #Region "IEquatable(Of VehicleType)の実装"
     Public Overloads Function Equals(other As Belmeren.dss.Business.VehicleType) As Boolean Implements System.IEquatable(Of Belmeren.dss.Business.VehicleType).Equals
         ' Check state and order count too, so two copies of one type differ once checked
-        ' differently. VB string "=" treats Nothing and "" as equal. other must not be Nothing.
-        Return IsChecked = other.IsChecked AndAlso
+        ' differently. VB string "=" treats Nothing and "" as equal. Nothing is never equal.
+        Return other IsNot Nothing AndAlso IsChecked = other.IsChecked AndAlso
             Name = other.Name AndAlso
             OrderNo = other.OrderNo AndAlso
             TypeId = other.TypeId
