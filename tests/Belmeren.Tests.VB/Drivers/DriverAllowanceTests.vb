@@ -67,6 +67,20 @@ Namespace Drivers
             End Using
         End Sub
 
+        <Fact>
+        Public Sub AnAllowancesChangedCalculationSubjectIsStored()
+            DriverData.Prepare()
+            Dim rider = DriverData.AddDriver("DRV43", "手当三郎")
+            DriverData.AddAllowance(rider, "DRV歩合手当", True, 5D, 0D)
+
+            Dim generated = BillAllowances.Generate(rider)
+            Dim edited = Belmeren.Tools.Utilities.CommonModule.DeepCopy(generated.ToList())
+            edited.Single().CalculateSubjectType = CalculateSubjectType.SalesSubtotal
+            BillAllowances.Update(edited, generated, rider)
+
+            Assert.Equal(CalculateSubjectType.SalesSubtotal, BillAllowances.Create(rider).Single(Function(a) a.Id <> 0).CalculateSubjectType)
+        End Sub
+
     End Class
 
 End Namespace
