@@ -115,4 +115,19 @@ Public Class BillReportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheCombinedBillsHeaderNamesTheTaxRateOfItsClosingDay()
+        ReportData.Prepare("IsVisiblePreviousCharge", "0", "IsShowTaxOfBillHeader", "1")
+        ReportData.AddCustomer("RPT001", "ベルメ商事", "1000005")
+        ReportData.AddSlip("RPT-1001", "RPT001", #5/10/2019#, 10000D)
+        Dim bill = ReportData.SearchStatement("RPT001", #5/1/2019#, #5/31/2019#, #6/1/2019#)
+
+        Using report As New BillAllDeliverReport(False, ReportData.AddBiller("RPT本社"), New BillCustomer With {.AccountCode = "RPT001"}, bill)
+            report.Run()
+
+            ' The period closed before the rate went from 8% to 10% on 2019-10-01.
+            Assert.Contains("内消費税(8%)", ReportData.Texts(report, 1))
+        End Using
+    End Sub
+
 End Class
