@@ -34,6 +34,21 @@ Public Class BillVariantReportTests
     End Sub
 
     <Fact>
+    Public Sub TheCourierBillsHeaderNamesTheTaxRateOfItsClosingDay()
+        ReportData.Prepare("IsVisiblePreviousCharge", "0", "IsShowTaxOfBillHeader", "1")
+        ReportData.AddCustomer("RPT001", "ベルメ商事", "1000005")
+        ReportData.AddCourierSlip("RPT-3001", "RPT001", #5/12/2019#, ("RPT宅配60", 2, 1000D))
+        Dim bill = ReportData.SearchStatement("RPT001", #5/1/2019#, #5/31/2019#, #6/1/2019#)
+
+        Using report As New BillHomeDeliveryReport(False, ReportData.AddBiller("RPT本社"), New BillCustomer With {.AccountCode = "RPT001"}, bill)
+            report.Run()
+
+            ' The period closed before the rate went from 8% to 10% on 2019-10-01.
+            Assert.Contains("内消費税(8%)", ReportData.Texts(report, 1))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AReissuedQuavetoBillIsMarkedAndNotesTheTaxItsPricesHold()
         ReportData.Prepare("ZeiType", "inside", "IsQuaveto", "1")
         ReportData.AddCustomer("RPT001", "ベルメ商事", "1000005")
