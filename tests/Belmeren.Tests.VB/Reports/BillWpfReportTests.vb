@@ -40,4 +40,26 @@ Public Class BillWpfReportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheDetailWindowsCombinedBillPrintsNoBarcodeForAZipCodeWrittenWithAHyphen()
+        ReportData.Prepare()
+        ReportData.AddCustomer("RPT001", "ベルメ商事", "100-0005")
+        Dim orders = BillOrders.Create(ReportData.AddSlip("RPT-1001", "RPT001", #5/10/2024#, 10000D))
+        Dim customer As New BillCustomer With {.AccountCode = "RPT001"}
+        Dim supporter As New BillReportSupporter With {
+            .AccountCode = customer.AccountCode, .AccountId = customer.AccountId,
+            .BeginDate = #5/1/2024#, .EndDate = #5/31/2024#, .SubmitDate = #6/1/2024#, .IsHistory = False,
+            .Sales = 10000D, .Total = 11000D, .PresentCharge = 11000D, .PresentBalance = 11000D}
+
+        Using report As New BillAllDeliverWpfReport(False, ReportData.AddBiller("RPT本社"), customer, supporter)
+            report.DataSource = orders
+            report.Run()
+
+            Dim page = ReportData.Texts(report, 1)
+            Assert.Contains("お客様コード No. RPT001", page)
+            ' The barcode's placeholder, which stands until a seven-digit zip code replaces it.
+            Assert.DoesNotContain("0000000", page)
+        End Using
+    End Sub
+
 End Class
