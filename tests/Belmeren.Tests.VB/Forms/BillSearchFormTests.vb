@@ -77,6 +77,24 @@ Namespace Forms
             End Sub)
         End Sub
 
+        <Fact>
+        Public Sub ACustomerWhoseLatestBillIsEmptyIsListedByTheBalanceOfTheBillBefore()
+            ' A bill still owing 5,000 yen, then an empty bill, for which no detail row is written.
+            Execute("insert into d_seikyuu (seikyuu_code, account_code, begin_date, end_date, submit_date, pay_plan_date) values ('B-1', @p0, '2024-02-21', '2024-03-20', '2024-03-20', '2024-03-20'), ('B-2', @p0, '2024-03-21', '2024-04-20', '2024-04-20', '2024-04-20')", _code)
+            Execute("insert into d_seikyuu_detail (id, present_charge, present_balance, balance) select id, 5000, 5000, 5000 from d_seikyuu where account_code = @p0 and seikyuu_code = 'B-1'", _code)
+
+            Open(New BillSearchForm(), Sub(form)
+                SetConditions(form, _code)
+                Find(Of ExCheckBox)(form, "chkHasSales").Checked = False
+                Find(Of ExCheckBox)(form, "chkHasBalance").Checked = True
+                Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+
+                Dim rows = DirectCast(Find(Of ExGcMultiRow)(form, "cMultiRow").DataSource, DataTable).Rows
+                Assert.Equal(1, rows.Count)
+                Assert.Equal(5000D + CDec(rows(0)("sum_total")), CDec(rows(0)("balance")))
+            End Sub)
+        End Sub
+
         ''' <summary>Runs an action on the modal form of type T once it shows, then closes it with Cancel.</summary>
         Private Shared Sub WithModal(Of T As Form)(ByVal open As Action, ByVal onShown As Action(Of T))
             Dim done = False
