@@ -95,6 +95,22 @@ Namespace Forms
             End Sub)
         End Sub
 
+        <Fact>
+        Public Sub TwoBillsClosingOnTheSameDayListTheCustomerOnceWithTheLaterBillsBalance()
+            Execute("insert into d_seikyuu (seikyuu_code, account_code, begin_date, end_date, submit_date, pay_plan_date) values ('B-1', @p0, '2024-03-21', '2024-04-20', '2024-04-20', '2024-04-20'), ('B-2', @p0, '2024-03-21', '2024-04-20', '2024-04-20', '2024-04-20')", _code)
+            Execute("insert into d_seikyuu_detail (id, present_charge, present_balance, balance) select id, 3000, if(seikyuu_code = 'B-1', 3000, 2000), 0 from d_seikyuu where account_code = @p0", _code)
+
+            Open(New BillSearchForm(), Sub(form)
+                SetConditions(form, _code)
+                Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+
+                Dim rows = DirectCast(Find(Of ExGcMultiRow)(form, "cMultiRow").DataSource, DataTable).Rows
+                Assert.Equal(1, rows.Count)
+                Assert.Equal(10000D, CDec(rows(0)("sum_sales")))
+                Assert.Equal(2000D + CDec(rows(0)("sum_total")), CDec(rows(0)("balance")))
+            End Sub)
+        End Sub
+
         ''' <summary>Runs an action on the modal form of type T once it shows, then closes it with Cancel.</summary>
         Private Shared Sub WithModal(Of T As Form)(ByVal open As Action, ByVal onShown As Action(Of T))
             Dim done = False
