@@ -161,6 +161,28 @@ Namespace Forms
             End Sub)
         End Sub
 
+        <Fact>
+        Public Sub TheDetailRefusesADiscountAboveTheCharge()
+            Open(New BillSearchForm(), Sub(form)
+                SetConditions(form, _code)
+                Find(Of ExGcDate)(form, "dtSubmitDate").Value = New Date(2024, 5, 25)
+                Answering(Sub() Find(Of ExButton)(form, "btnSearch").PerformClick())
+                Dim total = CDec(Find(Of ExGcMultiRow)(form, "cMultiRow").Rows(0).Cells("sum_total").Value)
+                Dim captions As List(Of String) = Nothing
+                Dim charge As Decimal? = Nothing
+
+                WithModal(Of BillDetailForm)(
+                    Sub() Find(Of ExButton)(form, "cbtnDetail").PerformClick(),
+                    Sub(detail)
+                        captions = Answering(Sub() Find(Of ExGcNumber)(detail, "numBestDiscountPrice").Value = total + 1D)
+                        charge = Find(Of ExGcNumber)(detail, "numPresentCharge").Value
+                    End Sub)
+
+                Assert.Equal({"請求書発行"}, captions)
+                Assert.Equal(total, charge.Value)
+            End Sub)
+        End Sub
+
         ''' <summary>The detail opens with the biller the DefaultBiller setting names selected and its address shown.</summary>
         <Fact>
         Public Sub TheDetailOpensWithTheDefaultBiller()
