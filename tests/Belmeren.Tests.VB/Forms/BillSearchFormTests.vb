@@ -235,6 +235,17 @@ Namespace Forms
             Assert.Equal(10000D, model.PriceSales)
         End Sub
 
+        ''' <summary>The footer of the bill detail window (the single slip's bill), with tax added to the prices.</summary>
+        <Fact>
+        Public Sub TheBillDetailWindowCountsTheLinesTaxOnceInTheTotal()
+            Using model As New BillDetailViewModel With {.EndDate = New Date(2024, 5, 20)}
+                model.Orders = New System.Collections.ObjectModel.ObservableCollection(Of BillOrder) From {New BillOrder With {.Sales = 10000D, .Tax = 1000D}}
+
+                ' Sales, the total and the billed amount.
+                Assert.Equal({10000D, 11000D, 11000D}.Select(Function(value) value.ToString("c")), model.FooterPrices.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
