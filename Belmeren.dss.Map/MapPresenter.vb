@@ -135,7 +135,7 @@ Public Module MapPresenter
                     accumulatedPv += ExCalcDistance(ptX, ptY, nextPtX, nextPtY)
                     If accumulatedPv > targetPv * 1000 Then
                         movingPoints.Add(Enumerable.ElementAtOrDefault(points, i))
-                        targetPv += targetPv
+                        targetPv += interval * speed
                     End If
                 Next
             End If
@@ -194,6 +194,7 @@ Public Module MapPresenter
                 ' This needs at least one stop index after the first point. Otherwise speeds is
                 ' empty, the exception is caught, and the result is empty.
                 Dim targetPv As Integer = interval * speeds(index)
+                accumulatedPv = 0
                 For i As Integer = 0 To Enumerable.Count(points) - 2
                     Dim ptX, ptY, nextPtX, nextPtY As String
                     ptX = Enumerable.ElementAtOrDefault(points, i).X
@@ -211,7 +212,7 @@ Public Module MapPresenter
 
                     If accumulatedPv > targetPv * 1000 Then
                         movingPoints.Add(Enumerable.ElementAtOrDefault(points, i))
-                        targetPv += targetPv
+                        targetPv += interval * speeds(index)
                     End If
                 Next
             End If
