@@ -143,13 +143,17 @@ Public NotInheritable Class ScheduleControl
 
 #Region "Event Overrides"
     Protected Overrides Sub OnHandleDestroyed(ByVal e As System.EventArgs)
-        RemoveHandler btnMale.CheckedChanged, AddressOf OnMaleCheckedChanged
-        RemoveHandler btnFemale.CheckedChanged, AddressOf OnMaleCheckedChanged
-        RemoveHandler btnSign.CheckedChanged, AddressOf OnSignCheckedChanged
-        RemoveHandler btnSeal.CheckedChanged, AddressOf OnSignCheckedChanged
-        RemoveHandler dateFinish.ValueChanged, AddressOf OnFinishChanged
-        RemoveHandler dateSchedule.ValueChanged, AddressOf OnScheduleChanged
-        RemoveHandler txtMinutes.TextChanged, AddressOf OnMinutesChanged
+        ' The handlers wired by Handles are detached once the handle is gone for good (not while
+        ' the handle is being recreated).
+        If Not Me.RecreatingHandle Then
+            RemoveHandler btnMale.CheckedChanged, AddressOf OnMaleCheckedChanged
+            RemoveHandler btnFemale.CheckedChanged, AddressOf OnMaleCheckedChanged
+            RemoveHandler btnSign.CheckedChanged, AddressOf OnSignCheckedChanged
+            RemoveHandler btnSeal.CheckedChanged, AddressOf OnSignCheckedChanged
+            RemoveHandler dateFinish.ValueChanged, AddressOf OnFinishChanged
+            RemoveHandler dateSchedule.ValueChanged, AddressOf OnScheduleChanged
+            RemoveHandler txtMinutes.TextChanged, AddressOf OnMinutesChanged
+        End If
         MyBase.OnHandleDestroyed(e)
     End Sub
 
