@@ -186,11 +186,13 @@ Partial Public NotInheritable Class ChargeControl
 
     ''' <summary>
     ''' Handlers and bindings are released before the base call, while the child controls still
-    ''' exist.
+    ''' exist, once the handle is gone for good (not while the handle is being recreated).
     ''' </summary>
     Protected Overrides Sub OnHandleDestroyed(e As EventArgs)
-        Me.RemoveHandlers()
-        Me.ClearDataBindings()
+        If Not Me.RecreatingHandle Then
+            Me.RemoveHandlers()
+            Me.ClearDataBindings()
+        End If
         MyBase.OnHandleDestroyed(e)
     End Sub
 #End Region
