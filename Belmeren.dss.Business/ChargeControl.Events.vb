@@ -427,8 +427,10 @@ Partial Public NotInheritable Class ChargeControl
         ' of 10,000,000, a value of 6,000,000 is refused and 4,000,000 becomes 8,000,000. The new
         ' TopMost form is the owner, so the message appears above other windows.
         If (Me.numPriceTollway.Value * 2) > Me.numPriceTollway.MaxValue Then
-            MessageBox.Show(New Form() With {.TopMost = True},
-            "高速料金の上限値 10,000,000 円を超えるため、往復料金の設定はできません。", "高速料金")
+            Using owner As New Form() With {.TopMost = True}
+                MessageBox.Show(owner,
+                "高速料金の上限値 10,000,000 円を超えるため、往復料金の設定はできません。", "高速料金")
+            End Using
         Else
             ' Setting Value raises priceTollway_ValueChanged, which stores the doubled toll and
             ' recalculates.
