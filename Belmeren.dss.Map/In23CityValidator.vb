@@ -24,11 +24,13 @@ Public MustInherit Class In23CityValidator
 				Tbl = mysql.GetDataTable(sql.ToString())
 			End Using
 		Catch ex As Exception
-			MessageBox.Show(New Form() With {.TopMost = True},
-			 String.Format("データベースエラーが発生したため登録に失敗しました。{0}{1}", vbCrLf, ex.Message),
-							"belmeren.dss.Map.MapControl.GetCities",
-			 MessageBoxButtons.OK,
-			 MessageBoxIcon.Error)
+			Using owner As New Form() With {.TopMost = True}
+				MessageBox.Show(owner,
+				 String.Format("データベースエラーが発生したため登録に失敗しました。{0}{1}", vbCrLf, ex.Message),
+								"belmeren.dss.Map.MapControl.GetCities",
+				 MessageBoxButtons.OK,
+				 MessageBoxIcon.Error)
+			End Using
 		End Try
 
 		' Tbl stays Nothing when the query fails, so an empty list is returned.
