@@ -68,11 +68,13 @@ Public NotInheritable Class AreaSearcher
 
 			' An empty reply returns 0 and leaves HasError False.
 			If String.IsNullOrEmpty(responseXml) Then
-				MessageBox.Show(New Form() With {.TopMost = True},
-								String.Format("エリア料金取得に失敗しました。{0}サーバーから空の文字列が返されました。", vbCrLf),
-								"エリア料金取得",
-								MessageBoxButtons.OK,
-								MessageBoxIcon.Exclamation)
+				Using owner As New Form() With {.TopMost = True}
+					MessageBox.Show(owner,
+									String.Format("エリア料金取得に失敗しました。{0}サーバーから空の文字列が返されました。", vbCrLf),
+									"エリア料金取得",
+									MessageBoxButtons.OK,
+									MessageBoxIcon.Exclamation)
+				End Using
 				Return 0
 			End If
 
@@ -92,7 +94,9 @@ Public NotInheritable Class AreaSearcher
 			If xml.Descendants("Comment") IsNot Nothing Then
 				Dim comment = (From c In xml.Descendants("Comment") Select c.Value)
 				If comment.Any Then
-					MessageBox.Show(New Form() With {.TopMost = True}, comment.First, "エリア料金")
+					Using owner As New Form() With {.TopMost = True}
+						MessageBox.Show(owner, comment.First, "エリア料金")
+					End Using
 				End If
 			End If
 
@@ -102,26 +106,32 @@ Public NotInheritable Class AreaSearcher
 				Dim errMsg = (From err In xml.Descendants("ErrMsg") Select err.Value)
 				If errMsg IsNot Nothing AndAlso errMsg.Any Then
 					' エラーダイアログ
-					MessageBox.Show(New Form() With {.TopMost = True},
-									String.Format("エリア料金取得に失敗しました。{0}", errMsg.First),
-									"エリア料金取得",
-									MessageBoxButtons.OK,
-									MessageBoxIcon.Exclamation)
+					Using owner As New Form() With {.TopMost = True}
+						MessageBox.Show(owner,
+										String.Format("エリア料金取得に失敗しました。{0}", errMsg.First),
+										"エリア料金取得",
+										MessageBoxButtons.OK,
+										MessageBoxIcon.Exclamation)
+					End Using
 				End If
 			End If
 		Catch ex As UriFormatException
-			MessageBox.Show(New Form() With {.TopMost = True},
-							"エリア料金取得に失敗しました" & vbCrLf & ex.Message & vbCrLf & "開発元に確認してください。",
-							"エリア料金取得",
-							MessageBoxButtons.OK,
-							MessageBoxIcon.Exclamation)
+			Using owner As New Form() With {.TopMost = True}
+				MessageBox.Show(owner,
+								"エリア料金取得に失敗しました" & vbCrLf & ex.Message & vbCrLf & "開発元に確認してください。",
+								"エリア料金取得",
+								MessageBoxButtons.OK,
+								MessageBoxIcon.Exclamation)
+			End Using
 			HasError = True
 		Catch ex As XmlException
-			MessageBox.Show(New Form() With {.TopMost = True},
-							"エリア料金取得に失敗しました" & vbCrLf & "サーバーから返却された XML の構文が不正です。",
-							"エリア料金取得",
-							MessageBoxButtons.OK,
-							MessageBoxIcon.Exclamation)
+			Using owner As New Form() With {.TopMost = True}
+				MessageBox.Show(owner,
+								"エリア料金取得に失敗しました" & vbCrLf & "サーバーから返却された XML の構文が不正です。",
+								"エリア料金取得",
+								MessageBoxButtons.OK,
+								MessageBoxIcon.Exclamation)
+			End Using
 			HasError = True
 		Catch ex As WebException
 			MessageBox.Show("エリア料金取得に失敗しました" & vbCrLf & "区間料金サーバーへ接続できません。",
