@@ -354,9 +354,12 @@ Public NotInheritable Class DistanceWindowViewModel
             AddPrices(count)
         ElseIf count < Me.DistancePrices.Count Then
             Dim text As String = count.ToString() & " を超す項目は削除されます。よろしいですか?"
-            If MessageBox.Show(New Window With {.Topmost = True}, text,
+            Dim owner As New Window With {.Topmost = True}
+            Dim answer = MessageBox.Show(owner, text,
                                     "距離料金", MessageBoxButton.YesNo,
-                                    MessageBoxImage.Exclamation) = MessageBoxResult.No Then
+                                    MessageBoxImage.Exclamation)
+            owner.Close()
+            If answer = MessageBoxResult.No Then
                 ' Declining keeps all rows and leaves OtherPrice.Distance unchanged.
                 _MaxDistance = Me.DistancePrices.Count
                 Me.RaisePropertyChanged("MaxDistance")
