@@ -139,6 +139,7 @@ Public NotInheritable Class AreaTableViewModel
 		' A topmost owner keeps the confirmation above other windows.
 		Dim win As New System.Windows.Window With {.Topmost = True}
 		Dim result As MessageBoxResult = MessageBox.Show(win, "区間料金を削除します。" & ControlChars.NewLine & "よろしいですか?", "区間料金", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No)
+		win.Close()
 		If result = MessageBoxResult.Yes Then
 			AreaPrices.Delete()
 			Me.Messenger.Raise(New WindowActionMessage(WindowAction.Close, "Close"))
