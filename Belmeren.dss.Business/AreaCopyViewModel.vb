@@ -129,7 +129,9 @@ Public NotInheritable Class AreaCopyViewModel
 
         ' The owner window is topmost so the prompt is not hidden behind other windows. Yes is
         ' the default button, so pressing Enter confirms the overwrite.
-        Dim Result = MessageBox.Show(New Window With {.Topmost = True}, "コピー先の種別に区画料金が存在する場合、上書きされます。よろしいですか?", "区間料金複写", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes)
+        Dim owner As New Window With {.Topmost = True}
+        Dim Result = MessageBox.Show(owner, "コピー先の種別に区画料金が存在する場合、上書きされます。よろしいですか?", "区間料金複写", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes)
+        owner.Close()
 
         If Result <> MessageBoxResult.Yes Then
             Return
@@ -145,7 +147,9 @@ Public NotInheritable Class AreaCopyViewModel
 
             'Insertする
             AreaPrices.Insert()
-            MessageBox.Show(New Window With {.Topmost = True}, "コピーしました。", "区間料金複写")
+            owner = New Window With {.Topmost = True}
+            MessageBox.Show(owner, "コピーしました。", "区間料金複写")
+            owner.Close()
 
         Finally
             Mouse.OverrideCursor = Nothing
