@@ -162,9 +162,11 @@ Public NotInheritable Class DriverStandbyViewModel
     Private Sub Update()
         ' This check repeats CanUpdateCommand. An empty place shows a warning and saves nothing.
         If String.IsNullOrEmpty(Place) Then
-            MessageBox.Show(New Window With {.Topmost = True},
+            Dim owner As New Window With {.Topmost = True}
+            MessageBox.Show(owner,
                             "待機場所が空です。待機場所を指定してください。", "登録確認",
                             MessageBoxButton.OK, MessageBoxImage.Exclamation)
+            owner.Close()
             Exit Sub
         End If
 
@@ -281,11 +283,13 @@ Public NotInheritable Class DriverStandbyViewModel
 
         Catch ex As Exception
             ' Load failures are only reported. The properties keep their earlier values.
-            MessageBox.Show(New Window With {.Topmost = True},
+            Dim owner As New Window With {.Topmost = True}
+            MessageBox.Show(owner,
                             String.Format("待機場所データの読み込みに失敗しました。{0}{1}",
                                     vbCrLf, ex.Message),
                             "データベースエラー",
                             MessageBoxButton.OK, MessageBoxImage.Error)
+            owner.Close()
 
         End Try
     End Sub
@@ -318,11 +322,13 @@ Public NotInheritable Class DriverStandbyViewModel
                 End Using
             End Using
         Catch ex As Exception
-            MessageBox.Show(New Window With {.Topmost = True},
+            Dim owner As New Window With {.Topmost = True}
+            MessageBox.Show(owner,
                             String.Format("待機場所データの読み込みに失敗しました。{0} {1}",
                                     vbCrLf, ex.Message),
                             "データベースエラー",
                             MessageBoxButton.OK, MessageBoxImage.Error)
+            owner.Close()
         End Try
 
     End Sub
