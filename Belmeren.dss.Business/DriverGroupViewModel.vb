@@ -48,7 +48,9 @@ Public NotInheritable Class DriverGroupViewModel
                                       _errors("ActiveGroup") = "グループ名は空にできません。"
                                       ' The new Topmost window is used as owner so the warning is
                                       ' not hidden behind the editor.
-                                      MessageBox.Show(New System.Windows.Window() With {.Topmost = True}, _errors.Item("ActiveGroup"), "ドライバーグループ管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                      Dim owner As New System.Windows.Window() With {.Topmost = True}
+                                      MessageBox.Show(owner, _errors.Item("ActiveGroup"), "ドライバーグループ管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                      owner.Close()
                                   End If
                               Else
                                   _errors("ActiveGroup") = Nothing
