@@ -51,7 +51,9 @@ Public NotInheritable Class TransportTypeViewModel
                                                  _errors("ActiveType") = "グループ名は空にできません。"
                                                  ' A new Topmost window is the owner, so the message
                                                  ' appears above other windows.
-                                                 MessageBox.Show(New Window() With {.Topmost = True}, _errors("ActiveType"), "配送内容管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                                 Dim owner As New Window() With {.Topmost = True}
+                                                 MessageBox.Show(owner, _errors("ActiveType"), "配送内容管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                                 owner.Close()
                                              End If
                                          Else
                                              Me._errors("ActiveType") = Nothing
