@@ -46,6 +46,17 @@ Namespace Forms
         End Sub
 
         <Fact>
+        Public Sub TheChosenOptionShowsItsUnitName()
+            Dim charge As New Charge With {.TaxRate = 10D}
+            Open(New OptionChargeForm(charge), Sub(form)
+                form.SetEditState(EditState.Edit)
+
+                Choose(form, _taxed, 3D)
+                Assert.Equal("km", Find(Of Control)(form, "txtUnit").Text)
+            End Sub)
+        End Sub
+
+        <Fact>
         Public Sub OptionsAreOnlyShownWhenTheOrderIsNotEdited()
             Dim charge As New Charge With {.TaxRate = 10D}
             Open(New OptionChargeForm(charge), Sub(form)
