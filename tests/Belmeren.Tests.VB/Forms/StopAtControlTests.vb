@@ -106,6 +106,34 @@ Namespace Forms
             End Using
         End Sub
 
+        <Fact>
+        Public Sub ChangingAStopOverToAnotherCustomerTakesThatCustomersCode()
+            Dim code = CStr(Scalar("select kokyaku_code from m_kokyaku where id = @p0", _customerId))
+            Using form = Host()
+                Find(Of DataGridView)(form, "grdStopAt").Rows(0).Selected = True
+                Dim done = False
+                Using timer As New Timer With {.Interval = 50}
+                    AddHandler timer.Tick,
+                        Sub()
+                            Dim dialog = Application.OpenForms.OfType(Of StopAtForm)().FirstOrDefault(Function(f) f.Visible)
+                            If dialog Is Nothing OrElse done Then
+                                Return
+                            End If
+                            done = True
+                            TypeCode(Find(Of CustomerControl)(dialog, "cstStopAt"), code)
+                            Find(Of Button)(dialog, "btnFix").PerformClick()
+                        End Sub
+                    timer.Start()
+                    Find(Of Button)(form, "btnChange").PerformClick()
+                End Using
+                ThrowErrors()
+
+                Dim row = Find(Of StopAtControl)(form, "stopAt").Table.Rows(0)
+                Assert.Equal(_customerId, CInt(row("id")))
+                Assert.Equal(code, row("kokyaku_code"))
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
