@@ -97,6 +97,32 @@ Namespace Order
             Assert.Null(viewModel.Order)
         End Sub
 
+        ''' <summary>
+        ''' The order slip's history list (HistoryControl): a double-click on its column header copies no order.
+        ''' </summary>
+        <Fact>
+        Public Sub ADoubleClickOnTheHistoryListsHeaderCopiesNoOrder()
+            Dim customer = NewCustomer("履歴テスト本舗")
+            NewOrder(customer, customer, NewCustomer("履歴テスト支店"))
+            Using form As New System.Windows.Forms.Form()
+                Dim history As New Belmeren.dss.Business.HistoryControl()
+                form.Controls.Add(history)
+                form.Show()
+                history.Show()
+                history.SetGridData(customer, Belmeren.dss.Business.CustomerType.Client)
+                Dim fixes = 0
+                AddHandler history.Fixed, Sub() fixes += 1
+                Dim grid = Find(Of System.Windows.Forms.DataGridView)(history, "grdHistory")
+                Assert.Equal(1, grid.RowCount)
+
+                ' Mono's grid raises no CellDoubleClick for a header, so the control's handler gets the header's cell as .NET's does.
+                GetType(Belmeren.dss.Business.HistoryControl).GetMethod("grid_CellDoubleClick", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic).
+                    Invoke(history, {grid, New System.Windows.Forms.DataGridViewCellEventArgs(0, -1)})
+
+                Assert.Equal(0, fixes)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
