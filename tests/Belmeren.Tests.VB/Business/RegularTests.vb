@@ -86,4 +86,53 @@ Public Class RegularTests
         Assert.Equal(0D, monthly.Select("ryoukin_kubun_id = " & CInt(PriceTypes.Total)).Single().ToDecimal("price"))
     End Sub
 
+    ''' <summary>
+    ''' A stop-over typed as a new customer that the master already holds is refused, as the other parties are,
+    ''' and the regular is then not stored at all.
+    ''' </summary>
+    <Fact>
+    Public Sub ARegularWhoseStopOverIsRefusedIsNotStored()
+        Belmeren.Tests.WpfStandIns.Install()
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            SystemInfo.Reset(db)
+        End Using
+        Dim regular As New Regular With {
+            .SlipType = SlipTypes.Regular, .Title = "定期" & Guid.NewGuid().ToString("N").Substring(0, 6), .PatternId = 1,
+            .BeginDate = Date.Today, .EndDate = Date.Today.AddDays(10), .Week = &B101010, .Price = 5000D, .Discount = 500D,
+            .BeginTime = "09:00", .EndTime = "17:00"}
+        Dim register As New RegularRegister(regular) With {.StartTime = "09:00", .EndTime = "17:00"}
+        Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
+            Dim client = StoredCustomer(db, CustomerType.Client, "定期依頼主")
+            regular.ClientId = client.Id
+            regular.AccountId = client.Id
+            register.SetClient(client)
+            register.SetReceipt(StoredCustomer(db, CustomerType.Receipt, "定期荷受"))
+            register.SetDeliver(StoredCustomer(db, CustomerType.Deliver, "定期荷届"))
+            register.SetAccount(Customer.Create(db, client.Id))
+            Dim stored = StoredCustomer(db, CustomerType.StopAt, "定期立寄")
+            regular.StopAtTable = DataTableFactory.CreateStopatList(0, db)
+            Dim stopOver = regular.StopAtTable.NewRow()
+            For Each column As DataColumn In regular.StopAtTable.Columns
+                If column.DataType Is GetType(String) Then stopOver(column) = ""
+            Next
+            stopOver("id") = 0
+            stopOver("account_id") = 0
+            stopOver("kokyaku_mei") = stored.Name
+            stopOver("kokyaku_mei_kana") = stored.Kana
+            stopOver("juusho1_id") = stored.PrefectureId
+            stopOver("juusho2") = stored.Address
+            stopOver("kakutei_flg") = 0
+            stopOver("order_no") = 1
+            stopOver("tachiyori_kubun_id") = 2
+            regular.StopAtTable.Rows.Add(stopOver)
+
+            Assert.False(register.Regist(1))
+
+            Using count As New MySqlCommand("select count(*) from b_teikibin where title = @title")
+                count.Parameters.AddWithValue("@title", regular.Title)
+                Assert.Equal(0L, CLng(db.ExecuteScalar(count)))
+            End Using
+        End Using
+    End Sub
+
 End Class
