@@ -65,6 +65,19 @@ Namespace Forms
             Assert.Equal(0, order.Drivers.Count)
         End Sub
 
+        <Fact>
+        Public Sub APlaceWhoseDriverIsClearedLocksAndEmptiesItsAmounts()
+            Open(New OrderDriverForm With {.Order = ArrangedOrder()}, Sub(form)
+                Dim place = form.DriverControls(0)
+                Assert.False(Find(Of Belmeren.Tools.Controls2.ExGcNumber)(place, "numSales").ReadOnly)
+
+                Find(Of BizComboBox)(place, "cboDriver").SelectedIndex = 0
+
+                Assert.True(Find(Of Belmeren.Tools.Controls2.ExGcNumber)(place, "numSales").ReadOnly)
+                Assert.Equal(0D, Find(Of Belmeren.Tools.Controls2.ExGcNumber)(place, "numRate").Value.GetValueOrDefault())
+            End Sub)
+        End Sub
+
     End Class
 
 End Namespace
