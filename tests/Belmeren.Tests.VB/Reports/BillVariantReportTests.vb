@@ -65,4 +65,32 @@ Public Class BillVariantReportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AQuavetoBillPrintsNoBarcodeForAZipCodeWithAHyphen()
+        ReportData.Prepare("ZeiType", "inside", "IsQuaveto", "1")
+        ReportData.AddCustomer("RPT001", "ベルメ商事", "100-0005")
+        ReportData.AddSlip("RPT-1001", "RPT001", #5/10/2024#, 22000D)
+        Dim bill = ReportData.SearchStatement("RPT001", #5/1/2024#, #5/31/2024#, #6/1/2024#)
+
+        Using report As New QuadetoBillReport(False, ReportData.AddBiller("RPT本社"), New BillCustomer With {.AccountCode = "RPT001"}, bill)
+            report.Run()
+
+            Assert.DoesNotContain("0000000", ReportData.Texts(report, 1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AQuavetoCombinedBillPrintsNoBarcodeForAZipCodeWithAHyphen()
+        ReportData.Prepare("ZeiType", "inside", "IsQuaveto", "1")
+        ReportData.AddCustomer("RPT001", "ベルメ商事", "100-0005")
+        ReportData.AddSlip("RPT-1001", "RPT001", #5/10/2024#, 22000D)
+        Dim bill = ReportData.SearchStatement("RPT001", #5/1/2024#, #5/31/2024#, #6/1/2024#)
+
+        Using report As New QuadetoBillAllDeliverReport(False, ReportData.AddBiller("RPT本社"), New BillCustomer With {.AccountCode = "RPT001"}, bill)
+            report.Run()
+
+            Assert.DoesNotContain("0000000", ReportData.Texts(report, 1))
+        End Using
+    End Sub
+
 End Class
