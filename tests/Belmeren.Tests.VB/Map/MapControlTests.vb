@@ -49,6 +49,21 @@ Namespace Map
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Choosing the other calculation keeps the traffic information (VICS) setting.
+        ''' </summary>
+        <Fact>
+        Public Sub ChoosingTheOtherCalculationKeepsTheTrafficSetting()
+            Using form As New Form()
+                Dim map = ShowMap(form)
+                map.RouteConfig = New RouteConfig(CalculatePriority.Time, False, StartingPoint.OnRoad, True, True)
+
+                DirectCast(form.Controls.Find("cboCalcMethod", True)(0), ComboBox).SelectedIndex = 1
+
+                Assert.True(map.RouteConfig.UseVICS)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
