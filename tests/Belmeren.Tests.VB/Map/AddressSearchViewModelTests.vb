@@ -34,6 +34,23 @@ Namespace Map
             Assert.Contains(tokyo.Children, Function(a) a.Name = "港区")
         End Sub
 
+        ''' <summary>
+        ''' A city with one ward checked and one ward only partly checked is undecided, not checked.
+        ''' </summary>
+        <Fact>
+        Public Sub ACityWithAPartlyCheckedWardIsUndecided()
+            Dim marunouchi As New Address("丸の内")
+            Dim chiyoda As New Address("千代田区") With {.Children = New System.Collections.ObjectModel.ObservableCollection(Of Address) From {marunouchi, New Address("大手町")}}
+            Dim minato As New Address("港区")
+            Dim city As New Address("東京都") With {.Children = New System.Collections.ObjectModel.ObservableCollection(Of Address) From {minato, chiyoda}}
+
+            minato.IsChecked = True
+            marunouchi.IsChecked = True
+
+            Assert.Null(chiyoda.IsChecked)
+            Assert.Null(city.IsChecked)
+        End Sub
+
     End Class
 
 End Namespace
