@@ -107,4 +107,23 @@ Public Class PriceWindowTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub DecliningToShortenTheDistanceTableKeepsItsLength()
+        Belmeren.Tests.WpfStandIns.Install()
+        Using vm As New DistanceWindowViewModel(PatternInfo.Create(NewPattern("距離")))
+            vm.Initialize()
+            Assert.Equal(100, vm.MaxDistance)
+
+            Belmeren.Tests.WpfStandIns.AnswerYes = False
+            Try
+                vm.MaxDistance = 50
+            Finally
+                Belmeren.Tests.WpfStandIns.ClearShown()
+            End Try
+
+            Assert.Equal(100, vm.DistancePrices.Count)
+            Assert.Equal(100, vm.MaxDistance)
+        End Using
+    End Sub
+
 End Class
