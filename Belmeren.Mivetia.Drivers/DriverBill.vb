@@ -273,7 +273,9 @@ Partial Public NotInheritable Class DriverBill
             End Using
         Catch ex As Exception
             ' The owner form is TopMost so the message box is not hidden behind other windows.
-            MessageBox.Show(New Form With {.TopMost = True}, "下払請求明細データの取得に失敗しました。", "下払請求", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, "下払請求明細データの取得に失敗しました。", "下払請求", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End Using
         End Try
     End Sub
 
@@ -283,7 +285,9 @@ Partial Public NotInheritable Class DriverBill
                 _driverBillTable = db.GetDataTable(DriverBillSelector.GetDriverBillHistoryDetail(_bill_Id))
             End Using
         Catch ex As Exception
-            MessageBox.Show(New Form With {.TopMost = True}, "下払請求明細データの取得に失敗しました。", "下払請求", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, "下払請求明細データの取得に失敗しました。", "下払請求", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End Using
         End Try
     End Sub
 
