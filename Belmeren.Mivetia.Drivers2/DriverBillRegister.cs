@@ -206,11 +206,12 @@ namespace Belmeren.Mivetia.Drivers2 {
                 db.Rollback();
 
                 // A topmost owner form keeps the error message above other windows.
-                MessageBox.Show(new Form() { TopMost = true },
-                                "下払請求データの書き込みに失敗しました。" + "\n" + ex.Message,
-                                CommonModule.GetCurrentMethodName(MethodBase.GetCurrentMethod()),
-                                MessageBoxButtons.OK,
-                                MessageBoxIcon.Error);
+                using (var owner = new Form() { TopMost = true })
+                    MessageBox.Show(owner,
+                                    "下払請求データの書き込みに失敗しました。" + "\n" + ex.Message,
+                                    CommonModule.GetCurrentMethodName(MethodBase.GetCurrentMethod()),
+                                    MessageBoxButtons.OK,
+                                    MessageBoxIcon.Error);
             }
 
             return status;
