@@ -879,7 +879,8 @@ namespace Belmeren.Mivetia.Order2
             }
             catch (Exception ex)
             {
-                MessageBox.Show(new Form() { TopMost = true }, ex.Message, "BaseOrderForm2.SetPageInfo");
+                using (var owner = new Form() { TopMost = true })
+                    MessageBox.Show(owner, ex.Message, "BaseOrderForm2.SetPageInfo");
             }
         }
 
