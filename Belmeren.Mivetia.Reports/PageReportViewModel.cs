@@ -130,12 +130,13 @@ namespace Belmeren.Mivetia.Reports
                     // viewer has loaded it.
                     Report.Document.Render(pdf, provider, settings);
 
-                    System.Windows.Forms.MessageBox.Show(
-                        new Form() { TopMost = true },
-                        "PDFファイルへの出力が完了しました。",
-                        "PDF出力",
-                        MessageBoxButtons.OK,
-                        MessageBoxIcon.Asterisk);
+                    using (var owner = new Form() { TopMost = true })
+                        System.Windows.Forms.MessageBox.Show(
+                            owner,
+                            "PDFファイルへの出力が完了しました。",
+                            "PDF出力",
+                            MessageBoxButtons.OK,
+                            MessageBoxIcon.Asterisk);
                 }
             }
         }
