@@ -288,9 +288,10 @@ namespace Belmeren.dss.Forms2
             {
                 // The throwaway topmost form is the owner, which keeps the message above other
                 // windows.
-                MessageBox.Show(new Form {TopMost = true},
-                    "MACアドレスの読み込みに失敗しました。" + System.Environment.NewLine + ex.Message,
-                    "データベースエラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                using (var owner = new Form {TopMost = true})
+                    MessageBox.Show(owner,
+                        "MACアドレスの読み込みに失敗しました。" + System.Environment.NewLine + ex.Message,
+                        "データベースエラー", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 throw;
             }
 
@@ -358,10 +359,11 @@ namespace Belmeren.dss.Forms2
                 catch (Exception ex)
                 {
                     mySqlFacade.Rollback();
-                    MessageBox.Show(new Form {TopMost = true},
-                        "MACアドレスの書き込みに失敗しました。" + System.Environment.NewLine + ex.Message,
-                        CommonModule.GetCurrentMethodName(MethodBase.GetCurrentMethod()),
-                        MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    using (var owner = new Form {TopMost = true})
+                        MessageBox.Show(owner,
+                            "MACアドレスの書き込みに失敗しました。" + System.Environment.NewLine + ex.Message,
+                            CommonModule.GetCurrentMethodName(MethodBase.GetCurrentMethod()),
+                            MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
 
@@ -478,10 +480,11 @@ namespace Belmeren.dss.Forms2
                 catch (Exception ex)
                 {
                     mySqlFacade.Rollback();
-                    MessageBox.Show(new Form {TopMost = true},
-                        "MACアドレスの書き込みに失敗しました。" + System.Environment.NewLine + ex.Message,
-                        CommonModule.GetCurrentMethodName(MethodBase.GetCurrentMethod()),
-                        MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    using (var owner = new Form {TopMost = true})
+                        MessageBox.Show(owner,
+                            "MACアドレスの書き込みに失敗しました。" + System.Environment.NewLine + ex.Message,
+                            CommonModule.GetCurrentMethodName(MethodBase.GetCurrentMethod()),
+                            MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
             }
 
