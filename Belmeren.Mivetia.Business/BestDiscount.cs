@@ -59,6 +59,10 @@ namespace Belmeren.dss.Business
 			sb.AppendLine("	inner join d_denpyou_ryoukin ddr ");
 			sb.AppendLine("		on  dd.id = ddr.denpyou_id ");
 			sb.AppendLine("		and ddr.ryoukin_kubun_id = 81 ");
+			// The largest discount (most negative stored amount) comes first; ties are broken by id.
+			sb.AppendLine("order by ");
+			sb.AppendLine("	ddr.price, ");
+			sb.AppendLine("	dd.id ");
 
 			using (var cm = new MySqlCommand(sb.ToString()))
 			{
@@ -69,8 +73,8 @@ namespace Belmeren.dss.Business
 
 				using (var dt = db.GetDataTable(cm))
 				{
-					// Only the first matching row is used; the query has no ORDER BY, so which row
-					// that is is not fixed.
+					// Only the first matching row is used; the query orders by the largest discount
+					// first, so with several matches the best one is used.
 					if (dt.Rows.Count > 0)
 					{
 						var row = dt.Rows[0];
