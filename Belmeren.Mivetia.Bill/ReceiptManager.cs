@@ -168,8 +168,8 @@ namespace Belmeren.Mivetia.Bill
         }
 
         /// <summary>
-        /// Sums one charge type on slips in one status and payment method set that are not yet
-        /// linked to any of this customer's bills. It returns zero when nothing matches.
+        /// Sums one charge type on parent slips in one status and payment method set that are not
+        /// yet linked to any of this customer's bills. It returns zero when nothing matches.
         /// </summary>
         public static decimal GetNonRequested(string code)
         {
@@ -196,6 +196,7 @@ namespace Belmeren.Mivetia.Bill
             sql.AppendLine("			    	    on s.account_code = @account_code and dsd.seikyuu_id = s.id and d.parent_id <= 0 and s.sakujo_flg = 0 ");
             sql.AppendLine("		        ) ");
             sql.AppendLine("		    and dd.sakujo_flg = 0 ");
+            sql.AppendLine("		    and dd.parent_id <= 0 ");
             sql.AppendLine("	inner join d_denpyou_kokyaku ddk ");
             // Only the slip party row with order number -9999 is matched, so each slip counts once
             // for the customer.
