@@ -826,9 +826,9 @@ namespace Belmeren.Mivetia.Drivers2
         }
 
         /// <summary>
-        /// Reads the deduction from the driver's latest salary record, and only if that record
-        /// covers the period end date and is not deleted; with no such row the scalar is null and
-        /// converts to 0.
+        /// Reads the deduction from the driver's non-deleted salary record with the latest begin
+        /// date among those that cover the period end date; with no such row the scalar is null
+        /// and converts to 0.
         /// </summary>
         private decimal GetDeduction()
         {
@@ -840,7 +840,7 @@ namespace Belmeren.Mivetia.Drivers2
             sql.AppendLine("select ");
             sql.AppendLine("\tcoalesce(mrs1.deduction, 0) as deduction ");
             sql.AppendLine("from m_rider_salary mrs1 ");
-            sql.AppendLine("\tinner join (select mrs.rider_id, max(mrs.begin_date) as latest from m_rider_salary mrs where mrs.rider_id = @rider_id  group by mrs.rider_id) mrs2 ");
+            sql.AppendLine("\tinner join (select mrs.rider_id, max(mrs.begin_date) as latest from m_rider_salary mrs where mrs.rider_id = @rider_id and @end_date between mrs.begin_date and mrs.end_date and mrs.sakujo_flg = 0  group by mrs.rider_id) mrs2 ");
             sql.AppendLine("\t\ton mrs1.rider_id = @rider_id and mrs1.rider_id = mrs2.rider_id and mrs1.begin_date = mrs2.latest ");
             sql.AppendLine("\t\t\tand @end_date between mrs1.begin_date and mrs1.end_date and mrs1.sakujo_flg = 0; ");
 
