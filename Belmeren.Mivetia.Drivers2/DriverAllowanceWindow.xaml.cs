@@ -171,7 +171,7 @@ namespace Belmeren.Mivetia.Drivers2
                     XmlSerializer serializer = new XmlSerializer(typeof(DriverAllowanceFieldsSetting));
 
                     // 書き込むファイルを開く
-                    using (FileStream stream = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + @"\driver_allowance_fields_setting.xml", FileMode.Truncate, FileAccess.Write))
+                    using (FileStream stream = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + @"\driver_allowance_fields_setting.xml", FileMode.Create, FileAccess.Write))
                     {
                         serializer.Serialize(stream, setting);
                     }
@@ -215,8 +215,10 @@ namespace Belmeren.Mivetia.Drivers2
                         string fieldInfos = "";
 
                         XmlSerializer serializer = new XmlSerializer(typeof(DriverAllowanceFieldsSetting));
-                        // OpenOrCreate makes an empty file on first run; deserializing it raises
-                        // InvalidOperationException, which goes to the handler below.
+                        // With no file yet, the default layout stays. Deserializing an empty or
+                        // malformed file raises InvalidOperationException, which goes to the
+                        // handler below.
+                        if (!File.Exists(ApplicationDeployment.CurrentDeployment.DataDirectory + @"\driver_allowance_fields_setting.xml")) return;
                         using (FileStream stream = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + @"\driver_allowance_fields_setting.xml", FileMode.OpenOrCreate, FileAccess.Read))
                         {
                             DriverAllowanceFieldsSetting setting = serializer.Deserialize(stream) as DriverAllowanceFieldsSetting;

@@ -111,9 +111,8 @@ namespace Belmeren.Mivetia.Drivers2
                     var setting = new DriverBillSubmitFieldsSetting() { Fields = sFieldInfos, IsShowNoCharge = _viewModel.IsShowNoCharge };
                     var conf = new XmlSerializer(typeof(DriverBillSubmitFieldsSetting));
 
-                    // FileMode.Truncate throws if the file does not exist. SetSettings opens it
-                    // with OpenOrCreate first, so loading must happen before saving.
-                    using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + @"\driver_bill_submit_fields_setting.xml", FileMode.Truncate, FileAccess.Write))
+                    // Create makes the file on the first save and truncates an existing one.
+                    using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + @"\driver_bill_submit_fields_setting.xml", FileMode.Create, FileAccess.Write))
                     {
                         conf.Serialize(fs, setting);
                     }
@@ -160,8 +159,10 @@ namespace Belmeren.Mivetia.Drivers2
                         var sFieldInfos = String.Empty;
 
                         var conf = new XmlSerializer(typeof(DriverBillSubmitFieldsSetting));
-                        // OpenOrCreate may create an empty file, and deserializing it throws
-                        // InvalidOperationException, which is caught below.
+                        // With no file yet, the default layout stays. Deserializing an empty or
+                        // malformed file throws InvalidOperationException, which is caught below.
+                        if (!File.Exists(ApplicationDeployment.CurrentDeployment.DataDirectory + @"\driver_bill_submit_fields_setting.xml"))
+                            return;
                         using (var fs = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + @"\driver_bill_submit_fields_setting.xml", FileMode.OpenOrCreate, FileAccess.Read))
                         {
                             var setting = (DriverBillSubmitFieldsSetting)conf.Deserialize(fs);

@@ -225,9 +225,13 @@ namespace Belmeren.Mivetia.Drivers2
 
                         System.Xml.Serialization.XmlSerializer serializer = new System.Xml.Serialization.XmlSerializer(typeof(DriverReportListFieldsSetting));
 
-                        // OpenOrCreate creates an empty file on first run, so Deserialize throws
-                        // InvalidOperationException on it and the user sees the message box below;
-                        // the file gets written on close by SaveSettings.
+                        // With no file yet, the default layout stays; the file gets written on
+                        // close by SaveSettings. An empty or malformed file makes Deserialize throw
+                        // InvalidOperationException, and the user sees the message box below.
+                        if (!System.IO.File.Exists(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory + "\\" + "driver_report_list_fields_setting.xml"))
+                        {
+                            return;
+                        }
                         using (System.IO.FileStream fs = new System.IO.FileStream(System.Deployment.Application.ApplicationDeployment.CurrentDeployment.DataDirectory + "\\" + "driver_report_list_fields_setting.xml", System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Read))
                         {
                             DriverReportListFieldsSetting setting = (DriverReportListFieldsSetting)serializer.Deserialize(fs);
