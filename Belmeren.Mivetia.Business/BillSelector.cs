@@ -110,7 +110,7 @@ namespace Belmeren.dss.Business {
                 // pattern name made only of full-width spaces is treated as empty, so no empty
                 // brackets are printed.
                 query.AppendLine( "			case when coalesce(BT.title,'') = '' then " );
-                query.AppendLine( "			    (case when trim(leading '　' from MAX(MRK.pattern_name)) = '' then '' else concat( '(', coalesce(MAX(MRK.pattern_name), ''), ')' ) end) " );
+                query.AppendLine( "			    (case when trim(leading '　' from coalesce(MAX(MRK.pattern_name), '')) = '' then '' else concat( '(', coalesce(MAX(MRK.pattern_name), ''), ')' ) end) " );
                 query.AppendLine( " 			else  " );
                 query.AppendLine( "			    concat( '(', coalesce(IM4.value,''), ')' ) " );
                 query.AppendLine( "			end " );
@@ -482,7 +482,7 @@ namespace Belmeren.dss.Business {
                 query.AppendLine( "	case when DD.denpyou_shubetsu_id = 210 THEN '' " );
                 query.AppendLine( "   else " );
                 query.AppendLine( "       case when coalesce(BT.title,'') = '' then  " );
-                query.AppendLine( "           (case when trim(leading '　' from MAX(MRK.pattern_name)) = '' then '' else concat( '(', coalesce(MAX(MRK.pattern_name), ''), ')' ) end) " );
+                query.AppendLine( "           (case when trim(leading '　' from coalesce(MAX(MRK.pattern_name), '')) = '' then '' else concat( '(', coalesce(MAX(MRK.pattern_name), ''), ')' ) end) " );
                 query.AppendLine( "       else  " );
                 query.AppendLine( "           concat( '(', coalesce(IM4.value,''), ')' ) " );
                 query.AppendLine( "       end " );
