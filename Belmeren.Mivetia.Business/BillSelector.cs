@@ -1266,13 +1266,14 @@ namespace Belmeren.dss.Business {
                     query.AppendLine( "                        and MK.kokyaku_code >= @begin_code " );
                 }
                 query.AppendLine( "                inner join d_seikyuu_detail as DSD on DS.id = DSD.id " );
-                // DSMAX keeps only each customer's latest bill by end date, deleted bills
-                // included. A customer is listed for having a balance if that bill has a detail
-                // row. The balance amount is not checked here.
+                // DSMAX keeps only each customer's latest bill by end date among bills that have
+                // a detail row, deleted bills included. A customer is listed for having a balance
+                // by that bill. The balance amount is not checked here.
                 query.AppendLine( "                inner join ( " );
                 query.AppendLine( "                        select " );
                 query.AppendLine( "                                DS.account_code, MAX( DS.end_date ) as end_date " );
                 query.AppendLine( "                        from d_seikyuu DS " );
+                query.AppendLine( "                        where exists (select * from d_seikyuu_detail as DSD2 where DSD2.id = DS.id) " );
                 query.AppendLine( "                        group by DS.account_code order by null");
                 query.AppendLine( "                    ) as DSMAX " );
                 query.AppendLine( "                on DS.account_code = DSMAX.account_code and DS.end_date = DSMAX.end_date " );
@@ -1545,6 +1546,7 @@ namespace Belmeren.dss.Business {
                 query.AppendLine( "                        select " );
                 query.AppendLine( "                                DS.account_code, MAX( DS.end_date ) as end_date " );
                 query.AppendLine( "                        from d_seikyuu DS " );
+                query.AppendLine( "                        where exists (select * from d_seikyuu_detail as DSD2 where DSD2.id = DS.id) " );
                 query.AppendLine( "                        group by DS.account_code order by null");
                 query.AppendLine( "                    ) as DSMAX " );
                 query.AppendLine( "                on DS.account_code = DSMAX.account_code and DS.end_date = DSMAX.end_date " );
