@@ -1388,9 +1388,8 @@ namespace Belmeren.dss.Business {
             //最終請求を取る
             query.AppendLine( "        left join ( " );
             // This is a self anti-join. A bill row is kept when no other non-deleted bill of the
-            // same customer has a later end date, so each customer gets the latest balance. Two
-            // bills with the same latest end date would both be kept and would duplicate the
-            // customer's rows.
+            // same customer has a later end date, nor the same end date and a higher id, so each
+            // customer gets the latest balance once.
             query.AppendLine( "               select  " );
             query.AppendLine( "               	\t\tds1.account_code,  " );
             query.AppendLine( "               	\t\tds1.present_balance as balance,  " );
@@ -1399,7 +1398,7 @@ namespace Belmeren.dss.Business {
             query.AppendLine( "               	\t\t\t(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds1 " );
             query.AppendLine( "               left join  " );
             query.AppendLine( "               	\t\t\t(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds2  " );
-            query.AppendLine( "               	\t\t\ton ds1.account_code = ds2.account_code and ds1.end_date < ds2.end_date " );
+            query.AppendLine( "               	\t\t\ton ds1.account_code = ds2.account_code and (ds1.end_date < ds2.end_date or (ds1.end_date = ds2.end_date and ds1.id < ds2.id)) " );
             query.AppendLine( "               where ds2.present_balance is null " );
             query.AppendLine( "        ) as DS " );
             query.AppendLine( "                on DS.account_code = mk.kokyaku_code " );
@@ -1452,7 +1451,7 @@ namespace Belmeren.dss.Business {
             query.AppendLine( "	(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds1  " );
             query.AppendLine( "left join   " );
             query.AppendLine( "	(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds2  " );
-            query.AppendLine( "	on ds1.account_code = ds2.account_code and ds1.end_date < ds2.end_date  " );
+            query.AppendLine( "	on ds1.account_code = ds2.account_code and (ds1.end_date < ds2.end_date or (ds1.end_date = ds2.end_date and ds1.id < ds2.id))  " );
             query.AppendLine( "where ds2.present_balance is null; " );
 
             return new MySqlCommand( query.ToString() );
@@ -1492,7 +1491,7 @@ namespace Belmeren.dss.Business {
             query.AppendLine( "	(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds1  " );
             query.AppendLine( "left join   " );
             query.AppendLine( "	(select ds.id, ds.account_code, ds.end_date, dsd.present_balance from d_seikyuu ds inner join d_seikyuu_detail dsd on ds.id = dsd.id and ds.sakujo_flg = 0) as ds2  " );
-            query.AppendLine( "	on ds1.account_code = ds2.account_code and ds1.end_date < ds2.end_date  " );
+            query.AppendLine( "	on ds1.account_code = ds2.account_code and (ds1.end_date < ds2.end_date or (ds1.end_date = ds2.end_date and ds1.id < ds2.id))  " );
             query.AppendLine( "where ds2.present_balance is null; " );
 
             // WK1 holds the chosen customer codes, built the same way as WK in
