@@ -1976,9 +1976,8 @@ namespace Belmeren.dss.Business {
             query.AppendLine( "       and r.ryoukin_kubun_id = @ryoukin_kubun " );
             query.AppendLine( "		and d.denpyou_status = @denpyou_status " );
             query.AppendLine( "       and d.shiharai_houhou_id in (@monthly_charge, @monthly_collect) " );
-            // A slip is left out once it appears on any non-deleted bill of this account. The
-            // parent_id test sits inside the subquery, so child slips are not excluded from the
-            // outer selection by it.
+            // A slip is left out once it appears on any non-deleted bill of this account. Only
+            // parent slips (parent_id zero or below) are summed.
             query.AppendLine( "		and NOT d.id in  " );
             query.AppendLine( "		    ( select distinct d.id " );
             query.AppendLine( "			  from d_denpyou d " );
@@ -1991,6 +1990,7 @@ namespace Belmeren.dss.Business {
             query.AppendLine( "					and s.sakujo_flg = 0 " );
             query.AppendLine( "		    ) " );
             query.AppendLine( "		and d.sakujo_flg = 0 " );
+            query.AppendLine( "		and d.parent_id <= 0 " );
             query.AppendLine( "	inner join d_denpyou_kokyaku c " );
             query.AppendLine( "		on  c.denpyou_id = d.id " );
             query.AppendLine( "		and c.kokyaku_code = @account_code " );
