@@ -105,6 +105,28 @@ namespace Belmeren.Tests.Bill
         }
 
         /// <summary>
+        /// The amount not yet billed is what the customer's next bill takes: its monthly parent
+        /// slips, not their child slips.
+        /// </summary>
+        [Fact]
+        public void TheAmountNotYetBilledLeavesChildSlipsOut()
+        {
+            var code = BillTesting.NewAccount("親子伝票商事");
+            var parent = BillTesting.NewOrder("RP" + Guid.NewGuid().ToString("N").Substring(0, 8), code, "親子伝票商事", DateTime.Today);
+            var child = BillTesting.NewOrder("RC" + Guid.NewGuid().ToString("N").Substring(0, 8), code, "親子伝票商事", DateTime.Today);
+            BillTesting.Execute("update d_denpyou set denpyou_status = 60, parent_id = if(id = @p1, @p0, 0) where id in (@p0, @p1)", parent, child);
+            BillTesting.Execute("insert into d_denpyou_ryoukin (denpyou_id, ryoukin_kubun_id, unit_size, price) values (@p0, 49, 0, 5000), (@p1, 49, 0, 2000)", parent, child);
+            using (var vm = new ReceiptMoneyViewModel { OperatorInfo = _operator })
+            {
+                vm.Initialize();
+
+                vm.CustomerCode = code;
+
+                Assert.Equal(5000m, vm.NonReqested);
+            }
+        }
+
+        /// <summary>
         /// Before anything is written the screen asks: for a customer with no bill, whether to take
         /// an overpayment; when a bill was issued after the receipt date, whether to recalculate it;
         /// and for the receipt itself. A "no" to any question writes nothing.

@@ -101,6 +101,38 @@ namespace Belmeren.Tests.Business
             });
         }
 
+        /// <summary>Of two discounts given in the bill's period, the bill takes the larger one.</summary>
+        [Fact]
+        public void TheLargerOfTwoDiscountsInThePeriodIsTaken()
+        {
+            var accountCode = Bill.BillTesting.NewAccount("値引商事");
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                foreach (var discount in new[] { (1m, -100m), (3m, -300m) })
+                {
+                    using (var command = new MySqlCommand(
+                        "insert into d_denpyou (denpyou_code, denpyou_shubetsu_id, denpyou_status, shiharai_houhou_id, account_id, account_date, parent_id, sakujo_flg) " +
+                        "select @code, 200, 60, 2, id, @date, 0, 0 from m_kokyaku where kokyaku_code = @code"))
+                    {
+                        command.Parameters.AddWithValue("@code", accountCode);
+                        command.Parameters.AddWithValue("@date", End);
+                        db.ExecuteNonQuery(command);
+                    }
+                    using (var command = new MySqlCommand(
+                        "insert into d_denpyou_ryoukin (denpyou_id, ryoukin_kubun_id, unit_size, price) values (last_insert_id(), 81, @rate, @price)"))
+                    {
+                        command.Parameters.AddWithValue("@rate", discount.Item1);
+                        command.Parameters.AddWithValue("@price", discount.Item2);
+                        db.ExecuteNonQuery(command);
+                    }
+                }
+
+                var best = new BestDiscount(db, accountCode, Begin, End);
+
+                Assert.Equal((300m, 3m), (best.Price, best.Rate));
+            }
+        }
+
         [Fact]
         public void OrdersAlreadyOnABillAreNotBilledAgain()
         {

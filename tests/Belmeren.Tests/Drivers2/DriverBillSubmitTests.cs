@@ -92,5 +92,18 @@ namespace Belmeren.Tests.Drivers2
 
             Assert.Equal(17600m + 500m, viewModel.Bill.Total);
         }
+
+        [Fact]
+        public void TheDeductionIsTheOneOfTheSalaryRowInForceAtTheClosingDayThoughALaterRowIsEntered()
+        {
+            var driver = Drivers2Testing.NewDriver("D2002", "控除二郎", Drivers2Testing.NewGroup("D2班"));
+            Drivers2Testing.Execute("insert into m_rider_salary (rider_id, contract_base, rate, deduction, begin_date, end_date) " +
+                                    "values (@p0, 0, 100, 1000, '2024-01-01', '2024-12-31'), (@p0, 0, 100, 2000, '2025-01-01', '2025-12-31')", driver);
+            Drivers2Testing.NewSlip(driver, new DateTime(2024, 5, 10, 9, 0, 0), 15000m, 10000m);
+
+            var bill = DriverBills.Create(new DateTime(2024, 5, 1), new DateTime(2024, 5, 31), driver).Single();
+
+            Assert.Equal(1000m, bill.Deduction);
+        }
     }
 }

@@ -8,7 +8,7 @@ namespace Belmeren.Tests.Drivers2
 {
     /// <summary>
     /// Rows the drivers' report, sales and payment tests insert: a driver group and drivers (codes
-    /// starting with "D2"), finished slips they drove, stored daily reports, the daily inspection's
+    /// starting with "D2") and their salary rows, finished slips they drove, stored daily reports, the daily inspection's
     /// check points ("D2" keys), allowances and billers ("D2" names) and drivers' bills; the delivery tests' orders and stops.
     /// </summary>
     internal static class Drivers2Testing
@@ -42,6 +42,7 @@ namespace Belmeren.Tests.Drivers2
             Execute("delete from d_denpyou_rider where rider_id in " + riders);
             Execute("delete from d_denpyou where denpyou_code like 'D2%'");
             Execute("delete from d_rider where rider_id in " + riders);
+            Execute("delete from m_rider_salary where rider_id in " + riders);
             Execute("delete from m_rider where rider_code like 'D2%'");
             Execute("delete from m_driver_group where group_mei like 'D2%'");
             Execute("delete from m_daily_inspection where `key` like 'D2%'");
