@@ -274,9 +274,10 @@ namespace Belmeren.Mivetia.Master
                         // layout in place.
                         string _FieldInfos = "";
                         XmlSerializer serializer = new XmlSerializer(typeof(CustomerListFieldsSetting));
-                        // OpenOrCreate makes a missing file empty instead of missing;
-                        // deserializing an empty file throws InvalidOperationException, which is
-                        // caught below.
+                        // With no file yet, the default layout stays; deserializing an empty
+                        // or malformed file throws InvalidOperationException, which is caught
+                        // below.
+                        if (!File.Exists(ApplicationDeployment.CurrentDeployment.DataDirectory + "\\customer_list_fields_setting.xml")) return;
                         using (System.IO.FileStream __FileStream = new FileStream(ApplicationDeployment.CurrentDeployment.DataDirectory + "\\customer_list_fields_setting.xml", FileMode.OpenOrCreate, System.IO.FileAccess.Read))
                         {
                             CustomerListFieldsSetting _Section = (CustomerListFieldsSetting)serializer.Deserialize(__FileStream);
