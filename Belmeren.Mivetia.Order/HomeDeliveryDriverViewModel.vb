@@ -437,6 +437,12 @@ Public Class HomeDeliveryDriverViewModel : Inherits BaseViewModel
 			' Reloading goes through the setter, so the snapshot is rebuilt from what was just
 			' saved before the next diff.
 			DriverDeliveries = DriversDeliveryPrices.Create()
+		Catch ex As Exception
+			' A failed save is shown and the list is not reloaded, so the edits stay on screen.
+			Dim failedOwner As New Window With {.Topmost = True}
+			MessageBox.Show(failedOwner, "更新に失敗しました。しばらく時間を置いてから再度実行ください。", "ドライバー宅配料金管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+			failedOwner.Close()
+			Return
 		Finally
 			Mouse.OverrideCursor = Nothing
 		End Try
