@@ -32,6 +32,7 @@ Public Class HomeDeliveryCustomerViewModel
     Private _SelectedCustomer As CustomerInfo
 
     Private _SelectedCustomerDelivery As CustomerDelivery
+    Private _selectedCustomerDeliveryListener As Livet.EventListeners.WeakEvents.PropertyChangedWeakEventListener
 
 #Region "Bindable(Public) Properties"
 
@@ -151,15 +152,21 @@ Public Class HomeDeliveryCustomerViewModel
                 _SelectedCustomerDelivery = value
                 RaisePropertyChanged("SelectedCustomerDelivery")
 
-                ' A new weak listener is added for every selected row and is disposed only with
-                ' CompositeDisposable, so earlier rows keep notifying until the view model is
-                ' disposed. The weak listener means the row does not keep this view model alive.
+                ' Only the selected row is watched: each selection replaces the previous weak
+                ' listener, and CompositeDisposable releases the current one with the view model.
+                ' The weak listener means the row does not keep this view model alive.
+                If _selectedCustomerDeliveryListener IsNot Nothing Then
+                    CompositeDisposable.Remove(_selectedCustomerDeliveryListener)
+                    _selectedCustomerDeliveryListener.Dispose()
+                    _selectedCustomerDeliveryListener = Nothing
+                End If
                 If _SelectedCustomerDelivery IsNot Nothing Then
                     ' イベントリスナを登録する
                     Dim listener = New Livet.EventListeners.WeakEvents.PropertyChangedWeakEventListener(_SelectedCustomerDelivery) From {
                         {"IsChecked", AddressOf OnOrderPropertyChanged}
                     }
                     CompositeDisposable.Add(listener)
+                    _selectedCustomerDeliveryListener = listener
                 End If
 
                 ' Delete and Update button
