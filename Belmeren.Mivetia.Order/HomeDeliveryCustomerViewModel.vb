@@ -422,14 +422,15 @@ Public Class HomeDeliveryCustomerViewModel
     End Property
 
     Private Function CanUpdate() As Boolean
-        ' An empty list keeps Update disabled, so a list with every row removed cannot be saved.
+        ' Update is disabled only while both the list and the snapshot are empty, so a list with
+        ' every row removed can be saved.
         If Me.CustomerDeliveries Is Nothing Then
             Return False
         End If
 
         ' 文字数等が違うときはしらべていないので、
-        ' レコードがある時に更新ボタンを有効化
-        Return Me.CustomerDeliveries.Any
+        ' レコードがある時か、編集前にレコードがあった時に更新ボタンを有効化
+        Return Me.CustomerDeliveries.Any OrElse (_originCustomerDeliveries IsNot Nothing AndAlso _originCustomerDeliveries.Any)
     End Function
 
     Private Sub Update()
