@@ -111,6 +111,23 @@ Namespace Order
             Assert.Equal("0", Scalar("select count(*) from m_driver_takuhaibin where driver_id = @p0", driverId).ToString())
         End Sub
 
+        ''' <summary>A driver's price the master can't hold is not saved: the failure is told and the price stays on screen.</summary>
+        <Fact>
+        Public Sub AFailedSaveOfADriverPriceIsToldAndKeepsThePrice()
+            Dim serviceId = Service(Unique("宅配"))
+            Dim driverCode = Unique("H")
+            NewDriver("宅配ドライバー", code:=driverCode, kana:="タクハイ")
+
+            Dim viewModel As New HomeDeliveryDriverViewModel With {.OperatorInfo = SignedIn}
+            viewModel.SelectedDriver = viewModel.Drivers.First(Function(d) d.DriverCode = driverCode)
+            viewModel.SelectedDelivery = viewModel.HomeDeliveries.First(Function(d) d.HomeDeliveryId = serviceId)
+            viewModel.Price = 100000000000000D
+            viewModel.AddCommand.Execute()
+            Assert.Empty(Answering(Sub() viewModel.UpdateCommand.Execute(), DialogResult.OK))
+            Assert.Equal("ドライバー宅配料金管理: 更新に失敗しました。しばらく時間を置いてから再度実行ください。", WpfStandIns.Shown.Last())
+            Assert.Contains(viewModel.DriverDeliveries, Function(d) d.Id = 0 AndAlso d.DeliveryId = serviceId AndAlso d.Price = 100000000000000D)
+        End Sub
+
         ''' <summary>A customer's service is saved with the service's price; the same pair can't be added twice.</summary>
         <Fact>
         Public Sub ACustomersServiceIsSavedOnceForThePair()
@@ -126,6 +143,43 @@ Namespace Order
             Assert.Equal({"顧客宅配便管理: その顧客と宅配便の組み合わせは登録済みのため追加できません。"}, WpfStandIns.Shown)
             Answering(Sub() viewModel.UpdateCommand.Execute(), DialogResult.OK)
             Assert.Equal("1", Scalar("select count(*) from m_kokyaku_takuhaibin where kokyaku_id = @p0 and takuhaibin_id = @p1 and is_tax = 1", customerId, serviceId).ToString())
+        End Sub
+
+        ''' <summary>Every customer's service deleted on screen is deleted from the master by the update.</summary>
+        <Fact>
+        Public Sub DeletingEveryCustomersServiceDeletesThemFromTheMaster()
+            Dim serviceId = Service(Unique("宅配"))
+            Dim customerId = NewCustomer(Unique("HC"), "宅配テスト顧客", "タクハイ")
+            Execute("insert into m_kokyaku_takuhaibin (kokyaku_id, takuhaibin_id, is_tax) values (@p0, @p1, 1)", customerId, serviceId)
+
+            Dim viewModel As New HomeDeliveryCustomerViewModel With {.OperatorInfo = SignedIn}
+            For Each delivery In viewModel.CustomerDeliveries
+                delivery.IsChecked = True
+            Next
+            Answering(Sub() viewModel.DeleteCommand.Execute(), DialogResult.Yes)
+            Assert.Empty(viewModel.CustomerDeliveries)
+            Assert.True(viewModel.UpdateCommand.CanExecute)
+            Answering(Sub() viewModel.UpdateCommand.Execute(), DialogResult.OK)
+            Assert.Equal("0", Scalar("select count(*) from m_kokyaku_takuhaibin where kokyaku_id = @p0", customerId).ToString())
+        End Sub
+
+        ''' <summary>Ticking the selected customer's service refreshes the commands once, however often the row was selected before.</summary>
+        <Fact>
+        Public Sub TickingTheSelectedCustomersServiceRefreshesTheCommandsOnce()
+            Dim customerId = NewCustomer(Unique("HC"), "宅配テスト顧客", "タクハイ")
+            For Each serviceId In {Service(Unique("宅配")), Service(Unique("宅配"))}
+                Execute("insert into m_kokyaku_takuhaibin (kokyaku_id, takuhaibin_id, is_tax) values (@p0, @p1, 1)", customerId, serviceId)
+            Next
+
+            Dim viewModel As New HomeDeliveryCustomerViewModel With {.OperatorInfo = SignedIn}
+            Dim rows = viewModel.CustomerDeliveries.Where(Function(d) d.CustomerId = customerId).ToList()
+            viewModel.SelectedCustomerDelivery = rows(0)
+            viewModel.SelectedCustomerDelivery = rows(1)
+            viewModel.SelectedCustomerDelivery = rows(0)
+            Dim refreshes = 0
+            AddHandler viewModel.DeleteCommand.CanExecuteChanged, Sub(sender, e) refreshes += 1
+            rows(0).IsChecked = True
+            Assert.Equal(1, refreshes)
         End Sub
 
     End Class
