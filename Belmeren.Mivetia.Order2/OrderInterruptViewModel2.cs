@@ -837,6 +837,7 @@ namespace Belmeren.Mivetia.Order2
                 if (!Validate()) return;
                 var owner = new Window { Topmost = true };
                 var result = MessageBox.Show(owner, "この内容で登録します。よろしいですか?", "登録確認", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes);
+                owner.Close();
                 if (result == MessageBoxResult.No) return;
                 // The wait cursor is set only after the user has confirmed, so the dialogs above
                 // show the normal cursor. The finally block always resets it.
@@ -927,6 +928,7 @@ namespace Belmeren.Mivetia.Order2
                                         "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
                 }
+                owner.Close();
             }
             catch (WebException wex)
             {
@@ -942,12 +944,14 @@ namespace Belmeren.Mivetia.Order2
                     MessageBox.Show(owner, $"リモートへの接続に失敗しました。\nエラーコード : {httpResponse.StatusCode}\nネットワークに障害が発生しています。", "割込確定登録",
                                     MessageBoxButton.OK, MessageBoxImage.Exclamation);
                 }
+                owner.Close();
             }
             catch (Exception e)
             {
                 var owner = new Window { Topmost = true };
                 MessageBox.Show(owner, $"問題が発生しました。\n\n{e.Message}\n\n暫く時間を置いてから再度操作するか、管理者に確認ください。", "割込確定登録",
                                 MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
             }
             finally
             {
@@ -1156,7 +1160,9 @@ namespace Belmeren.Mivetia.Order2
             // non-numeric or outside 1..row count is rejected with a warning.
             if (!int.TryParse(index, out var num) || num < 1 || num > table.Rows.Count)
             {
-                MessageBox.Show(new Window { Topmost = true }, "無効な立寄先のインデックスです。", "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                var owner = new Window { Topmost = true };
+                MessageBox.Show(owner, "無効な立寄先のインデックスです。", "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                owner.Close();
                 return;
             }
 
@@ -1969,6 +1975,7 @@ namespace Belmeren.Mivetia.Order2
                     "割込確定登録",
                     MessageBoxButton.OK,
                     MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
@@ -1985,51 +1992,58 @@ namespace Belmeren.Mivetia.Order2
             // Requiring registered customers is a system setting. When it is off, unregistered
             // parties pass.
             if (!SystemInfo.IsCustomerLocked) return true;
-            var owner = new Window { Topmost = true };
 
             // Id 0 marks an unregistered customer. A null customer gives null here, which is not
             // 0, so it passes this check.
             if (ClientViewModel.Customer?.Id == 0)
             {
+                var owner = new Window { Topmost = true };
                 MessageBox.Show(
                     owner,
                     "依頼主が登録されてない顧客です。確認してください。",
                     "割込確定登録",
                     MessageBoxButton.OK,
                     MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (ReceiptViewModel.Customer?.Id == 0)
             {
+                var owner = new Window { Topmost = true };
                 MessageBox.Show(
                     owner,
                     "荷受先が登録されてない顧客です。確認してください。",
                     "割込確定登録",
                     MessageBoxButton.OK,
                     MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (DeliverViewModel.Customer?.Id == 0)
             {
+                var owner = new Window { Topmost = true };
                 MessageBox.Show(
                     owner,
                     "荷届先が登録されてない顧客です。確認してください。",
                     "割込確定登録",
                     MessageBoxButton.OK,
                     MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (AccountViewModel.Customer?.Id == 0)
             {
+                var owner = new Window { Topmost = true };
                 MessageBox.Show(
                     owner,
                     "請求先が登録されてない顧客です。確認してください。",
                     "割込確定登録",
                     MessageBoxButton.OK,
                     MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
@@ -2038,12 +2052,14 @@ namespace Belmeren.Mivetia.Order2
             // Each stop row is checked as well. Any row whose id is 0 blocks registration.
             if (StopAtPlainViewModel.StopAtList.Cast<DataRowView>().Any(row => (int)row["id"] == 0))
             {
+                var owner = new Window { Topmost = true };
                 MessageBox.Show(
                     owner,
                     "立寄先に登録されてない顧客が存在します。確認してください。",
                     "割込確定登録",
                     MessageBoxButton.OK,
                     MessageBoxImage.Warning);
+                owner.Close();
 
                 return false;
             }
@@ -2061,27 +2077,32 @@ namespace Belmeren.Mivetia.Order2
             if (!ClientViewModel.ValidateInput())
             {
                 MessageBox.Show(owner, ClientViewModel.ErrorMessage, "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (!ReceiptViewModel.ValidateInput())
             {
                 MessageBox.Show(owner, ReceiptViewModel.ErrorMessage, "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (!DeliverViewModel.ValidateInput())
             {
                 MessageBox.Show(owner, DeliverViewModel.ErrorMessage, "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (!AccountViewModel.ValidateInput())
             {
                 MessageBox.Show(owner, AccountViewModel.ErrorMessage, "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
+            owner.Close();
             return true;
         }
 
@@ -2133,6 +2154,7 @@ namespace Belmeren.Mivetia.Order2
                 var owner = new Window { Topmost = true };
                 var messageResult = MessageBox.Show(owner, "営業時間外の配送ですが、割増料金が設定されていません。よろしいですか?",
                                                     "登録確認", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+                owner.Close();
 
                 if (messageResult == MessageBoxResult.No)
                 {
@@ -2159,6 +2181,7 @@ namespace Belmeren.Mivetia.Order2
             {
                 var owner = new Window { Topmost = true };
                 MessageBox.Show(owner, "荷受予定時刻が荷届予定時刻より後に指定されています。\n予定時刻を確認ください", "割込確定登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 

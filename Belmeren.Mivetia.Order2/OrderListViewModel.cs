@@ -1269,10 +1269,14 @@ namespace Belmeren.Mivetia.Order2 {
       try {
         var items = DataPresenter.GetFilteredInItems<OrderRow>();
         if (!items.Any()) {
-          MessageBox.Show(new Window(){Topmost = true}, "対象となる伝票が存在しないため、一括削除は行えません。", "一括削除");
+          var owner = new Window(){Topmost = true};
+          MessageBox.Show(owner, "対象となる伝票が存在しないため、一括削除は行えません。", "一括削除");
+          owner.Close();
           return;
         }
-        var res = MessageBox.Show(new Window() { Topmost = true }, "現在チェックされている伝票を削除します。よろしいですか?\r\nなお請求済みの伝票は削除できません。修正/確定画面から個別に削除してください。", "一括削除", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+        var confirmOwner = new Window() { Topmost = true };
+        var res = MessageBox.Show(confirmOwner, "現在チェックされている伝票を削除します。よろしいですか?\r\nなお請求済みの伝票は削除できません。修正/確定画面から個別に削除してください。", "一括削除", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+        confirmOwner.Close();
         if (res != MessageBoxResult.Yes) {
           return;
         }
@@ -1281,17 +1285,23 @@ namespace Belmeren.Mivetia.Order2 {
         // the whole list, not the checked set.
         int count = OrderRows.Delete(items.Where(o => o.IsChecked), OperatorInfo.OperatorId);
         if (count == 0) {
-          MessageBox.Show(new Window() { Topmost = true }, "伝票は削除できませんでした。\r\n請求済み伝票か確認してください。", "一括削除");
+          var owner = new Window() { Topmost = true };
+          MessageBox.Show(owner, "伝票は削除できませんでした。\r\n請求済み伝票か確認してください。", "一括削除");
+          owner.Close();
         }
         else {
-          MessageBox.Show(new Window() { Topmost = true }, $"{Orders.Count} 件中、請求済み伝票を除く {count} 件の伝票を削除しました。", "一括削除");
+          var owner = new Window() { Topmost = true };
+          MessageBox.Show(owner, $"{Orders.Count} 件中、請求済み伝票を除く {count} 件の伝票を削除しました。", "一括削除");
+          owner.Close();
           // Searches again, so the deleted rows disappear from the grid.
           Search();
         }
       }
       catch (Exception ex) {
-        MessageBox.Show(new Window() { Topmost = true }, "伝票の削除に失敗しました。\r\n" + ex.Message, CommonModule.GetCurrentMethodName(MethodInfo.GetCurrentMethod()),
+        var owner = new Window() { Topmost = true };
+        MessageBox.Show(owner, "伝票の削除に失敗しました。\r\n" + ex.Message, CommonModule.GetCurrentMethodName(MethodInfo.GetCurrentMethod()),
                       MessageBoxButton.OK, MessageBoxImage.Exclamation);
+        owner.Close();
       }
     }
 
@@ -1526,13 +1536,15 @@ namespace Belmeren.Mivetia.Order2 {
       if (OrderCount == 0) {
         return;
       }
+      var owner = new Window() { Topmost = true };
       var res = MessageBox.Show(
-        new Window() { Topmost = true },
+        owner,
         "左端チェックのON/OFFに関わらず、編集した伝票 (請求基準日・備考等) を更新します。\r\nなおこの機能では、料金の更新および「請求済み伝票」の「請求基準日」の更新はできません。よろしいですか?",
         "伝票更新", 
         MessageBoxButton.YesNo,
         MessageBoxImage.None,
         MessageBoxResult.No);
+      owner.Close();
       if (res != MessageBoxResult.Yes) {
         return;
       }
@@ -1861,42 +1873,49 @@ namespace Belmeren.Mivetia.Order2 {
         DataPresenter.UpdateLayout();
       }
       catch (MySqlException ex) {
+        var owner = new Window() { Topmost = true };
         // Maps MySQL server error numbers to user messages. Any number not listed falls through to
         // default, which shows the number and the server text.
         switch (ex.Number) {
           case 1042:
-            MessageBox.Show(new Window() { Topmost = true }, "データベースへの接続に失敗しました。サーバーに接続できません。\r\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+            MessageBox.Show(owner, "データベースへの接続に失敗しました。サーバーに接続できません。\r\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
             break;
           case 1054:
-            MessageBox.Show(new Window() { Topmost = true }, "存在しないフィールドを指定しました。開発元に連絡してください。\r\n\r\n" + ex.Message, "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+            MessageBox.Show(owner, "存在しないフィールドを指定しました。開発元に連絡してください。\r\n\r\n" + ex.Message, "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
             break;
           case 1064:
           case 1149:
-            MessageBox.Show(new Window() { Topmost = true }, "不正なクエリが検出されました。開発元に連絡してください。\r\n\r\n" + ex.Message, "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+            MessageBox.Show(owner, "不正なクエリが検出されました。開発元に連絡してください。\r\n\r\n" + ex.Message, "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
             break;
           case 1213:
-            MessageBox.Show(new Window() { Topmost = true }, "サーバーでデッドロックが発生しました。\r\nしばらく時間を置いてから再度実行ください。", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+            MessageBox.Show(owner, "サーバーでデッドロックが発生しました。\r\nしばらく時間を置いてから再度実行ください。", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
             break;
           case 1205: // 本来はトランザクションタイムアウト
-            MessageBox.Show(new Window() { Topmost = true }, "タイムアウトが発生しました。。\r\n検索期間を短くするか、条件を絞り込んで再度検索ください。", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+            MessageBox.Show(owner, "タイムアウトが発生しました。。\r\n検索期間を短くするか、条件を絞り込んで再度検索ください。", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
             break;
           default:
-            MessageBox.Show(new Window() { Topmost = true }, $"データベースとの接続で問題が発生しました。 エラーコード : {ex.Number}{"\r\n"}ネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。{"\r\n"}{"\r\n"}{ex.Message}", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+            MessageBox.Show(owner, $"データベースとの接続で問題が発生しました。 エラーコード : {ex.Number}{"\r\n"}ネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。{"\r\n"}{"\r\n"}{ex.Message}", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
             break;
         }
+        owner.Close();
       }
       catch (WebException ex) {
+        var owner = new Window() { Topmost = true };
         // A WebException without a Response means no HTTP reply arrived at all. In that case there
         // is no status code to show.
         if (ex.Response == null) {
-          MessageBox.Show(new Window() { Topmost = true }, "リモートへの接続に失敗しました。\r\nネットワークの接続を確認してください。", "伝票更新", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+          MessageBox.Show(owner, "リモートへの接続に失敗しました。\r\nネットワークの接続を確認してください。", "伝票更新", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+          owner.Close();
           return;
         }
         HttpWebResponse res = (HttpWebResponse)ex.Response;
-        MessageBox.Show(new Window() { Topmost = true }, $"リモートへの接続に失敗しました。{"\r\n"}エラーコード : {res.StatusCode}{"\r\n"}ネットワークに障害が発生しています。", "伝票更新", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+        MessageBox.Show(owner, $"リモートへの接続に失敗しました。{"\r\n"}エラーコード : {res.StatusCode}{"\r\n"}ネットワークに障害が発生しています。", "伝票更新", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+        owner.Close();
       }
       catch (Exception ex) {
-        MessageBox.Show(new Window() { Topmost = true }, $"問題が発生しました。\r\n\r\n{ex.Message}\r\n\r\n暫く時間を置いてから再度操作するか、管理者に確認ください。", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+        var owner = new Window() { Topmost = true };
+        MessageBox.Show(owner, $"問題が発生しました。\r\n\r\n{ex.Message}\r\n\r\n暫く時間を置いてから再度操作するか、管理者に確認ください。", "伝票検索", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+        owner.Close();
       }
       finally {
         IsWorking = false;

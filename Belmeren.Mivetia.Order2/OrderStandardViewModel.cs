@@ -1201,12 +1201,15 @@ namespace Belmeren.Mivetia.Order2
             {
                 if (this.Validate() == false) return;
 
-                if (MessageBox.Show(new Window() { Topmost = true },
+                var owner = new Window() { Topmost = true };
+                var answer = MessageBox.Show(owner,
                     "この内容で登録します。よろしいですか?",
                     "登録確認",
                     MessageBoxButton.YesNo,
                     MessageBoxImage.None,
-                    MessageBoxResult.Yes) == MessageBoxResult.No) return;
+                    MessageBoxResult.Yes);
+                owner.Close();
+                if (answer == MessageBoxResult.No) return;
 
                 Mouse.OverrideCursor = Cursors.Wait;
 
@@ -1259,13 +1262,14 @@ namespace Belmeren.Mivetia.Order2
             }
             catch (MySql.Data.MySqlClient.MySqlException ex)
             {
+                var owner = new Window() { Topmost = true };
                 // MySQL server error numbers select the message. Every code not listed falls to
                 // the generic message, which shows the number and the server text.
                 switch (ex.Number)
                 {
                     case 1042: //connection error
                         MessageBox.Show(
-                                        new Window() { Topmost = true },
+                                        owner,
                                         "データベースへの接続に失敗しました。サーバーに接続できません。\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。",
                                         "伝票登録",
                                         MessageBoxButton.OK,
@@ -1273,7 +1277,7 @@ namespace Belmeren.Mivetia.Order2
                         break;
                     case 1054: //field not exist
                         MessageBox.Show(
-                                        new Window() { Topmost = true },
+                                        owner,
                                         "存在しないフィールドを指定しました。開発元に連絡してください。\n\n" + ex.Message,
                                         "伝票登録",
                                         MessageBoxButton.OK,
@@ -1281,7 +1285,7 @@ namespace Belmeren.Mivetia.Order2
                         break;
                     case 1064: //SQL error
                         MessageBox.Show(
-                                        new Window() { Topmost = true },
+                                        owner,
                                         "不正なクエリが検出されました。開発元に連絡してください。\n\n" + ex.Message,
                                         "伝票登録",
                                         MessageBoxButton.OK,
@@ -1289,7 +1293,7 @@ namespace Belmeren.Mivetia.Order2
                         break;
                     case 1149: //SQL error
                         MessageBox.Show(
-                                        new Window() { Topmost = true },
+                                        owner,
                                         "不正なクエリが検出されました。開発元に連絡してください。\n\n" + ex.Message,
                                         "伝票登録",
                                         MessageBoxButton.OK,
@@ -1297,7 +1301,7 @@ namespace Belmeren.Mivetia.Order2
                         break;
                     case 1213: //Deadlock error
                         MessageBox.Show(
-                                        new Window() { Topmost = true },
+                                        owner,
                                         "サーバーでデッドロックが発生しました。\nしばらく時間を置いてから再度実行ください。",
                                         "伝票登録",
                                         MessageBoxButton.OK,
@@ -1305,13 +1309,14 @@ namespace Belmeren.Mivetia.Order2
                         break;
                     default:
                         MessageBox.Show(
-                                        new Window() { Topmost = true },
+                                        owner,
                                         string.Format("データベースとの接続で問題が発生しました。 エラーコード : {0}\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。\n\n{1}", ex.Number, ex.Message),
                                         "伝票登録",
                                         MessageBoxButton.OK,
                                         MessageBoxImage.Warning);
                         break;
                 }
+                owner.Close();
             }
             catch (System.Net.WebException ex)
             {
@@ -1319,33 +1324,39 @@ namespace Belmeren.Mivetia.Order2
                 // status code is available.
                 if (ex.Response == null)
                 {
+                    var owner = new Window() { Topmost = true };
                     MessageBox.Show(
-                                    new Window() { Topmost = true },
+                                    owner,
                                     "リモートへの接続に失敗しました。\nネットワークの接続を確認してください。",
                                     "伝票登録",
                                     MessageBoxButton.OK,
                                     MessageBoxImage.Warning);
+                    owner.Close();
                 }
                 else
                 {
                     // The status code is read only when a response came back.
                     var res = ex.Response as System.Net.HttpWebResponse;
+                    var owner = new Window() { Topmost = true };
                     MessageBox.Show(
-                                    new Window() { Topmost = true },
+                                    owner,
                                     string.Format("リモートへの接続に失敗しました。\nエラーコード : {0}\nネットワークに障害が発生しています。", res.StatusCode),
                                     "伝票登録",
                                     MessageBoxButton.OK,
                                         MessageBoxImage.Warning);
+                    owner.Close();
                 }
             }
             catch (Exception ex)
             {
+                var owner = new Window() { Topmost = true };
                 MessageBox.Show(
-                                new Window() { Topmost = true },
+                                owner,
                                 string.Format("問題が発生しました。\n\n{0}\n\n暫く時間を置いてから再度操作するか、管理者に確認ください。", ex.Message),
                                 "伝票登録",
                                 MessageBoxButton.OK,
                                 MessageBoxImage.Warning);
+                owner.Close();
             }
             finally
             {
@@ -2520,6 +2531,7 @@ namespace Belmeren.Mivetia.Order2
             {
                 var win = new Window() { Topmost = true };
                 MessageBox.Show(win, "請求基準日が設定されていません。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             return true;
@@ -2535,21 +2547,25 @@ namespace Belmeren.Mivetia.Order2
             if (ClientViewModel.Customer?.Id == 0)
             {
                 MessageBox.Show(win, "依頼主が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             if (ReceiptViewModel.Customer?.Id == 0)
             {
                 MessageBox.Show(win, "荷受先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             if (DeliverViewModel.Customer?.Id == 0)
             {
                 MessageBox.Show(win, "荷届先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             if (AccountViewModel.Customer?.Id == 0)
             {
                 MessageBox.Show(win, "請求先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             if (StopAtPlainViewModel?.StopAtList != null)
@@ -2559,9 +2575,11 @@ namespace Belmeren.Mivetia.Order2
                 if (StopAtPlainViewModel.StopAtList.Cast<DataRowView>().Any(row => (int)row["id"] == 0))
                 {
                     MessageBox.Show(win, "立寄先に登録されてない顧客が存在します。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                    win.Close();
                     return false;
                 }
             }
+            win.Close();
             return true;
         }
 
@@ -2571,24 +2589,28 @@ namespace Belmeren.Mivetia.Order2
             {
                 var win = new Window() { Topmost = true };
                 MessageBox.Show(win, this.ClientViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             if (ReceiptViewModel.ValidateInput() == false)
             {
                 var win = new Window() { Topmost = true };
                 MessageBox.Show(win, this.ReceiptViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             if (DeliverViewModel.ValidateInput() == false)
             {
                 var win = new Window() { Topmost = true };
                 MessageBox.Show(win, this.DeliverViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             if (AccountViewModel.ValidateInput() == false)
             {
                 var win = new Window() { Topmost = true };
                 MessageBox.Show(win, this.AccountViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             return true;
@@ -2623,12 +2645,15 @@ namespace Belmeren.Mivetia.Order2
             // prompt stops registration.
             if (OpenHoursValidater.Validate(date) == false && price.GetValueOrDefault() == decimal.Zero)
             {
-                if (MessageBox.Show(new Window() { Topmost = true },
+                var owner = new Window() { Topmost = true };
+                var answer = MessageBox.Show(owner,
                 "営業時間外の配送ですが、割増料金が設定されていません。よろしいですか?",
                 "登録確認",
                 MessageBoxButton.YesNo,
                 MessageBoxImage.None,
-                MessageBoxResult.No) == MessageBoxResult.No)
+                MessageBoxResult.No);
+                owner.Close();
+                if (answer == MessageBoxResult.No)
                 {
                     ret = false;
                 }
@@ -2650,6 +2675,7 @@ namespace Belmeren.Mivetia.Order2
             {
                 var win = new Window() { Topmost = true };
                 MessageBox.Show(win, "荷受予定時刻が荷届予定時刻より後に指定されています。\n予定時刻を確認ください", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+                win.Close();
                 return false;
             }
             return true;

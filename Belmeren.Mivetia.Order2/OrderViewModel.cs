@@ -935,7 +935,10 @@ namespace Belmeren.Mivetia.Order2
 				if (!Validate())
 					return;
 
-				if (MessageBox.Show(new Window { Topmost=true }, "この内容で登録します。よろしいですか?", "登録確認", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes) == MessageBoxResult.No)
+				var owner = new Window { Topmost=true };
+				var answer = MessageBox.Show(owner, "この内容で登録します。よろしいですか?", "登録確認", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes);
+				owner.Close();
+				if (answer == MessageBoxResult.No)
 					return;
 
 				Mouse.OverrideCursor = Cursors.Wait;
@@ -987,33 +990,34 @@ namespace Belmeren.Mivetia.Order2
 			}
 			catch (MySqlException ex)
 			{
+				var owner = new Window { Topmost=true };
 				// MySQL server error numbers map to messages: 1042 is a connection failure, 1054
 				// an unknown column, 1064 and 1149 syntax errors, and 1213 a deadlock. Any other
 				// number shows a generic message that includes the error code.
 				switch (ex.Number)
 				{
 				case 1042:
-					MessageBox.Show(new Window { Topmost=true }, "データベースへの接続に失敗しました。サーバーに接続できません。\n" +
+					MessageBox.Show(owner, "データベースへの接続に失敗しました。サーバーに接続できません。\n" +
 						"ネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。",
 						"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
 					break;
 				case 1054:
-					MessageBox.Show(new Window { Topmost=true }, "存在しないフィールドを指定しました。開発元に連絡してください。\n\n" + ex.Message,
+					MessageBox.Show(owner, "存在しないフィールドを指定しました。開発元に連絡してください。\n\n" + ex.Message,
 						"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
 					break;
 				case 1064:
 				case 1149:
-					MessageBox.Show(new Window { Topmost=true }, "不正なクエリが検出されました。開発元に連絡してください。\n\n" + ex.Message,
+					MessageBox.Show(owner, "不正なクエリが検出されました。開発元に連絡してください。\n\n" + ex.Message,
 						"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
 					break;
 				case 1213:
-					MessageBox.Show(new Window { Topmost=true }, "サーバーでデッドロックが発生しました。\n" +
+					MessageBox.Show(owner, "サーバーでデッドロックが発生しました。\n" +
 						"しばらく時間を置いてから再度実行ください。",
 						"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
 					break;
 				default:
 				{
-						MessageBox.Show(new Window { Topmost=true }, 
+						MessageBox.Show(owner, 
 							"データベースとの接続で問題が発生しました。 " +
 							"エラーコード : " + ex.Number + "\n" +
 							"ネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。\n\n" + ex.Message, 
@@ -1021,6 +1025,7 @@ namespace Belmeren.Mivetia.Order2
 					};
 					break;
 				}
+				owner.Close();
 			}
 			catch (WebException ex)
 			{
@@ -1028,20 +1033,26 @@ namespace Belmeren.Mivetia.Order2
 				// response, the HTTP status code is shown.
 				if (ex.Response==null)
 				{
-					MessageBox.Show(new Window { Topmost=true }, "リモートへの接続に失敗しました。\nネットワークの接続を確認してください。",
+					var owner = new Window { Topmost=true };
+					MessageBox.Show(owner, "リモートへの接続に失敗しました。\nネットワークの接続を確認してください。",
 						"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+					owner.Close();
 				}
 				else
 				{
 					var response = ex.Response as HttpWebResponse;
-					MessageBox.Show(new Window { Topmost=true }, "リモートへの接続に失敗しました。" + "\nエラーコード : " + response.StatusCode + "\nネットワークに障害が発生しています。",
+					var owner = new Window { Topmost=true };
+					MessageBox.Show(owner, "リモートへの接続に失敗しました。" + "\nエラーコード : " + response.StatusCode + "\nネットワークに障害が発生しています。",
 						"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+					owner.Close();
 				}
 			}
 			catch (Exception ex)
 			{
-				MessageBox.Show(new Window { Topmost=true }, "問題が発生しました。\n\n" + ex.Message + "\n\n暫く時間を置いてから再度操作するか、管理者に確認ください。",
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, "問題が発生しました。\n\n" + ex.Message + "\n\n暫く時間を置いてから再度操作するか、管理者に確認ください。",
 					"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 			}
 			finally
 			{
@@ -1203,7 +1214,9 @@ namespace Belmeren.Mivetia.Order2
 			// swap.
 			if (!int.TryParse(index, out int i) || i < 1 || i > stopAtTable.Rows.Count)
 			{
-				MessageBox.Show(new Window { Topmost = true }, "無効な立寄先のインデックスです。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				var owner = new Window { Topmost = true };
+				MessageBox.Show(owner, "無効な立寄先のインデックスです。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 				return;
 			}
 			// At this point the index is known to parse and to lie between 1 and the row count, so
@@ -2008,8 +2021,10 @@ namespace Belmeren.Mivetia.Order2
 
 			if (!AccountDate.HasValue)
 			{
-				MessageBox.Show(new Window { Topmost=true }, "請求基準日が設定されていません。確認してください。",
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, "請求基準日が設定されていません。確認してください。",
 					"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 				return false;
 			}
 			return true;
@@ -2023,29 +2038,37 @@ namespace Belmeren.Mivetia.Order2
 			// null customer passes, because `?.` gives null and null is not equal to 0.
 			if (ClientViewModel.Customer?.Id == 0)
 			{
-				MessageBox.Show(new Window { Topmost=true }, "依頼主が登録されてない顧客です。確認してください。",
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, "依頼主が登録されてない顧客です。確認してください。",
 					"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 
 				return false;
 			}
 			if (ReceiptViewModel.Customer?.Id == 0)
 			{
-				MessageBox.Show(new Window { Topmost=true }, "荷受先が登録されてない顧客です。確認してください。",
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, "荷受先が登録されてない顧客です。確認してください。",
 					"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 
 				return false;
 			}
 			if (DeliverViewModel.Customer?.Id == 0)
 			{
-				MessageBox.Show(new Window { Topmost=true }, "荷届先が登録されてない顧客です。確認してください。",
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, "荷届先が登録されてない顧客です。確認してください。",
 					"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 
 				return false;
 			}
 			if (AccountViewModel.Customer?.Id == 0)
 			{
-				MessageBox.Show(new Window { Topmost=true }, "請求先が登録されてない顧客です。確認してください。",
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, "請求先が登録されてない顧客です。確認してください。",
 					"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 
 				return false;
 			}
@@ -2055,8 +2078,10 @@ namespace Belmeren.Mivetia.Order2
 				// an int value.
 				if (StopAtPlainViewModel.StopAtList.Cast<DataRowView>().Any(row => (int)row["id"] == 0))
 				{
-					MessageBox.Show(new Window { Topmost=true }, "立寄先に登録されてない顧客が存在します。確認してください。",
+					var owner = new Window { Topmost=true };
+					MessageBox.Show(owner, "立寄先に登録されてない顧客が存在します。確認してください。",
 						"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+					owner.Close();
 
 					return false;
 				}
@@ -2067,22 +2092,30 @@ namespace Belmeren.Mivetia.Order2
 		{
 			if (!ClientViewModel.ValidateInput())
 			{
-				MessageBox.Show(new Window { Topmost=true }, ClientViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, ClientViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 				return false;
 			}
 			if (!ReceiptViewModel.ValidateInput())
 			{
-				MessageBox.Show(new Window { Topmost=true }, ReceiptViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, ReceiptViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 				return false;
 			}
 			if (!DeliverViewModel.ValidateInput())
 			{
-				MessageBox.Show(new Window { Topmost=true }, DeliverViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, DeliverViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 				return false;
 			}
 			if (!AccountViewModel.ValidateInput())
 			{
-				MessageBox.Show(new Window { Topmost=true }, AccountViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, AccountViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 				return false;
 			}
 			return true;
@@ -2122,8 +2155,11 @@ namespace Belmeren.Mivetia.Order2
 				// explicit Yes. No is the default button. A null surcharge counts as zero.
 				if ((price ?? 0) == 0)
 				{
-					if (MessageBox.Show(new Window { Topmost=true }, "営業時間外の配送ですが、割増料金が設定されていません。よろしいですか?", "登録確認",
-						MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) == MessageBoxResult.No)
+					var owner = new Window { Topmost=true };
+					var answer = MessageBox.Show(owner, "営業時間外の配送ですが、割増料金が設定されていません。よろしいですか?", "登録確認",
+						MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+					owner.Close();
+					if (answer == MessageBoxResult.No)
 					{
 						result = false;
 					}
@@ -2140,8 +2176,10 @@ namespace Belmeren.Mivetia.Order2
 			var deliverSchedule = DeliverScheduleViewModel.Schedule ?? now;
 			if (receiptSchedule > deliverSchedule)
 			{
-				MessageBox.Show(new Window { Topmost=true }, "荷受予定時刻が荷届予定時刻より後に指定されています。\n予定時刻を確認ください",
+				var owner = new Window { Topmost=true };
+				MessageBox.Show(owner, "荷受予定時刻が荷届予定時刻より後に指定されています。\n予定時刻を確認ください",
 					"伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+				owner.Close();
 
 				return false;
 			}

@@ -961,7 +961,9 @@ namespace Belmeren.Mivetia.Order2
                 // message and stops registration without touching the database.
                 if (Validate() == false) return;
 
-                var result = MessageBox.Show(new Window() { Topmost = true }, "この内容で登録します。よろしいですか?", "登録確認", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes);
+                var owner = new Window() { Topmost = true };
+                var result = MessageBox.Show(owner, "この内容で登録します。よろしいですか?", "登録確認", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes);
+                owner.Close();
                 // Only an explicit No cancels. Yes is the default button.
                 if (result == MessageBoxResult.No) return;
 
@@ -1023,30 +1025,32 @@ namespace Belmeren.Mivetia.Order2
             }
             catch (MySqlException e)
             {
+                var owner = new Window() { Topmost = true };
                 // MySQL server error numbers select the message. 1042 means the host could not be
                 // reached, 1054 an unknown column, 1064 and 1149 a query syntax error, and 1213 a
                 // deadlock. Any other number is shown with its code.
                 switch (e.Number)
                 {
                     case 1042:
-                        MessageBox.Show(new Window() { Topmost = true }, "データベースへの接続に失敗しました。サーバーに接続できません。\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                        MessageBox.Show(owner, "データベースへの接続に失敗しました。サーバーに接続できません。\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
                     case 1054:
-                        MessageBox.Show(new Window() { Topmost = true }, "存在しないフィールドを指定しました。開発元に連絡してください。\n\n" + e.Message, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                        MessageBox.Show(owner, "存在しないフィールドを指定しました。開発元に連絡してください。\n\n" + e.Message, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
                     case 1064:
-                        MessageBox.Show(new Window() { Topmost = true }, "不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                        MessageBox.Show(owner, "不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
                     case 1149:
-                        MessageBox.Show(new Window() { Topmost = true }, "不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                        MessageBox.Show(owner, "不正なクエリが検出されました。開発元に連絡してください。\n\n" + e.Message, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
                     case 1213:
-                        MessageBox.Show(new Window() { Topmost = true }, "サーバーでデッドロックが発生しました。\nしばらく時間を置いてから再度実行ください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                        MessageBox.Show(owner, "サーバーでデッドロックが発生しました。\nしばらく時間を置いてから再度実行ください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
                     default:
-                        MessageBox.Show(new Window() { Topmost = true }, $"データベースとの接続で問題が発生しました。 エラーコード : {e.Number}\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。\n\n{e.Message}", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                        MessageBox.Show(owner, $"データベースとの接続で問題が発生しました。 エラーコード : {e.Number}\nネットワークの接続を確認の上、しばらく時間を置いてから再度実行ください。\n\n{e.Message}", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
                         break;
                 }
+                owner.Close();
             }
             catch (WebException e)
             {
@@ -1054,17 +1058,23 @@ namespace Belmeren.Mivetia.Order2
                 // a response, its HTTP status code is shown.
                 if (e.Response == null)
                 {
-                    MessageBox.Show(new Window() { Topmost = true }, "リモートへの接続に失敗しました。\nネットワークの接続を確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                    var owner = new Window() { Topmost = true };
+                    MessageBox.Show(owner, "リモートへの接続に失敗しました。\nネットワークの接続を確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                    owner.Close();
                 }
                 else
                 {
                     var response = e.Response as HttpWebResponse;
-                    MessageBox.Show(new Window() { Topmost = true }, $"リモートへの接続に失敗しました。\nエラーコード : {response.StatusCode}\nネットワークに障害が発生しています。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                    var owner = new Window() { Topmost = true };
+                    MessageBox.Show(owner, $"リモートへの接続に失敗しました。\nエラーコード : {response.StatusCode}\nネットワークに障害が発生しています。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                    owner.Close();
                 }
             }
             catch (Exception e)
             {
-                MessageBox.Show(new Window() { Topmost = true }, "問題が発生しました。\n\n" + e.Message + "\n\n暫く時間を置いてから再度操作するか、管理者に確認ください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "問題が発生しました。\n\n" + e.Message + "\n\n暫く時間を置いてから再度操作するか、管理者に確認ください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
             }
             finally
             {
@@ -1326,7 +1336,9 @@ namespace Belmeren.Mivetia.Order2
             // 0, or a number past the last stop shows a message and swaps nothing.
             if (int.TryParse(index, out tempIndex) == false || tempIndex < 1 || tempIndex > table.Rows.Count)
             {
-                MessageBox.Show(new Window() { Topmost = true }, "無効な立寄先のインデックスです。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "無効な立寄先のインデックスです。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return;
             }
 
@@ -2176,7 +2188,9 @@ namespace Belmeren.Mivetia.Order2
 
             if (this.AccountDate == null)
             {
-                MessageBox.Show(new Window() { Topmost = true }, "請求基準日が設定されていません。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "請求基準日が設定されていません。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
@@ -2198,22 +2212,30 @@ namespace Belmeren.Mivetia.Order2
             // passes this check.
             if (ClientViewModel.Customer?.Id == 0)
             {
-                MessageBox.Show(new Window() { Topmost = true }, "依頼主が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "依頼主が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
             if (ReceiptViewModel.Customer?.Id == 0)
             {
-                MessageBox.Show(new Window() { Topmost = true }, "荷受先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "荷受先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
             if (DeliverViewModel.Customer?.Id == 0)
             {
-                MessageBox.Show(new Window() { Topmost = true }, "荷届先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "荷届先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
             if (AccountViewModel.Customer?.Id == 0)
             {
-                MessageBox.Show(new Window() { Topmost = true }, "請求先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "請求先が登録されてない顧客です。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
             if (StopAtPlainViewModel?.StopAtList != null)
@@ -2222,7 +2244,9 @@ namespace Belmeren.Mivetia.Order2
                 // without a registered customer.
                 if (StopAtPlainViewModel.StopAtList.Cast<DataRowView>().Any(row => (int)row["id"] == 0))
                 {
-                    MessageBox.Show(new Window() { Topmost = true }, "立寄先に登録されてない顧客が存在します。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                    var owner = new Window() { Topmost = true };
+                    MessageBox.Show(owner, "立寄先に登録されてない顧客が存在します。確認してください。", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                    owner.Close();
                     return false;
                 }
             }
@@ -2240,25 +2264,33 @@ namespace Belmeren.Mivetia.Order2
         {
             if (this.ClientViewModel.ValidateInput() == false)
             {
-                MessageBox.Show(new Window() { Topmost = true }, this.ClientViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, this.ClientViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (this.ReceiptViewModel.ValidateInput() == false)
             {
-                MessageBox.Show(new Window() { Topmost = true }, this.ReceiptViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, this.ReceiptViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (this.DeliverViewModel.ValidateInput() == false)
             {
-                MessageBox.Show(new Window() { Topmost = true }, this.DeliverViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, this.DeliverViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
             if (this.AccountViewModel.ValidateInput() == false)
             {
-                MessageBox.Show(new Window() { Topmost = true }, this.AccountViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, this.AccountViewModel.ErrorMessage, "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
@@ -2303,7 +2335,10 @@ namespace Belmeren.Mivetia.Order2
             if (OpenHoursValidater.Validate(date) == false && (price ?? 0) == 0)
             {
                 // No is the default button here, so pressing Enter cancels registration.
-                if (MessageBox.Show(new Window() { Topmost = true }, "営業時間外の配送ですが、割増料金が設定されていません。よろしいですか?", "登録確認", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) == MessageBoxResult.No)
+                var owner = new Window() { Topmost = true };
+                var answer = MessageBox.Show(owner, "営業時間外の配送ですが、割増料金が設定されていません。よろしいですか?", "登録確認", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+                owner.Close();
+                if (answer == MessageBoxResult.No)
                 {
                     result = false;
                 }
@@ -2329,7 +2364,9 @@ namespace Belmeren.Mivetia.Order2
             // A pickup at exactly the same time as delivery is accepted.
             if (receipt > deliver)
             {
-                MessageBox.Show(new Window() { Topmost = true }, "荷受予定時刻が荷届予定時刻より後に指定されています。\n予定時刻を確認ください", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner, "荷受予定時刻が荷届予定時刻より後に指定されています。\n予定時刻を確認ください", "伝票登録", MessageBoxButton.OK, MessageBoxImage.Exclamation);
+                owner.Close();
                 return false;
             }
 
