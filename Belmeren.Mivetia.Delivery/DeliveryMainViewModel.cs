@@ -398,16 +398,22 @@ public sealed class DeliveryMainViewModel:BaseViewModel
   public async void AllDelete()
   {
     //実行しますか?
-    if(MessageBox.Show(new Window { Topmost=true },"チェックされた伝票を一括で取り消し(削除)ます。よろしいですか?",
-      "配車",MessageBoxButton.YesNo,MessageBoxImage.None,MessageBoxResult.No)!=MessageBoxResult.Yes)
+    var owner = new Window { Topmost=true };
+    var answer = MessageBox.Show(owner,"チェックされた伝票を一括で取り消し(削除)ます。よろしいですか?",
+      "配車",MessageBoxButton.YesNo,MessageBoxImage.None,MessageBoxResult.No);
+    owner.Close();
+    if(answer!=MessageBoxResult.Yes)
     {
       return;
     }
 
     //本当に実行しますか?
-    if(MessageBox.Show(new Window { Topmost=true },
+    owner = new Window { Topmost=true };
+    answer = MessageBox.Show(owner,
       "伝票を取り消すと配送者との紐付や下払金額は初期化され、\n復旧しても元へ戻せません。それでもよろしいですか?",
-      "配車",MessageBoxButton.YesNo,MessageBoxImage.Warning,MessageBoxResult.No)!=MessageBoxResult.Yes)
+      "配車",MessageBoxButton.YesNo,MessageBoxImage.Warning,MessageBoxResult.No);
+    owner.Close();
+    if(answer!=MessageBoxResult.Yes)
     {
       return;
     }
@@ -496,8 +502,11 @@ public sealed class DeliveryMainViewModel:BaseViewModel
   public async void AllFinish()
   {
     //実行しますか?
-    if(MessageBox.Show(new Window { Topmost=true },"チェックされた伝票を一括完了します。よろしいですか?\n(常駐便は強制完了しません)",
-      "配車",MessageBoxButton.YesNo,MessageBoxImage.None,MessageBoxResult.No)!=MessageBoxResult.Yes)
+    var owner = new Window { Topmost=true };
+    var answer = MessageBox.Show(owner,"チェックされた伝票を一括完了します。よろしいですか?\n(常駐便は強制完了しません)",
+      "配車",MessageBoxButton.YesNo,MessageBoxImage.None,MessageBoxResult.No);
+    owner.Close();
+    if(answer!=MessageBoxResult.Yes)
     {
       return;
     }
