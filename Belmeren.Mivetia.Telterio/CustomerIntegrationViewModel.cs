@@ -453,8 +453,10 @@ namespace Belmeren.Mivetia.Telterio
 		public void Delete()
 		{
 			var window = new Window { Topmost = true };
-			if (MessageBox.Show(window, "チェックされた記号セットを削除します。よろしいですか?",
-				"顧客連携登録", MessageBoxButton.YesNo, MessageBoxImage.Warning, MessageBoxResult.No) != MessageBoxResult.Yes)
+			var answer = MessageBox.Show(window, "チェックされた記号セットを削除します。よろしいですか?",
+				"顧客連携登録", MessageBoxButton.YesNo, MessageBoxImage.Warning, MessageBoxResult.No);
+			window.Close();
+			if (answer != MessageBoxResult.Yes)
 			{
 				return;
 			}
@@ -465,6 +467,7 @@ namespace Belmeren.Mivetia.Telterio
 			{
 				window = new Window { Topmost = true };
 				MessageBox.Show(window, "削除対象が見つかりませんでした。", "顧客連携登録", MessageBoxButton.OK, MessageBoxImage.Information);
+				window.Close();
 				return;
 			}
 
@@ -486,11 +489,13 @@ namespace Belmeren.Mivetia.Telterio
 
 				window = new Window { Topmost = true };
 				MessageBox.Show(window, $"{result} 件の記号セットを削除しました。", "顧客連携登録");
+				window.Close();
 			}
 			catch (Exception ex)
 			{
 				window = new Window { Topmost = true };
 				MessageBox.Show(window, "削除に失敗しました。\r\n" + ex.Message, "顧客連携登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+				window.Close();
 			}
 			finally
 			{
@@ -569,11 +574,13 @@ namespace Belmeren.Mivetia.Telterio
 
 				var window = new Window { Topmost = true };
 				MessageBox.Show(window, $"{result} 件の記号セットを登録／更新しました。", "顧客連携登録");
+				window.Close();
 			}
 			catch (Exception ex)
 			{
 				var window = new Window { Topmost = true };
 				MessageBox.Show(window, "更新に失敗しました。\r\n" + ex.Message, "顧客連携登録", MessageBoxButton.OK, MessageBoxImage.Warning);
+				window.Close();
 			}
 			finally
 			{
