@@ -728,10 +728,13 @@ namespace Belmeren.Mivetia.Drivers2
         private void GenelateAll()
         {
             // 確認メッセージ
-            if (System.Windows.MessageBox.Show(new Window { Topmost = true },
+            var owner = new Window { Topmost = true };
+            var answer = System.Windows.MessageBox.Show(owner,
                     "ドライバーマスタから手当を一括作成します。よろしいですか?",
                     "ドライバー手当管理",
-                    MessageBoxButton.YesNo) != MessageBoxResult.Yes)
+                    MessageBoxButton.YesNo);
+            owner.Close();
+            if (answer != MessageBoxResult.Yes)
                 return;
 
             Mouse.OverrideCursor = Cursors.Wait;
@@ -769,10 +772,13 @@ namespace Belmeren.Mivetia.Drivers2
         private void GenelateDriver()
         {
             // 確認メッセージ
-            if (System.Windows.MessageBox.Show(new Window { Topmost = true },
+            var owner = new Window { Topmost = true };
+            var answer = System.Windows.MessageBox.Show(owner,
                     "ドライバーマスタから手当を作成します。よろしいですか?",
                     "ドライバー手当管理",
-                    MessageBoxButton.YesNo) != MessageBoxResult.Yes)
+                    MessageBoxButton.YesNo);
+            owner.Close();
+            if (answer != MessageBoxResult.Yes)
                 return;
 
             Mouse.OverrideCursor = Cursors.Wait;
@@ -910,10 +916,13 @@ namespace Belmeren.Mivetia.Drivers2
         private void Update()
         {
             // 確認メッセージ
-            if (System.Windows.MessageBox.Show(new Window { Topmost = true },
+            var owner = new Window { Topmost = true };
+            var answer = System.Windows.MessageBox.Show(owner,
                     "ドライバー手当を更新しますが、よろしいですか?",
                     "ドライバー手当管理",
-                    MessageBoxButton.YesNo) != MessageBoxResult.Yes)
+                    MessageBoxButton.YesNo);
+            owner.Close();
+            if (answer != MessageBoxResult.Yes)
                 return;
 
             Mouse.OverrideCursor = Cursors.Wait;

@@ -681,8 +681,10 @@ namespace Belmeren.Mivetia.Drivers2
             }
             catch (Exception exp)
             {
-                MessageBox.Show(new Window() { Topmost = true },
+                var owner = new Window() { Topmost = true };
+                MessageBox.Show(owner,
                     $"{exp.Message}\n-----------------------------------\n{exp.StackTrace}");
+                owner.Close();
             }
         }
 
@@ -707,9 +709,12 @@ namespace Belmeren.Mivetia.Drivers2
         }
         private void DrawupBill()
         {
-            if (MessageBox.Show(new Window() { Topmost = true },
+            var owner = new Window() { Topmost = true };
+            var answer = MessageBox.Show(owner,
                 "請求書を印刷します。(請求情報は登録しません)\nよろしいですか?",
-                "請求書印刷", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) != MessageBoxResult.Yes)
+                "請求書印刷", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+            owner.Close();
+            if (answer != MessageBoxResult.Yes)
                 return;
 
             // DrawupBill sets the same fields as Issue but never calls Regist, so the printed bill
@@ -749,9 +754,12 @@ namespace Belmeren.Mivetia.Drivers2
                     return;
             }
 
-            if (MessageBox.Show(new Window() { Topmost = true },
+            var owner = new Window() { Topmost = true };
+            var answer = MessageBox.Show(owner,
                 "請求書を発行します。(請求情報も同時に登録します)\nよろしいですか?",
-                "請求書印刷", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) != MessageBoxResult.Yes)
+                "請求書印刷", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+            owner.Close();
+            if (answer != MessageBoxResult.Yes)
                 return;
 
             Bill.SubmitDate = SubmitDate;

@@ -201,8 +201,10 @@ namespace Belmeren.Mivetia.Drivers2
         {
             // The Topmost owner keeps the prompt in front of the other windows; No is the default,
             // so pressing Enter does not reset.
-            MessageBoxResult result = MessageBox.Show(new Window { Topmost = true }, "列の設定を初期化しますか?",
+            var owner = new Window { Topmost = true };
+            MessageBoxResult result = MessageBox.Show(owner, "列の設定を初期化しますか?",
                 "ドライバー売上一覧", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+            owner.Close();
             if (result != MessageBoxResult.Yes) return;
 
             FieldLayout fieldLayout = XamDataGrid1.FieldLayouts[0];
