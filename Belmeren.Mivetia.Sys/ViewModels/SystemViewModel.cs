@@ -3766,9 +3766,12 @@ namespace Belmeren.Mivetia.Sys.ViewModels
         {
             // Nothing is written unless the user answers Yes. The owner is a new topmost Window so
             // the dialog is not hidden behind other windows. Yes is also the default button.
-            if (MessageBox.Show(
-                new Window() { Topmost = true }, "システム設定を更新しますが、よろしいですか?", "システム メンテナンス",
-                MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes) != MessageBoxResult.Yes)
+            var owner = new Window() { Topmost = true };
+            var answer = MessageBox.Show(
+                owner, "システム設定を更新しますが、よろしいですか?", "システム メンテナンス",
+                MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.Yes);
+            owner.Close();
+            if (answer != MessageBoxResult.Yes)
             {
                 return;
             }
@@ -3920,9 +3923,11 @@ namespace Belmeren.Mivetia.Sys.ViewModels
             // The settings take effect only after logging in again, as the message below says.
             // Values already loaded in SystemInfo for this session are not refreshed here.
             updater.Update();
+            owner = new Window() { Topmost = true };
             MessageBox.Show(
-                new Window() { Topmost = true }, "システム設定を更新しました。\r\n更新された設定は、" + SystemInfo.ApplicationName + "をログインし直した後に反映されます。",
+                owner, "システム設定を更新しました。\r\n更新された設定は、" + SystemInfo.ApplicationName + "をログインし直した後に反映されます。",
                 "システム メンテナンス");
+            owner.Close();
             // CloseParent is set before the close message so that the view closes its owning
             // window as well. Window must have been set by the view before this runs.
             Window.CloseParent = true;
