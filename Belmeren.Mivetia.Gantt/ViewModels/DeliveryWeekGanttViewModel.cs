@@ -421,13 +421,19 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
             // connection appears or stop with No.
             while (!NetworkInterface.GetIsNetworkAvailable())
             {
-                if (MessageBox.Show(new Window { Topmost = true }, "ネットワークに接続できません。再試行しますか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) != MessageBoxResult.Yes)
+                var owner = new Window { Topmost = true };
+                var answer = MessageBox.Show(owner, "ネットワークに接続できません。再試行しますか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+                owner.Close();
+                if (answer != MessageBoxResult.Yes)
                 {
                     return;
                 }
             }
 
-            if (MessageBox.Show(new Window { Topmost = true }, "編集した内容で確定してもよろしいですか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.Question, MessageBoxResult.No) == MessageBoxResult.Yes)
+            var window = new Window { Topmost = true };
+            var confirmed = MessageBox.Show(window, "編集した内容で確定してもよろしいですか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.Question, MessageBoxResult.No);
+            window.Close();
+            if (confirmed == MessageBoxResult.Yes)
             {
                 var deliveries = new List<Delivery>();
 
@@ -1119,14 +1125,23 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
                 // When editing is unsaved, the user must confirm before the reload throws the
                 // edits away. The timer path calls Search(), which asks this too, but the tick
                 // handler already skips when IsModified is set.
-                if (Drivers.Any(d => d.IsModified) && MessageBox.Show(new Window { Topmost = true }, "編集された配送があります。編集を取り消し最新の情報に更新しますか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) != MessageBoxResult.Yes)
+                if (Drivers.Any(d => d.IsModified))
                 {
-                    return;
+                    var owner = new Window { Topmost = true };
+                    var answer = MessageBox.Show(owner, "編集された配送があります。編集を取り消し最新の情報に更新しますか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+                    owner.Close();
+                    if (answer != MessageBoxResult.Yes)
+                    {
+                        return;
+                    }
                 }
 
                 while (!NetworkInterface.GetIsNetworkAvailable())
                 {
-                    if (MessageBox.Show(new Window { Topmost = true }, "ネットワークに接続できません。再試行しますか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) != MessageBoxResult.Yes)
+                    var owner = new Window { Topmost = true };
+                    var answer = MessageBox.Show(owner, "ネットワークに接続できません。再試行しますか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+                    owner.Close();
+                    if (answer != MessageBoxResult.Yes)
                     {
                         return;
                     }
@@ -1270,21 +1285,30 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 
                 if (!drivers.Any())
                 {
-                    MessageBox.Show(new Window { Topmost = true }, "対象ドライバーが存在しないため、配車変更メールは送信されません。", "配送管理");
+                    var window = new Window { Topmost = true };
+                    MessageBox.Show(window, "対象ドライバーが存在しないため、配車変更メールは送信されません。", "配送管理");
+                    window.Close();
                     return;
                 }
 
-                if (MessageBox.Show(new Window { Topmost = true }, "ドライバーに配車変更のメールを送信しますか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) == MessageBoxResult.Yes)
+                var owner = new Window { Topmost = true };
+                var answer = MessageBox.Show(owner, "ドライバーに配車変更のメールを送信しますか?", "配送管理", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+                owner.Close();
+                if (answer == MessageBoxResult.Yes)
                 {
                     // The returned count can be lower than the number of drivers selected. A zero
                     // count gets its own message.
                     var count = Models.Drivers.SendDeliveryChangeMail(drivers, OperatorInfo);
                     if (count == 0)
                     {
-                        MessageBox.Show(new Window { Topmost = true }, "対象ドライバーが存在しないか、メールアドレスが設定されていないため、配車変更メールは送信されませんでした。", "配送管理");
+                        owner = new Window { Topmost = true };
+                        MessageBox.Show(owner, "対象ドライバーが存在しないか、メールアドレスが設定されていないため、配車変更メールは送信されませんでした。", "配送管理");
+                        owner.Close();
                         return;
                     }
-                    MessageBox.Show(new Window { Topmost = true }, $"{count}名のドライバーに配車変更のメールを送信しました。", "配送管理");
+                    owner = new Window { Topmost = true };
+                    MessageBox.Show(owner, $"{count}名のドライバーに配車変更のメールを送信しました。", "配送管理");
+                    owner.Close();
                 }
             }
             finally

@@ -219,12 +219,14 @@ namespace Belmeren.Mivetia.Gantt.ViewModels {
       if (!records.Any(d => d.IsModified)) { return; }
       // A topmost owner window keeps the confirmation above other windows.
       var message = new Window() { Topmost = true };
-      if (MessageBox.Show(message
+      var answer = MessageBox.Show(message
           , "更新します。よろしいですか?"
           , "運行ID組み合わせ"
           , MessageBoxButton.YesNo
           , MessageBoxImage.None
-          , MessageBoxResult.No) != MessageBoxResult.Yes) { return; }
+          , MessageBoxResult.No);
+      message.Close();
+      if (answer != MessageBoxResult.Yes) { return; }
       Exception error = null;
       try {
         Mouse.OverrideCursor = Cursors.Wait;
@@ -245,6 +247,7 @@ namespace Belmeren.Mivetia.Gantt.ViewModels {
         } else {
           MessageBox.Show(complete, error.Message, "運行ID組み合わせ", MessageBoxButton.OK, MessageBoxImage.Error);
         }
+        complete.Close();
       }
     }
 

@@ -356,14 +356,18 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 
 			if (this.IsNewly)
 			{
-				var result = MessageBox.Show(new Window { Topmost = true }, "配送エリアを登録します。よろしいですか?", "配送エリア登録", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+				var owner = new Window { Topmost = true };
+				var result = MessageBox.Show(owner, "配送エリアを登録します。よろしいですか?", "配送エリア登録", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+				owner.Close();
 				if (result != MessageBoxResult.Yes)
 					return;
 				this.DeliveryArea.Regist();
 			}
 			else
 			{
-				var result = MessageBox.Show(new Window { Topmost = true }, "変更された内容で確定します。よろしいですか?", "配送エリア登録", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+				var owner = new Window { Topmost = true };
+				var result = MessageBox.Show(owner, "変更された内容で確定します。よろしいですか?", "配送エリア登録", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+				owner.Close();
 				if (result != MessageBoxResult.Yes)
 					return;
 				// Only Summary, Addresses and Exclusions are copied back to the original; the new
@@ -628,7 +632,9 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 		/// </summary>
 		public void Delete()
 		{
-			var result = MessageBox.Show(new Window { Topmost = true }, "この配送エリアを削除します。よろしいですか?", "配送エリア登録", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+			var owner = new Window { Topmost = true };
+			var result = MessageBox.Show(owner, "この配送エリアを削除します。よろしいですか?", "配送エリア登録", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+			owner.Close();
 			if (result != MessageBoxResult.Yes)
 				return;
 			// The stored original is deleted, not the edited copy; clearing DeliveryArea

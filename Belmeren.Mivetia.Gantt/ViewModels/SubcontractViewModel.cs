@@ -455,8 +455,11 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 
         public void Delete()
         {
-            if (MessageBox.Show(new Window { Topmost = true }, "チェックされたドライバーを削除しますか?\nこの機能でレコードを削除しても、「更新」を実行しない限りマスタには反映されません。",
-                "委託先ドライバー一覧", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) == MessageBoxResult.Yes)
+            var owner = new Window { Topmost = true };
+            var answer = MessageBox.Show(owner, "チェックされたドライバーを削除しますか?\nこの機能でレコードを削除しても、「更新」を実行しない限りマスタには反映されません。",
+                "委託先ドライバー一覧", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+            owner.Close();
+            if (answer == MessageBoxResult.Yes)
             {
                 // This checks the whole collection, not only the rows that pass the grid filter.
                 // Rows that are checked but filtered out of view are deleted too.
@@ -605,7 +608,10 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 
         public async void Update()
         {
-            if (MessageBox.Show(new Window { Topmost = true }, "更新します。よろしいですか?", "委託先ドライバー一覧", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No) == MessageBoxResult.Yes)
+            var owner = new Window { Topmost = true };
+            var answer = MessageBox.Show(owner, "更新します。よろしいですか?", "委託先ドライバー一覧", MessageBoxButton.YesNo, MessageBoxImage.None, MessageBoxResult.No);
+            owner.Close();
+            if (answer == MessageBoxResult.Yes)
             {
                 IsWorking = true;
                 bool ret = false;
@@ -633,11 +639,15 @@ namespace Belmeren.Mivetia.Gantt.ViewModels
 
                 if (ret)
                 {
-                    MessageBox.Show(new Window { Topmost = true }, "更新しました。", "委託先ドライバー一覧");
+                    owner = new Window { Topmost = true };
+                    MessageBox.Show(owner, "更新しました。", "委託先ドライバー一覧");
+                    owner.Close();
                 }
                 else
                 {
-                    MessageBox.Show(new Window { Topmost = true }, "サーバーエラーにより更新に失敗しました。しばらく時間をおいてから再度実行してみてください。", "委託先ドライバー一覧");
+                    owner = new Window { Topmost = true };
+                    MessageBox.Show(owner, "サーバーエラーにより更新に失敗しました。しばらく時間をおいてから再度実行してみてください。", "委託先ドライバー一覧");
+                    owner.Close();
                 }
             }
         }
