@@ -1021,8 +1021,9 @@ namespace Belmeren.Mivetia.Drivers2
             {
                 // Failure leaves the previous table in place and only warns; the caller is not
                 // told.
-                System.Windows.Forms.MessageBox.Show(new System.Windows.Forms.Form() { TopMost = true }, "下払請求明細データの取得に失敗しました。", "下払請求", System.Windows.Forms.MessageBoxButtons.OK
-                    , System.Windows.Forms.MessageBoxIcon.Warning);
+                using (var owner = new System.Windows.Forms.Form() { TopMost = true })
+                    System.Windows.Forms.MessageBox.Show(owner, "下払請求明細データの取得に失敗しました。", "下払請求", System.Windows.Forms.MessageBoxButtons.OK
+                        , System.Windows.Forms.MessageBoxIcon.Warning);
             }
         }
 
@@ -1037,8 +1038,9 @@ namespace Belmeren.Mivetia.Drivers2
             }
             catch (Exception)
             {
-                System.Windows.Forms.MessageBox.Show(new System.Windows.Forms.Form() { TopMost = true }, "下払請求明細データの取得に失敗しました。", "下払請求", System.Windows.Forms.MessageBoxButtons.OK
-                    , System.Windows.Forms.MessageBoxIcon.Warning);
+                using (var owner = new System.Windows.Forms.Form() { TopMost = true })
+                    System.Windows.Forms.MessageBox.Show(owner, "下払請求明細データの取得に失敗しました。", "下払請求", System.Windows.Forms.MessageBoxButtons.OK
+                        , System.Windows.Forms.MessageBoxIcon.Warning);
             }
         }
 
