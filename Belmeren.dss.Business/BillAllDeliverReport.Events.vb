@@ -104,10 +104,9 @@ Partial Public NotInheritable Class BillAllDeliverReport
     txtAccountCode.Value = "お客様コード No. " & _customer.AccountCode
 
     ' 郵便番号が数字7桁の場合のみバーコード処理
-    Dim reg1 As New Regex("^[0-9]{7}")
-    ' Only the start is anchored, so any zip beginning with seven digits passes and is used
-    ' whole, while a hyphenated form such as 123-4567 hides the barcode. IsMatch throws if
-    ' ZipCode is Nothing.
+    Dim reg1 As New Regex("^[0-9]{7}\z")
+    ' Both ends are anchored, so only a zip of exactly seven digits passes, while a hyphenated
+    ' form such as 123-4567 hides the barcode. IsMatch throws if ZipCode is Nothing.
     If reg1.IsMatch(_customer.ZipCode) Then
       customerBarcode.Text = _customer.ZipCode
     Else
@@ -194,8 +193,9 @@ Partial Public NotInheritable Class BillAllDeliverReport
   ''' グレード調整により最終ページのフッダーは改行を優先し詰められないので処理
   ''' </summary>
   Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageHeader.Format
-    ' The customer, biller, balance and bank blocks print only on the first page.
-    customerBarcode.Visible = PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}")
+    ' The customer, biller, balance and bank blocks print only on the first page; the barcode
+    ' only for a seven-digit zip code.
+    customerBarcode.Visible = PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z")
     txtBillerAddress.Visible = PageNumber = 1
     lblComment.Visible = PageNumber = 1
     lblPresentCharge.Visible = PageNumber = 1

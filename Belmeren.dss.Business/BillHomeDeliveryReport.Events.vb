@@ -144,10 +144,10 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
         '顧客コード(7桁郵便コード)をセットする
         customerBarcode.Text = "*" & _customer.ZipCode & "*"
         'また7桁から始まっているか確認する
-        Dim rx As New Regex("^[0-9]{7}")
-        ' The pattern is anchored only at the start, so a code such as "1000001" matches and is
-        ' printed as it stands, while "100-0001" fails and the barcode is hidden. A Nothing
-        ' ZipCode makes IsMatch throw.
+        Dim rx As New Regex("^[0-9]{7}\z")
+        ' The pattern is anchored at both ends, so a code such as "1000001" matches and is
+        ' printed as it stands, while "100-0001" or a longer one fails and the barcode is hidden.
+        ' A Nothing ZipCode makes IsMatch throw.
         If rx.IsMatch(_customer.ZipCode) Then
             customerBarcode.Text = _customer.ZipCode
         Else
@@ -216,8 +216,8 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
     ''' <remarks></remarks>
     Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageHeader.Format
         ' This runs for every page, so header items are switched on for page 1 and off for every
-        ' later page.
-        customerBarcode.Visible = (PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}"))
+        ' later page; the barcode is switched on only for a seven-digit zip code.
+        customerBarcode.Visible = (PageNumber = 1) AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z")
         txtBillerAddress.Visible = (PageNumber = 1)
         lblComment.Visible = (PageNumber = 1)
         lblPresentCharge.Visible = (PageNumber = 1)

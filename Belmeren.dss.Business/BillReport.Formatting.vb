@@ -20,9 +20,9 @@ Partial Public NotInheritable Class BillReport
         ' on every page.
         If _statement Is Nothing Then Return
 
-        ' The barcode (only for a zip code of seven digits), biller address, balance summary and
-        ' bank account appear only on the first page.
-        customerBarcode.Visible = (PageNumber = 1 AndAlso System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}"))
+        ' The barcode (for a seven-digit zip code only), biller address, balance summary and bank
+        ' account appear only on the first page.
+        customerBarcode.Visible = (PageNumber = 1) AndAlso System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z")
         txtBillerAddress.Visible = (PageNumber = 1)
         lblComment.Visible = (PageNumber = 1)
 

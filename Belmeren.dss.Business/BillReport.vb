@@ -78,9 +78,8 @@ Partial Public NotInheritable Class BillReport
             String.Concat("お客様コード No. ",
                           _customer.AccountCode)
 
-        Dim fm As New Regex("^[0-9]{7}")
-        ' The pattern anchors only the start, so any value whose first seven characters are digits
-        ' passes, including longer ones.
+        Dim fm As New Regex("^[0-9]{7}\z")
+        ' The pattern anchors both ends, so only a value of exactly seven digits passes.
         If fm.IsMatch(_customer.ZipCode) Then
             customerBarcode.Text = _customer.ZipCode
         Else
