@@ -62,4 +62,23 @@ Public Class BillWpfReportTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ACustomerWithoutAZipCodeGetsNoBarcode()
+        ReportData.Prepare()
+        ReportData.AddCustomer("RPT001", "ベルメ商事", "")
+        Dim orders = BillOrders.Create(ReportData.AddSlip("RPT-1001", "RPT001", #5/10/2024#, 10000D))
+        Dim customer As New BillCustomer With {.AccountCode = "RPT001"}
+        Dim supporter As New BillReportSupporter With {
+            .AccountCode = customer.AccountCode, .AccountId = customer.AccountId,
+            .BeginDate = #5/1/2024#, .EndDate = #5/31/2024#, .SubmitDate = #6/1/2024#, .IsHistory = False}
+
+        Using report As New BillWpfReport(False, ReportData.AddBiller("RPT本社"), customer, supporter)
+            report.DataSource = orders
+            report.Run()
+
+            ' The barcode's placeholder text is not printed on the first page.
+            Assert.DoesNotContain("0000000", ReportData.Texts(report, 1))
+        End Using
+    End Sub
+
 End Class
