@@ -69,6 +69,22 @@ Namespace Forms
             End Using
         End Sub
 
+        <Fact>
+        Public Sub LeavingCancelModeShowsTheCustomerDiscountAgain()
+            Using form = Host()
+                Dim control = Find(Of ChargeControl)(form, "charge")
+                control.SetEditState(EditState.Edit)
+                control.SetPattern(_patternId)
+                control.IsCancelMode = True
+                control.IsCancelMode = False
+
+                control.CustomerDiscount = 300D
+                control.Account = Nothing
+
+                Assert.Equal(300D, Find(Of ExGcNumber)(control, "numPriceCustomerDiscount").Value.Value)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
