@@ -56,6 +56,18 @@ Namespace Forms
             End Sub)
         End Sub
 
+        <Fact>
+        Public Sub ACustomerOfTheSameNameInAnotherWardIsNoDuplicate()
+            Dim name = Unique("同名")
+            Execute("insert into m_kokyaku (kokyaku_code, kokyaku_mei, kokyaku_mei_kana, shiten_mei, busho_mei, juusho1_id, juusho2, shiharai_houhou_id, sakujo_flg) values (@p0, @p1, 'ドウメイ', '', '', 13, '千代田区1-1', 1, 0)", Unique("W"), name)
+            Execute("insert into m_kokyaku_tel (kokyaku_code, kokyaku_tel_id, tel) select kokyaku_code, 1, '06-9876-0001' from m_kokyaku where kokyaku_mei = @p0", name)
+
+            Dim found = New CustomerDuplicateSearcher(New Customer With {
+                .Name = name, .Kana = "ドウメイ", .Branch = "", .Post = "", .PrefectureId = 13, .Address = "中央区", .Telephone = "06-9876-0002"}).GetCustomers()
+
+            Assert.Equal(0, found.Rows.Count)
+        End Sub
+
     End Class
 
 End Namespace
