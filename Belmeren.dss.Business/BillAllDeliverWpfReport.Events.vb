@@ -82,9 +82,9 @@ Partial Public NotInheritable Class BillAllDeliverWpfReport
         txtAccountAddress.Value = _customer.AccountAddress
         txtAccountTelephone.Value = _customer.AccountTelephone
         txtAccountCode.Value = "お客様コード No. " & _customer.AccountCode
-        ' Only the first seven characters must be digits; the whole ZipCode string is then given
-        ' to the barcode. A null ZipCode makes IsMatch throw.
-        Dim regularExpression As New Regex("^[0-9]{7}")
+        ' The ZipCode must be exactly seven digits; it is then given to the barcode. A null
+        ' ZipCode makes IsMatch throw.
+        Dim regularExpression As New Regex("^[0-9]{7}\z")
         If regularExpression.IsMatch(_customer.ZipCode) Then
             customerBarcode.Text = _customer.ZipCode
         Else
@@ -145,7 +145,7 @@ Partial Public NotInheritable Class BillAllDeliverWpfReport
     ''' on every later page.
     ''' </summary>
     Private Sub PageHeader_Format(ByVal sender As Object, ByVal e As EventArgs) Handles PageHeader.Format
-        customerBarcode.Visible = (Me.PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}"))        'バーコード印字
+        customerBarcode.Visible = (Me.PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z"))        'バーコード印字
         txtBillerAddress.Visible = (Me.PageNumber = 1)       '請求先情報印字
         lblComment.Visible = (Me.PageNumber = 1)             '項目名印字
         lblPresentCharge.Visible = (Me.PageNumber = 1)       '項目名印字

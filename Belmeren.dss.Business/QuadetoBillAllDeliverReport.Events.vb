@@ -73,9 +73,9 @@ Partial Public NotInheritable Class QuadetoBillAllDeliverReport
         Me.txtAccountAddress.Value = _customer.AccountAddress
         Me.txtAccountTelephone.Value = _customer.AccountTelephone
         Me.txtAccountCode.Value = "お客様コード No. " & _customer.AccountCode
-        ' Matches any zip code that begins with seven digits; otherwise the barcode is hidden. A
-        ' Nothing ZipCode makes IsMatch throw.
-        Dim r_zip As New System.Text.RegularExpressions.Regex("^[0-9]{7}")
+        ' Matches a zip code of exactly seven digits; otherwise the barcode is hidden. A Nothing
+        ' ZipCode makes IsMatch throw.
+        Dim r_zip As New System.Text.RegularExpressions.Regex("^[0-9]{7}\z")
         If r_zip.IsMatch(_customer.ZipCode) Then
             Me.customerBarcode.Text = _customer.ZipCode
         Else
@@ -141,7 +141,7 @@ Partial Public NotInheritable Class QuadetoBillAllDeliverReport
     Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles PageHeader.Format
         ' These header parts print only on the first page.
-        customerBarcode.Visible = System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}") AndAlso PageNumber = 1
+        customerBarcode.Visible = System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z") AndAlso PageNumber = 1
         txtBillerAddress.Visible = PageNumber = 1
         lblComment.Visible = PageNumber = 1
         lblPresentCharge.Visible = PageNumber = 1

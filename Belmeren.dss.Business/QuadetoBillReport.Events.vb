@@ -86,10 +86,9 @@ Partial Public NotInheritable Class QuadetoBillReport
             Me.txtAccountCode.Value = "お客様コード No. " & _customer.AccountCode
 
             '郵便BARコード領域に数字だけ場合
-            Dim regexBarcode As New System.Text.RegularExpressions.Regex("^[0-9]{7}")
-            ' The pattern is anchored only at the start, so it checks just the first seven
-            ' characters, yet the whole ZipCode string goes to the barcode. A Nothing ZipCode
-            ' makes IsMatch throw.
+            Dim regexBarcode As New System.Text.RegularExpressions.Regex("^[0-9]{7}\z")
+            ' The pattern is anchored at both ends, so only a ZipCode of exactly seven digits goes
+            ' to the barcode. A Nothing ZipCode makes IsMatch throw.
             If regexBarcode.IsMatch(_customer.ZipCode) Then
                 customerBarcode.Text = _customer.ZipCode
             Else
@@ -180,7 +179,7 @@ Partial Public NotInheritable Class QuadetoBillReport
         If _statement Is Nothing Then Exit Sub
 
         ' ヘッダー印字
-        Me.customerBarcode.Visible = (Me.PageNumber = 1) AndAlso System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}")
+        Me.customerBarcode.Visible = (Me.PageNumber = 1) AndAlso System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z")
         Me.txtBillerAddress.Visible = (Me.PageNumber = 1)
         Me.lblComment.Visible = (Me.PageNumber = 1)
         Me.lblPresentCharge.Visible = (Me.PageNumber = 1)
