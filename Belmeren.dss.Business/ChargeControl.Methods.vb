@@ -204,11 +204,13 @@ Partial Public NotInheritable Class ChargeControl
         Catch ex As OverflowException
             ' An overflow is reported and the panel is cleared. Any other exception propagates
             ' unchanged.
-            MessageBox.Show(New Form With {.TopMost = True},
-                String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorOverflow, ex.Message),
-                "belmeren.dss.Business.ChargeControl.GetCharge",
-                MessageBoxButtons.OK,
-                MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner,
+                    String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorOverflow, ex.Message),
+                    "belmeren.dss.Business.ChargeControl.GetCharge",
+                    MessageBoxButtons.OK,
+                    MessageBoxIcon.Error)
+            End Using
             Clear()
         Catch ex As Exception
             Throw
@@ -242,11 +244,13 @@ Partial Public NotInheritable Class ChargeControl
             End If
 
         Catch ex As OverflowException
-            MessageBox.Show(New Form With {.TopMost = True},
-                String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorOverflow, ex.Message),
-                "belmeren.dss.Business.ChargeControl.GetCharge",
-                MessageBoxButtons.OK,
-                MessageBoxIcon.Error)
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner,
+                    String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorOverflow, ex.Message),
+                    "belmeren.dss.Business.ChargeControl.GetCharge",
+                    MessageBoxButtons.OK,
+                    MessageBoxIcon.Error)
+            End Using
             Clear()
         Catch ex As Exception
             Throw
@@ -707,11 +711,13 @@ Partial Public NotInheritable Class ChargeControl
                     numPriceOption.Value = _charge.PriceSalesOption
                     numPriceAdvanceSupplement.Value = _charge.PriceAdvanceOption
                 Catch ex As Exception
-                    MessageBox.Show(New Form With {.TopMost = True},
-                        $"データベースの登録に失敗しました。{vbCrLf}{ex.Message}",
-                        "付加料金登録",
-                        MessageBoxButtons.OK,
-                        MessageBoxIcon.Error)
+                    Using owner As New Form With {.TopMost = True}
+                        MessageBox.Show(owner,
+                            $"データベースの登録に失敗しました。{vbCrLf}{ex.Message}",
+                            "付加料金登録",
+                            MessageBoxButtons.OK,
+                            MessageBoxIcon.Error)
+                    End Using
                 End Try
             End Using
         Finally

@@ -86,10 +86,12 @@ Public NotInheritable Class DataTableFactory
         Catch ex As Exception
             ' A new topmost form is the owner, so the error dialog opens in front of other
             ' windows.
-            MessageBox.Show(New System.Windows.Forms.Form() With {.TopMost = True},
-                            String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseSelect, ex.Message),
-                            "belmeren.dss.Business.TableFactory.CreateRegularCharge",
-                            MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New System.Windows.Forms.Form() With {.TopMost = True}
+                MessageBox.Show(owner,
+                                String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseSelect, ex.Message),
+                                "belmeren.dss.Business.TableFactory.CreateRegularCharge",
+                                MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         Finally
             s_orderId = 0
 
@@ -265,10 +267,12 @@ Public NotInheritable Class DataTableFactory
                 table = db.GetDataTable(command, resultTable)
             End Using
         Catch ex As Exception
-            MessageBox.Show(New System.Windows.Forms.Form() With {.TopMost = True},
-                            String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseSelect, ex.Message),
-                            "belmeren.dss.Business.TableFactory.CreateStopat",
-                            MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New System.Windows.Forms.Form() With {.TopMost = True}
+                MessageBox.Show(owner,
+                                String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseSelect, ex.Message),
+                                "belmeren.dss.Business.TableFactory.CreateStopat",
+                                MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         End Try
 
         Return table
@@ -382,10 +386,12 @@ Public NotInheritable Class DataTableFactory
             table = db.GetDataTable(RegularSelector.GetRegulerStopAtList(regularId))
 
         Catch ex As Exception
-            MessageBox.Show(New System.Windows.Forms.Form() With {.TopMost = True},
-                    String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseSelect, ex.Message),
-                    "belmeren.dss.Business.TableFactory.CreateStopat",
-                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New System.Windows.Forms.Form() With {.TopMost = True}
+                MessageBox.Show(owner,
+                        String.Format(Belmeren.Tools.Utilities.Message.MessageText.ErrorDatabaseSelect, ex.Message),
+                        "belmeren.dss.Business.TableFactory.CreateStopat",
+                        MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         End Try
 
         Return table

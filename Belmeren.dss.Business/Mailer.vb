@@ -61,11 +61,13 @@ Public NotInheritable Class Mailer
                 Return SendMail(db, divisionId, toAddress, subject, body)
             End Using
         Catch ex As Exception
-            MessageBox.Show(
-                New System.Windows.Forms.Form() With {.TopMost = True},
-                String.Format("メールデータの書き込みに失敗しました。{0}{1}", vbCrLf, ex.Message),
-                GetCurrentMethodName(System.Reflection.MethodBase.GetCurrentMethod()),
-                MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Using owner As New System.Windows.Forms.Form() With {.TopMost = True}
+                MessageBox.Show(
+                    owner,
+                    String.Format("メールデータの書き込みに失敗しました。{0}{1}", vbCrLf, ex.Message),
+                    GetCurrentMethodName(System.Reflection.MethodBase.GetCurrentMethod()),
+                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Using
         End Try
         Return False
     End Function
@@ -78,7 +80,9 @@ Public NotInheritable Class Mailer
             String.IsNullOrEmpty(sendUrl) OrElse
             String.IsNullOrEmpty(header)) Then
             Dim message As String = String.Format("メールの送信に失敗しました。{0}メールサーバーで何らかの障害が発生した可能性があります。メーカーにお問い合わせ下さい。", vbCrLf)
-            MessageBox.Show(New System.Windows.Forms.Form() With {.TopMost = True}, message, "快走韋駄天", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Using owner As New System.Windows.Forms.Form() With {.TopMost = True}
+                MessageBox.Show(owner, message, "快走韋駄天", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End Using
             Return False
         End If
         Dim dr As New DeliveryRegister
@@ -125,7 +129,9 @@ Public NotInheritable Class Mailer
             String.IsNullOrEmpty(sendUrl) = True OrElse
             String.IsNullOrEmpty(header) = True) Then
             Dim message As String = String.Format("メールの送信に失敗しました。{0}メールサーバーで何らかの障害が発生した可能性があります。メーカーにお問い合わせ下さい。", vbCrLf)
-            MessageBox.Show(New System.Windows.Forms.Form() With {.TopMost = True}, message, "快走韋駄天", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Using owner As New System.Windows.Forms.Form() With {.TopMost = True}
+                MessageBox.Show(owner, message, "快走韋駄天", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End Using
             Return False
         End If
         Dim dr As New DeliveryRegister
@@ -168,7 +174,9 @@ Public NotInheritable Class Mailer
         If (String.IsNullOrEmpty(seekingCarUrl) = True OrElse
             String.IsNullOrEmpty(header) = True) Then
             Dim message As String = String.Format("メールの送信に失敗しました。{0}メール送信用 API の URL が設定されていません。メーカーにお問い合わせ下さい。", vbCrLf)
-            MessageBox.Show(New System.Windows.Forms.Form() With {.TopMost = True}, message, "快走韋駄天", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Using owner As New System.Windows.Forms.Form() With {.TopMost = True}
+                MessageBox.Show(owner, message, "快走韋駄天", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End Using
             Return False
         End If
         Try
@@ -188,7 +196,9 @@ Public NotInheritable Class Mailer
                 End If
             End Using
         Catch ex As Exception
-            MessageBox.Show(New System.Windows.Forms.Form() With {.TopMost = True}, String.Format("メールの送信に失敗しました。{0}メールサーバーで何らかの障害が発生した可能性があります。", vbCrLf), "快走韋駄天", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Using owner As New System.Windows.Forms.Form() With {.TopMost = True}
+                MessageBox.Show(owner, String.Format("メールの送信に失敗しました。{0}メールサーバーで何らかの障害が発生した可能性があります。", vbCrLf), "快走韋駄天", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End Using
             res = False
         End Try
         Return res
