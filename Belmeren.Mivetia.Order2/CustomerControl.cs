@@ -993,20 +993,16 @@ namespace Belmeren.Mivetia.Order2
             bool flag = this.ValidateInput();
             if (this._EditType == EditType.Modify && !flag)
             {
-                MessageBox.Show(new Form
-                {
-                    TopMost = true
-                }, this._ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                using (var owner = new Form { TopMost = true })
+                    MessageBox.Show(owner, this._ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
             }
             if (this._customerType == CustomerType.Client)
             {
                 if (!flag)
                 {
-                    MessageBox.Show(new Form
-                    {
-                        TopMost = true
-                    }, this._ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                    using (var owner = new Form { TopMost = true })
+                        MessageBox.Show(owner, this._ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                     return;
                 }
                 // Only new orders seed the billing panel from the client. In Fix mode the billing
@@ -1018,10 +1014,8 @@ namespace Belmeren.Mivetia.Order2
             }
             if (this._customerType == CustomerType.Receipt && !flag)
             {
-                MessageBox.Show(new Form
-                {
-                    TopMost = true
-                }, this._ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                using (var owner = new Form { TopMost = true })
+                    MessageBox.Show(owner, this._ErrorMessage, "入力エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 this.SetFocus();
                 return;
             }
@@ -1470,10 +1464,8 @@ namespace Belmeren.Mivetia.Order2
                     }
                     else
                     {
-                        MessageBox.Show(new Form
-                        {
-                            TopMost = true
-                        }, "指定された住所は、地図サーバーに登録されておりません。確認してください。", "住所確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                        using (var owner = new Form { TopMost = true })
+                            MessageBox.Show(owner, "指定された住所は、地図サーバーに登録されておりません。確認してください。", "住所確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                         // An address the map server does not know is moved into the sub-address
                         // box, so the typed text is kept and the address field is left empty for
                         // re-entry. For example, address "A" and sub-address "B" become
@@ -2155,10 +2147,8 @@ namespace Belmeren.Mivetia.Order2
             }
             catch (TimeoutException)
             {
-                MessageBox.Show(new Form
-                {
-                    TopMost = true
-                }, "ネットワークの接続に時間がかかっております。再度お試しください。", "ネットワークエラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                using (var owner = new Form { TopMost = true })
+                    MessageBox.Show(owner, "ネットワークの接続に時間がかかっております。再度お試しください。", "ネットワークエラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
             finally
             {
