@@ -1484,10 +1484,10 @@ namespace Belmeren.Mivetia.Master
 		{
 			var result = true;
 
-			// The match is not anchored, so text containing a valid address passes. Up to four
-			// addresses are checked. Blank entries are skipped, and a single message covers every
-			// failure.
-			var regex = new Regex(@"\b[A-Z0-9._%+-]+@[A-Z0-9.-]+\.[A-Z]{2,4}\b", RegexOptions.IgnoreCase);
+			// The match is anchored at both ends, so the whole entry must be one address. Up to
+			// four addresses are checked. Blank entries are skipped, and a single message covers
+			// every failure.
+			var regex = new Regex(@"\A[A-Z0-9._%+-]+@[A-Z0-9.-]+\.[A-Z]{2,4}\z", RegexOptions.IgnoreCase);
 			var address = this.Customer.MailAddress.Trim(new char[] { ' ', '\t', });
 
 			if (!string.IsNullOrEmpty(address) && !regex.Match(address).Success) result = false;
