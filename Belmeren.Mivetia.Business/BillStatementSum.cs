@@ -484,10 +484,11 @@ namespace Belmeren.dss.Business
         {
             System.Data.DataTable dtResult = null;
 
+            using (MySql.Data.MySqlClient.MySqlCommand cmd = this.GetHistoryDetailSumQuery(billId))
             using (MySqlFacade mysql = MySqlFacade.Create(global::Belmeren.Database.ConnectionInfo.ConnectionString))
             {   // ファサードを生成
                 // 結果を取得
-                dtResult = mysql.GetDataTable(this.GetHistoryDetailSumQuery(billId));
+                dtResult = mysql.GetDataTable(cmd);
             }
 
             return dtResult;
