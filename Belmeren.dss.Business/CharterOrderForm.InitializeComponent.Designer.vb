@@ -796,7 +796,7 @@ Partial Class CharterOrderForm
         Me.tblBase.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.tblBase.Controls.Add(Me.tlpCommands, 0, 7)
         Me.tblBase.Controls.Add(Me.tlpBottom, 0, 5)
-        Me.tblBase.Controls.Add(Me.tlpMain, 3, 3)
+        Me.tblBase.Controls.Add(Me.tlpMain, 0, 3)
         Me.tblBase.Controls.Add(Me.tlpHeader, 0, 1)
         Me.tblBase.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tblBase.Location = New System.Drawing.Point(0, 0)
