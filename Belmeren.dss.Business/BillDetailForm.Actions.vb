@@ -533,8 +533,8 @@ Partial Public NotInheritable Class BillDetailForm
 
         ' The handler is attached before the default is assigned, so assigning SelectedValue can
         ' raise it.
-        RemoveHandler cboBiller.SelectedValueChanged, AddressOf Me.lf
-        AddHandler cboBiller.SelectedValueChanged, AddressOf Me.lf
+        RemoveHandler cboBiller.SelectedValueChanged, AddressOf Me.cboBiller_SelectedValueChanged
+        AddHandler cboBiller.SelectedValueChanged, AddressOf Me.cboBiller_SelectedValueChanged
 
         '' システム設定の「請求書発行者」を設定する
         Me.cboBiller.SelectedValue = SystemInfo.DefaultBiller
