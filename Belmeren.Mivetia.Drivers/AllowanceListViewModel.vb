@@ -16,7 +16,7 @@ Imports Belmeren.Tools.Win32
 Public NotInheritable Class AllowanceListViewModel
     Inherits BaseViewModel
 
-#Region "f[^tB[h"
+#Region "Fields"
 
     Private _originAllowances As ObservableCollection(Of Allowance)
 
@@ -28,7 +28,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #End Region
 
-#Region "RXgubg"
+#Region "Command fields"
 
     Private _AddCommand As ViewModelCommand
     Private _AllCheckCommand As ViewModelCommand
@@ -38,7 +38,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #End Region
 
-#Region "RXgN^@@@@"
+#Region "Constructor"
 
     Public Sub New()
 
@@ -58,7 +58,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #End Region
 
-#Region "Allowancesv"
+#Region "Allowances"
 
     Public ReadOnly Property Allowances As ObservableCollection(Of Allowance)
         Get
@@ -68,7 +68,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #End Region
 
-#Region "NewNamev"
+#Region "NewName"
 
     Public Property NewName As String
         <DebuggerNonUserCode>
@@ -86,7 +86,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #End Region
 
-#Region "SelectedAllowancev"
+#Region "SelectedAllowance"
 
     Public Property SelectedAllowance As Allowance
         Get
@@ -454,7 +454,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #End Region
 
-#Region "eXgp^C\bh"
+#Region "ExistsNewName"
 
     Private Function ExistsNewName() As Boolean
 
@@ -468,7 +468,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #End Region
 
-#Region "RaiseCanExecuteChangedI[o[Ch"
+#Region "RaiseCanExecuteChanged override"
 
     Public Overrides Sub RaiseCanExecuteChanged()
 
@@ -483,7 +483,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #End Region
 
-#Region "SettitleI[o[i\bh"
+#Region "SetTitle override"
 
     Protected Overrides Sub SetTitle()
         ' Without operator info the title is left as it is.

@@ -8,16 +8,16 @@ Public NotInheritable Class BacthPrintViewModel
     Private _SubcontractorName As String
     Private _PrintCommand As ViewModelCommand
 
-#Region "fX"
+#Region "Properties"
 
-#Region "ResulthJ"
+#Region "Result"
     ''' <summary>
     ''' True only after Print. Closing the window any other way leaves the default False.
     ''' </summary>
     Public Property Result As Boolean
 #End Region
 
-#Region "SubcontractorNamevJ"
+#Region "SubcontractorName"
     Public Property SubcontractorName As String
         Get
             Return _SubcontractorName
@@ -30,13 +30,13 @@ Public NotInheritable Class BacthPrintViewModel
     End Property
 #End Region
 
-#Region "SubmitDatehJ"
+#Region "SubmitDate"
     Public Property SubmitDate As Date
 #End Region
 
 #End Region
 
-#Region "\bh"
+#Region "Constructor"
     Public Sub New()
         ' The date starts as today, so the dialog never opens without one.
         SubmitDate = Date.Today
@@ -65,7 +65,7 @@ Public NotInheritable Class BacthPrintViewModel
     End Sub
 #End Region
 
-#Region "RaiseCanExecuteChangedI[o[Ch"
+#Region "RaiseCanExecuteChanged override"
     Public Overrides Sub RaiseCanExecuteChanged()
         MyBase.RaiseCanExecuteChanged()
     End Sub
