@@ -821,15 +821,15 @@ Public NotInheritable Class SpotOrder
         Dim yotei_time As String
         Dim yotei_date As DateTime
         yotei_time = dr("deliver_yotei_time").ToString()
-        ' An "HH:mm" parse with no date part gives today's date at that time, the same day the
-        ' fallback below uses.
+        ' An empty time, which the query returns for a null yotei_time, is taken as today at
+        ' midnight. An "HH:mm" parse with no date part gives today's date at that time, the same
+        ' day the fallback below uses.
         If yotei_time = "" Then
             yotei_date = DateTime.Today
         ElseIf DateTime.TryParseExact(yotei_time, "HH:mm", System.Globalization.CultureInfo.CurrentCulture,
                 System.Globalization.DateTimeStyles.None, yotei_date) = False Then
             ' The fallback takes the first two colon-separated parts. "9:30" becomes today at
-            ' 09:30, and "09:30:00" becomes today at 09:30 with the seconds dropped. An empty
-            ' time, which the query returns for a null yotei_time, is taken as today at midnight.
+            ' 09:30, and "09:30:00" becomes today at 09:30 with the seconds dropped.
             Dim times As String() = yotei_time.Split(System.Convert.ToChar(":"))
 
             yotei_date = DateTime.Today.Add(
@@ -843,7 +843,7 @@ Public NotInheritable Class SpotOrder
             .Reserve = DataRowExtension.ToInt32(dr, "deliver_reserve_flg")
         }
 
-        ' yotei_date is reused here. Both branches overwrite it, so nothing from the deliver time
+        ' yotei_date is reused here. Every branch overwrites it, so nothing from the deliver time
         ' carries over.
         yotei_time = dr("receipt_yotei_time").ToString()
         If yotei_time = "" Then
