@@ -374,8 +374,6 @@ Public NotInheritable Class DriverBillHistoryViewModel
     End Function
 
     Private Sub Detail()
-        Dim selectedDriver = Me.Drivers.Where(Function(d) d.DriverId = Me.Bill.DriverId).Select(Function(d) d).FirstOrDefault
-
         Dim vm As New DriverBillDailyViewModel With {.OperatorInfo = Me.OperatorInfo,
                                                      .Drivers = dss.Business.Drivers.Create(Me.OperatorInfo, dss.Business.DriverAciveType.Active, True, False)}
 
@@ -384,7 +382,7 @@ Public NotInheritable Class DriverBillHistoryViewModel
             ' The driver is taken from the new view model's own list. If the bill's driver is not
             ' in that active list, it is loaded by its id instead and added to the list, so the
             ' driver box can show it.
-            .Driver = If(.Drivers.Where(Function(o) o.DriverId = Me.Bill.DriverId).Select(Function(o) o).FirstOrDefault,
+            .Driver = If(.Drivers.Where(Function(o) o.DriverId = Me.Bill.DriverId).FirstOrDefault,
                          dss.Business.Driver.Create(Me.Bill.DriverId))
             If Not .Drivers.Contains(.Driver) Then .Drivers.Add(.Driver)
             .Orders = DriverOrders.Create(Bill.DriverId, Bill.AccountDate)
