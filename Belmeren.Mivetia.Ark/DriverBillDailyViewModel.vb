@@ -438,8 +438,8 @@ Public NotInheritable Class DriverBillDailyViewModel
         ' message.
         If Not String.IsNullOrEmpty(code) Then
 
-            Me.ShowMessage($"請求が確定されました。{vbCrLf}{vbCrLf}請求番号 : {code}",
-                           "ドライバー請求(日次)")
+            ShowMessage($"請求が確定されました。{vbCrLf}{vbCrLf}請求番号 : {code}",
+                        "ドライバー請求(日次)")
 
             Me.AccountCode = code
 
@@ -473,8 +473,8 @@ Public NotInheritable Class DriverBillDailyViewModel
         ' An already confirmed day is reported and nothing is loaded, so the current figures stay
         ' as they were.
         If registered Then
-            Me.ShowMessage("請求は確定済みです。",
-                           "ドライバー請求(日次)")
+            ShowMessage("請求は確定済みです。",
+                        "ドライバー請求(日次)")
             Return
         End If
 
@@ -485,20 +485,24 @@ Public NotInheritable Class DriverBillDailyViewModel
             Me.IsRegistered = False
             RegisterCommand.RaiseCanExecuteChanged()
         Else
-            Me.ShowMessage("該当する伝票がありません。",
-                           "ドライバー請求(日次)")
+            ShowMessage("該当する伝票がありません。",
+                        "ドライバー請求(日次)")
         End If
     End Sub
 
-    Private Sub ShowMessage(text As String, caption As String)
-        ' The owner window is closed afterwards so it does not stay in the application's windows.
+    ' Shows a message box over a topmost owner window, which is closed afterwards so it does not
+    ' stay in the application's windows. The history screen shows its messages through it too.
+    Friend Shared Function ShowMessage(text As String, caption As String,
+                                       Optional button As MessageBoxButton = MessageBoxButton.OK,
+                                       Optional icon As MessageBoxImage = MessageBoxImage.None,
+                                       Optional defaultResult As MessageBoxResult = MessageBoxResult.None) As MessageBoxResult
         Dim owner As New Window With {.Topmost = True}
         Try
-            MessageBox.Show(owner, text, caption)
+            Return MessageBox.Show(owner, text, caption, button, icon, defaultResult)
         Finally
             owner.Close()
         End Try
-    End Sub
+    End Function
 
     Private Sub Clear()
         ' Clearing the existing collection does not go through the Orders setter, so the sums are

@@ -295,17 +295,17 @@ Public NotInheritable Class DriverBillHistoryViewModel
             ' This repeats the CanDelete test, because the checks may have changed since the
             ' button was enabled.
             If Me.Bills.AsParallel.Count(Function(item) item.IsChecked = True) = 0 Then
-                ShowMessage("対象となる請求が存在しないため、削除できません。",
-                            "削除")
+                DriverBillDailyViewModel.ShowMessage("対象となる請求が存在しないため、削除できません。",
+                                                     "削除")
                 Return
             End If
 
             ' No is the default button, so pressing Enter does not delete.
-            If ShowMessage("現在チェックされている請求を削除します。よろしいですか?",
-                           "一括削除",
-                           MessageBoxButton.YesNo,
-                           MessageBoxImage.None,
-                           MessageBoxResult.No) = MessageBoxResult.No Then
+            If DriverBillDailyViewModel.ShowMessage("現在チェックされている請求を削除します。よろしいですか?",
+                                                    "一括削除",
+                                                    MessageBoxButton.YesNo,
+                                                    MessageBoxImage.None,
+                                                    MessageBoxResult.No) = MessageBoxResult.No Then
                 Return
             End If
 
@@ -316,37 +316,24 @@ Public NotInheritable Class DriverBillHistoryViewModel
             ' When nothing is deleted, the method returns without searching again, so the list
             ' stays as it is.
             If retDiverDailyBills = 0 Then
-                ShowMessage($"請求は削除できませんでした。{vbCrLf}削除済み請求か確認してください。",
-                            "一括削除")
+                DriverBillDailyViewModel.ShowMessage($"請求は削除できませんでした。{vbCrLf}削除済み請求か確認してください。",
+                                                     "一括削除")
                 Exit Sub
             Else
-                ShowMessage($"{retDiverDailyBills} 件の請求を削除しました。",
-                            "一括削除")
+                DriverBillDailyViewModel.ShowMessage($"{retDiverDailyBills} 件の請求を削除しました。",
+                                                     "一括削除")
             End If
 
             ' Search is an Async Sub. The call returns at its first Await, and errors raised after
             ' that do not reach the Catch below.
             Me.Search()
         Catch ex As Exception
-            ShowMessage($"請求の削除に失敗しました。{vbCrLf}{ex.Message}",
-                        GetCurrentMethodName(System.Reflection.MethodInfo.GetCurrentMethod),
-                        MessageBoxButton.OK,
-                        MessageBoxImage.Exclamation)
+            DriverBillDailyViewModel.ShowMessage($"請求の削除に失敗しました。{vbCrLf}{ex.Message}",
+                                                 GetCurrentMethodName(System.Reflection.MethodInfo.GetCurrentMethod),
+                                                 MessageBoxButton.OK,
+                                                 MessageBoxImage.Exclamation)
         End Try
     End Sub
-
-    Private Shared Function ShowMessage(text As String, caption As String,
-                                        Optional button As MessageBoxButton = MessageBoxButton.OK,
-                                        Optional icon As MessageBoxImage = MessageBoxImage.None,
-                                        Optional defaultResult As MessageBoxResult = MessageBoxResult.None) As MessageBoxResult
-        ' The topmost owner window is closed afterwards so it does not stay in the application's windows.
-        Dim owner As New Window With {.Topmost = True}
-        Try
-            Return MessageBox.Show(owner, text, caption, button, icon, defaultResult)
-        Finally
-            owner.Close()
-        End Try
-    End Function
 
 #End Region
 
