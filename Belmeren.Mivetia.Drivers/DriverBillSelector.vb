@@ -421,17 +421,7 @@ Public MustInherit Class DriverBillSelector
         ' The rounding for tax comes from TaxRoundType, and any other value falls back to
         ' floor. Example: a subtotal of 10001 at rate 10 gives 1000.1, so floor and round give
         ' 1000 and ceil gives 1001.
-        Select Case SystemInfo.TaxRoundType
-            Case RoundType.Floor
-                sql.AppendLine("	floor( ")
-            Case RoundType.Ceil
-                sql.AppendLine("	ceil( ")
-            Case RoundType.Round
-                sql.AppendLine("	round( ")
-            Case Else
-                sql.AppendLine("	floor( ")
-
-        End Select
+        sql.AppendLine("	" & TaxRoundFunction() & "( ")
 
         sql.AppendLine("		(coalesce(wk_dsr.contract_base, 0)  ")
         sql.AppendLine("			+ sum(WK.agreed_value)  ")
@@ -474,17 +464,7 @@ Public MustInherit Class DriverBillSelector
 
         ' This must use the same rounding as sales_tax above, or charge stops equalling
         ' subtotal + sales_tax + the other terms.
-        Select Case SystemInfo.TaxRoundType
-            Case RoundType.Floor
-                sql.AppendLine("	+ floor( ")
-            Case RoundType.Ceil
-                sql.AppendLine("	+ ceil( ")
-            Case RoundType.Round
-                sql.AppendLine("	+ round( ")
-            Case Else
-                sql.AppendLine("	+ floor( ")
-
-        End Select
+        sql.AppendLine("	+ " & TaxRoundFunction() & "( ")
 
         sql.AppendLine("			(coalesce(wk_dsr.contract_base, 0)  ")
         sql.AppendLine("				+ sum(WK.agreed_value)  ")
@@ -848,7 +828,8 @@ Public MustInherit Class DriverBillSelector
     End Function
 
     ''' <summary>
-    ''' Returns the SQL rounding function for tax from TaxRoundType; other values give floor.
+    ''' Returns the SQL rounding function for tax from TaxRoundType; other values give floor. Both
+    ''' halves of the bill query round through it.
     ''' </summary>
     Private Shared Function TaxRoundFunction() As String
         Select Case SystemInfo.TaxRoundType
