@@ -411,21 +411,20 @@ Public NotInheritable Class ClosingViewModel
         ' kept and marked "削除済".
         Dim cl = searcher.GetCollection()
 
-        ' The row put in the lists is assigned to Current afterwards, so _Origin is that row and
-        ' paging finds it at the same position.
+        Dim row As OrderRow = Current
         If cl.Any Then
-            OriginOrders(idx1) = cl.First()
-            FilteredInOrders(idx2) = cl.First()
-            Current = cl.First()
+            row = cl.First()
         Else
             If Current.削除フラグ Then
                 Current.配送状態 = "削除済"
             End If
-            Dim row = Current
-            OriginOrders(idx1) = row
-            FilteredInOrders(idx2) = row
-            Current = row
         End If
+
+        ' The row put in the lists is assigned to Current afterwards, so _Origin is that row and
+        ' paging finds it at the same position.
+        OriginOrders(idx1) = row
+        FilteredInOrders(idx2) = row
+        Current = row
 
         DeleteCommand.RaiseCanExecuteChanged()
         UpdateCommand.RaiseCanExecuteChanged()
