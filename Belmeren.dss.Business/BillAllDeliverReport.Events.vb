@@ -94,6 +94,10 @@ Partial Public NotInheritable Class BillAllDeliverReport
     End If
   End Sub
 
+  ' Set by DataInitialize when the zip code is one the barcode can print; the page header
+  ' reads it.
+  Private _isBarcodeZipCode As Boolean
+
   Private Sub BillStatementReport_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DataInitialize
     'ヘッダのタイトルを設定する
     'デザイン程度で設定するとミスる可能性を排除する為コードで設定する
@@ -109,6 +113,7 @@ Partial Public NotInheritable Class BillAllDeliverReport
     ' form such as 123-4567 hides the barcode. IsMatch throws if ZipCode is Nothing.
     If reg1.IsMatch(_customer.ZipCode) Then
       customerBarcode.Text = _customer.ZipCode
+      _isBarcodeZipCode = True
     Else
       customerBarcode.Visible = False
     End If
@@ -195,7 +200,7 @@ Partial Public NotInheritable Class BillAllDeliverReport
   Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageHeader.Format
     ' The customer, biller, balance and bank blocks print only on the first page; the barcode
     ' only for a seven-digit zip code.
-    customerBarcode.Visible = PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z")
+    customerBarcode.Visible = PageNumber = 1 AndAlso _isBarcodeZipCode
     txtBillerAddress.Visible = PageNumber = 1
     lblComment.Visible = PageNumber = 1
     lblPresentCharge.Visible = PageNumber = 1

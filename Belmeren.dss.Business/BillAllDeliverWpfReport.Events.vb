@@ -75,6 +75,10 @@ Partial Public NotInheritable Class BillAllDeliverWpfReport
     ''' <summary>
     ''' 初期化
     ''' </summary>
+    ' Set by DataInitialize when the zip code is one the barcode can print; the page header
+    ' reads it.
+    Private _isBarcodeZipCode As Boolean
+
     Private Sub BillStatementReport_DataInitialize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.DataInitialize
         'ヘッダのキャプションと可視設定
         SetHeaderCaptionAndVisiblity()
@@ -87,6 +91,7 @@ Partial Public NotInheritable Class BillAllDeliverWpfReport
         Dim regularExpression As New Regex("^[0-9]{7}\z")
         If regularExpression.IsMatch(_customer.ZipCode) Then
             customerBarcode.Text = _customer.ZipCode
+            _isBarcodeZipCode = True
         Else
             customerBarcode.Visible = False
         End If
@@ -145,7 +150,7 @@ Partial Public NotInheritable Class BillAllDeliverWpfReport
     ''' on every later page.
     ''' </summary>
     Private Sub PageHeader_Format(ByVal sender As Object, ByVal e As EventArgs) Handles PageHeader.Format
-        customerBarcode.Visible = (Me.PageNumber = 1 AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z"))        'バーコード印字
+        customerBarcode.Visible = (Me.PageNumber = 1 AndAlso _isBarcodeZipCode)        'バーコード印字
         txtBillerAddress.Visible = (Me.PageNumber = 1)       '請求先情報印字
         lblComment.Visible = (Me.PageNumber = 1)             '項目名印字
         lblPresentCharge.Visible = (Me.PageNumber = 1)       '項目名印字

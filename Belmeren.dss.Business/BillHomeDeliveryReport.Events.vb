@@ -130,6 +130,10 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
     ''' データの初期化後処理
     ''' </summary>
     ''' <remarks></remarks>
+    ' Set by DataInitialize when the zip code is one the barcode can print; the page header
+    ' reads it.
+    Private _isBarcodeZipCode As Boolean
+
     Private Sub BillStatementReport_DataInitialize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DataInitialize
         'データをセットする前に、各領域の表示設定を行う。
         SetHeaderCaptionAndVisiblity()
@@ -150,6 +154,7 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
         ' A Nothing ZipCode makes IsMatch throw.
         If rx.IsMatch(_customer.ZipCode) Then
             customerBarcode.Text = _customer.ZipCode
+            _isBarcodeZipCode = True
         Else
             customerBarcode.Visible = False
         End If
@@ -217,7 +222,7 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
     Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageHeader.Format
         ' This runs for every page, so header items are switched on for page 1 and off for every
         ' later page; the barcode is switched on only for a seven-digit zip code.
-        customerBarcode.Visible = (PageNumber = 1) AndAlso Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z")
+        customerBarcode.Visible = (PageNumber = 1) AndAlso _isBarcodeZipCode
         txtBillerAddress.Visible = (PageNumber = 1)
         lblComment.Visible = (PageNumber = 1)
         lblPresentCharge.Visible = (PageNumber = 1)

@@ -22,7 +22,7 @@ Partial Public NotInheritable Class BillReport
 
         ' The barcode (for a seven-digit zip code only), biller address, balance summary and bank
         ' account appear only on the first page.
-        customerBarcode.Visible = (PageNumber = 1) AndAlso System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z")
+        customerBarcode.Visible = (PageNumber = 1) AndAlso _isBarcodeZipCode
         txtBillerAddress.Visible = (PageNumber = 1)
         lblComment.Visible = (PageNumber = 1)
 

@@ -66,6 +66,10 @@ Partial Public NotInheritable Class BillReport
         End If
     End Sub
 
+    ' Set by DataInitialize when the zip code is one the barcode can print; the page header
+    ' reads it.
+    Private _isBarcodeZipCode As Boolean
+
     Private Sub BillReport_DataInitialize(sender As Object, e As EventArgs) Handles MyBase.DataInitialize
 
         ' Built through the parameterless constructor, there is no data to fill.
@@ -82,6 +86,7 @@ Partial Public NotInheritable Class BillReport
         ' The pattern anchors both ends, so only a value of exactly seven digits passes.
         If fm.IsMatch(_customer.ZipCode) Then
             customerBarcode.Text = _customer.ZipCode
+            _isBarcodeZipCode = True
         Else
             customerBarcode.Visible = False
         End If

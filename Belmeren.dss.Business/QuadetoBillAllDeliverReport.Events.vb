@@ -67,6 +67,10 @@ Partial Public NotInheritable Class QuadetoBillAllDeliverReport
     ' コンポーネントは初期化の呼び出しを必要とします。
     ' InitializeComponent() 呼び出しを記載するプロシージャを削除しないでください。
 
+    ' Set by DataInitialize when the zip code is one the barcode can print; the page header
+    ' reads it.
+    Private _isBarcodeZipCode As Boolean
+
     Private Sub BillStatementReport_DataInitialize(sender As System.Object, e As System.EventArgs) Handles MyBase.DataInitialize
         SetHeaderCaptionAndVisiblity()
         ' 請求書データのセット
@@ -78,6 +82,7 @@ Partial Public NotInheritable Class QuadetoBillAllDeliverReport
         Dim r_zip As New System.Text.RegularExpressions.Regex("^[0-9]{7}\z")
         If r_zip.IsMatch(_customer.ZipCode) Then
             Me.customerBarcode.Text = _customer.ZipCode
+            _isBarcodeZipCode = True
         Else
             Me.customerBarcode.Visible = False
         End If
@@ -141,7 +146,7 @@ Partial Public NotInheritable Class QuadetoBillAllDeliverReport
     Private Sub PageHeader_Format(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles PageHeader.Format
         ' These header parts print only on the first page.
-        customerBarcode.Visible = System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z") AndAlso PageNumber = 1
+        customerBarcode.Visible = _isBarcodeZipCode AndAlso PageNumber = 1
         txtBillerAddress.Visible = PageNumber = 1
         lblComment.Visible = PageNumber = 1
         lblPresentCharge.Visible = PageNumber = 1

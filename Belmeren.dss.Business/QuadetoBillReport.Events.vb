@@ -72,6 +72,10 @@ Partial Public NotInheritable Class QuadetoBillReport
         Me.customerBarcode.Style = GrapeCity.ActiveReports.SectionReportModel.BarCodeStyle.JapanesePostal
     End Sub
 
+    ' Set by DataInitialize when the zip code is one the barcode can print; the page header
+    ' reads it.
+    Private _isBarcodeZipCode As Boolean
+
     Private Sub BillReport_DataInitialize(sender As Object, e As System.EventArgs) Handles Me.DataInitialize
         ' With no statement nothing is filled in, and the designer layout prints as is. When a
         ' statement is set, _customer and _biller are used without a check, so both must be
@@ -91,6 +95,7 @@ Partial Public NotInheritable Class QuadetoBillReport
             ' to the barcode. A Nothing ZipCode makes IsMatch throw.
             If regexBarcode.IsMatch(_customer.ZipCode) Then
                 customerBarcode.Text = _customer.ZipCode
+                _isBarcodeZipCode = True
             Else
                 Me.customerBarcode.Visible = False
             End If
@@ -179,7 +184,7 @@ Partial Public NotInheritable Class QuadetoBillReport
         If _statement Is Nothing Then Exit Sub
 
         ' ヘッダー印字
-        Me.customerBarcode.Visible = (Me.PageNumber = 1) AndAlso System.Text.RegularExpressions.Regex.IsMatch(_customer.ZipCode, "^[0-9]{7}\z")
+        Me.customerBarcode.Visible = (Me.PageNumber = 1) AndAlso _isBarcodeZipCode
         Me.txtBillerAddress.Visible = (Me.PageNumber = 1)
         Me.lblComment.Visible = (Me.PageNumber = 1)
         Me.lblPresentCharge.Visible = (Me.PageNumber = 1)
