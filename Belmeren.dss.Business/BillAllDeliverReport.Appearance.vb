@@ -183,7 +183,7 @@ Partial Public NotInheritable Class BillAllDeliverReport
             ' the tax again.
             If Not Forms2.SystemInfo.IsVisiblePreviousCharge And Forms2.SystemInfo.IsShowTaxOfBillHeader Then
                 ' The caption takes the rate in force on the statement's closing date.
-                Me.lblPreviousCharge.Text = String.Format("内消費税({0}%)", Forms2.Tax.Create(_statement.EndDate, _statement.Sales).Rate)
+                Me.lblPreviousCharge.Text = String.Format("内消費税({0:0}%)", Forms2.Tax.Create(_statement.EndDate, _statement.Sales).Rate)
                 Me.lblPreviousCharge.Visible = True
                 ' "#,##0" groups thousands with no decimals, so 12345 prints as "12,345" and 0
                 ' prints as "0".
