@@ -619,31 +619,31 @@ Public NotInheritable Class DriverBillHistoryViewModel
         ' search runs.
         Me.Bills.Clear()
         Try
-        Await Task.Run(Sub()
-                           Try
-                               ' The new collection replaces the old one instead of being merged
-                               ' into it.
-                               Me.Bills = DriverDailyBills.Create(Me.Driver, Me.BeginDate, Me.EndDate)
-                               If Me.Bills.Any Then
-                                   ' The first bill is selected so Detail and Monthly become
-                                   ' available. On an empty result, Bill keeps its previous value.
-                                   Me.Bill = Me.Bills.First
-                               End If
-                           Catch ex As MySql.Data.MySqlClient.MySqlException
-                               ' Only error 1205 is handled, and the message treats it as a
-                               ' timeout. Other MySQL errors are rethrown and reported after the
-                               ' Await.
-                               If ex.Number = 1205 Then
-                                   MessageBox.Show($"タイムアウトが発生しました。{vbCrLf}条件を絞り込んでから再度検索してみてください。",
-                                                   "ドライバー請求履歴(日次)",
-                                                   MessageBoxButton.OK,
-                                                   MessageBoxImage.Warning)
-                                   Me.Bills = New ObjectModel.ObservableCollection(Of DriverDailyBill)
-                               Else
-                                   Throw
-                               End If
-                           End Try
-                       End Sub)
+            Await Task.Run(Sub()
+                               Try
+                                   ' The new collection replaces the old one instead of being merged
+                                   ' into it.
+                                   Me.Bills = DriverDailyBills.Create(Me.Driver, Me.BeginDate, Me.EndDate)
+                                   If Me.Bills.Any Then
+                                       ' The first bill is selected so Detail and Monthly become
+                                       ' available. On an empty result, Bill keeps its previous value.
+                                       Me.Bill = Me.Bills.First
+                                   End If
+                               Catch ex As MySql.Data.MySqlClient.MySqlException
+                                   ' Only error 1205 is handled, and the message treats it as a
+                                   ' timeout. Other MySQL errors are rethrown and reported after the
+                                   ' Await.
+                                   If ex.Number = 1205 Then
+                                       MessageBox.Show($"タイムアウトが発生しました。{vbCrLf}条件を絞り込んでから再度検索してみてください。",
+                                                       "ドライバー請求履歴(日次)",
+                                                       MessageBoxButton.OK,
+                                                       MessageBoxImage.Warning)
+                                       Me.Bills = New ObjectModel.ObservableCollection(Of DriverDailyBill)
+                                   Else
+                                       Throw
+                                   End If
+                               End Try
+                           End Sub)
         Catch ex As Exception
             MessageBox.Show($"検索に失敗しました。{vbCrLf}{ex.Message}",
                             "ドライバー請求履歴(日次)",
