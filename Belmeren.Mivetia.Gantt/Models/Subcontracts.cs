@@ -134,8 +134,8 @@ namespace Belmeren.Mivetia.Gantt.Models
 			sql.AppendLine( "); " );
 			using (var command = new MySqlCommand(sql.ToString()))
 			{
-				// Only records with Id zero are inserted; the new id is not read back, so a second
-				// save would insert them again.
+				// Only records with Id zero are inserted; the new id is read back, so a second
+				// save updates them rather than inserting them again.
 				foreach (var s in source.Where( s => s.Id == 0 ))
 				{
 					command.Parameters.Clear( );
@@ -149,6 +149,7 @@ namespace Belmeren.Mivetia.Gantt.Models
 					command.Parameters.AddWithValue( "@capacity", s.Capacity );
 
 					db.ExecuteNonQuery( command );
+					s.Id = (int)command.LastInsertedId;
 					s.IsModified = false;
 				}
 			}

@@ -210,6 +210,19 @@ namespace Belmeren.Tests.Gantt
         }
 
         /// <summary>
+        /// A new subcontract driver saved twice without reloading is stored once.
+        /// </summary>
+        [Fact]
+        public void ANewSubcontractDriverSavedTwiceIsStoredOnce()
+        {
+            var company = "外注運送" + NewId();
+            var added = new[] { new Subcontract(0, "C1", company, "足立100あ3", "外注三郎", "09011114444", "元請", "4t", 4000) };
+            Assert.True(Subcontracts.Update(added, new Subcontract[0]));
+            Assert.True(Subcontracts.Update(added, new Subcontract[0]));
+            Assert.Equal(added[0].Id, Assert.Single(Subcontracts.Create(company)).Id);
+        }
+
+        /// <summary>
         /// Packings: a name added on the screen is registered on save, a renamed one updated and a
         /// deleted one no longer listed.
         /// </summary>
