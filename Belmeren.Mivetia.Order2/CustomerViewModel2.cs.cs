@@ -254,9 +254,9 @@ namespace Belmeren.Mivetia.Order2
 
 					return _Customer;
 				}
-				// An empty value replacing a non-empty customer is not stored: the old data stays
+				// An empty value replacing an empty customer is not stored: the old instance stays
 				// and only notifications fire, so the screen re-reads its current values. A null
-				// value, or an empty one over an empty or null customer, is stored.
+				// value, or an empty one over a non-empty or null customer, is stored.
 				set
 				{
 					// 変更なし
@@ -264,7 +264,7 @@ namespace Belmeren.Mivetia.Order2
 
 					if (value?.IsEmpty == true)
 					{
-						if (_Customer?.IsEmpty == false)
+						if (_Customer?.IsEmpty == true)
 						{
 							// 単にブロードキャストする
 							RaisePropertyChanged(nameof(Customer));
@@ -1438,8 +1438,7 @@ namespace Belmeren.Mivetia.Order2
 				Mouse.OverrideCursor = Cursors.Wait;
 				try
 				{
-					// The Customer setter ignores an empty customer when the held one is
-					// non-empty, so clearing a filled box keeps its data.
+					// The Customer setter keeps the held customer only when it is already empty.
 					Customer = new Customer();
 
 					SelectedPacking = null;

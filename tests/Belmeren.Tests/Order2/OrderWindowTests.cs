@@ -93,6 +93,18 @@ namespace Belmeren.Tests.Order2
             Assert.Same(pattern, vm.ChargeViewModel.PatternInfo);
         }
 
+        [Fact]
+        public void TheClearCommandEmptiesAFilledCustomer()
+        {
+            var vm = new CustomerViewModel2(_operator);
+            vm.Customer = Customer.Create(BillTesting.CustomerId(BillTesting.NewAccount(_name)));
+
+            vm.ClearCommand.Execute();
+
+            Assert.True(vm.Customer.IsEmpty);
+            Assert.Equal(0, vm.CustomerId);
+        }
+
         /// <summary>
         /// The same stored customer in every place, pick-up at 10:00 and delivery at 15:00 today, a base price
         /// of 8000 and the driver.
