@@ -31,6 +31,7 @@ namespace Belmeren.Mivetia.Delivery
         private bool _IsDisposed;
         private bool _IsPeriodMode;
         private bool _IsWorking;
+        private int _filtering;
         private ObservableCollection<TDelivery> _OriginDeliveries;
         private OperatorInfo _OperatorInfo;
         private ObservableCollection<PatternInfo> _Patterns;
@@ -702,19 +703,20 @@ namespace Belmeren.Mivetia.Delivery
         }
 
         /// <summary>
-        /// Filter runs on a worker thread, so Deliveries is assigned from it. IsWorking brackets
-        /// the call so that the commands are disabled and the pattern listeners stay quiet
-        /// meanwhile.
+        /// Filter runs on a worker thread. IsWorking brackets the call so that the commands are
+        /// disabled and the pattern listeners stay quiet meanwhile. When calls overlap, only the
+        /// latest one assigns Deliveries and clears IsWorking.
         /// </summary>
         public async void SetDeliveries()
         {
             if (OriginDeliveries == null)
                 return;
+            var filtering = ++_filtering;
             IsWorking = true;
-            await Task.Run(() =>
-            {
-                Deliveries = Filter(OriginDeliveries);
-            });
+            var deliveries = await Task.Run(() => Filter(OriginDeliveries));
+            if (filtering != _filtering)
+                return;
+            Deliveries = deliveries;
             IsWorking = false;
         }
         public abstract void Update();

@@ -86,6 +86,7 @@ namespace Belmeren.Mivetia.Delivery
         #region Deliverers
 
         private ObservableCollection<Deliverer> _Deliverers;
+        private int _filtering;
 
         public ObservableCollection<Deliverer> Deliverers
         {
@@ -458,16 +459,20 @@ namespace Belmeren.Mivetia.Delivery
         }
 
         /// <summary>
-        /// Filtering runs off the UI thread. An earlier call and a later one can overlap, and the
-        /// first to finish clears IsWorking.
+        /// Filtering runs off the UI thread. An earlier call and a later one can overlap; only the
+        /// latest one assigns Deliverers and clears IsWorking.
         /// </summary>
         private async void SetDeliveries()
         {
             if (OriginDeliverers == null)
                 return;
 
+            var filtering = ++_filtering;
             IsWorking = true;
-            await Task.Run(() => Deliverers = Filter(OriginDeliverers));
+            var deliverers = await Task.Run(() => Filter(OriginDeliverers));
+            if (filtering != _filtering)
+                return;
+            Deliverers = deliverers;
             IsWorking = false;
         }
         /// <summary>

@@ -1,5 +1,8 @@
 using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
 using System.Linq;
+using System.Threading;
 using Belmeren.Mivetia.Common;
 using Belmeren.Mivetia.Delivery;
 using Xunit;
@@ -190,6 +193,42 @@ namespace Belmeren.Tests.Delivery
 
             Assert.False(delivery.IsChecked);
             Assert.Equal((int)SlipStatus.Finish, Convert.ToInt32(Scalar("select denpyou_status from d_denpyou where id = @p0", delivery.OrderId)));
+        }
+
+        [Fact]
+        public void AnEarlierFilterThatEndsLastDoesNotReplaceTheList()
+        {
+            var vm = new TwoFilters { Patterns = new ObservableCollection<Belmeren.dss.Business.PatternInfo> { new Belmeren.dss.Business.PatternInfo { Id = 1 } } };
+            vm.OriginDeliveries = new ObservableCollection<SpotDelivery> { new SpotDelivery(), new SpotDelivery() };
+
+            vm.SetDeliveries();
+            Assert.True(vm.Entered.Wait(10000));
+            vm.SetDeliveries();
+            Assert.True(SpinWait.SpinUntil(() => !vm.IsWorking, 10000));
+            vm.Gate.Set();
+
+            Assert.False(SpinWait.SpinUntil(() => vm.Deliveries.Count == 1, 1000));
+            Assert.Equal(2, vm.Deliveries.Count);
+        }
+
+        /// <summary>Its first filter on a worker waits for the gate and keeps one slip; the others keep all.</summary>
+        private sealed class TwoFilters : BaseDeliveryViewModel<SpotDelivery>
+        {
+            public readonly ManualResetEventSlim Entered = new ManualResetEventSlim(), Gate = new ManualResetEventSlim();
+            private int _calls;
+
+            protected override ObservableCollection<SpotDelivery> Filter(IEnumerable<SpotDelivery> origin)
+            {
+                if (Interlocked.Increment(ref _calls) != 2) return new ObservableCollection<SpotDelivery>(origin);
+                Entered.Set();
+                Gate.Wait();
+                return new ObservableCollection<SpotDelivery>(origin.Take(1));
+            }
+
+            public override bool CanAlocate() => false;
+            public override void Alocate() { }
+            public override void Detail() { }
+            public override void Update() { }
         }
     }
 }
