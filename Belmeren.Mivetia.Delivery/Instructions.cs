@@ -149,6 +149,7 @@ namespace Belmeren.Mivetia.Delivery
                 {
                     try
                     {
+                        db.BeginTransaction(IsolationLevel.RepeatableRead);
                         foreach (var instruction in instructions)
                         {
                             // The command is reused for each instruction, so old parameters must

@@ -154,6 +154,17 @@ namespace Belmeren.Tests.Delivery
         }
 
         [Fact]
+        public void ABatchDeleteThatFailsPartwayDeletesNone()
+        {
+            NewInstruction().Regist(SignedIn.OperatorId);
+            var listed = Instructions.Create(DateTime.Today, DateTime.Today.AddDays(2), _driverId).Single();
+
+            Assert.ThrowsAny<Exception>(() => Instructions.Delete(new[] { listed, null }, SignedIn.OperatorId));
+
+            Assert.Single(Instructions.Create(DateTime.Today, DateTime.Today.AddDays(2), _driverId));
+        }
+
+        [Fact]
         public void TheListStillFiltersItsDriversByGroupAfterASearch()
         {
             var name = "指示組" + Unique(4);
