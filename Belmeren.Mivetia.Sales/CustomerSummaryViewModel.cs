@@ -196,8 +196,8 @@ namespace Belmeren.Mivetia.Sales.ViewModels
             if (SystemInfo.HasInstance)
             {
                 Prefectures = SystemInfo.PrefectureCollection;
-                // The blank entry is inserted into the collection held by SystemInfo itself, so
-                // each call adds another entry at the front.
+                // PrefectureCollection hands out a new copy on each read, so the blank entry goes
+                // into this screen's list alone, once per call.
                 Prefectures.Insert(0, new Prefecture(-1, ""));
                 Customer.PrefectureId = Prefectures.First().Id;
             }
