@@ -1178,14 +1178,13 @@ namespace Belmeren.dss.Business
 			driver.UpdateDate = default;
 			driver.UpdateName = "";
 
-			// DeepCopy already copied the payment list; clearing it and re-adding the source items
-			// means the clone holds the same Paiment instances as this driver, and setting Id to 0
-			// below changes them on the source too.
+			// The payment list is refilled with copies of this driver's payments, so setting Id to 0
+			// below leaves this driver's own payments as they are.
 			driver.Paiments?.Clear();
 
 			if (this.Paiments != null)
 			{
-				foreach (var paiment in this.Paiments)
+				foreach (var paiment in CommonModule.DeepCopy(this.Paiments))
 				{
 					// An Id of 0 marks each payment as not yet stored, so the clone's payments are
 					// saved as new rows.
