@@ -143,8 +143,9 @@ namespace Belmeren.Mivetia.Sales {
                         // returned by SalesSummaries2.
                         foreach( var summary in list ) {
                             if( seikyuu.Any(c => c.CustomerCode == summary.CustomerCode) ) {
-                                // ０円の請求
-                                if( seikyuu.Any(c => c.Sales == 0) ) {
+                                // ０円の請求: a customer whose own statement comes to zero
+                                // keeps its summed totals; other customers' statements play no part.
+                                if( !seikyuu.Any(c => c.CustomerCode == summary.CustomerCode && c.Sales == 0) ) {
                                     var cash = seikyuu.First(c => c.CustomerCode == summary.CustomerCode).Sales;
                                     if( summary.Total != cash ) {
                                         // The difference is taken out of Tax so that Total matches

@@ -100,6 +100,24 @@ namespace Belmeren.Tests.Sales
             Assert.Equal("SLS一般便", Assert.Single(north.Summaries).PatternName);
         }
 
+        /// <summary>
+        /// Summed by bill, each customer's total is brought to its own May bill, the difference taken
+        /// off the tax, whatever the other customers' bills are.
+        /// </summary>
+        [Fact]
+        public void ByBillEachCustomersTotalIsBroughtToItsOwnBill()
+        {
+            SalesData.Execute("update d_seikyuu_detail set present_charge = 22400 where id = (select id from d_seikyuu where seikyuu_code = 'SLS-BA05')");
+            var viewModel = Open();
+            viewModel.BeginDate = new DateTime(2024, 5, 1);
+            viewModel.IsAccountBase = true;
+
+            var north = Search(viewModel)[0];
+
+            Assert.Equal(22400m, north.Total);
+            Assert.Equal(1900m, north.Tax);
+        }
+
         [Fact]
         public void CashOnlyLeavesOutTheSlipsBilledMonthly()
         {
