@@ -429,11 +429,8 @@ Public Class RequestTranporter
         ' so result stays Nothing.
         If dt?.Rows.Count <> 0 Then
             Dim dr As DataRow = dt?.Rows(0)
-            ' Initializer order matters because setting OrderId to a nonzero id triggers
-            ' SetOrderData. When the order is found, the members set above OrderId (CarNumber,
-            ' DeliverAppoint, DeliverDate, DeliverNote, IssueDate) end up with order data and
-            ' today's date. The members set after it (OrderNote and the Receipt ones) keep the
-            ' saved values. Moving OrderId in this list changes which values survive.
+            ' The id goes into the field, not through OrderId, whose setter would reload the
+            ' order's data (SetOrderData) over the saved values.
             result = New RequestTranporter With {
                 .CargoText = CType(dr("cargo").ToString(), String), '貨物欄
                 .CarNumber = CType(dr("car_number").ToString(), String),
@@ -444,7 +441,7 @@ Public Class RequestTranporter
                 .IssueDate = CType(dr, DataRow).ToDateTime("issue_date"),          '発行日付
                 .MaterialText = CType(dr("material").ToString(), String),
                 .Number = CType(dr("number").ToString(), String),
-                .OrderId = CType(dr, DataRow).ToInt32("denpyou_id"),
+                ._OrderId = CType(dr, DataRow).ToInt32("denpyou_id"),
                 .OrderNote = CType(dr("order_note").ToString(), String),
                 .PackingText = CType(dr("packing").ToString(), String),
                 .ReceiptAppoint = CType(dr("receipt_appoint").ToString(), String),
