@@ -123,9 +123,9 @@ Public NotInheritable Class AgreedControl
     End Sub
 
     Private Sub SetReadOnlyControls()
-        ' Only the EDITING state makes the box read-only on AliceBlue; any other state leaves it
-        ' editable on white.
-        Dim mode As Boolean = (_editStatus = Forms2.EditState.Edit)
+        ' Only the EDITING state leaves the box editable on white; any other state makes it
+        ' read-only on AliceBlue, as the designer locks it.
+        Dim mode As Boolean = (_editStatus <> Forms2.EditState.Edit)
         numAgreed.ReadOnly = mode
         numAgreed.BackColor = If(mode, Color.AliceBlue, Color.White)
     End Sub
