@@ -116,12 +116,14 @@ Partial Public NotInheritable Class BillHomeDeliveryReport
             encoder.Frames.Add(BitmapFrame.Create(DirectCast(_biller.CorporateSeal, BitmapSource)))
 
             'ストリーム変換
-            Using stream As New System.IO.MemoryStream()
-                ' Re-encoding as PNG turns the WPF bitmap into bytes that System.Drawing can
-                ' load into the report picture.
-                encoder.Save(stream)
-                pictureSeal.Image = System.Drawing.Image.FromStream(stream)
-            End Using
+            ' The image reads the stream from its start and needs it for as long as it lives, so
+            ' the stream is rewound and left open.
+            Dim stream As New System.IO.MemoryStream()
+            ' Re-encoding as PNG turns the WPF bitmap into bytes that System.Drawing can
+            ' load into the report picture.
+            encoder.Save(stream)
+            stream.Position = 0
+            pictureSeal.Image = System.Drawing.Image.FromStream(stream)
         End If
     End Sub
 
