@@ -85,12 +85,14 @@ Partial Public NotInheritable Class BillAllDeliverReport
     _biller.SetSeal()
     ' SetSeal may leave no seal, and then no picture is set.
     If _biller.CorporateSeal IsNot Nothing Then
-      Using ms = New System.IO.MemoryStream()
-        Dim encoder = New System.Windows.Media.Imaging.PngBitmapEncoder()
-        encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(CType(_biller.CorporateSeal, System.Windows.Media.Imaging.BitmapSource)))
-        encoder.Save(ms)
-        Me.pictureSeal.Image = System.Drawing.Image.FromStream(ms)
-      End Using
+      ' The image reads the stream from its start and needs it for as long as it lives, so the
+      ' stream is rewound and left open.
+      Dim ms = New System.IO.MemoryStream()
+      Dim encoder = New System.Windows.Media.Imaging.PngBitmapEncoder()
+      encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(CType(_biller.CorporateSeal, System.Windows.Media.Imaging.BitmapSource)))
+      encoder.Save(ms)
+      ms.Position = 0
+      Me.pictureSeal.Image = System.Drawing.Image.FromStream(ms)
     End If
   End Sub
 

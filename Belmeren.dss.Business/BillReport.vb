@@ -54,15 +54,16 @@ Partial Public NotInheritable Class BillReport
         _biller.SetSeal()
         If _biller.CorporateSeal IsNot Nothing Then
             ' The seal is re-encoded as PNG to turn the WPF bitmap into a System.Drawing image
-            ' for the picture control.
-            Using msPicture As New IO.MemoryStream
-                Dim pngEncoder = New System.Windows.Media.Imaging.PngBitmapEncoder()
-                pngEncoder.Frames.Add(
-                    System.Windows.Media.Imaging.BitmapFrame.Create(
-                        _biller.CorporateSeal))
-                pngEncoder.Save(msPicture)
-                pictureSeal.Image = Drawing.Image.FromStream(msPicture)
-            End Using
+            ' for the picture control. The image reads the stream from its start and needs it for
+            ' as long as it lives, so the stream is rewound and left open.
+            Dim msPicture As New IO.MemoryStream
+            Dim pngEncoder = New System.Windows.Media.Imaging.PngBitmapEncoder()
+            pngEncoder.Frames.Add(
+                System.Windows.Media.Imaging.BitmapFrame.Create(
+                    _biller.CorporateSeal))
+            pngEncoder.Save(msPicture)
+            msPicture.Position = 0
+            pictureSeal.Image = Drawing.Image.FromStream(msPicture)
         End If
     End Sub
 

@@ -38,14 +38,16 @@ Partial Public NotInheritable Class BillTotalReport
         _biller.SetSeal()
         If _biller.CorporateSeal IsNot Nothing Then
             ' BitmapImage => Imageへの変換処理
-            Using memoryStream = New IO.MemoryStream
-                ' The seal arrives as a WPF bitmap. Encoding it to PNG lets GDI+ read it as
-                ' the Image the Picture control takes.
-                Dim encoder = New System.Windows.Media.Imaging.PngBitmapEncoder
-                encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(_biller.CorporateSeal))
-                encoder.Save(memoryStream)
-                pictureSeal.Image = System.Drawing.Image.FromStream(memoryStream)
-            End Using
+            ' The Image reads the stream from its start and needs it for as long as it lives, so
+            ' the stream is rewound and left open.
+            Dim memoryStream = New IO.MemoryStream
+            ' The seal arrives as a WPF bitmap. Encoding it to PNG lets GDI+ read it as
+            ' the Image the Picture control takes.
+            Dim encoder = New System.Windows.Media.Imaging.PngBitmapEncoder
+            encoder.Frames.Add(System.Windows.Media.Imaging.BitmapFrame.Create(_biller.CorporateSeal))
+            encoder.Save(memoryStream)
+            memoryStream.Position = 0
+            pictureSeal.Image = System.Drawing.Image.FromStream(memoryStream)
         End If
     End Sub
 
