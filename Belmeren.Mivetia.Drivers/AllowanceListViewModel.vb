@@ -439,6 +439,7 @@ Public NotInheritable Class AllowanceListViewModel
             ' The list is reloaded before the new snapshot is taken, so the snapshot carries
             ' the Ids of the rows just registered.
             _Allowances = Global.Belmeren.dss.Business.Allowances.Create()
+            RaisePropertyChanged("Allowances")
             _originAllowances = CommonModule.DeepCopy(Allowances)
 
         Finally

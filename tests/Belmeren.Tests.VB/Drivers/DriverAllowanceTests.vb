@@ -68,6 +68,26 @@ Namespace Drivers
         End Sub
 
         <Fact>
+        Public Sub AnEditMadeInTheListAfterAnUpdateIsStoredByTheNextUpdate()
+            DriverData.Prepare()
+            Using New AnsweredDialogs("Belmeren.dss.Business.AllowanceListViewModel.Add", "Belmeren.dss.Business.AllowanceListViewModel.Update")
+                Using viewModel As New AllowanceListViewModel()
+                    ' The grid shows the collection the view model last announced.
+                    Dim shown = viewModel.Allowances
+                    AddHandler viewModel.PropertyChanged, Sub(sender, e) If e.PropertyName = "Allowances" Then shown = viewModel.Allowances
+                    viewModel.NewName = "DRV新手当"
+                    viewModel.AddCommand.Execute()
+                    viewModel.UpdateCommand.Execute()
+
+                    shown.Single(Function(a) a.Name = "DRV新手当").DefaultPrice = 500D
+                    viewModel.UpdateCommand.Execute()
+
+                    Assert.Equal(500D, Allowances.Create().Single(Function(a) a.Name = "DRV新手当").DefaultPrice)
+                End Using
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AnAllowancesChangedCalculationSubjectIsStored()
             DriverData.Prepare()
             Dim rider = DriverData.AddDriver("DRV43", "手当三郎")
