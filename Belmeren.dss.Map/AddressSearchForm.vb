@@ -189,7 +189,7 @@ Public NotInheritable Class AddressSearchForm
                     _placies.Add(New AddressInfo() With {.LowerName = value.Trim()})
                 Next
                 Try
-                    Me.ResumeLayout()
+                    Me.SuspendLayout()
                     treeAddress.BeginUpdate()
                     ' Old children are replaced, so a repeated double-click reloads the level
                     ' instead of duplicating it.
@@ -201,7 +201,7 @@ Public NotInheritable Class AddressSearchForm
                     lblAddress.Text = address
                 Finally
                     treeAddress.EndUpdate()
-                    Me.SuspendLayout()
+                    Me.ResumeLayout()
                 End Try
                 ' With no lower names the lowest level is reached, and the dialog is accepted at
                 ' once.

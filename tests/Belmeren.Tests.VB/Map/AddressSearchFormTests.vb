@@ -39,6 +39,27 @@ Namespace Map
             End Using
         End Sub
 
+        ''' <summary>
+        ''' Double-clicking a node loads the names below it and leaves the form laying out: a wider form
+        ''' still stretches the table docked over it.
+        ''' </summary>
+        <Fact>
+        Public Sub TheFormStillLaysOutAfterANodeIsDoubleClicked()
+            Using form As New AddressSearchForm(CreateOperator(), "東京都千代田区丸の内")
+                form.Show()
+                Application.DoEvents()
+                Dim tree = DirectCast(form.Controls.Find("treeAddress", True).Single(), TreeView)
+                Dim node = tree.Nodes.Cast(Of TreeNode)().Single(Function(n) n.Text = "東京都")
+                GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                    Invoke(tree, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 2, 0, 0)})
+                Assert.NotEmpty(node.Nodes)
+
+                form.Width += 100
+
+                Assert.Equal(form.ClientSize.Width, form.Controls("tableBase").Width)
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
