@@ -853,11 +853,7 @@ Public NotInheritable Class MapControl
 
                     isValid = True
                 End If
-                ' If the first address fails to resolve, no stops are loaded. After one resolves,
-                ' later failures are just skipped.
-                If Not isValid Then
-                    Exit For
-                End If
+                ' An address that fails to resolve is skipped, the first as well as a later one.
             Next
             If isValid AndAlso _Centering Then
 

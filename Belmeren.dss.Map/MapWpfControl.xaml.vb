@@ -778,10 +778,8 @@ Public NotInheritable Class MapWpfControl
 				index += 1
 				result = True
 			End If
-			' If the first address does not resolve, the loop ends with no stops. Once one
-			' stop has resolved, later unresolved addresses are skipped: "A", bad, "B" gives A
-			' and B.
-			If result = False Then Exit Sub
+			' An unresolved address is skipped, the first as well as a later one: bad, "A", "B"
+			' and "A", bad, "B" both give A and B.
 		Next
 
 		If result Then

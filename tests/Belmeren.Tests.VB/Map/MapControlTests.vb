@@ -31,12 +31,12 @@ Namespace Map
         End Sub
 
         ''' <summary>
-        ''' Stops that the server does not know are skipped once one stop was found; when the first
-        ''' one is unknown, no stop is kept.
+        ''' Stops that the server does not know are skipped, the first as well as a later one; the
+        ''' others are kept.
         ''' </summary>
         <Theory>
         <InlineData(2, "東京都港区六本木", "架空県架空市", "東京都中央区銀座")>
-        <InlineData(0, "架空県架空市", "東京都港区六本木", "東京都中央区銀座")>
+        <InlineData(2, "架空県架空市", "東京都港区六本木", "東京都中央区銀座")>
         Public Sub UnknownStopsAreSkipped(expected As Integer, first As String, second As String, third As String)
             Using form As New Form()
                 Dim map = ShowMap(form)
