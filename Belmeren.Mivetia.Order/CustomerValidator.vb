@@ -67,13 +67,13 @@ Public NotInheritable Class CustomerValidator
     Public ReadOnly Property ErrorMessage As String
         Get
             'レジ誘導の場合
-            If _customer.CustomerType = CustomerType.StopAt Then
+            If _customer.CustomerType = CustomerType.StopAt AndAlso _ErrorMessage <> "" Then
                 'n番目を付加する
                 Dim message = String.Format("{0:d}番目の", _customer.OrderNo)
 
                 ' For Alternative customers the order number, formatted with the "d" specifier, is
-                ' put in front of the stored message.
-                _ErrorMessage = message & _ErrorMessage
+                ' put in front of the stored message on each read; a passing run gives "".
+                Return message & _ErrorMessage
             End If
 
             Return _ErrorMessage
