@@ -74,8 +74,12 @@ Public Class QuavetoImporter
                         account.OrderNo = DeliveryOrderNo.Account
                         newOrder.Account = account
 
-                        ' Column C must match a prefecture name exactly. With no match, First
-                        ' throws instead of taking the message-and-stop path.
+                        ' Columns C and N must match a prefecture name exactly; a row with no match
+                        ' is told and stops the import.
+                        If Not prefectures.Any(Function(p) p.Name = GetCellString(cells, 2)) Then
+                            MessageBox.Show($"{r.Index + 1}行目、積込の都道府県「{GetCellString(cells, 2)}」が不正です。確認してください。", "伝票一括登録", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                            Exit For
+                        End If
                         Dim shipper As Customer = New Customer With {
                             .CustomerType = CustomerType.Receipt,
                             .OrderNo = DeliveryOrderNo.Receipt,
@@ -98,6 +102,10 @@ Public Class QuavetoImporter
                         newOrder.ReceiptScheduler = New Scheduler() With {.ScheduledDate = receiptDate,
                                                                           .FinishDate = receiptDate}
 
+                        If Not prefectures.Any(Function(p) p.Name = GetCellString(cells, 13)) Then
+                            MessageBox.Show($"{r.Index + 1}行目、降ろしの都道府県「{GetCellString(cells, 13)}」が不正です。確認してください。", "伝票一括登録", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                            Exit For
+                        End If
                         Dim receiver As Customer = New Customer With {
                             .CustomerType = CustomerType.Deliver,
                             .OrderNo = DeliveryOrderNo.Deliver,

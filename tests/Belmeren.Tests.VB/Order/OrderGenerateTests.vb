@@ -240,7 +240,7 @@ Namespace Order
             Customer("QV000001", "取込依頼主", "QV000000")
 
             Dim viewModel = Import("QuavetoImporter", "quaveto-prefecture.xlsx")
-            Assert.Single(WpfStandIns.Shown)
+            Assert.Equal({"伝票一括登録: 2行目、積込の都道府県「東京」が不正です。確認してください。"}, WpfStandIns.Shown)
             Assert.True(viewModel.ImportCommand.CanExecute)
         End Sub
 
