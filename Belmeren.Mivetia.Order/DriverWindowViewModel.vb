@@ -10,7 +10,7 @@ Imports Belmeren.Tools.Utilities
 ''' <summary>
 ''' Drives the dispatch screen. Rows come from the model as one DataView, and the group and
 ''' spot/charter choices only change its RowFilter. Reloading starts once OperatorInfo is set and
-''' then repeats every minute.
+''' then repeats every minute until the view model is disposed.
 ''' </summary>
 Public NotInheritable Class DriverWindowViewModel
     Inherits BaseViewModel
@@ -129,6 +129,12 @@ Public NotInheritable Class DriverWindowViewModel
         If SystemInfo.HasInstance Then
             _model = New DriverDelivererModel
         End If
+    End Sub
+
+    Protected Overrides Sub Dispose(disposing As Boolean)
+        MyBase.Dispose(disposing)
+        ' The window is closed: the reload timer stops with it.
+        _dispatcherTimer.Stop()
     End Sub
 
 #End Region
@@ -338,7 +344,8 @@ Public NotInheritable Class DriverWindowViewModel
     End Sub
 
     Private Sub SetDispatcherTimer()
-        ' 配車画面更新タイマ
+        ' 配車画面更新タイマ (a second sign-in stops the timer it replaces)
+        _dispatcherTimer.Stop()
         _dispatcherTimer = New DispatcherTimer(DispatcherPriority.Normal)
         ' Hours 0, minutes 1, seconds 0: one reload per minute.
         _dispatcherTimer.Interval = New TimeSpan(0, 1, 0)

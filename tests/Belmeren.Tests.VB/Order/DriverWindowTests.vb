@@ -50,6 +50,19 @@ Namespace Order
             Assert.Equal("東京駅八重洲口/午後から", CStr(Scalar("select concat(place, '/', memo) from d_rider where rider_id = @p0", busy)))
         End Sub
 
+        ''' <summary>Signing in again leaves one reload timer running, and closing the window stops it.</summary>
+        <Fact>
+        Public Sub OneReloadTimerRunsAndClosingStopsIt()
+            Dim timer = Function(vm As DriverWindowViewModel) DirectCast(GetType(DriverWindowViewModel).GetField("_dispatcherTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(vm), System.Windows.Threading.DispatcherTimer)
+            Dim viewModel As New DriverWindowViewModel With {.OperatorInfo = SignedIn}
+            Dim first = timer(viewModel)
+            viewModel.OperatorInfo = SignedIn
+            Assert.False(first.IsEnabled)
+            Assert.True(timer(viewModel).IsEnabled)
+            viewModel.Dispose()
+            Assert.False(timer(viewModel).IsEnabled)
+        End Sub
+
     End Class
 
 End Namespace
