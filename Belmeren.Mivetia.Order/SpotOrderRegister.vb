@@ -1573,7 +1573,7 @@ Public NotInheritable Class SpotOrderRegister
                 Return True
         End Select
 
-        If Order.Status = SlipStatus.Reserved AndAlso Order.Drivers Is Nothing Then
+        If Order.Drivers Is Nothing Then
             Return True
         End If
 

@@ -100,6 +100,20 @@ Namespace Order
             Assert.True(viewModel.PaymentViewModel.IsMonthlyCharge)
         End Sub
 
+        ''' <summary>A fixed slip updated without a drivers' list is saved, its drivers left as they are.</summary>
+        <Fact>
+        Public Sub AFixedSlipUpdatedWithoutDriversIsSaved()
+            Dim code = Unique("HD")
+            NewCustomer(code, "宅配更新テスト", "タクハイ", billedToItself:=True)
+            Execute("insert into d_denpyou (denpyou_code, denpyou_status, denpyou_shubetsu_id, sakujo_flg, touroku_date, update_date) values (@p0, 10, @p1, 0, now(), '2024-04-01 10:00:00')", code, CInt(SlipTypes.HomeDelivery))
+            Dim order As New SpotOrder With {.OrderId = CInt(Scalar("select id from d_denpyou where denpyou_code = @p0", code)), .SlipType = SlipTypes.HomeDelivery, .Status = Belmeren.Mivetia.Common.SlipStatus.Fixed,
+                .UpdateDate = New Date(2024, 4, 1, 10, 0, 0), .Client = Customer.Create(code), .Receipt = Customer.Create(code), .Deliver = Customer.Create(code), .Account = Customer.Create(code)}
+            order.Receipt.OrderNo = DeliveryOrderNo.Receipt
+            order.Deliver.OrderNo = DeliveryOrderNo.Deliver
+            order.Account.OrderNo = DeliveryOrderNo.Account
+            Assert.True(order.UpdateHomeDelivery(SignedIn.OperatorId))
+        End Sub
+
     End Class
 
 End Namespace
