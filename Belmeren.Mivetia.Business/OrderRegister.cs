@@ -1375,9 +1375,8 @@ namespace Belmeren.dss.Business {
                 return true;
             }
 
-            // Drivers may be null only for Reserved slips. Any other status dereferences Drivers
-            // below.
-            if (_order.Status == SlipStatus.Reserved && _order.Drivers == null) {
+            // A slip without a drivers' list leaves its drivers as they are, whatever its status.
+            if (_order.Drivers == null) {
                 return true;
             }
             if (_order.Drivers.OrderId == 0 && _order.OrderId != 0) {

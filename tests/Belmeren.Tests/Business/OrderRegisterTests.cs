@@ -122,5 +122,29 @@ namespace Belmeren.Tests.Business
                 Assert.Equal(0, Customer.Create(db, int.MaxValue).Id);
             }
         }
+
+        [Fact]
+        public void AFixedOrderWithoutDriversIsRegistered()
+        {
+            var name = "確定" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            var client = NewCustomer(CustomerType.Client, name);
+            var order = new Order { SlipType = SlipTypes.Spot, Status = Belmeren.Mivetia.Common.SlipStatus.Fixed, PaymentWay = PaymentWay.Cash, PatternId = 1 };
+            var register = new OrderRegister(order);
+            register.SetClient(client);
+            register.SetReceipt(NewCustomer(CustomerType.Receipt, name));
+            register.SetDeliver(NewCustomer(CustomerType.Deliver, name));
+            register.SetAccount(NewCustomer(CustomerType.Account, name));
+
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            {
+                db.BeginTransaction();
+                var generator = CustomerCodeGenerator.Create(db);
+                client.Id = client.AccountId = generator.NewId;
+                client.Code = generator.NewCustomerCode;
+                Assert.Equal(1, db.ExecuteNonQuery(OrderUpdater.GetInsertCustomer(client, 1)));
+                Assert.True(register.Regist(db, 1));
+                db.Commit();
+            }
+        }
     }
 }
