@@ -25,19 +25,17 @@ namespace Belmeren.Tests.Business
             };
         }
 
-        [Fact]
-        public void RegistersAnOrderForANewCustomerAndReadsItBack()
+        /// <summary>Registers the order for a new client of the name (receipt, deliver and account the same business); returns the client.</summary>
+        private static Customer RegistForNewClient(Order order, string name, Action<OrderRegister> prepare = null)
         {
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString)) SystemInfo.Reset(db);
-            var name = "依頼主" + Guid.NewGuid().ToString("N").Substring(0, 8);
             var client = NewCustomer(CustomerType.Client, name);
-            var order = new Order { SlipType = SlipTypes.Spot, Status = Belmeren.Mivetia.Common.SlipStatus.Accepted, PaymentWay = PaymentWay.Cash, PatternId = 1, OrderNote = "テスト伝票" };
             var register = new OrderRegister(order);
             register.SetClient(client);
             // Receipt, deliver and account are the same business as the client, so they take its new id.
             register.SetReceipt(NewCustomer(CustomerType.Receipt, name));
             register.SetDeliver(NewCustomer(CustomerType.Deliver, name));
             register.SetAccount(NewCustomer(CustomerType.Account, name));
+            prepare?.Invoke(register);
 
             using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
             {
@@ -50,6 +48,16 @@ namespace Belmeren.Tests.Business
                 Assert.True(register.Regist(db, 1));
                 db.Commit();
             }
+            return client;
+        }
+
+        [Fact]
+        public void RegistersAnOrderForANewCustomerAndReadsItBack()
+        {
+            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString)) SystemInfo.Reset(db);
+            var name = "依頼主" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            var order = new Order { SlipType = SlipTypes.Spot, Status = Belmeren.Mivetia.Common.SlipStatus.Accepted, PaymentWay = PaymentWay.Cash, PatternId = 1, OrderNote = "テスト伝票" };
+            var client = RegistForNewClient(order, name);
 
             Assert.NotEqual(0, order.OrderId);
             Assert.StartsWith("SP" + DateTime.Now.ToString("yyMMdd"), order.Code);
@@ -80,27 +88,13 @@ namespace Belmeren.Tests.Business
         {
             using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString)) SystemInfo.Reset(db);
             var name = "届先" + Guid.NewGuid().ToString("N").Substring(0, 8);
-            var client = NewCustomer(CustomerType.Client, name);
             var order = new Order { SlipType = SlipTypes.Spot, Status = Belmeren.Mivetia.Common.SlipStatus.Accepted, PaymentWay = PaymentWay.Cash, PatternId = 1 };
-            var register = new OrderRegister(order);
-            register.SetClient(client);
-            register.SetReceipt(NewCustomer(CustomerType.Receipt, name));
-            register.SetDeliver(NewCustomer(CustomerType.Deliver, name));
-            register.SetAccount(NewCustomer(CustomerType.Account, name));
-            register.DeliverScheduler.FinishDate = DateTime.Today;
-            register.DeliverScheduler.Sex = ItemDef.Sex.Female;
-            register.DeliverScheduler.Sign = ItemDef.SignTypes.Sign;
-
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
+            RegistForNewClient(order, name, register =>
             {
-                db.BeginTransaction();
-                var generator = CustomerCodeGenerator.Create(db);
-                client.Id = client.AccountId = generator.NewId;
-                client.Code = generator.NewCustomerCode;
-                Assert.Equal(1, db.ExecuteNonQuery(OrderUpdater.GetInsertCustomer(client, 1)));
-                Assert.True(register.Regist(db, 1));
-                db.Commit();
-            }
+                register.DeliverScheduler.FinishDate = DateTime.Today;
+                register.DeliverScheduler.Sex = ItemDef.Sex.Female;
+                register.DeliverScheduler.Sign = ItemDef.SignTypes.Sign;
+            });
 
             using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
             using (var command = new MySqlCommand("select sex_id, sign_id from d_denpyou_kokyaku where denpyou_id = @id and order_no = @order_no;"))
@@ -127,24 +121,8 @@ namespace Belmeren.Tests.Business
         public void AFixedOrderWithoutDriversIsRegistered()
         {
             var name = "確定" + Guid.NewGuid().ToString("N").Substring(0, 8);
-            var client = NewCustomer(CustomerType.Client, name);
             var order = new Order { SlipType = SlipTypes.Spot, Status = Belmeren.Mivetia.Common.SlipStatus.Fixed, PaymentWay = PaymentWay.Cash, PatternId = 1 };
-            var register = new OrderRegister(order);
-            register.SetClient(client);
-            register.SetReceipt(NewCustomer(CustomerType.Receipt, name));
-            register.SetDeliver(NewCustomer(CustomerType.Deliver, name));
-            register.SetAccount(NewCustomer(CustomerType.Account, name));
-
-            using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString))
-            {
-                db.BeginTransaction();
-                var generator = CustomerCodeGenerator.Create(db);
-                client.Id = client.AccountId = generator.NewId;
-                client.Code = generator.NewCustomerCode;
-                Assert.Equal(1, db.ExecuteNonQuery(OrderUpdater.GetInsertCustomer(client, 1)));
-                Assert.True(register.Regist(db, 1));
-                db.Commit();
-            }
+            RegistForNewClient(order, name);
         }
     }
 }
