@@ -182,7 +182,12 @@ Public Class QuavetoImporter
                         ' The single driver from column Y goes into position 1.
                         newOrder.Drivers.SetDriver(dr, 1)
 
-                        ' Column AD must match a pattern name exactly, or First throws.
+                        ' Column AD must match a pattern name exactly; a row with no match is told
+                        ' and stops the import.
+                        If Not patterns.Any(Function(p) p.Name = GetCellString(cells, 29)) Then
+                            MessageBox.Show($"{r.Index + 1}行目、配送種別 {GetCellString(cells, 29)} はマスタに存在しません。確認してください。", "伝票一括登録", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                            Exit For
+                        End If
                         Dim pattern As PatternInfo = patterns.First(Function(p) p.Name = GetCellString(cells, 29))
 
                         Dim orderCharge As New Charge()

@@ -244,6 +244,20 @@ Namespace Order
             Assert.True(viewModel.ImportCommand.CanExecute)
         End Sub
 
+        ''' <summary>A Quaveto row with a pattern name the master doesn't know is told and stops the reading, keeping the rows before it.</summary>
+        <Fact>
+        Public Sub QuavetoRowWithAnUnknownPatternIsToldKeepingTheRowsBefore()
+            Customer("QV000000", "取込請求先")
+            Customer("QV000001", "取込依頼主", "QV000000")
+            Driver("QVD01", "取込ドライバー")
+            Pattern("取込便", 12000D)
+
+            Dim viewModel = Import("QuavetoImporter", "quaveto-pattern.xlsx")
+            Assert.Equal({"伝票一括登録: 3行目、配送種別 未登録便 はマスタに存在しません。確認してください。"}, WpfStandIns.Shown)
+            Assert.Equal({2}, viewModel.Orders.Select(Function(o) o.RowNumber))
+            Assert.True(viewModel.ImportCommand.CanExecute)
+        End Sub
+
         ''' <summary>
         ''' Dalvenex's sheet: header rows are skipped, load and unload times (AM, 早朝, a clock time) are added to the
         ''' dates, finished orders register with their driver; the first row with a bad value (here an unknown
