@@ -776,8 +776,8 @@ Public NotInheritable Class SpotOrderRegister
 
         Dim deliverDate As Date? = Order.DeliverScheduler.ScheduledDate
         Dim receiptDate As Date? = Order.ReceiptScheduler.ScheduledDate
-        Dim span1 As TimeSpan = Order.DeliverScheduler.ScheduledDate.GetValueOrDefault() - Date.Today
-        Dim span2 As TimeSpan = Order.ReceiptScheduler.ScheduledDate.GetValueOrDefault() - Date.Today
+        Dim span1 As TimeSpan = Order.DeliverScheduler.ScheduledDate.GetValueOrDefault(Date.Today) - Date.Today
+        Dim span2 As TimeSpan = Order.ReceiptScheduler.ScheduledDate.GetValueOrDefault(Date.Today) - Date.Today
 
         Using db = MySqlFacade.Create(ConnectionInfo.ConnectionString)
             Try
