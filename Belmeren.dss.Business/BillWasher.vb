@@ -214,9 +214,9 @@ Public NotInheritable Class BillWasher
                                 Dim previous As Decimal = previousBalance - previousReceipt
                                 Dim sales As Decimal = row.ToDecimal("sum_sales")
                                 Dim tax As Decimal
-                                ' Tax is added only for Uchizei; in every other case it stays 0.
+                                ' Tax is added only for Outside (外税); in every other case it stays 0.
                                 ' The rate used is the one for the period's end date.
-                                If SystemInfo.TaxType = TaxType.Uchizei Then
+                                If SystemInfo.TaxType = TaxType.Outside Then
                                     tax = Dss.Forms2.Tax.Calculate(sales, Dss.Forms2.Tax.Create(item.Item5).Rate)
                                 End If
                                 ' sum_discount is added with the sign it has in the data.
