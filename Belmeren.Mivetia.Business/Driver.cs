@@ -1951,10 +1951,12 @@ namespace Belmeren.dss.Business
 					  // いいえかキャンセルなら退勤処理中止、フィールドをもとに戻す。
 					  if (ret == 7 || ret == 2)
 					  {
-						  // The backing field is written directly, so no PropertyChanged is
-						  // raised; a view bound to IsAttend keeps showing the unchecked state
-						  // until it is refreshed some other way.
+						  // The backing field is written directly and the change is raised for all
+						  // properties, so a view bound to IsAttend shows the flag checked again,
+						  // while the attendance list, which registers each change of IsAttend,
+						  // does not register the reverted value as a new attendance.
 						  this._IsAttend = true;
+						  this.RaisePropertyChanged(string.Empty);
 						  return false;
 					  }
 				  }
