@@ -65,16 +65,14 @@ namespace Belmeren.Mivetia.Telterio
 
 			sql.AppendLine("from d_delivery_items ddi ");
 			sql.AppendLine("	left join d_denpyou dd ");
-			// is_deleted sits in the join condition, not the where clause. Deleted lines are still
-			// returned, but with no slip, so their slip fields take the coalesce defaults.
-			sql.AppendLine("		on ddi.denpyou_id = dd.id and dd.sakujo_flg = 0 and ddi.is_deleted = 0 ");
+			sql.AppendLine("		on ddi.denpyou_id = dd.id and dd.sakujo_flg = 0 ");
 			sql.AppendLine("	left join d_denpyou_kokyaku ddk ");
 			sql.AppendLine("		on ddk.denpyou_id = dd.id and ddk.order_no = 19 ");
 			sql.AppendLine("	left join d_denpyou_rider ddr ");
 			sql.AppendLine("		on ddr.denpyou_id = dd.id and ddr.rider_order_no = 1 ");
 			sql.AppendLine("	left join item ");
 			sql.AppendLine("		on dd.denpyou_status = item.sub_id and item.id = 3 ");
-			sql.AppendLine("where ddi.received_date between @begin_date and @end_date and ddi.received_id = @received_id; ");
+			sql.AppendLine("where ddi.received_date between @begin_date and @end_date and ddi.received_id = @received_id and ddi.is_deleted = 0; ");
 
 			using (MySqlCommand cmd = new MySqlCommand(sql.ToString()))
 			{
