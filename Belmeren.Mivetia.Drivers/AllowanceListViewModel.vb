@@ -42,10 +42,11 @@ Public NotInheritable Class AllowanceListViewModel
 
     Public Sub New()
 
-        ' Without SystemInfo the list starts empty and _originAllowances stays Nothing, so
-        ' CanUpdate always returns False.
+        ' Without SystemInfo the list and its snapshot start empty, so CanUpdate returns False
+        ' until a row is added.
         If (Not SystemInfo.HasInstance) Then
             _Allowances = New ObservableCollection(Of Allowance)()
+            _originAllowances = New ObservableCollection(Of Allowance)()
             Return
         End If
 

@@ -1,4 +1,5 @@
 Imports Belmeren.dss.Business
+Imports Belmeren.dss.Forms2
 Imports Belmeren.Mivetia.Drivers
 Imports Belmeren.Tests.VB.Forms
 Imports Xunit
@@ -85,6 +86,25 @@ Namespace Drivers
                     Assert.Equal(500D, Allowances.Create().Single(Function(a) a.Name = "DRV新手当").DefaultPrice)
                 End Using
             End Using
+        End Sub
+
+        <Fact>
+        Public Sub AnAllowanceIsAddedToTheListOpenedWithoutTheSystemSettings()
+            DriverData.Prepare()
+            SystemInfo.Terminate()
+            Try
+                Using New AnsweredDialogs("Belmeren.dss.Business.AllowanceListViewModel.Add")
+                    Using viewModel As New AllowanceListViewModel()
+                        viewModel.NewName = "DRV新手当"
+                        viewModel.AddCommand.Execute()
+
+                        Assert.Equal({"DRV新手当"}, viewModel.Allowances.Select(Function(a) a.Name))
+                    End Using
+                End Using
+            Finally
+                ' Reset reloads the settings but leaves the instance flag Terminate cleared.
+                GetType(SystemInfo).GetField("_hasInstance", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, True)
+            End Try
         End Sub
 
         <Fact>
