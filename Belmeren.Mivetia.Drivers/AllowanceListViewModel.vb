@@ -51,6 +51,9 @@ Public NotInheritable Class AllowanceListViewModel
         End If
 
         _Allowances = Global.Belmeren.dss.Business.Allowances.Create()
+        For Each loaded In _Allowances
+            AddNameListener(loaded)
+        Next
         SelectedAllowance = _Allowances.FirstOrDefault()
         ' This load-time snapshot is how Update finds deletions: any Id in it that is no
         ' longer in Allowances is deleted from the master.
@@ -151,8 +154,7 @@ Public NotInheritable Class AllowanceListViewModel
         ' Clearing the name makes CanAdd False until a new name is typed.
         NewName = Nothing
 
-        ' Only rows added through Add get these listeners. Rows loaded in the constructor get
-        ' no Name check here.
+        ' Rows loaded from the master get the same Name check through AddNameListener.
         Dim wpclType = New PropertyChangedWeakEventListener(newAllowance)
 
         wpclType.Add("IsChecked", Sub(sender As Object, e As PropertyChangedEventArgs)
@@ -440,6 +442,9 @@ Public NotInheritable Class AllowanceListViewModel
             ' The list is reloaded before the new snapshot is taken, so the snapshot carries
             ' the Ids of the rows just registered.
             _Allowances = Global.Belmeren.dss.Business.Allowances.Create()
+            For Each loaded In _Allowances
+                AddNameListener(loaded)
+            Next
             RaisePropertyChanged("Allowances")
             _originAllowances = CommonModule.DeepCopy(Allowances)
 
@@ -467,6 +472,33 @@ Public NotInheritable Class AllowanceListViewModel
         Return results.Any
 
     End Function
+
+#End Region
+
+#Region "AddNameListener"
+
+    ' A row loaded from the master gets the Name check Add gives the rows it adds.
+    Private Sub AddNameListener(allowance As Allowance)
+
+        Dim wpclType = New PropertyChangedWeakEventListener(allowance)
+
+        wpclType.Add("Name", Sub(sender As Object, e As PropertyChangedEventArgs)
+                                 If String.IsNullOrEmpty(allowance.Name) Then
+                                     _errors("Allowances") = "手当名は空にできません。"
+                                     MessageBox.Show(_errors("Allowances"), "ドライバー手当管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                 ElseIf Allowances.Where(Function(a) a.Name = allowance.Name).Count > 1 Then
+                                     _errors("Allowances") = "編集した手当名は他で使用中です。"
+                                     MessageBox.Show(_errors("Allowances"), "ドライバー手当管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
+                                 ElseIf Not Allowances.Any(Function(a) String.IsNullOrEmpty(a.Name) OrElse Allowances.Where(Function(o) o.Name = a.Name).Count > 1) Then
+                                     _errors("Allowances") = Nothing
+                                 End If
+
+                                 UpdateCommand.RaiseCanExecuteChanged()
+                             End Sub)
+
+        Me.CompositeDisposable.Add(wpclType)
+
+    End Sub
 
 #End Region
 

@@ -108,6 +108,37 @@ Namespace Drivers
         End Sub
 
         <Fact>
+        Public Sub AnAllowanceOfTheMasterRenamedToANameInUseOrToNothingIsAnError()
+            DriverData.Prepare()
+            ReportData.Execute("insert into m_allowance (allowance_name, calculate_subject_type, default_price, subject_percent, is_tax, is_payment, priority) values ('DRV甲手当', 0, 0, 0, 1, 1, 1), ('DRV乙手当', 0, 0, 0, 1, 1, 2)")
+
+            Using viewModel As New AllowanceListViewModel()
+                viewModel.Allowances.Single(Function(a) a.Name = "DRV乙手当").Name = "DRV甲手当"
+                Assert.Equal("編集した手当名は他で使用中です。", viewModel.Error)
+
+                viewModel.Allowances.First(Function(a) a.Name = "DRV甲手当").Name = ""
+                Assert.Equal("手当名は空にできません。", viewModel.Error)
+            End Using
+        End Sub
+
+        <Fact>
+        Public Sub AnAllowanceRenamedToANameInUseAfterAnUpdateIsAnError()
+            DriverData.Prepare()
+            ReportData.Execute("insert into m_allowance (allowance_name, calculate_subject_type, default_price, subject_percent, is_tax, is_payment, priority) values ('DRV甲手当', 0, 0, 0, 1, 1, 1)")
+            Using New AnsweredDialogs("Belmeren.dss.Business.AllowanceListViewModel.Add", "Belmeren.dss.Business.AllowanceListViewModel.Update")
+                Using viewModel As New AllowanceListViewModel()
+                    viewModel.NewName = "DRV乙手当"
+                    viewModel.AddCommand.Execute()
+                    viewModel.UpdateCommand.Execute()
+
+                    viewModel.Allowances.Single(Function(a) a.Name = "DRV乙手当").Name = "DRV甲手当"
+
+                    Assert.Equal("編集した手当名は他で使用中です。", viewModel.Error)
+                End Using
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AnAllowancesChangedCalculationSubjectIsStored()
             DriverData.Prepare()
             Dim rider = DriverData.AddDriver("DRV43", "手当三郎")
