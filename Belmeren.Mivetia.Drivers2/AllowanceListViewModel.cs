@@ -122,11 +122,12 @@ namespace Belmeren.Mivetia.Drivers2
 
         public AllowanceListViewModel()
         {
-            // Without a SystemInfo instance the list starts empty, and _originAllowances stays
-            // null, so CanUpdate returns false and Add fails at its _originAllowances.Add call.
+            // Without a SystemInfo instance the list and its baseline start empty, so CanUpdate
+            // returns false until a row is added.
             if (!SystemInfo.HasInstance)
             {
                 this.Allowances = new ObservableCollection<Allowance>();
+                this._originAllowances = new ObservableCollection<Allowance>();
             }
             else
             {
@@ -384,8 +385,8 @@ namespace Belmeren.Mivetia.Drivers2
                 return false;
             if (this._originAllowances == null)
                 return false;
-            // With an empty baseline, saving stays disabled even after rows are added, because Add
-            // only appends to a baseline that already exists.
+            // With an empty baseline, saving stays disabled until Add appends a copy of a new row to
+            // it.
             if (!this._originAllowances.Any())
                 return false;
             return true;

@@ -1,6 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Reflection;
+using Belmeren.Database;
 using Belmeren.dss.Forms2;
 using Belmeren.Mivetia.Common;
 using Belmeren.Mivetia.Drivers2;
@@ -100,6 +102,27 @@ namespace Belmeren.Tests.Drivers2
 
             Assert.Equal(last + 1, Convert.ToInt32(Drivers2Testing.Scalar("select priority from m_allowance where allowance_name = 'D2通信手当'")));
             Assert.NotEqual(0, viewModel.Allowances.Single(a => a.Name == "D2通信手当").Id);
+        }
+
+        [Fact]
+        public void AnAllowanceIsAddedToTheListOpenedWithoutTheSystemSettings()
+        {
+            SystemInfo.Terminate();
+            try
+            {
+                var viewModel = new AllowanceListViewModel { OperatorInfo = _operator };
+                viewModel.NewName = "D2通信手当";
+                viewModel.AddCommand.Execute();
+
+                Assert.Equal(new[] { "D2通信手当" }, viewModel.Allowances.Select(a => a.Name));
+            }
+            finally
+            {
+                // Reset reloads the settings (the prefectures only with an instance) but leaves the
+                // instance flag Terminate cleared.
+                typeof(SystemInfo).GetField("_hasInstance", BindingFlags.NonPublic | BindingFlags.Static).SetValue(null, true);
+                using (var db = MySqlFacade.Create(ConnectionInfo.ConnectionString)) SystemInfo.Reset(db);
+            }
         }
 
         [Fact]
