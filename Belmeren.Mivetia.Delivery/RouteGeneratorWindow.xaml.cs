@@ -233,8 +233,8 @@ namespace Belmeren.Mivetia.Delivery
 					ArrivalTime = time.AddHours(restInterval)
 				};
 
-				// The stop's length in minutes is taken from AverageSpeed.
-				schedule.DepartureTime = schedule.ArrivalTime.GetValueOrDefault().AddMinutes(avgSpeed);
+				// The stop's length in minutes is taken from BreakTime.
+				schedule.DepartureTime = schedule.ArrivalTime.GetValueOrDefault().AddMinutes(_viewModel.BreakTime);
 				_viewModel.Instruction.Schedules.Add(schedule);
 				restInterval += _viewModel.RestInterval;
 			}
