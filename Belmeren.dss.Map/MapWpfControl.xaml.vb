@@ -168,6 +168,9 @@ Public NotInheritable Class MapWpfControl
 	Private Sub MapWpfControl_Unloaded(sender As Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded
 		' 表示し続けていると、しばらく後にメモリ使用量が上昇し続けました。
 		' 今後起こり得る不具合を防ぐために、地図コントロールのアンロード時は明示的にオブジェクトを解放するようにします。
+		' A later Unloaded (the control removed and added again, a tab switch) finds the map
+		' already released and leaves it so.
+		If formsHost.Child Is Nothing Then Return
 		Call Clear()
 		' Clear still uses the map controls, so it has to run before they are detached and
 		' disposed.
