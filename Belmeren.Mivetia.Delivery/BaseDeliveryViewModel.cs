@@ -26,6 +26,7 @@ namespace Belmeren.Mivetia.Delivery
         private DateTime? _BeginDate;
         private ConcurrentDictionary<int, bool> _checkeds;
         private ObservableCollection<TDelivery> _Deliveries;
+        private LivetCompositeDisposable _deliveryListeners;
         private DateTime? _EndDate;
         private DataPresenterBase _DataPresenter;
         private bool _IsDisposed;
@@ -100,6 +101,15 @@ namespace Belmeren.Mivetia.Delivery
                     return;
                 _Deliveries = value;
                 RaisePropertyChanged();
+                // The item listeners of the previous list are released, so that an item Filter
+                // returns again is not listened to twice.
+                if (_deliveryListeners != null)
+                {
+                    CompositeDisposable?.Remove(_deliveryListeners);
+                    _deliveryListeners.Dispose();
+                }
+                _deliveryListeners = new LivetCompositeDisposable();
+                CompositeDisposable?.Add(_deliveryListeners);
                 // This only runs for a non-empty list. Assigning null or an empty list leaves the
                 // check map and SelectedDelivery as they were.
                 if (value?.Any() == true)
@@ -118,7 +128,7 @@ namespace Belmeren.Mivetia.Delivery
                         else
                             _checkeds.GetOrAdd(item.OrderId, false);
                         // Listeners are only attached while CompositeDisposable exists, so that
-                        // they are released together with the view model.
+                        // they are released with the next list or together with the view model.
                         if (CompositeDisposable != null)
                         {
                             // The listener keeps the check map in step with the grid. It raises
@@ -135,7 +145,7 @@ namespace Belmeren.Mivetia.Delivery
                                 if (e.PropertyName == nameof(Delivery.DriverInput))
                                     OnChangeIsModified(new EventArgs());
                             });
-                            CompositeDisposable?.Add(lsnr);
+                            _deliveryListeners.Add(lsnr);
                         }
                     }
 

@@ -211,6 +211,21 @@ namespace Belmeren.Tests.Delivery
             Assert.Equal(2, vm.Deliveries.Count);
         }
 
+        [Fact]
+        public void ASlipListedAgainRaisesOneCheckChangePerTick()
+        {
+            var vm = new TwoFilters();
+            var delivery = new SpotDelivery();
+            vm.Deliveries = new ObservableCollection<SpotDelivery> { delivery };
+            vm.Deliveries = new ObservableCollection<SpotDelivery> { delivery };
+            var raised = 0;
+            vm.ChangeIsChecked += (sender, e) => raised++;
+
+            delivery.IsChecked = true;
+
+            Assert.Equal(1, raised);
+        }
+
         /// <summary>Its first filter on a worker waits for the gate and keeps one slip; the others keep all.</summary>
         private sealed class TwoFilters : BaseDeliveryViewModel<SpotDelivery>
         {
