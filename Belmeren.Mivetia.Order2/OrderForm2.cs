@@ -2623,7 +2623,7 @@ public class OrderForm2 : BaseOrderForm2
 
 	private bool ValidateFinishDate()
 	{
-		if (this._order.Status != SlipStatus.Finished || this._order.Status != SlipStatus.Fixed)
+		if (this._order.Status != SlipStatus.Finished && this._order.Status != SlipStatus.Fixed)
 		{
 			return true;
 		}
