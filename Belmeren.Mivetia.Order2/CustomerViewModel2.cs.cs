@@ -1648,6 +1648,8 @@ namespace Belmeren.Mivetia.Order2
 		{
 			if (!SystemInfo.HasInstance) return;
 
+			ClearCommand.RaiseCanExecuteChanged();
+			CopyClientCommand.RaiseCanExecuteChanged();
 			CopyToOrderNoteCommand.RaiseCanExecuteChanged();
 			EditCommand.RaiseCanExecuteChanged();
 			SearchCommand = new RelayCommand(SearchCommand.ExecuteAction, CanExecute);

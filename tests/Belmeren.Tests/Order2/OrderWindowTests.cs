@@ -105,6 +105,21 @@ namespace Belmeren.Tests.Order2
             Assert.Equal(0, vm.CustomerId);
         }
 
+        [Fact]
+        public void MakingTheCustomerReadOnlyDisablesClearAndCopyClient()
+        {
+            var vm = new CustomerViewModel2(_operator);
+            var refreshed = new System.Collections.Generic.List<object>();
+            vm.ClearCommand.CanExecuteChanged += (sender, e) => refreshed.Add(sender);
+            vm.CopyClientCommand.CanExecuteChanged += (sender, e) => refreshed.Add(sender);
+
+            vm.IsReadOnly = true;
+
+            Assert.Contains(vm.ClearCommand, refreshed);
+            Assert.Contains(vm.CopyClientCommand, refreshed);
+            Assert.False(vm.ClearCommand.CanExecute);
+        }
+
         /// <summary>
         /// The same stored customer in every place, pick-up at 10:00 and delivery at 15:00 today, a base price
         /// of 8000 and the driver.
