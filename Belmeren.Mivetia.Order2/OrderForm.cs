@@ -1383,7 +1383,7 @@ namespace Belmeren.Mivetia.Order2
                     , "伝票"
                     , MbYesNo
                     , 0
-                    , "Belmeren.dss.Business.OrderForm.OnClosing");
+                    , "Belmeren.dss.Business.OrderForm.ChangeToWait");
 
             return result != IdNo && result != IdCancel;
         }

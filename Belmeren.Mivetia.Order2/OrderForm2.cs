@@ -1089,7 +1089,7 @@ public class OrderForm2 : BaseOrderForm2
 	/// </summary>
 	private bool ChangeToWaitMessage()
 	{
-		int num = NativeMethods.SHMessageBoxCheck(base.Handle, "入力内容をクリアして、待機状態となります。\nよろしいですか?", "伝票", 4, 0, "Belmeren.dss.Business.OrderForm.OnClosing");
+		int num = NativeMethods.SHMessageBoxCheck(base.Handle, "入力内容をクリアして、待機状態となります。\nよろしいですか?", "伝票", 4, 0, "Belmeren.dss.Business.OrderForm.ChangeToWait");
 		return num != 7 && num != 2;
 	}
 

@@ -234,6 +234,25 @@ Namespace Order2
         End Sub
 
         <Fact>
+        Public Sub SilencingTheCloseQuestionStillAsksBeforeClearingTheSlip()
+            ' As by a user who ticked "don't show again" when closing the slip.
+            Using New AnsweredDialogs("Belmeren.dss.Business.OrderForm.OnClosing")
+                For Each slip As Belmeren.Mivetia.Order2.BaseOrderForm2 In {New Belmeren.Mivetia.Order2.OrderForm(), New Belmeren.Mivetia.Order2.OrderForm2()}
+                    Dim client = Unique("依頼")
+                    OpenSlip(slip, Sub(form)
+                        Press(form, 1)
+                        Fill(form, "cstClient", client, "0312345678", "架空町1-1")
+
+                        Dim captions = Press(form, 1, DialogResult.No)
+
+                        Assert.Equal({"伝票"}, captions)
+                        Assert.Equal(client, Find(Of ExGcTextBox)(Find(Of CustomerControl)(form, "cstClient"), "txtCustomerName").Text)
+                    End Sub)
+                Next
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AnInterruptOrderIsFinishedOnItsRegistrationDate()
             Dim client = Unique("依頼")
             OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(True), Sub(form)
