@@ -1250,10 +1250,9 @@ namespace Belmeren.Mivetia.Order2
         }
 
         /// <summary>
-        /// Resets the form to the wait state. _order is cleared first, even when the user declines,
-        /// so later code never finds a null order. The prompt is skipped while _isInit is set,
-        /// which happens on the first load and after a successful registration. Declining keeps the
-        /// screen but still sets the edit type to insert.
+        /// Resets the form to the wait state. _order is cleared only when the user agrees, so
+        /// declining keeps the screen and the slip it shows. The prompt is skipped while _isInit is
+        /// set, which happens on the first load and after a successful registration.
         /// </summary>
         public override void ChangeToWait()
         {
@@ -1261,14 +1260,14 @@ namespace Belmeren.Mivetia.Order2
             {
                 SuspendLayout();
 
-                // SQL生成のため、処理の最初でオブジェクトNULLを回避するために作っている
-                _order.Clear();
-
-                //　編集状態をデフォルトに戻す
-                _editType = EditType.Add;
-
                 if (_isInit || ChangeToWaitMessage())
                 {
+                    // SQL生成のため、処理の最初でオブジェクトNULLを回避するために作っている
+                    _order.Clear();
+
+                    //　編集状態をデフォルトに戻す
+                    _editType = EditType.Add;
+
                     tmrRegist.Enabled = false;
 
                     dateAccount.ReadOnly = true;

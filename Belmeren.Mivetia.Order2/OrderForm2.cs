@@ -997,19 +997,19 @@ public class OrderForm2 : BaseOrderForm2
 	}
 
 	/// <summary>
-	/// Returns the screen to its empty waiting state. The slip data is cleared before the prompt,
-	/// so choosing No leaves _order empty while the controls still show the old values. The prompt
-	/// is skipped on first load and after a successful registration.
+	/// Returns the screen to its empty waiting state. The slip data is cleared only once the prompt
+	/// is answered Yes, so choosing No keeps _order with the values the controls still show. The
+	/// prompt is skipped on first load and after a successful registration.
 	/// </summary>
 	public override void ChangeToWait()
 	{
 		try
 		{
 			this.SuspendLayout();
-			this._order.Clear();
-			this._editType = EditType.Add;
 			if (this._isInit || this.ChangeToWaitMessage())
 			{
+				this._order.Clear();
+				this._editType = EditType.Add;
 				this.tmrRegist.Enabled = false;
 				this.dateAccount.ReadOnly = true;
 				((Control)this.dateAccount).BackColor = System.Drawing.Color.AliceBlue;

@@ -253,6 +253,19 @@ Namespace Order2
         End Sub
 
         <Fact>
+        Public Sub DecliningToClearKeepsTheSlipBeingEntered()
+            For Each slip As Belmeren.Mivetia.Order2.BaseOrderForm2 In {New Belmeren.Mivetia.Order2.OrderForm(), New Belmeren.Mivetia.Order2.OrderForm2()}
+                OpenSlip(slip, Sub(form)
+                    Press(form, 1)
+
+                    Press(form, 1, DialogResult.No)
+
+                    Assert.Equal(Belmeren.Mivetia.Common.SlipStatus.Accepted, form.Status)
+                End Sub)
+            Next
+        End Sub
+
+        <Fact>
         Public Sub AnInterruptOrderIsFinishedOnItsRegistrationDate()
             Dim client = Unique("依頼")
             OpenSlip(New Belmeren.Mivetia.Order2.OrderForm(True), Sub(form)
