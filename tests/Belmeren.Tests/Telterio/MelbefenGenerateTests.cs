@@ -295,7 +295,7 @@ namespace Belmeren.Tests.Telterio
 
         /// <summary>
         /// The delete button's deletion (the lines the grid shows, checked and not registered): the checked lines are
-        /// marked deleted.
+        /// marked deleted, and the next search no longer lists them.
         /// </summary>
         [Fact]
         public void DeletingMarksTheCheckedLinesDeleted()
@@ -311,19 +311,6 @@ namespace Belmeren.Tests.Telterio
 
             Assert.Equal(1L, Convert.ToInt64(Scalar("select is_deleted from d_delivery_items where order_number = 'TLT-1002'")));
             Assert.Equal(0L, Convert.ToInt64(Scalar("select sum(is_deleted) from d_delivery_items where order_number = 'TLT-1001'")));
-        }
-
-        /// <summary>A line deleted is no longer listed by the next search.</summary>
-        [Fact]
-        public void ADeletedLineIsNoLongerListed()
-        {
-            var viewModel = Import();
-            GenerateAndSearch(viewModel);
-            foreach (var item in viewModel.DeliveryItems)
-            {
-                item.IsChecked = item.OrderNumber == "TLT-1002";
-            }
-            MelbefenDeliveryItems.Delete(viewModel.DeliveryItems, SignedIn.OperatorId);
 
             viewModel.SearchCommand.Execute();
 
