@@ -1559,6 +1559,7 @@ public class OrderForm2 : BaseOrderForm2
 		base.SetControls(account, client, deliver, payment, receipt);
 		this.AddPageButtons(this.btn06, this.btn05, this.btn07);
 		this._mediator.AddFunctionButtons(this.btn01, this.btn02, this.btn03, this.btn04, this.btn05, this.btn06, this.btn07, this.btn08, this.btn09, this.btn10, this.btn11, this.btn12);
+		this.AddMapButton(this.btn03);
 	}
 
 	protected override void SetControlsVisibled(bool visible)

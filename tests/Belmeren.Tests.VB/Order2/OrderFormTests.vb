@@ -78,9 +78,9 @@ Namespace Order2
         End Function
 
         ''' <summary>The slip showing an order, as the order list opens it.</summary>
-        Private Shared Function Slip(ByVal orderId As Integer) As Form
+        Private Shared Function Slip(Of T As {Belmeren.Mivetia.Order2.BaseOrderForm2, New})(ByVal orderId As Integer) As T
             Dim orders = New OrderSearcher With {.OrderId = orderId}.GetCollection()
-            Return New Belmeren.Mivetia.Order2.OrderForm With {.OriginOrders = orders, .FilteredInOrders = New System.Collections.ObjectModel.ObservableCollection(Of OrderRow)(orders), .Current = orders.Single()}
+            Return New T With {.OriginOrders = orders, .FilteredInOrders = New System.Collections.ObjectModel.ObservableCollection(Of OrderRow)(orders), .Current = orders.Single()}
         End Function
 
         Private Shared Function OrderOf(ByVal client As String) As Integer
@@ -220,16 +220,36 @@ Namespace Order2
             Dim orderId = OrderOf(client)
 
             Execute("update d_denpyou set denpyou_status = 20 where id = @p0", orderId)
-            OpenSlip(DirectCast(Slip(orderId), Belmeren.Mivetia.Order2.OrderForm), Sub(form)
+            OpenSlip(Slip(Of Belmeren.Mivetia.Order2.OrderForm)(orderId), Sub(form)
                 Assert.False(Find(Of FunctionButton)(form, "btn09").Enabled)
             End Sub)
 
             Execute("update d_denpyou set denpyou_status = 10 where id = @p0", orderId)
-            OpenSlip(DirectCast(Slip(orderId), Belmeren.Mivetia.Order2.OrderForm), Sub(form)
+            OpenSlip(Slip(Of Belmeren.Mivetia.Order2.OrderForm)(orderId), Sub(form)
                 Dim captions = Press(form, 9, DialogResult.Yes)
 
                 Assert.Contains("削除確認", captions)
                 Assert.Equal(1, CInt(Scalar("select sakujo_flg from d_denpyou where id = @p0", orderId)))
+            End Sub)
+        End Sub
+
+        <Fact>
+        Public Sub TheSecondSlipShowsAFinishedOrderAndWillNotFixItWithoutTheDeliveryFinishDate()
+            Dim client = Unique("依頼")
+            OpenSlip(New Belmeren.Mivetia.Order2.OrderForm2(), Sub(form)
+                EnterCustomers(form, client, Unique("荷届"))
+                PriceAndRegister(form)
+            End Sub)
+            Dim orderId = OrderOf(client)
+
+            Execute("update d_denpyou set denpyou_status = 50 where id = @p0", orderId)
+            OpenSlip(Slip(Of Belmeren.Mivetia.Order2.OrderForm2)(orderId), Sub(form)
+                Assert.Equal(client, Find(Of ExGcTextBox)(Find(Of CustomerControl)(form, "cstClient"), "txtCustomerName").Text)
+
+                Dim captions = Press(form, 11, DialogResult.Yes)
+
+                Assert.Equal({"完了日時の検証"}, captions)
+                Assert.Equal(50, CInt(Scalar("select denpyou_status from d_denpyou where id = @p0", orderId)))
             End Sub)
         End Sub
 
