@@ -44,9 +44,9 @@ Namespace Order
             Return CInt(Scalar("select id from m_kokyaku where kokyaku_code = @p0", code))
         End Function
 
-        ''' <summary>The customer with the id (the MileBex sheets name their clients by id), made if missing.</summary>
+        ''' <summary>The customer with the id (the MileBex sheets name their clients by id), made in place of any customer holding the id.</summary>
         Private Shared Sub CustomerWithId(id As Integer, name As String)
-            Execute("insert ignore into m_kokyaku (id, kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, juusho3, shiten_mei, busho_mei, account_id, shiharai_houhou_id, shime_bi, shiharai_bi, shiharai_site, furikomi_id, shuuryou_houkoku_umu_flg, sakujo_flg) values (@p0, @p1, @p2, '', 13, '千代田区1-1', '', '', '', @p0, 2, 20, 30, 1, 0, 0, 0)", id, "MB" & id.ToString("D6"), name)
+            Execute("replace into m_kokyaku (id, kokyaku_code, kokyaku_mei, kokyaku_mei_kana, juusho1_id, juusho2, juusho3, shiten_mei, busho_mei, account_id, shiharai_houhou_id, shime_bi, shiharai_bi, shiharai_site, furikomi_id, shuuryou_houkoku_umu_flg, sakujo_flg) values (@p0, @p1, @p2, '', 13, '千代田区1-1', '', '', '', @p0, 2, 20, 30, 1, 0, 0, 0)", id, "MB" & id.ToString("D6"), name)
         End Sub
 
         ''' <summary>The fare pattern with the name (made once); returns its id.</summary>
