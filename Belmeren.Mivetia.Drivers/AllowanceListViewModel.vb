@@ -154,32 +154,17 @@ Public NotInheritable Class AllowanceListViewModel
         ' Clearing the name makes CanAdd False until a new name is typed.
         NewName = Nothing
 
-        ' Rows loaded from the master get the same Name check through AddNameListener.
         Dim wpclType = New PropertyChangedWeakEventListener(newAllowance)
 
         wpclType.Add("IsChecked", Sub(sender As Object, e As PropertyChangedEventArgs)
                                       RaiseCanExecuteChanged()
                                   End Sub)
-        wpclType.Add("Name", Sub(sender As Object, e As PropertyChangedEventArgs)
-                                 If String.IsNullOrEmpty(newAllowance.Name) Then
-                                     _errors("Allowances") = "手当名は空にできません。"
-                                     MessageBox.Show(_errors("Allowances"), "ドライバー手当管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
-                                 ElseIf Allowances.Where(Function(a) a.Name = newAllowance.Name).Count > 1 Then
-                                     _errors("Allowances") = "編集した手当名は他で使用中です。"
-                                     MessageBox.Show(_errors("Allowances"), "ドライバー手当管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
-                                 ElseIf Not Allowances.Any(Function(a) String.IsNullOrEmpty(a.Name) OrElse Allowances.Where(Function(o) o.Name = a.Name).Count > 1) Then
-                                     ' Another row may still hold an empty or shared name, so the
-                                     ' error is kept until every row is valid.
-                                     _errors("Allowances") = Nothing
-                                 End If
-
-                                 ' UpdateCommand is asked again after every Name change so
-                                 ' CanUpdate reads the current Error.
-                                 UpdateCommand.RaiseCanExecuteChanged()
-                             End Sub)
 
         ' The listener is disposed together with the view model.
         Me.CompositeDisposable.Add(wpclType)
+
+        ' The Name check, as the rows loaded from the master get it.
+        AddNameListener(newAllowance)
 
         RaiseCanExecuteChanged()
 
@@ -477,7 +462,7 @@ Public NotInheritable Class AllowanceListViewModel
 
 #Region "AddNameListener"
 
-    ' A row loaded from the master gets the Name check Add gives the rows it adds.
+    ' The Name check of a row, added by Add or loaded from the master.
     Private Sub AddNameListener(allowance As Allowance)
 
         Dim wpclType = New PropertyChangedWeakEventListener(allowance)
@@ -490,9 +475,13 @@ Public NotInheritable Class AllowanceListViewModel
                                      _errors("Allowances") = "編集した手当名は他で使用中です。"
                                      MessageBox.Show(_errors("Allowances"), "ドライバー手当管理", MessageBoxButton.OK, MessageBoxImage.Exclamation)
                                  ElseIf Not Allowances.Any(Function(a) String.IsNullOrEmpty(a.Name) OrElse Allowances.Where(Function(o) o.Name = a.Name).Count > 1) Then
+                                     ' Another row may still hold an empty or shared name, so the
+                                     ' error is kept until every row is valid.
                                      _errors("Allowances") = Nothing
                                  End If
 
+                                 ' UpdateCommand is asked again after every Name change so
+                                 ' CanUpdate reads the current Error.
                                  UpdateCommand.RaiseCanExecuteChanged()
                              End Sub)
 
